@@ -1,0 +1,18 @@
+''' <summary>
+''' Members take implicit values from zero; inserting one renumbers later members.
+''' </summary>
+Public Enum BarcodePrintCase
+    来料记录打印_DII
+    来料记录打印_DII_批量
+    来料包装标签打印
+    来料包装标签打印_V2
+End Enum
+Public Enum enTouchSelectItem
+    生产线退回
+End Enum
+Public Enum ucDeliveryContent_Usage
+    ShowDeliveryAllContent
+    ShowDeliveryOnWay
+    ShowDeliveryOnWay_For_Selection
+    ShowDeliveryOnWay_For_Selection_AW
+End Enum

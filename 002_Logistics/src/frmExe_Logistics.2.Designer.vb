@@ -1,0 +1,55 @@
+Partial Class frmExe_Logistics
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    Friend WithEvents cbbItemIncome As C1.Win.C1Ribbon.C1Ribbon
+    Friend WithEvents RibbonApplicationMenu1 As C1.Win.C1Ribbon.RibbonApplicationMenu
+    Friend WithEvents RibbonConfigToolBar1 As C1.Win.C1Ribbon.RibbonConfigToolBar
+    Friend WithEvents RibbonQat1 As C1.Win.C1Ribbon.RibbonQat
+    Friend WithEvents rtItemIncome As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents rbDII_Refresh As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup11 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbQueryWeek As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbQueryMonth As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator5 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents txtQueryFilter As C1.Win.C1Ribbon.RibbonTextBox
+    Friend WithEvents rbQuery As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rtDII As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RibbonGroup13 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbAcceptSupplierIncome As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbAcceptSupplierIncomeAndLabel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rtOuterWork As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RibbonGroup2 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rtReturn As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RibbonGroup3 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents cdtDII As C1.Win.C1Command.C1DockingTab
+    Friend WithEvents tpDII As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents fgII As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents RibbonGroup1 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbDII_Label_It As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbToBeCheck As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbReprintLabel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbDII_Out_Register As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbQueryDII_ToBe_Out As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbQueryDII_OutIng As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbDII_Out_Done As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbQueryDII_OutDone As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbAcceptDIIOnWay As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator1 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents rbDeleteDII_ByLogis As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonBottomToolBar1 As C1.Win.C1Ribbon.RibbonBottomToolBar
+    Friend WithEvents RibbonTopToolBar1 As C1.Win.C1Ribbon.RibbonTopToolBar
+    Friend WithEvents rbQueryMonthPre As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup5 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbSetItAccepted As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbSettleInWarehouse As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbQueryMonthRecentThree As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rtOnway As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RibbonGroup6 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RibbonGroup4 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbDII_Query_OnWay As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents tpOnway As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents C1SplitContainer1 As C1.Win.C1SplitContainer.C1SplitContainer
+    Friend WithEvents C1SplitterPanel1 As C1.Win.C1SplitContainer.C1SplitterPanel
+    Friend WithEvents fgOnWay As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents C1SplitterPanel3 As C1.Win.C1SplitContainer.C1SplitterPanel
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmLogisIncomeManage
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    Friend WithEvents rbReworkStart As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup17 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbQueryDSII_ToBeIQC As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup3 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbII_IQC As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbDII_IQCResult As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbReworkDoneWSS As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents dtpDSII_Rework As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents fgII_Rework As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents dtpDSII_IQC As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents fgII_IQC As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents rtNGReview As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RibbonGroup18 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbQueryDSII_NGReview As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents dtpDSII_Review As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents RibbonGroup19 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbII_NG_Review As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents fgII_Review As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents rbQueryDSII_IQC_Done As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator9 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RibbonGroup20 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbPrintDII_Onway As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbQuerySupplierOnWayRecentAccept As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbQueryDSII_NGReview_DoneRecent As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbQueryDSII_ReworkDone As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rtOuterJob As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RibbonGroup7 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbOuterSendOut As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbOuter_DII As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents dtpOuterJob As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents fgII_Outer As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents RibbonGroup201 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbPrintDII As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup2 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbOuterDIIQuery_Outering As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbOuterDIIQuery_OuteringDone As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbItemIncomeNew_Rework As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup5 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbItemIncomeModify_Rework As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbItemIncomeDelete_Rework As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup51 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbItemIncomeNew_Outer As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbItemIncomeModify_Outer As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbItemIncomeDelete_Outer As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup202 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbPrintDII_Rework As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup203 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbPrintDII_Outer As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonButton6 As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonButton7 As C1.Win.C1Ribbon.RibbonButton
+End Class

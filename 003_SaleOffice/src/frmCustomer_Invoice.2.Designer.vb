@@ -1,0 +1,60 @@
+Partial Class frmCustomer_Invoice
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents scInvoice_Main As System.Windows.Forms.SplitContainer
+    Friend WithEvents txtRemark As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents rbZeng As System.Windows.Forms.RadioButton
+    Friend WithEvents rbNormal As System.Windows.Forms.RadioButton
+    Friend WithEvents txtNo As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents dtpDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents scInvoice_Body As System.Windows.Forms.SplitContainer
+    Friend WithEvents dgvSII As System.Windows.Forms.DataGridView
+    Friend WithEvents lblContent As System.Windows.Forms.Label
+    Friend WithEvents ssInvoice_item As System.Windows.Forms.StatusStrip
+    Friend WithEvents ttssSIICount As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tssSum As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tssTotalNoTax As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tssTax As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tssTotal As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents scInvoice_Suppliment As System.Windows.Forms.SplitContainer
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents ssSV As System.Windows.Forms.StatusStrip
+    Friend WithEvents tssSVSum As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ssSV_CII As System.Windows.Forms.StatusStrip
+    Friend WithEvents tssSUM2 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents btnSave As System.Windows.Forms.Button
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents cmCII As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmSII_PV As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmSV As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents 登记ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 登记所选行ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 登记所有行ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents rbAbroad As System.Windows.Forms.RadioButton
+    Friend WithEvents cboC As System.Windows.Forms.ComboBox
+    Friend WithEvents cboCF As System.Windows.Forms.ComboBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmiLocateSV As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmiRegisterNewRow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiRegisterNewRow_Many As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiRegisterNewRow_All As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmiAddExtraSV As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tssCurrency As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents txtMaxInvoiceValue As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents tsmDeleteCII As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtCustomerFilter As System.Windows.Forms.TextBox
+    Friend WithEvents txtCFFilter As System.Windows.Forms.TextBox
+    Friend WithEvents tsmiRegisterByLimit_Combine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiRegisterByLimit_Rows As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+
+End Class

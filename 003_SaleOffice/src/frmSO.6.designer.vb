@@ -1,0 +1,4 @@
+Partial Class frmSO
+    Inherits System.Windows.Forms.Form
+
+End Class
