@@ -43,13 +43,13 @@ Partial Public Class Ac_Book
                        " Where OverDaysTable.Quality_Days - DateDiff(day,LotDate,GetDate()) Between 0 And 30 And A.Status_id=101 Group By A.Item_ID) As I_NearlyOver" &
                        " On I.Item_ID=I_NearlyOver.Item_ID " &
                        " Inner Join Item On Item.Item_ID=I.Item_ID " &
-                       " Where 1=1 And " & SQL_Item_Filter(Filter, False) &
+                       " Where 1=1 And " & t_Item.SQL_Item_Filter(Filter, False) &
                        " Union " & vbCrLf &
                        " Select Item.Item_ID,Item As 物料编码,Item_Name As 名称,Item_Spec2 As 规格 ,Item_Unit As 单位, Item.Quality_Guarantee_Days As 质保天数," &
                        " 0 As 库存,0 As 接近过期库存,0 As 过期库存, 0 As Inv_Value  From " &
                        " Item " &
                        " Inner Join #III On Item.Item_ID=#III.Item_ID " &
-                       " And " & SQL_Item_Filter(Filter, False)
+                       " And " & t_Item.SQL_Item_Filter(Filter, False)
                 Else
 
                     Dim InvGood As String = "Select Isnull(WMRO.No,99999) As No, VI.Item_ID,Item As 物料编码,Item_Name As 名称,Item_Spec2 As 规格, Item_Unit As 单位,Item.Quality_Guarantee_Days As 质保天数,Inv As 库存, OverThreeMonthsInv As 超三个月库存, NearlyOverInv As 接近过期库存, OverInv As 过期库存, BadInv As 不合格数, BackInv As 备品数,SafeInv.Safe_Abso_Max As 最高安全库存,SafeInv.Safe_Abso_Min As 最低安全库存  From #InvItem As VI " & vbCrLf &
@@ -88,7 +88,7 @@ Partial Public Class Ac_Book
                                    " Inner Join Item On Item.Item_ID=VI.Item_ID " &
                                    " Left Join WMRO On WMRO.Item_ID = Item.Item_ID And WMRO.Bu_ID=" & Bu.ID & " And WMRO.Ac_Book_Type_ID=1" &
                                    " Left Join SafeInv On VI.Item_ID=SafeInv.Item_ID And SafeInv.Cal_Type=1 And SafeInv.Deleted=0 And SafeInv.Deleted_Time Is Null " &
-                                   " Where 1=1 And " & SQL_Item_Filter(Filter, False) &
+                                   " Where 1=1 And " & t_Item.SQL_Item_Filter(Filter, False) &
                                    " Union " & vbCrLf &
                                    " Select (Case When WMRO.No Is null Then 99999+99999 Else WMRO.No+99999 End) As No, Item.Item_ID,Item,Item_Name,Item_Spec2,Item_Unit As 单位,Item.Quality_Guarantee_Days As 质保天数," &
                                    " 0 As 库存, Null As 超三个月库存,Null As 接近过期库存, NULL As 过期库存,NULL As 不合格数,NULL As 备品数,SafeInv.Safe_Abso_Max 最高安全库存,SafeInv.Safe_Abso_Min 最低安全库存  From " &
@@ -96,7 +96,7 @@ Partial Public Class Ac_Book
                                    " Inner Join #III On Item.Item_ID=#III.Item_ID " &
                                    " Left Join WMRO On WMRO.Item_ID = Item.Item_ID And WMRO.Bu_ID=" & Bu.ID & " And WMRO.Ac_Book_Type_ID=1" &
                                    " Left Join SafeInv On Item.Item_ID=SafeInv.Item_ID And SafeInv.Cal_Type=1 And SafeInv.Deleted=0 And SafeInv.Deleted_Time Is Null " &
-                                   " Where  " & SQL_Item_Filter(Filter, False)
+                                   " Where  " & t_Item.SQL_Item_Filter(Filter, False)
 
                     InvGood = "Select Item_ID,物料编码,名称,规格, 单位,质保天数,库存,最高安全库存,最低安全库存,超三个月库存,接近过期库存,过期库存,不合格数,备品数 From (" & InvGood & ") As XXX Order By No" &
                                 " Offset " & PageNi & " Rows Fetch Next " & NumberInPage & " Rows Only "
@@ -253,14 +253,14 @@ Partial Public Class Ac_Book
                                    " Group By A.Item_ID) As BackInv On VI.Item_ID=BackInv.Item_ID " &
                                    " Inner Join Item On Item.Item_ID=VI.Item_ID " &
                                    " Left Join WMRO On WMRO.Item_ID = Item.Item_ID And WMRO.Bu_ID=" & Bu.ID & " And WMRO.Ac_Book_Type_ID=1" &
-                                   " Where 1=1 And " & SQL_Item_Filter(Filter, False) & " And Item.Item_Type_ID=4" &
+                                   " Where 1=1 And " & t_Item.SQL_Item_Filter(Filter, False) & " And Item.Item_Type_ID=4" &
                                    " Union " & vbCrLf &
                                    " Select (Case When WMRO.No Is null Then 99999+99999 Else WMRO.No+99999 End) As No, Item.Item_ID,Item,Item_Name,Item_Spec2,Item_Unit As 单位,Item.Quality_Guarantee_Days As 质保天数," &
                                    " 0 As 库存,Null As 接近过期库存, NULL As 过期库存   From " &
                                    " Item " &
                                    " Inner Join #III On Item.Item_ID=#III.Item_ID " &
                                    " Left Join WMRO On WMRO.Item_ID = Item.Item_ID And WMRO.Bu_ID=" & Bu.ID & " And WMRO.Ac_Book_Type_ID=1" &
-                                   " Where  " & SQL_Item_Filter(Filter, False) & " And Item.Item_Type_ID=4"
+                                   " Where  " & t_Item.SQL_Item_Filter(Filter, False) & " And Item.Item_Type_ID=4"
 
                     InvGood = "Select Item_ID,物料编码,名称,规格, 单位,质保天数,库存,接近过期库存,过期库存 From (" & InvGood & ") As XXX Order By No"
 
@@ -332,7 +332,7 @@ Partial Public Class Ac_Book
                                    " Group By A.Item_ID) As BackInv On VI.Item_ID=BackInv.Item_ID " &
                                    " Inner Join Item On Item.Item_ID=VI.Item_ID " &
                                    " Left Join WMRO On WMRO.Item_ID = Item.Item_ID And WMRO.Bu_ID=" & Bu.ID & " And WMRO.Ac_Book_Type_ID=1" &
-                                   " Where 1=1 And " & SQL_Item_Filter(Filter, False) &
+                                   " Where 1=1 And " & t_Item.SQL_Item_Filter(Filter, False) &
                                    " Union " & vbCrLf &
                                    " Select (Case When WMRO.No Is null Then 99999+99999 Else WMRO.No+99999 End) As No, Item.Item_ID,Item,Item_Name,Item_Spec2,Item_Unit As 单位,Item.Quality_Guarantee_Days As 质保天数," &
                                    " 0 As 库存,Null As 接近过期库存, NULL As 过期库存   From " &
@@ -340,7 +340,7 @@ Partial Public Class Ac_Book
                                    " Inner Join #III On Item.Item_ID=#III.Item_ID " &
                                    " Inner Join Bu_Half On Bu_Half.Item_ID=#III.Item_ID And Bu_Half.Bu_ID=" & Bu.ID & " " &
                                    " Left Join WMRO On WMRO.Item_ID = Item.Item_ID And WMRO.Bu_ID=" & Bu.ID & " And WMRO.Ac_Book_Type_ID=1" &
-                                   " Where  " & SQL_Item_Filter(Filter, False)
+                                   " Where  " & t_Item.SQL_Item_Filter(Filter, False)
 
                     InvGood = "Select Item_ID,物料编码,名称,规格, 单位,质保天数,库存,接近过期库存,过期库存 From (" & InvGood & ") As XXX Order By No"
 

@@ -3,6 +3,25 @@ Imports DataControl
 Public Class ERP_RALDATEC
     Public Shared RALDATECGroup As Group
     Public Shared RALDATEC As Company
+    ''' <summary>
+    ''' SHB and SHBGroup are the other names of RALDATEC and RALDATECGroup (see ERP_SHB).
+    ''' </summary>
+    Public Shared Property SHB As Company
+        Get
+            Return RALDATEC
+        End Get
+        Set(value As Company)
+            RALDATEC = value
+        End Set
+    End Property
+    Public Shared Property SHBGroup As Group
+        Get
+            Return RALDATECGroup
+        End Get
+        Set(value As Group)
+            RALDATECGroup = value
+        End Set
+    End Property
     Public Shared FC As t_Financial_Center
     Public Shared theBu As Bu
     Public Shared theRole As Role

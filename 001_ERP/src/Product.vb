@@ -620,7 +620,11 @@ Imports DataControl
     End Function
 
     Public Sub CreatePS_Table(ByVal T As SqlClient.SqlTransaction, ByVal V As PS_Version)
-
+        DC.T_ExecuteNonQuery(T, "Create Table [" & V.PS_Table & "] (ID int IDENTITY(1,1) Primary Key, ParentRowID int, PIV_ID int, CIV_ID int, Quantity real,OrderID smallint,Remark Text, Unit nvarchar(10), Unit2 nvarchar(10),UnitExchange float,Qty2 real)")
+        DC.T_ExecuteNonQuery(T, My.Resources.TR_PS_Drop.Replace("#TableName", V.PS_Table))
+        For Each TR As String In New String() {My.Resources.TR_PS_Insert, My.Resources.TR_PS_Update, My.Resources.TR_PS_Delete}
+            DC.T_ExecuteNonQuery(T, TR.Replace("#TableName", V.PS_Table).Replace("#PS_ID", V.ID))
+        Next
     End Sub
 
     Public Sub UpdateItemID()

@@ -15,7 +15,7 @@ Partial Public Class frmCustomer_Invoice
                 Dim Customer_ID As Integer = cboC.SelectedValue
                 '-------------------
                 '-------------------
-                Cu = GetCustomer(Customer_ID)
+                Cu = SHB.GetCustomer(Customer_ID)
                 '-------------------
                 Bu.Bind_Combo_Customer_Facility(cboCF, cboC.SelectedValue, "")
                 ' Called directly so facility-dependent state is refreshed after the facility list

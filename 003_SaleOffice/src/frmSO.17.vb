@@ -60,7 +60,7 @@ Partial Public Class frmSO
     End Sub
 
     Private Sub rbMR_ByProduct_Click(sender As System.Object, e As System.EventArgs) Handles rbMR_ByProduct.Click
-        If Check_Permit(t_FM_Fun.en_Fun.月报表, iBu) = False Then Exit Sub
+        If SHB.Check_Permit(t_FM_Fun.en_Fun.月报表, iBu) = False Then Exit Sub
         If fgMR.Row <= fgMR.Rows.Fixed Then Exit Sub
         If fgMR.Col <= 0 Then Exit Sub
         If SaleReport = t_Sale_Report.SaleReportType.SR_ByCF_Spec Then
@@ -170,7 +170,7 @@ Partial Public Class frmSO
     Private Sub rbInvTM_Click(sender As System.Object, e As System.EventArgs) Handles rbInvTM.Click
         Dim iY As Integer = Me.dpInvTM.Value.Year
         Dim iM As Integer = Me.dpInvTM.Value.Month
-        If Check_Permit(t_FM_Fun.en_Fun.月报表, iBu, , , , True) Then
+        If SHB.Check_Permit(t_FM_Fun.en_Fun.月报表, iBu, , , , True) Then
             Cal_And_Show_Report_Inv_Too_Much_CF(iY, iM)
         End If
     End Sub
@@ -217,7 +217,7 @@ Partial Public Class frmSO
     Private Sub rbInvTM_Combine_Click(sender As Object, e As System.EventArgs) Handles rbInvTM_Combine.Click
         Dim iY As Integer = Me.dpInvTM.Value.Year
         Dim iM As Integer = Me.dpInvTM.Value.Month
-        If Check_Permit(t_FM_Fun.en_Fun.月报表, iBu, , , , True) Then
+        If SHB.Check_Permit(t_FM_Fun.en_Fun.月报表, iBu, , , , True) Then
             Cal_And_Show_Report_Inv_Too_Much_CF_Combine(iY, iM)
         End If
     End Sub
@@ -256,7 +256,7 @@ Partial Public Class frmSO
     End Sub
 
     Private Sub rbSR_Company_Click(sender As Object, e As System.EventArgs) Handles rbSR_Company.Click
-        If Check_Permit(t_FM_Fun.en_Fun.月报表, iBu, , , , True) Then
+        If SHB.Check_Permit(t_FM_Fun.en_Fun.月报表, iBu, , , , True) Then
             Dim f As New frmSR()
             f.Ini(Me.AW, Me.Wa)
             f.Ini_Date(Ye, Mo)
@@ -267,7 +267,7 @@ Partial Public Class frmSO
     End Sub
 
     Private Sub rbSR_Companys_Click(sender As Object, e As System.EventArgs) Handles rbSR_Companys.Click
-        If Check_Permit(t_FM_Fun.en_Fun.月报表, iBu, , , , True) Then
+        If SHB.Check_Permit(t_FM_Fun.en_Fun.月报表, iBu, , , , True) Then
             Dim f As New frmSR()
             f.Ini(Me.AW, Me.Wa)
             f.Ini_Date(Ye, Mo)

@@ -94,7 +94,7 @@ Partial Public Class frmSO
     Private Sub rbPreMonth_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbPreMonth.Click
         ' Both branches step the month the same way, so the month changes whatever Check_Permit
         ' returns.
-        If Check_Permit(ERP.t_FM_Fun.en_Fun.销售办公室, iBu, "", 0, 0, True) Then
+        If SHB.Check_Permit(ERP.t_FM_Fun.en_Fun.销售办公室, iBu, "", 0, 0, True) Then
             Dim Y As Integer = GetLM_Ye(Ye, Mo)
             Dim M As Integer = GetLM_Mo(Ye, Mo)
             Ye = Y : Mo = M
@@ -109,7 +109,7 @@ Partial Public Class frmSO
     End Sub
 
     Private Sub rbNextMonth_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbNextMonth.Click
-        If Check_Permit(ERP.t_FM_Fun.en_Fun.销售办公室, iBu, "", 0, 0, True) Then
+        If SHB.Check_Permit(ERP.t_FM_Fun.en_Fun.销售办公室, iBu, "", 0, 0, True) Then
             Dim Y As Integer = GetNM_Ye(Ye, Mo)
             Dim M As Integer = GetNM_Mo(Ye, Mo)
             Ye = Y : Mo = M

@@ -24,7 +24,7 @@ Public Class frmSaleValue_Invoice_Adjust
 
     Public Sub New(ByVal _Bu_ID As Integer, ByVal _CF_ID As Integer, ByVal _PS_ID As Long)
         InitializeComponent()
-        xBu = GetBu(_Bu_ID)
+        xBu = RALDATEC.GetBu(_Bu_ID)
 
         Me.CF_ID = _CF_ID
         Me.PS_ID = _PS_ID
