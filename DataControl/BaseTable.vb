@@ -16,6 +16,8 @@ Public MustInherit Class BaseTable
     Private ReadOnly mValues As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly mDirty As New List(Of String)
     <NonSerialized()> Private mOp As Op
+    ''' <summary>The Op given to the running call (Insert(mop), Update(mop, ...)), for that call only.</summary>
+    <NonSerialized()> Private mCallOp As Op
     Private mBoundDataRow As DataRow
     Private mSerializableProperty As List(Of String)
 
@@ -380,14 +382,24 @@ Public MustInherit Class BaseTable
 #Region "Where the SQL runs"
 
     ''' <summary>The table name as written in SQL: qualified with Default_DataBase when an Op runs it.</summary>
+    ''' <summary>The Op SQL runs through: the one given to this call, else the record's Op while it is open.</summary>
+    Private ReadOnly Property CurrentOp As Op
+        Get
+            If mCallOp IsNot Nothing Then Return mCallOp
+            If mOp IsNot Nothing AndAlso mOp.IsActive Then Return mOp
+            Return Nothing
+        End Get
+    End Property
+
     Private Function SqlTable(TableName As String) As String
-        If mOp IsNot Nothing AndAlso Default_DataBase <> "" Then Return DC.TableIn(TableName, Default_DataBase)
+        If CurrentOp IsNot Nothing AndAlso Default_DataBase <> "" Then Return DC.TableIn(TableName, Default_DataBase)
         Return TableName
     End Function
 
     ''' <summary>Runs Sql through the Op, else T, else Default_ConnectionString, else the main database.</summary>
     Private Function Run(Sql As String, P As List(Of SqlParameter), Optional T As SqlTransaction = Nothing) As DataTable
-        If mOp IsNot Nothing Then Return mOp.RunTable(Sql, P)
+        Dim o As Op = CurrentOp
+        If o IsNot Nothing Then Return o.RunTable(Sql, P)
         If T IsNot Nothing Then Return DC.RunTable(Sql, T.Connection, T, P)
         Dim cs As String = Default_ConnectionString
         If cs IsNot Nothing AndAlso cs <> "" Then
@@ -486,8 +498,12 @@ Public MustInherit Class BaseTable
     End Function
 
     Public Function ExistAndFill(mop As Op, Where As String) As Boolean
-        mOp = mop
-        Return ExistAndFill(Where)
+        mCallOp = mop
+        Try
+            Return ExistAndFill(Where)
+        Finally
+            mCallOp = Nothing
+        End Try
     End Function
 
     ''' <summary>Loads the first record with Col1 = V1 And Col2 = V2; True when found.</summary>
@@ -543,13 +559,21 @@ Public MustInherit Class BaseTable
     End Sub
 
     Public Sub Insert(mop As Op)
-        If mop IsNot Nothing Then mOp = mop
-        DoInsert(Table, Nothing)
+        mCallOp = mop
+        Try
+            DoInsert(Table, Nothing)
+        Finally
+            mCallOp = Nothing
+        End Try
     End Sub
 
     Public Sub Insert(mop As Op, TableName As String)
-        If mop IsNot Nothing Then mOp = mop
-        DoInsert(TableName, Nothing)
+        mCallOp = mop
+        Try
+            DoInsert(TableName, Nothing)
+        Finally
+            mCallOp = Nothing
+        End Try
     End Sub
 
     Private Sub DoInsert(TableName As String, T As SqlTransaction)
@@ -578,8 +602,12 @@ Public MustInherit Class BaseTable
     End Sub
 
     Public Sub Update(mop As Op)
-        If mop IsNot Nothing Then mOp = mop
-        DoUpdate("", Nothing)
+        mCallOp = mop
+        Try
+            DoUpdate("", Nothing)
+        Finally
+            mCallOp = Nothing
+        End Try
     End Sub
 
     Public Sub Update(T As SqlTransaction, Fields As String)
@@ -587,8 +615,12 @@ Public MustInherit Class BaseTable
     End Sub
 
     Public Sub Update(mop As Op, Fields As String)
-        If mop IsNot Nothing Then mOp = mop
-        DoUpdate(Fields, Nothing)
+        mCallOp = mop
+        Try
+            DoUpdate(Fields, Nothing)
+        Finally
+            mCallOp = Nothing
+        End Try
     End Sub
 
     ''' <summary>Writes only the dirty columns, then clears them; nothing dirty writes nothing.</summary>
@@ -598,8 +630,12 @@ Public MustInherit Class BaseTable
     End Sub
 
     Public Sub Update_DirtyCols(mop As Op)
-        If mop IsNot Nothing Then mOp = mop
-        Update_DirtyCols()
+        mCallOp = mop
+        Try
+            Update_DirtyCols()
+        Finally
+            mCallOp = Nothing
+        End Try
     End Sub
 
     Private Sub DoUpdate(Fields As String, T As SqlTransaction)
@@ -629,8 +665,12 @@ Public MustInherit Class BaseTable
     End Sub
 
     Public Sub Delete(mop As Op)
-        If mop IsNot Nothing Then mOp = mop
-        Delete()
+        mCallOp = mop
+        Try
+            Delete()
+        Finally
+            mCallOp = Nothing
+        End Try
     End Sub
 
 #End Region

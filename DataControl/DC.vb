@@ -30,13 +30,10 @@ Public Module DC
         If cs Is Nothing OrElse String.IsNullOrEmpty(cs.ConnectionString) Then
             Throw New ConfigurationErrorsException("Connection string """ & ConnectionStringName & """ is missing from the program's configuration.")
         End If
+        ' Called again with the same setting, the shared connection (and any transaction on it) stays.
+        If mConnection IsNot Nothing AndAlso mConnectionString = cs.ConnectionString Then Return
         mConnectionString = cs.ConnectionString
-        If mConnection IsNot Nothing Then
-            Try
-                mConnection.Close()
-            Catch ex As Exception
-            End Try
-        End If
+        If mConnection IsNot Nothing Then mConnection.Close()
         mConnection = New SqlConnection(mConnectionString)
     End Sub
 

@@ -73,6 +73,13 @@ Public Class Op
         If Not mOwnConnection Then mOnShared = Me
     End Sub
 
+    ''' <summary>True until the Op is committed or rolled back.</summary>
+    Friend ReadOnly Property IsActive As Boolean
+        Get
+            Return Not mFinished
+        End Get
+    End Property
+
     ''' <summary>The transaction of this Op.</summary>
     Friend ReadOnly Property Transaction As SqlTransaction
         Get

@@ -7,20 +7,23 @@ CREATE TABLE [dbo].[Abom](
 	[Item_ID] [int] NULL,
 	[Abv_ID] [int] NULL,
 	[Qty] [decimal](19, 4) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Abomv](
 	[Abv_ID] [int] NULL,
 	[Active] [bit] NULL,
 	[IV_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Ac_Title](
 	[Ac_Title_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Ac_Title] [nvarchar](200) NULL,
 	[Ac_IO] [int] NULL,
 	CONSTRAINT [PK_Ac_Title] PRIMARY KEY CLUSTERED ([Ac_Title_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Ac_Title_Combine](
 	[ATC_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -28,7 +31,8 @@ CREATE TABLE [dbo].[Ac_Title_Combine](
 	[Title_ID_0] [int] NULL,
 	[Title_ID_1] [int] NULL,
 	CONSTRAINT [PK_Ac_Title_Combine] PRIMARY KEY CLUSTERED ([ATC_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Delivery](
 	[Delivery_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -65,7 +69,8 @@ CREATE TABLE [dbo].[Account_Delivery](
 	[IsBackUp] [bit] NULL,
 	[Part_Done] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Account_Delivery] PRIMARY KEY CLUSTERED ([Delivery_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Delivery_Sheet](
 	[Delivery_ID] [bigint] NULL,
@@ -77,14 +82,16 @@ CREATE TABLE [dbo].[Account_Delivery_Sheet](
 	[Arrive_Date] [datetime] NULL,
 	[Arrive_Ac_Book_ID] [int] NULL,
 	[Arrive_SID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Pallet](
 	[Pallet_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Bu_ID] [int] NULL,
 	[Status_ID] [smallint] NULL,
 	CONSTRAINT [PK_Account_Pallet] PRIMARY KEY CLUSTERED ([Pallet_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Pallet_Inv](
 	[LotID] [bigint] NULL,
@@ -92,7 +99,8 @@ CREATE TABLE [dbo].[Account_Pallet_Inv](
 	[Product_ID] [int] NULL,
 	[Pallet_ID] [nvarchar](1000) NULL,
 	[Qty] [decimal](19, 4) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Sheet](
 	[SID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -137,7 +145,8 @@ CREATE TABLE [dbo].[Account_Sheet](
 	[DSP_ID] [int] NULL,
 	[MPIWC_ID] [bigint] NULL,
 	CONSTRAINT [PK_Account_Sheet] PRIMARY KEY CLUSTERED ([SID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Sheet_Combine](
 	[ASC_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -147,7 +156,8 @@ CREATE TABLE [dbo].[Account_Sheet_Combine](
 	[WID] [int] NULL,
 	[Remark] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Account_Sheet_Combine] PRIMARY KEY CLUSTERED ([ASC_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Sheet_Combine_SID](
 	[ASCS_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -156,7 +166,8 @@ CREATE TABLE [dbo].[Account_Sheet_Combine_SID](
 	[SID] [bigint] NULL,
 	[Remark] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Account_Sheet_Combine_SID] PRIMARY KEY CLUSTERED ([ASCS_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Storage_Inv](
 	[IST_ID] [int] NULL,
@@ -166,42 +177,49 @@ CREATE TABLE [dbo].[Account_Storage_Inv](
 	[Ac_Type] [int] NULL,
 	[Bu_ID] [int] NULL,
 	[Qty] [decimal](19, 4) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Storage_Pallet_Inv](
 	[IST_ID] [int] NULL,
 	[Pallet_ID] [nvarchar](1000) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Storage_Part2_Definition](
 	[Table_Storage_Inv] [nvarchar](200) NULL,
 	[IST_ID] [int] NULL,
 	[Qty] [decimal](19, 4) NULL,
 	[Sub_IST_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Storage_Part2_Inv](
 	[IST_ID] [int] NULL,
 	[LotID] [bigint] NULL,
 	[Qty] [decimal](19, 4) NULL,
 	[Sub_IST_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Account_Storage_Part_Definition](
 	[Table_Storage_Inv] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Au_File](
 	[FI_ID] [int] NULL,
 	[File_Lib_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Auto_Bu_Account](
 	[ABA_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Supplier_Bu_ID] [int] NULL,
 	[Customer_Bu_ID] [int] NULL,
 	CONSTRAINT [PK_Auto_Bu_Account] PRIMARY KEY CLUSTERED ([ABA_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[AW_Product_BOM](
 	[WPS_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -211,7 +229,8 @@ CREATE TABLE [dbo].[AW_Product_BOM](
 	[C_Qty] [decimal](19, 4) NULL,
 	[Remark] [nvarchar](200) NULL,
 	CONSTRAINT [PK_AW_Product_BOM] PRIMARY KEY CLUSTERED ([WPS_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[AW_Product_Format](
 	[APF_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -223,7 +242,8 @@ CREATE TABLE [dbo].[AW_Product_Format](
 	[FontItalic] [bit] NULL,
 	[FontSize] [real] NULL,
 	CONSTRAINT [PK_AW_Product_Format] PRIMARY KEY CLUSTERED ([APF_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Awarehouse](
 	[AW_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -231,12 +251,14 @@ CREATE TABLE [dbo].[Awarehouse](
 	[Company_ID] [int] NULL,
 	[AW_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Awarehouse] PRIMARY KEY CLUSTERED ([AW_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Awarehouse_Dep](
 	[AW_ID] [int] NULL,
 	[Department_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu](
 	[Bu_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -252,7 +274,8 @@ CREATE TABLE [dbo].[Bu](
 	[Delegate_Bu_ID] [int] NULL,
 	[Is_Wujin] [bit] NULL,
 	CONSTRAINT [PK_Bu] PRIMARY KEY CLUSTERED ([Bu_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Ac](
 	[Ac_Book_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -272,25 +295,29 @@ CREATE TABLE [dbo].[Bu_Ac](
 	[RID] [bigint] NULL,
 	[Remark] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Bu_Ac] PRIMARY KEY CLUSTERED ([Ac_Book_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Customer](
 	[Customer_ID] [int] NULL,
 	[Bu_ID] [int] NULL,
 	[BigCustomer] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Dep](
 	[Bu_Dep_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Bu_ID] [int] NULL,
 	[Department_ID] [int] NULL,
 	CONSTRAINT [PK_Bu_Dep] PRIMARY KEY CLUSTERED ([Bu_Dep_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Half](
 	[Bu_ID] [int] NULL,
 	[Item_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Basic](
 	[Left_Qty] [decimal](18, 2) NULL,
@@ -303,15 +330,18 @@ CREATE TABLE [dbo].[Bu_Part_Box_Basic](
 	[No] [int] NULL,
 	[SMLI_ID] [bigint] NULL,
 	[Sub_Ist_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Basic_IO](
 	[Qty] [decimal](19, 4) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Definition](
 	[Bu_Part_Box_Basic] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Middle](
 	[Left_Qty] [decimal](18, 2) NULL,
@@ -319,11 +349,13 @@ CREATE TABLE [dbo].[Bu_Part_Box_Middle](
 	[Sub_Ist_ID] [int] NULL,
 	[Box_Qty] [decimal](19, 4) NULL,
 	[Empty] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Middle_IO](
 	[Qty] [decimal](19, 4) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Top](
 	[Left_Qty] [decimal](18, 2) NULL,
@@ -331,21 +363,25 @@ CREATE TABLE [dbo].[Bu_Part_Box_Top](
 	[Sub_Ist_ID] [int] NULL,
 	[Box_Qty] [decimal](19, 4) NULL,
 	[Empty] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Top_IO](
 	[Qty] [decimal](19, 4) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Bu_W_Ac](
 	[Ac_Book_ID] [int] NULL,
 	[Warehouse_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[CB](
 	[BU_ID] [int] NULL,
 	[CC_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[CC](
 	[CC_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -354,24 +390,28 @@ CREATE TABLE [dbo].[CC](
 	[CC_Enabled] [int] NULL,
 	[Pay_Union] [nvarchar](200) NULL,
 	CONSTRAINT [PK_CC] PRIMARY KEY CLUSTERED ([CC_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[CF_AW](
 	[CF_ID] [int] IDENTITY(1,1) NOT NULL,
 	[AW_ID] [int] NULL,
 	CONSTRAINT [PK_CF_AW] PRIMARY KEY CLUSTERED ([CF_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[CF_Base](
 	[CFB_ID] [int] NULL,
 	[CF_Base_Name] [nvarchar](200) NULL,
 	[CF_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[CF_Base_Program](
 	[CFB_ID] [int] NULL,
 	[Program_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[CheckInventory](
 	[Ac_Type] [int] NULL,
@@ -387,7 +427,8 @@ CREATE TABLE [dbo].[CheckInventory](
 	[Warehouse_ID] [int] NULL,
 	[FronzenBy] [nvarchar](200) NULL,
 	[FrozenTime] [datetime] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[CheckInventoryItem](
 	[IV_ID] [int] NULL,
@@ -419,7 +460,8 @@ CREATE TABLE [dbo].[CheckInventoryItem](
 	[LotID] [bigint] NULL,
 	[PS_Version] [nvarchar](50) NULL,
 	[Sub_Ist_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Cii](
 	[CII_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -442,7 +484,8 @@ CREATE TABLE [dbo].[Cii](
 	[Item_Unit] [nvarchar](200) NULL,
 	[Currency] [int] NULL,
 	CONSTRAINT [PK_Cii] PRIMARY KEY CLUSTERED ([CII_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Company](
 	[Company_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -461,7 +504,8 @@ CREATE TABLE [dbo].[Company](
 	[PV_Table] [nvarchar](200) NULL,
 	[Share_Company] [int] NULL,
 	CONSTRAINT [PK_Company] PRIMARY KEY CLUSTERED ([Company_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Cu_Invoice](
 	[CI_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -491,7 +535,8 @@ CREATE TABLE [dbo].[Cu_Invoice](
 	[Payed_Money] [decimal](19, 4) NULL,
 	[Program_ID] [int] NULL,
 	CONSTRAINT [PK_Cu_Invoice] PRIMARY KEY CLUSTERED ([CI_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Cu_Pay](
 	[CP_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -508,7 +553,8 @@ CREATE TABLE [dbo].[Cu_Pay](
 	[Customer_ID] [int] NULL,
 	[Remark] [ntext] NULL,
 	CONSTRAINT [PK_Cu_Pay] PRIMARY KEY CLUSTERED ([CP_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Cu_Pay_Invoice](
 	[CP_CI_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -517,13 +563,15 @@ CREATE TABLE [dbo].[Cu_Pay_Invoice](
 	[CP_ID] [int] NULL,
 	[CC_Remark] [nvarchar](max) NULL,
 	CONSTRAINT [PK_Cu_Pay_Invoice] PRIMARY KEY CLUSTERED ([CP_CI_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Cu_Pm](
 	[CF_ID] [int] NULL,
 	[Program_ID] [int] NULL,
 	[CF_PM_NO] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Cu_Pr](
 	[PricePlusTax] [decimal](19, 4) NULL,
@@ -542,7 +590,8 @@ CREATE TABLE [dbo].[Cu_Pr](
 	[Currency] [int] NULL,
 	[Bu_ID] [int] NULL,
 	[MaxPayDays_Invoiced] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[cu_pr_his](
 	[PricePlusTax] [decimal](19, 4) NULL,
@@ -559,7 +608,8 @@ CREATE TABLE [dbo].[cu_pr_his](
 	[SamplePricePlusTax] [decimal](19, 4) NULL,
 	[Program_ID] [int] NULL,
 	[Bu_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Currency](
 	[CID] [int] IDENTITY(1,1) NOT NULL,
@@ -567,7 +617,8 @@ CREATE TABLE [dbo].[Currency](
 	[Symbol] [nvarchar](200) NULL,
 	[RMB_Rate] [decimal](19, 4) NULL,
 	CONSTRAINT [PK_Currency] PRIMARY KEY CLUSTERED ([CID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Customer](
 	[Customer_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -578,7 +629,8 @@ CREATE TABLE [dbo].[Customer](
 	[Customer_Remark] [nvarchar](max) NULL,
 	[Customer_WebSite] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Customer] PRIMARY KEY CLUSTERED ([Customer_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Customer_Facility](
 	[CF_ID] [int] NULL,
@@ -590,14 +642,16 @@ CREATE TABLE [dbo].[Customer_Facility](
 	[CF_Address] [nvarchar](200) NULL,
 	[Invoice_Pay_Days] [int] NULL,
 	[NameHelperPY] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Dep_Service_Company](
 	[DSC_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Department_ID] [int] NULL,
 	[Company_ID] [int] NULL,
 	CONSTRAINT [PK_Dep_Service_Company] PRIMARY KEY CLUSTERED ([DSC_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Department](
 	[Department_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -616,7 +670,8 @@ CREATE TABLE [dbo].[Department](
 	[Personal_Documents] [int] NULL,
 	[Root] [int] NULL,
 	CONSTRAINT [PK_Department] PRIMARY KEY CLUSTERED ([Department_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[DS_Item_Income](
 	[DII_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -658,7 +713,8 @@ CREATE TABLE [dbo].[DS_Item_Income](
 	[Tech_NGReview_Done_By_Who_Name] [nvarchar](200) NULL,
 	[Tech_NGReview_Done_OP_Time] [datetime] NULL,
 	CONSTRAINT [PK_DS_Item_Income] PRIMARY KEY CLUSTERED ([DII_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[DS_Item_Income_Item](
 	[DIII_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -677,13 +733,15 @@ CREATE TABLE [dbo].[DS_Item_Income_Item](
 	[ManuDate] [datetime] NULL,
 	[DIIS] [int] NULL,
 	CONSTRAINT [PK_DS_Item_Income_Item] PRIMARY KEY CLUSTERED ([DIII_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[DS_Item_Income_List](
 	[DSII_ID] [int] IDENTITY(1,1) NOT NULL,
 	[No] [int] NULL,
 	CONSTRAINT [PK_DS_Item_Income_List] PRIMARY KEY CLUSTERED ([DSII_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[DS_Item_Income_POI](
 	[DIP_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -694,17 +752,20 @@ CREATE TABLE [dbo].[DS_Item_Income_POI](
 	[POI_Due_Date] [datetime] NULL,
 	[POI_Qty] [decimal](19, 4) NULL,
 	CONSTRAINT [PK_DS_Item_Income_POI] PRIMARY KEY CLUSTERED ([DIP_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[DS_Item_Income_Send](
 	[OP_Done] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[DT](
 	[Dt_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Delivery] [nvarchar](200) NULL,
 	CONSTRAINT [PK_DT] PRIMARY KEY CLUSTERED ([Dt_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[EditMsg](
 	[EM_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -724,41 +785,48 @@ CREATE TABLE [dbo].[EditMsg](
 	[DT] [nvarchar](200) NULL,
 	[OP_Time] [datetime] NULL,
 	CONSTRAINT [PK_EditMsg] PRIMARY KEY CLUSTERED ([EM_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[ERP_Adm](
 	[Adm_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Adm_PW] [nvarchar](200) NULL,
 	CONSTRAINT [PK_ERP_Adm] PRIMARY KEY CLUSTERED ([Adm_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[ERP_Module](
 	[EM_ID] [int] IDENTITY(1,1) NOT NULL,
 	[EM_Name] [nvarchar](200) NULL,
 	[Min_EMV_ID] [int] NULL,
 	CONSTRAINT [PK_ERP_Module] PRIMARY KEY CLUSTERED ([EM_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FA_IO](
 	[FAT_ID] [int] NULL,
 	[FA_IO] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FA_Source](
 	[FAI_ID] [int] NULL,
 	[Item_Source] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Facility_Definition](
 	[Facility_Definition] [nvarchar](200) NULL,
 	[ID] [int] NULL,
 	[Remark] [ntext] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Facility_Type](
 	[Facility_Type_ID] [int] IDENTITY(1,1) NOT NULL,
 	CONSTRAINT [PK_Facility_Type] PRIMARY KEY CLUSTERED ([Facility_Type_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FacilityDefinition](
 	[Facility_Definition] [nvarchar](200) NULL,
@@ -768,45 +836,52 @@ CREATE TABLE [dbo].[FacilityDefinition](
 	[Facility_Usage] [nvarchar](200) NULL,
 	[ID] [int] NULL,
 	[Remark] [ntext] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FAS_Title](
 	[FAS_ID] [int] IDENTITY(1,1) NOT NULL,
 	[FAS_Title] [nvarchar](200) NULL,
 	CONSTRAINT [PK_FAS_Title] PRIMARY KEY CLUSTERED ([FAS_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FC_Company](
 	[FCC_ID] [int] IDENTITY(1,1) NOT NULL,
 	[FC_ID] [int] NULL,
 	[Company_ID] [int] NULL,
 	CONSTRAINT [PK_FC_Company] PRIMARY KEY CLUSTERED ([FCC_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Fi_Program_Type](
 	[FPT_ID] [int] IDENTITY(1,1) NOT NULL,
 	[FPT_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Fi_Program_Type] PRIMARY KEY CLUSTERED ([FPT_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Fi_Standard_Product](
 	[Fi_Standard_Product_Developing_Status] [int] NULL,
 	[Fi_Standard_Product_Type] [int] NULL,
 	[Product_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Fi_Standard_Product_Developing_Status](
 	[FSPD_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Fi_Standard_Product_Developing_Status] [int] NULL,
 	CONSTRAINT [PK_Fi_Standard_Product_Developing_Status] PRIMARY KEY CLUSTERED ([FSPD_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Fi_Standard_Product_Type](
 	[FiPT_ID] [int] IDENTITY(1,1) NOT NULL,
 	[TypeName] [nvarchar](200) NULL,
 	[Obsolete] [int] NULL,
 	CONSTRAINT [PK_Fi_Standard_Product_Type] PRIMARY KEY CLUSTERED ([FiPT_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[File_Lib](
 	[File_Lib_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -816,41 +891,48 @@ CREATE TABLE [dbo].[File_Lib](
 	[Lib_Name] [nvarchar](200) NULL,
 	[Root_FI_ID] [int] NULL,
 	CONSTRAINT [PK_File_Lib] PRIMARY KEY CLUSTERED ([File_Lib_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[File_lib_Storage](
 	[FLS_ID] [int] IDENTITY(1,1) NOT NULL,
 	CONSTRAINT [PK_File_lib_Storage] PRIMARY KEY CLUSTERED ([FLS_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[File_Limit_Folder](
 	[FI_ID] [int] NULL,
 	[File_Lib_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[File_Share_Folder](
 	[FI_ID] [int] NULL,
 	[File_Lib_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Financial_Center](
 	[FC_ID] [int] IDENTITY(1,1) NOT NULL,
 	[FC_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Financial_Center] PRIMARY KEY CLUSTERED ([FC_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FM_Fun](
 	[Fun_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Fun_Name] [nvarchar](200) NULL,
 	[FM_ID] [int] NULL,
 	CONSTRAINT [PK_FM_Fun] PRIMARY KEY CLUSTERED ([Fun_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FM_Module](
 	[FM_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Fun_Module] [nvarchar](200) NULL,
 	CONSTRAINT [PK_FM_Module] PRIMARY KEY CLUSTERED ([FM_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FM_Permit](
 	[FP_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -863,12 +945,14 @@ CREATE TABLE [dbo].[FM_Permit](
 	[Enabled] [bit] NULL,
 	[Permit] [bit] NULL,
 	CONSTRAINT [PK_FM_Permit] PRIMARY KEY CLUSTERED ([FP_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FM_xScope](
 	[Fun_ID] [int] NULL,
 	[xIDCol] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[FV](
 	[FV_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -897,22 +981,26 @@ CREATE TABLE [dbo].[FV](
 	[File_Lib_ID] [int] NULL,
 	[Old_FV] [bigint] NULL,
 	CONSTRAINT [PK_FV] PRIMARY KEY CLUSTERED ([FV_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[General_Structure](
 	[CIV_ID] [int] NULL,
 	[GS_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Group_Company](
 	[Group_Company_Name] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[GS_PS](
 	[GS_ID] [int] IDENTITY(1,1) NOT NULL,
 	[PS_ID] [int] NULL,
 	CONSTRAINT [PK_GS_PS] PRIMARY KEY CLUSTERED ([GS_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[HR](
 	[HR_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -922,7 +1010,8 @@ CREATE TABLE [dbo].[HR](
 	[HR_Email] [nvarchar](200) NULL,
 	[HR_Photo] [nvarchar](200) NULL,
 	CONSTRAINT [PK_HR] PRIMARY KEY CLUSTERED ([HR_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[HR_Adm](
 	[HR_Adm_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -932,13 +1021,15 @@ CREATE TABLE [dbo].[HR_Adm](
 	[Prime] [bit] NULL,
 	[Prime_Bu_ID] [int] NULL,
 	CONSTRAINT [PK_HR_Adm] PRIMARY KEY CLUSTERED ([HR_Adm_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Invoice_Status](
 	[IS_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Is_status] [bit] NULL,
 	CONSTRAINT [PK_Invoice_Status] PRIMARY KEY CLUSTERED ([IS_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item](
 	[Item_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -978,12 +1069,14 @@ CREATE TABLE [dbo].[Item](
 	[Grades] [nvarchar](200) NULL,
 	[Title] [int] NULL,
 	CONSTRAINT [PK_Item] PRIMARY KEY CLUSTERED ([Item_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item_Assist](
 	[Item_ID] [int] NULL,
 	[PItem_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item_Image](
 	[Exist] [int] NULL,
@@ -992,7 +1085,8 @@ CREATE TABLE [dbo].[Item_Image](
 	[Img_ID] [int] NULL,
 	[Img_Name] [nvarchar](200) NULL,
 	[Item_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item_Info_Audit](
 	[IA_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1002,7 +1096,8 @@ CREATE TABLE [dbo].[Item_Info_Audit](
 	[Audit_Done] [nvarchar](200) NULL,
 	[Done_Time] [datetime] NULL,
 	CONSTRAINT [PK_Item_Info_Audit] PRIMARY KEY CLUSTERED ([IA_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item_Storage](
 	[Ist_ID] [int] NULL,
@@ -1013,25 +1108,29 @@ CREATE TABLE [dbo].[Item_Storage](
 	[Obsolete] [int] NULL,
 	[Ac_Type] [int] NULL,
 	[Mark] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item_Storage_Layout](
 	[ISL_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Layout_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Item_Storage_Layout] PRIMARY KEY CLUSTERED ([ISL_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item_Storage_Layout_Item](
 	[ISL_ID] [int] NULL,
 	[IST_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item_Storage_Sub](
 	[Ist_Name] [nvarchar](200) NULL,
 	[Sub_Ist_ID] [int] NULL,
 	[Ist_ID] [int] NULL,
 	[Ist_Deleted] [bit] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item_Type](
 	[Item_Type_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1040,7 +1139,8 @@ CREATE TABLE [dbo].[Item_Type](
 	[Is_Equip_Type] [bit] NULL,
 	[Is_WuJin_Type] [bit] NULL,
 	CONSTRAINT [PK_Item_Type] PRIMARY KEY CLUSTERED ([Item_Type_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Item_Version](
 	[IV_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1048,23 +1148,27 @@ CREATE TABLE [dbo].[Item_Version](
 	[Item_Version] [nvarchar](200) NULL,
 	[IV_EffectiveDate] [datetime] NULL,
 	CONSTRAINT [PK_Item_Version] PRIMARY KEY CLUSTERED ([IV_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[LC](
 	[LC_ID] [int] IDENTITY(1,1) NOT NULL,
 	[LC_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_LC] PRIMARY KEY CLUSTERED ([LC_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Listp](
 	[LID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Lists](
 	[Plan_Type_ID] [int] NULL,
 	[Bu_ID] [int] NULL,
 	[LID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Login](
 	[Login_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1096,7 +1200,8 @@ CREATE TABLE [dbo].[Login](
 	[Description] [ntext] NULL,
 	[Role] [nvarchar](50) NULL,
 	CONSTRAINT [PK_Login] PRIMARY KEY CLUSTERED ([Login_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[LoginActive](
 	[ActiveID] [int] IDENTITY(1,1) NOT NULL,
@@ -1108,7 +1213,8 @@ CREATE TABLE [dbo].[LoginActive](
 	[PC] [nvarchar](200) NULL,
 	[LoginTime] [datetime] NULL,
 	CONSTRAINT [PK_LoginActive] PRIMARY KEY CLUSTERED ([ActiveID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[LoginLog](
 	[LID] [int] IDENTITY(1,1) NOT NULL,
@@ -1122,7 +1228,8 @@ CREATE TABLE [dbo].[LoginLog](
 	[PC] [nvarchar](200) NULL,
 	[Role_ID] [int] NULL,
 	CONSTRAINT [PK_LoginLog] PRIMARY KEY CLUSTERED ([LID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[LoginPC](
 	[LPID] [int] IDENTITY(1,1) NOT NULL,
@@ -1133,7 +1240,8 @@ CREATE TABLE [dbo].[LoginPC](
 	[User_Name] [nvarchar](200) NULL,
 	[Program_PC] [nvarchar](200) NULL,
 	CONSTRAINT [PK_LoginPC] PRIMARY KEY CLUSTERED ([LPID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Lot](
 	[LotID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -1154,7 +1262,8 @@ CREATE TABLE [dbo].[Lot](
 	[ManuLotNo] [nvarchar](200) NULL,
 	[Source_LotID] [int] NULL,
 	CONSTRAINT [PK_Lot] PRIMARY KEY CLUSTERED ([LotID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[LotPrint](
 	[LP_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -1162,14 +1271,16 @@ CREATE TABLE [dbo].[LotPrint](
 	[Printer_Name] [nvarchar](200) NULL,
 	[PrintTime] [datetime] NULL,
 	CONSTRAINT [PK_LotPrint] PRIMARY KEY CLUSTERED ([LP_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[LotStatus](
 	[LotStatus_ID] [int] IDENTITY(1,1) NOT NULL,
 	[LotStatus] [nvarchar](200) NULL,
 	[Outside] [int] NULL,
 	CONSTRAINT [PK_LotStatus] PRIMARY KEY CLUSTERED ([LotStatus_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[MPI](
 	[Bu_ID] [int] NULL,
@@ -1179,16 +1290,19 @@ CREATE TABLE [dbo].[MPI](
 	[MPI_Quantity] [decimal](19, 4) NULL,
 	[Product_ID] [int] NULL,
 	[PS_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[MPI_FollowUpDefine](
 	[Bu_ID] [int] NULL,
 	[MPI_FUD_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[MPI_FollowUpDefine_Product](
 	[MPI_FUD_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[MPI_WC](
 	[MPIWC_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -1205,7 +1319,8 @@ CREATE TABLE [dbo].[MPI_WC](
 	[IV_ID] [int] NULL,
 	[Product_ID] [int] NULL,
 	CONSTRAINT [PK_MPI_WC] PRIMARY KEY CLUSTERED ([MPIWC_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Mpiwc_iss](
 	[MI_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1231,7 +1346,8 @@ CREATE TABLE [dbo].[Mpiwc_iss](
 	[Sub_Ist_ID] [int] NULL,
 	[Unit] [nvarchar](10) NULL,
 	CONSTRAINT [PK_Mpiwc_iss] PRIMARY KEY CLUSTERED ([MI_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[MPIWC_ISS_Sheet](
 	[MIS_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1243,12 +1359,14 @@ CREATE TABLE [dbo].[MPIWC_ISS_Sheet](
 	[MPIWC_ID] [bigint] NULL,
 	[WC_ID] [int] NULL,
 	CONSTRAINT [PK_MPIWC_ISS_Sheet] PRIMARY KEY CLUSTERED ([MIS_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[NR_File](
 	[FI_ID] [int] NULL,
 	[File_Lib_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Org](
 	[ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1257,7 +1375,8 @@ CREATE TABLE [dbo].[Org](
 	[Company_ID] [int] NULL,
 	[OrderID] [int] NULL,
 	CONSTRAINT [PK_Org] PRIMARY KEY CLUSTERED ([ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[P_Equip_Prototype](
 	[PEP_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -1270,37 +1389,43 @@ CREATE TABLE [dbo].[P_Equip_Prototype](
 	[PEP_ShowName] [nvarchar](200) NULL,
 	[PEP_Spec] [nvarchar](200) NULL,
 	CONSTRAINT [PK_P_Equip_Prototype] PRIMARY KEY CLUSTERED ([PEP_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[P_PWC](
 	[Item_ID] [int] NULL,
 	[PID] [int] NULL,
 	[WC_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[P_WC](
 	[WC_ID] [int] NULL,
 	[WC_Name] [nvarchar](200) NULL,
 	[Bu_ID] [int] NULL,
 	[company_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[P_WC_Ac](
 	[WC_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Ac_Table] [nvarchar](200) NULL,
 	CONSTRAINT [PK_P_WC_Ac] PRIMARY KEY CLUSTERED ([WC_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Package](
 	[Package_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Package_Quantity] [decimal](19, 4) NULL,
 	CONSTRAINT [PK_Package] PRIMARY KEY CLUSTERED ([Package_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Package_Bom](
 	[Package_ID] [int] NULL,
 	[Item_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[PartScanOut](
 	[Entity_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1310,7 +1435,8 @@ CREATE TABLE [dbo].[PartScanOut](
 	[Item_ID] [int] NULL,
 	[LotID] [bigint] NULL,
 	CONSTRAINT [PK_PartScanOut] PRIMARY KEY CLUSTERED ([Entity_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[PFT](
 	[FI_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -1351,13 +1477,15 @@ CREATE TABLE [dbo].[PFT](
 	[Shared] [bit] NULL,
 	[Limited] [bit] NULL,
 	CONSTRAINT [PK_PFT] PRIMARY KEY CLUSTERED ([FI_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Phrase](
 	[Phrase_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Phrase_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Phrase] PRIMARY KEY CLUSTERED ([Phrase_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[PM_PD](
 	[PM_PD_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1367,21 +1495,24 @@ CREATE TABLE [dbo].[PM_PD](
 	[Plan_Include] [bit] NULL,
 	[CF_PM_No] [nvarchar](200) NULL,
 	CONSTRAINT [PK_PM_PD] PRIMARY KEY CLUSTERED ([PM_PD_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[PPP](
 	[Item_ID] [int] NULL,
 	[IV_ID] [int] NULL,
 	[Bu_ID] [int] NULL,
 	[PPP_Date] [datetime] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[PPP_Supplier](
 	[Item_ID] [int] NULL,
 	[IV_ID] [int] NULL,
 	[Bu_ID] [int] NULL,
 	[PPP_Date] [datetime] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Product](
 	[Product_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1420,13 +1551,15 @@ CREATE TABLE [dbo].[Product](
 	[ID] [int] NULL,
 	[Product_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Product] PRIMARY KEY CLUSTERED ([Product_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Product_BBP](
 	[BBP] [nvarchar](200) NULL,
 	[Company_ID] [int] NULL,
 	[PS_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Program](
 	[Program_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1449,7 +1582,8 @@ CREATE TABLE [dbo].[Program](
 	[ZenleVo] [int] NULL,
 	[Ac_ID] [int] NULL,
 	CONSTRAINT [PK_Program] PRIMARY KEY CLUSTERED ([Program_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[PS_Version](
 	[PS_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1462,13 +1596,15 @@ CREATE TABLE [dbo].[PS_Version](
 	[Active] [bit] NULL,
 	[Dirty] [nvarchar](200) NULL,
 	CONSTRAINT [PK_PS_Version] PRIMARY KEY CLUSTERED ([PS_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[PShift](
 	[PShift_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Shift_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_PShift] PRIMARY KEY CLUSTERED ([PShift_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Purchase_Value](
 	[PV_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1486,7 +1622,8 @@ CREATE TABLE [dbo].[Purchase_Value](
 	[P_PriceNoTax] [decimal](19, 4) NULL,
 	[P_ValueNoTax] [decimal](19, 4) NULL,
 	CONSTRAINT [PK_Purchase_Value] PRIMARY KEY CLUSTERED ([PV_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[QRQC_Org](
 	[QO_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1495,12 +1632,14 @@ CREATE TABLE [dbo].[QRQC_Org](
 	[Department_ID] [int] NULL,
 	[Leader_HR_ID] [int] NULL,
 	CONSTRAINT [PK_QRQC_Org] PRIMARY KEY CLUSTERED ([QO_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[QRQC_Org_Line_Warehouser](
 	[HR_ID] [int] NULL,
 	[QO_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Role](
 	[Role_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1509,7 +1648,8 @@ CREATE TABLE [dbo].[Role](
 	[Department_ID] [int] NULL,
 	[IsMaster] [bit] NULL,
 	CONSTRAINT [PK_Role] PRIMARY KEY CLUSTERED ([Role_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SafeInv](
 	[Cal_Type] [int] NULL,
@@ -1522,7 +1662,8 @@ CREATE TABLE [dbo].[SafeInv](
 	[Safe_Days_Max] [int] NULL,
 	[Safe_Days_Min] [int] NULL,
 	[Deleted_Time] [datetime] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Sale_Need_Plan](
 	[SP_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -1541,7 +1682,8 @@ CREATE TABLE [dbo].[Sale_Need_Plan](
 	[DeletedTime] [datetime] NULL,
 	[SP_Remark] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Sale_Need_Plan] PRIMARY KEY CLUSTERED ([SP_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Sale_Need_Plan_Month](
 	[SPM_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -1564,12 +1706,14 @@ CREATE TABLE [dbo].[Sale_Need_Plan_Month](
 	[Ac_Quantity] [decimal](24, 4) NULL,
 	[LotStatus_ID] [smallint] NULL,
 	CONSTRAINT [PK_Sale_Need_Plan_Month] PRIMARY KEY CLUSTERED ([SPM_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Sale_Report](
 	[Editor_Name] [nvarchar](200) NULL,
 	[Insert_Time] [datetime] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Sale_Report_Sub](
 	[SR_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1577,7 +1721,8 @@ CREATE TABLE [dbo].[Sale_Report_Sub](
 	[CC_ID] [int] NULL,
 	[Company_ID] [int] NULL,
 	CONSTRAINT [PK_Sale_Report_Sub] PRIMARY KEY CLUSTERED ([SR_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Sale_Value](
 	[SV_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1639,7 +1784,8 @@ CREATE TABLE [dbo].[Sale_Value](
 	[RID] [int] NULL,
 	[S_Qty_Invoice] [tinyint] NULL,
 	CONSTRAINT [PK_Sale_Value] PRIMARY KEY CLUSTERED ([SV_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Sheet_Template](
 	[CF_ID] [int] NULL,
@@ -1649,36 +1795,42 @@ CREATE TABLE [dbo].[Sheet_Template](
 	[Deleted] [bit] NULL,
 	[Editor] [int] NULL,
 	[Insert_Time] [datetime] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Sheet_Template_Item](
 	[ST_ID] [int] IDENTITY(1,1) NOT NULL,
 	[No] [int] NULL,
 	[PS_ID] [int] NULL,
 	CONSTRAINT [PK_Sheet_Template_Item] PRIMARY KEY CLUSTERED ([ST_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SMR](
 	[Month] [int] NULL,
 	[Year] [int] NULL,
 	[Company_ID] [int] NULL,
 	[MR_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SMR_CC](
 	[Month] [int] NULL,
 	[Year] [int] NULL,
 	[CC_ID] [int] NULL,
 	[MR_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SMR_CC_Item](
 	[MR_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SMR_Item](
 	[MR_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SO_Need_Plan](
 	[LastUpdateTime] [datetime] NULL,
@@ -1688,7 +1840,8 @@ CREATE TABLE [dbo].[SO_Need_Plan](
 	[NextMonthSuggest] [nvarchar](200) NULL,
 	[Remark] [ntext] NULL,
 	[SOPM_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SO_Need_Plan_Month](
 	[Plan_Month] [int] NULL,
@@ -1696,17 +1849,20 @@ CREATE TABLE [dbo].[SO_Need_Plan_Month](
 	[Deleted] [bit] NULL,
 	[Plan_Year] [int] NULL,
 	[SOPM_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SPW](
 	[ID] [int] NULL,
 	[SPW] [nvarchar](50) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[StandardName](
 	[ST_Name] [nvarchar](200) NULL,
 	[stp_id] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Supplier](
 	[Supplier_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1716,7 +1872,8 @@ CREATE TABLE [dbo].[Supplier](
 	[Hide] [bit] NULL,
 	[Si_Type] [int] NULL,
 	CONSTRAINT [PK_Supplier] PRIMARY KEY CLUSTERED ([Supplier_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Supplier_Invoice](
 	[Si_RecDate] [datetime] NULL,
@@ -1726,14 +1883,16 @@ CREATE TABLE [dbo].[Supplier_Invoice](
 	[Si_No] [nvarchar](200) NULL,
 	[Supplier_ID] [int] NULL,
 	[Bu_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Lot](
 	[SML_ID] [int] IDENTITY(1,1) NOT NULL,
 	[DII_ID] [bigint] NULL,
 	[Supplier_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Supplier_Manu_Lot] PRIMARY KEY CLUSTERED ([SML_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Lot_Item](
 	[SMLI_ID] [bigint] IDENTITY(1,1) NOT NULL,
@@ -1748,7 +1907,8 @@ CREATE TABLE [dbo].[Supplier_Manu_Lot_Item](
 	[MIS_ID] [int] NULL,
 	[SML_ID] [int] NULL,
 	CONSTRAINT [PK_Supplier_Manu_Lot_Item] PRIMARY KEY CLUSTERED ([SMLI_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Middle_Box](
 	[SMM_ID] [bigint] NULL,
@@ -1758,7 +1918,8 @@ CREATE TABLE [dbo].[Supplier_Manu_Middle_Box](
 	[LotID] [bigint] NULL,
 	[ManuLot] [nvarchar](200) NULL,
 	[smt_ID] [bigint] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Top_Box](
 	[SMT_ID] [bigint] NULL,
@@ -1766,7 +1927,8 @@ CREATE TABLE [dbo].[Supplier_Manu_Top_Box](
 	[Box_Name] [nvarchar](200) NULL,
 	[ManuLot] [nvarchar](200) NULL,
 	[No] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Supplier_Material](
 	[SMR] [int] NULL,
@@ -1774,7 +1936,8 @@ CREATE TABLE [dbo].[Supplier_Material](
 	[Supplier_ID] [int] NULL,
 	[Item_ID] [int] NULL,
 	[IV_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Supplier_Pay](
 	[SP_Date] [datetime] NULL,
@@ -1782,7 +1945,8 @@ CREATE TABLE [dbo].[Supplier_Pay](
 	[SP_Pay] [nvarchar](200) NULL,
 	[Supplier_ID] [int] NULL,
 	[Bu_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SV_CII](
 	[SV_CII_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1793,28 +1957,33 @@ CREATE TABLE [dbo].[SV_CII](
 	[TaxRate] [decimal](10, 4) NULL,
 	[Price] [decimal](19, 4) NULL,
 	CONSTRAINT [PK_SV_CII] PRIMARY KEY CLUSTERED ([SV_CII_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[SV_Pay](
 	[SV_ID] [bigint] NULL,
 	[CP_ID] [int] NULL,
 	[Money] [decimal](19, 4) NULL,
 	[SVP_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Team](
 	[Hr_ID] [int] NULL,
 	[Program_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Thumbnail](
 	[FV_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[W_Item](
 	[Item_ID] [int] NULL,
 	[Warehouse_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[Warehouse](
 	[Warehouse_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1823,38 +1992,44 @@ CREATE TABLE [dbo].[Warehouse](
 	[AW_ID] [int] NULL,
 	[Is_Wujin] [bit] NULL,
 	CONSTRAINT [PK_Warehouse] PRIMARY KEY CLUSTERED ([Warehouse_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[WC_List](
 	[Ac_Type] [int] NULL,
 	[Bu_ID] [int] NULL,
 	[LID] [int] NULL,
 	[ListName] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[WC_List_Item](
 	[LID] [int] NULL,
 	[List_No] [nvarchar](200) NULL,
 	[WC_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[WM_Application](
 	[ApplicationNo] [nvarchar](200) NULL,
 	[ApplicationContentName] [nvarchar](200) NULL,
 	[ApplicationNature] [nvarchar](200) NULL,
 	[ProjectName] [nvarchar](200) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[WMR](
 	[Bu_ID] [int] NULL,
 	[WR_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[WMR_Item](
 	[Item_ID] [int] NULL,
 	[WRI_ID] [int] NULL,
 	[WR_ID] [int] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[WMR_SO_Item](
 	[AfterMarket_Qty] [decimal](19, 4) NULL,
@@ -1872,7 +2047,8 @@ CREATE TABLE [dbo].[WMR_SO_Item](
 	[OtherOut_Qty] [decimal](19, 4) NULL,
 	[Warranty_Back_Qty] [decimal](19, 4) NULL,
 	[Zero_Back_Qty] [decimal](19, 4) NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[WMRi](
 	[Month] [int] NULL,
@@ -1882,7 +2058,8 @@ CREATE TABLE [dbo].[WMRi](
 	[Bu_ID] [int] NULL,
 	[Title] [int] NULL,
 	[Deleted] [bit] NULL
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[WMRi_Item](
 	[MRI_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1903,7 +2080,8 @@ CREATE TABLE [dbo].[WMRi_Item](
 	[Out_Qty] [decimal](19, 4) NULL,
 	[Out_Sample] [nvarchar](200) NULL,
 	CONSTRAINT [PK_WMRi_Item] PRIMARY KEY CLUSTERED ([MRI_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO
 
 CREATE TABLE [dbo].[WMRO](
 	[Ac_Book_Type_ID] [int] IDENTITY(1,1) NOT NULL,
@@ -1912,4 +2090,5 @@ CREATE TABLE [dbo].[WMRO](
 	[Item_ID] [int] NULL,
 	[PS_ID] [int] NULL,
 	CONSTRAINT [PK_WMRO] PRIMARY KEY CLUSTERED ([Ac_Book_Type_ID] ASC)
-) ON [PRIMARY];
+) ON [PRIMARY]
+GO

@@ -85,6 +85,54 @@ Public Class DataControlTests
         Assert.Equal("1,2", DC.LinkUpString(New List(Of Long) From {1, 2}))
     End Sub
 
+    ''' <summary>A table description only (name, ID column, columns), for building queries.</summary>
+    Private Class t_Shape
+        Inherits BaseTable
+        Private ReadOnly mTable As String
+        Private ReadOnly mIDCol As String
+        Private ReadOnly mCols As List(Of String)
+        Public Sub New(Table As String, Cols As String)
+            mTable = Table
+            mCols = Cols.ToLower().Split(","c).ToList()
+            mIDCol = Cols.Split(","c)(0)
+        End Sub
+        Public Overrides ReadOnly Property Table As String
+            Get
+                Return mTable
+            End Get
+        End Property
+        Public Overrides ReadOnly Property IDCol As String
+            Get
+                Return mIDCol
+            End Get
+        End Property
+        Public Overrides ReadOnly Property Cols As List(Of String)
+            Get
+                Return mCols
+            End Get
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub Query_joins_on_ID_columns_and_qualifies_shared_field_names()
+        Dim q As New Query(New t_Shape("Account_Delivery_Sheet", "ADS_ID,SID,Delivery_ID,CF_ID,Done"))
+        ' Bu joins through Account_Sheet, which comes after it in the list.
+        q.JoinTable = New BaseTable() {New t_Shape("Bu", "Bu_ID,Bu_Name"), New t_Shape("Account_Sheet", "SID,Bu_ID,Delivery_ID,RNo")}
+        q.AppendSelectField("SID", "")
+        q.AppendSelectField("Bu_Name", "发货车间")
+        q.AppendSelectField("Convert(bit,1)", "选择")
+        q.AppendWhere("Delivery_ID", 7L, "=")
+        q.AppendWhere("isnull(Account_Delivery_Sheet.Done,0)", 0, "=")
+        q.s_WhereOther = " And Account_Delivery_Sheet.CF_ID In (1) "
+        q.s_OrderBy = "RNo Desc"
+        Assert.Equal("Select Account_Delivery_Sheet.SID,Bu.Bu_Name As [发货车间],Convert(bit,1) As [选择]" &
+                     " From Account_Delivery_Sheet Inner Join Account_Sheet On Account_Delivery_Sheet.SID=Account_Sheet.SID " &
+                     " Inner Join Bu On Account_Sheet.Bu_ID=Bu.Bu_ID " &
+                     " Where Account_Delivery_Sheet.Delivery_ID = 7 And isnull(Account_Delivery_Sheet.Done,0) = 0 " &
+                     " And Account_Delivery_Sheet.CF_ID In (1) " &
+                     " Order By Account_Sheet.RNo Desc", q.ToSQL)
+    End Sub
+
 #End Region
 
 #Region "Database (SQL Server stand-in)"
@@ -158,6 +206,31 @@ Public Class DataControlTests
         Finally
             DC.ExecuteNonQuery("Drop Table " & T)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub An_ERP_currency_record_is_inserted_loaded_updated_and_deleted()
+        DC.Ini(True)
+        Dim mop As New Op(5, "test currency", True, True, "")
+        Dim c As New ERP.t_Currency()
+        c.f_Currency = "DC-" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        c.f_Symbol = "¤"
+        c.f_RMB_Rate = 6.5D
+        c.Insert(mop)
+        mop.Commit()
+        Try
+            Assert.True(c.IDValue > 0)
+            Dim l As New ERP.t_Currency(c.IDValue)
+            Assert.Equal(c.f_Currency, l.f_Currency)
+            Assert.Equal(6.5D, l.f_RMB_Rate)
+            l.f_RMB_Rate = 7.25D
+            l.Update_DirtyCols()
+            Assert.Equal(7.25D, New ERP.t_Currency(c.IDValue).f_RMB_Rate)
+            Assert.True(BaseTable.ListContainsOf(New List(Of ERP.t_Currency) From {l}, c))
+        Finally
+            c.Delete()
+        End Try
+        Assert.False(New ERP.t_Currency().IDExistAndFill(c.IDValue))
     End Sub
 
     <Fact>

@@ -79,4 +79,25 @@ Public Class OrgLoginTests
         Assert.Equal(7L, Prime.f_Role_ID)
         Assert.Empty(t_Bu_Dep.Get_Bu_List(Dep_ID + 1))
     End Sub
+    <Fact>
+    Public Sub Cost_centres_of_one_pay_union_settle_together()
+        Dim U As String = Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim A As Long = DC.Insert("CC", "CC_Name,Company_ID,Pay_Union", New Object() {"A", 1, U}, "CC_ID")
+        Dim B As Long = DC.Insert("CC", "CC_Name,Company_ID,Pay_Union", New Object() {"B", 2, U}, "CC_ID")
+        Dim Alone As Long = DC.Insert("CC", "CC_Name,Company_ID", New Object() {"C", 3}, "CC_ID")
+        Assert.Equal("(" & A & "," & B & ")", t_CC.Get_CC_Pay_Union(CInt(B)))
+        Assert.Equal("(1,2)", t_CC.Get_Company_Pay_Union(CInt(A)))
+        Assert.Equal("(" & Alone & ")", t_CC.Get_CC_Pay_Union(CInt(Alone)))
+        Assert.Equal("C", New t_CC(Alone).f_CC_Name)
+    End Sub
+
+    <Fact>
+    Public Sub A_replaced_unit_leads_to_the_unit_that_replaced_it()
+        Dim Old_ID As Long = DC.Insert("Bu", "Bu_Name,Company_ID", New Object() {"旧车间", 1}, "Bu_ID")
+        Dim New_ID As Long = DC.Insert("Bu", "Bu_Name,Company_ID,Old_Bu_ID,ID_Supplier", New Object() {"新车间", 1, Old_ID, 900000 + Old_ID}, "Bu_ID")
+        Assert.Equal("新车间", New t_Bu(Old_ID).Get_Possible_New_Bu().f_BU_Name)
+        Assert.Equal("新车间", New t_Bu(New_ID).Get_Possible_New_Bu().f_BU_Name)
+        Assert.Equal(New_ID, t_Bu.GetBu_BySupplier_ID(900000 + Old_ID).IDValue)
+        Assert.Null(t_Bu.GetBu_BySupplier_ID(-1))
+    End Sub
 End Class

@@ -12,10 +12,12 @@ Public Class Ac_Title
 
     ''' <summary>
     ''' Ac_Title_IDs the code names. The Title_8xx members carry the numbers of the outside
-    ''' warehouse titles (800 opening stock ... 830 material return); 657/658 are the finished-goods
-    ''' sales out of the product books and 2301/2349/2351 titles of the sale values (Sale_Value
-    ''' .Ac_Title_ID). Titles no literal of the tree shows get numbers of their own (9xx), the same as
-    ''' the member of the same name in Title_No_SaleOffice.
+    ''' warehouse titles (800 opening stock ... 830 material return); _OnPass and 盘点收货 open the
+    ''' receipt of a delivery, which the sheet form handles as 801, and 物料出海外仓提货 is the
+    ''' customer's pick-up, 802. 657 is the finished-goods sale out of the product books and
+    ''' 2301/2349/2351 titles of the sale values (Sale_Value.Ac_Title_ID). Titles no literal of the
+    ''' tree shows get numbers of their own (6xx, 9xx, 10xx), the same as the member of the same name
+    ''' in Title_No_SaleOffice.
     ''' </summary>
     Public Enum Title_No
         Title_800_Stock_Init = 800
@@ -40,9 +42,9 @@ Public Class Ac_Title
         收货 = 2301
         库存帐重估减少 = 2349
         销售折让 = 2351
-        _OnPass = 901
-        盘点收货 = 902
-        物料出海外仓提货 = 903
+        _OnPass = 801
+        盘点收货 = 801
+        物料出海外仓提货 = 802
         内部收入出库发票 = 904
         销售自提 = 1002
         借货 = 1003
@@ -291,8 +293,8 @@ Public Class Ac_Title
     ''' returns it. The row's quantity is stored as entered, with the title's direction in Ac_IO.
     ''' A row that brings goods in without a lot of its own (LotID 0 or empty) gets a new lot in the
     ''' business unit's lot table, numbered by the row's 批次 or t_Lot.NewLotNo, held for the
-    ''' counterparty and with the row's status (101 when none). Any other row books against the lot
-    ''' it names, with that lot's status. The counterparty is OtherCF_ID when the caller has one,
+    ''' counterparty and with the row's status (101 when none). A row that names its lot books
+    ''' against it, with that lot's status; an outgoing row without a lot (money titles) books none. The counterparty is OtherCF_ID when the caller has one,
     ''' else the sheet's. Ac_Left is the counterparty's stock of the product version in that status
     ''' after the row (the stock table's triggers have applied it by then).
     ''' </summary>
@@ -307,7 +309,9 @@ Public Class Ac_Title
         Dim LotNo As String = CStr(DC.Isnull(Row_Value(Dr, "批次"), ""))
         Dim Lot_Table As String = Sheet.Bu.Lot_Table
 
-        If LotID <= 0 Then
+        If LotID <= 0 AndAlso mIO = -1 Then
+            If Status = 0 Then Status = CInt(LotStatus.正常使用)
+        ElseIf LotID <= 0 Then
             If Status = 0 Then Status = CInt(LotStatus.正常使用)
             If LotNo = "" Then LotNo = t_Lot.NewLotNo(Lot_Table, Bu_ID, Book.ID, IV_ID, Sheet.Ac_Day)
             Dim L As New t_Lot(Lot_Table)
@@ -315,7 +319,7 @@ Public Class Ac_Title
             L.f_LotDate = Sheet.Ac_Day
             L.f_LotStatus_ID = Status
             L.f_IV_ID = IV_ID
-            L.f_LotQty = Qty * mIO
+            L.f_LotQty = Qty
             L.f_LotBu_ID = Bu_ID
             L.f_LotAc_Book_ID = CInt(Book.ID)
             L.f_LotSID = Sheet.SID

@@ -14,9 +14,8 @@ Imports DataControl
     Public Sub New(ByVal ID As Long)
         mID = ID
         If ID <= 0 Then Exit Sub
-        Dim P As New List(Of SqlClient.SqlParameter) From {New SqlClient.SqlParameter("@ID", ID)}
-        Dim dt As DataTable = DC.GetTable("Select Assembly_Line_Design_Name From Assembly_Line_Design Where Assembly_Line_Design_ID=@ID", P)
-        If dt.Rows.Count > 0 Then mName = DC.NotNull(dt.Rows(0).Item("Assembly_Line_Design_Name"))
+        Dim dr As DataRow = ERP_Sql.PRow("Select Assembly_Line_Design_Name From Assembly_Line_Design Where Assembly_Line_Design_ID=@p0", ID)
+        If dr IsNot Nothing Then mName = DC.NotNull(dr.Item("Assembly_Line_Design_Name"))
     End Sub
 
     ReadOnly Property ID As Long

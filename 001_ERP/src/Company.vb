@@ -327,7 +327,7 @@ Public Class Company
         For i As Integer = 0 To dt.Rows.Count - 1
             Dim FD As New FacilityDefinition
             FD.ID = CLng(dt.Rows(i)("ID"))
-            FD.FacilityDefinition = CStr(dt.Rows(i)("Facility_Definition"))
+            FD.FacilityDifinition = CStr(dt.Rows(i)("Facility_Definition"))
             FD.Remark = DC.NotNull(dt.Rows(i)("Remark"))
         Next
     End Sub

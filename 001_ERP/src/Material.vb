@@ -48,7 +48,7 @@ Imports DataControl
 
     Private Const SQL_By_IV As String = "Select Item.*, Item_Version.IV_ID As Ver_IV_ID, Item_Version.Item_Version As Ver_Version" &
                                         " From Item_Version Inner Join Item On Item.Item_ID=Item_Version.Item_ID" &
-                                        " Where Item_Version.IV_ID=@IV_ID"
+                                        " Where Item_Version.IV_ID=@p0"
 
 #Region "构造函数"
     ''' <summary>
@@ -70,16 +70,10 @@ Imports DataControl
     ''' </summary>
     Public Sub New(ByVal T As SqlClient.SqlTransaction, ByVal IV_ID As Long)
         mIV_ID = IV_ID
-        Dim P As New List(Of SqlClient.SqlParameter) From {New SqlClient.SqlParameter("@IV_ID", IV_ID)}
-        Dim dt As DataTable
-        If T Is Nothing Then
-            dt = DC.GetTable(SQL_By_IV, P)
-        Else
-            dt = DC.GetTable(T, SQL_By_IV, P)
-        End If
-        If dt.Rows.Count = 0 Then Exit Sub
-        FillItem(dt.Rows(0))
-        mVersion = DC.NotNull(dt.Rows(0).Item("Ver_Version"))
+        Dim dr As DataRow = ERP_Sql.PRow(T, SQL_By_IV, IV_ID)
+        If dr Is Nothing Then Exit Sub
+        FillItem(dr)
+        mVersion = DC.NotNull(dr.Item("Ver_Version"))
     End Sub
 
     ''' <summary>
@@ -89,14 +83,13 @@ Imports DataControl
     Public Sub New(ByVal Item_ID As Long, ByVal Com As Company)
         mID = Item_ID
         mCompany = Com
-        Dim P As New List(Of SqlClient.SqlParameter) From {New SqlClient.SqlParameter("@Item_ID", Item_ID)}
-        Dim dt As DataTable = DC.GetTable("Select Item.*, Item_Version.IV_ID As Ver_IV_ID, Item_Version.Item_Version As Ver_Version" &
-                                          " From Item Left Join Item_Version On Item_Version.IV_ID=Item.IV_ID" &
-                                          " Where Item.Item_ID=@Item_ID", P)
-        If dt.Rows.Count = 0 Then Exit Sub
-        FillItem(dt.Rows(0))
-        mIV_ID = CInt(DC.Isnull(dt.Rows(0).Item("Ver_IV_ID"), 0))
-        mVersion = DC.NotNull(dt.Rows(0).Item("Ver_Version"))
+        Dim dr As DataRow = ERP_Sql.PRow("Select Item.*, Item_Version.IV_ID As Ver_IV_ID, Item_Version.Item_Version As Ver_Version" &
+                                         " From Item Left Join Item_Version On Item_Version.IV_ID=Item.IV_ID" &
+                                         " Where Item.Item_ID=@p0", Item_ID)
+        If dr Is Nothing Then Exit Sub
+        FillItem(dr)
+        mIV_ID = CInt(DC.Isnull(dr.Item("Ver_IV_ID"), 0))
+        mVersion = DC.NotNull(dr.Item("Ver_Version"))
     End Sub
 
     ''' <summary>
@@ -173,8 +166,7 @@ Imports DataControl
     ''' True when some item already has the code Item.
     ''' </summary>
     Public Shared Function CheckExisted(ByVal Item As String) As Boolean
-        Dim P As New List(Of SqlClient.SqlParameter) From {New SqlClient.SqlParameter("@Item", Item)}
-        Return DC.GetTable("Select Item_ID From Item Where Item=@Item", P).Rows.Count > 0
+        Return ERP_Sql.PTable("Select Item_ID From Item Where Item=@p0", Item).Rows.Count > 0
     End Function
 
     ''' <summary>
@@ -192,13 +184,10 @@ Imports DataControl
     ''' its auditor rows is left unaccepted.
     ''' </summary>
     Public Shared Sub Audit_Accept(ByVal Item_ID As Int64, ByVal IA_ID As Long, ByVal IAH_ID As Long)
-        Dim P As New List(Of SqlClient.SqlParameter) From {
-            New SqlClient.SqlParameter("@Item_ID", Item_ID),
-            New SqlClient.SqlParameter("@IA_ID", IA_ID),
-            New SqlClient.SqlParameter("@IAH_ID", IAH_ID)}
-        DC.ExecuteNonQuery("Update Item_Info_Audit_HR Set Accepted=1, Accept_Time=GetDate() Where IAH_ID=@IAH_ID And IA_ID=@IA_ID;" &
-                           " Update Item_Info_Audit Set Audit_Done=1, Done_Time=GetDate() Where IA_ID=@IA_ID And Item_ID=@Item_ID" &
-                           " And Not Exists (Select IAH_ID From Item_Info_Audit_HR Where IA_ID=@IA_ID And Isnull(Accepted,0)=0)", P)
+        ERP_Sql.PExec("Update Item_Info_Audit_HR Set Accepted=1, Accept_Time=GetDate() Where IAH_ID=@p2 And IA_ID=@p1;" &
+                      " Update Item_Info_Audit Set Audit_Done=1, Done_Time=GetDate() Where IA_ID=@p1 And Item_ID=@p0" &
+                      " And Not Exists (Select IAH_ID From Item_Info_Audit_HR Where IA_ID=@p1 And Isnull(Accepted,0)=0)",
+                      Item_ID, IA_ID, IAH_ID)
     End Sub
 #End Region
 
@@ -207,10 +196,7 @@ Imports DataControl
     ''' True when an item other than this one already has the code Item.
     ''' </summary>
     Public Function CheckRepeat(ByVal Item As String) As Boolean
-        Dim P As New List(Of SqlClient.SqlParameter) From {
-            New SqlClient.SqlParameter("@Item", Item),
-            New SqlClient.SqlParameter("@Item_ID", mID)}
-        Return DC.GetTable("Select Item_ID From Item Where Item=@Item And Item_ID<>@Item_ID", P).Rows.Count > 0
+        Return ERP_Sql.PTable("Select Item_ID From Item Where Item=@p0 And Item_ID<>@p1", Item, mID).Rows.Count > 0
     End Function
 
     ''' <summary>

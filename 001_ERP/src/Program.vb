@@ -23,10 +23,8 @@ Imports DataControl
     ''' </summary>
     Public Sub New(ByVal Program_ID As Long)
         mID = Program_ID
-        Dim P As New List(Of SqlClient.SqlParameter) From {New SqlClient.SqlParameter("@Program_ID", Program_ID)}
-        Dim dt As DataTable = DC.GetTable("Select Program_Name,Customer_ID,Manager,Convert(nvarchar(4000),Remark) As Remark,Program_Phrase,Start_Date,Root From Program Where Program_ID=@Program_ID", P)
-        If dt.Rows.Count = 0 Then Exit Sub
-        Dim dr As DataRow = dt.Rows(0)
+        Dim dr As DataRow = ERP_Sql.PRow("Select Program_Name,Customer_ID,Manager,Convert(nvarchar(4000),Remark) As Remark,Program_Phrase,Start_Date,Root From Program Where Program_ID=@p0", Program_ID)
+        If dr Is Nothing Then Exit Sub
         mName = DC.NotNull(dr.Item("Program_Name"))
         mCustomer_ID = CInt(DC.Isnull(dr.Item("Customer_ID"), 0))
         mManager = CInt(DC.Isnull(dr.Item("Manager"), 0))

@@ -70,6 +70,8 @@ Public Class Role
 
         ' Takes the MAC of the first IP-enabled adapter in WMI enumeration order. If no adapter is
         ' IP-enabled, mMac stays Nothing.
+        ' WMI is not there under Mono: the messaging layer's MAC of this PC is taken then.
+        Try
         Using searcher = New ManagementObjectSearcher("SELECT * FROM Win32_NetworkAdapterConfiguration")
             For Each adapter As ManagementObject In searcher.Get()
                 If CType(adapter("IPEnabled"), Boolean) Then
@@ -78,6 +80,9 @@ Public Class Role
                 End If
             Next
         End Using
+        Catch ex As NotImplementedException
+            mMac = RALDATEC_Communication.Raldatec_Serv.MyMac
+        End Try
         mIP = Op.MyIP.ToString
         mBindIP = DataControl.DC.Isnull(X("BindIP"), "")
         mBindMAC = DataControl.DC.Isnull(X("BindMac"), "")
@@ -115,6 +120,8 @@ Public Class Role
         mShowExt = L.f_ShowExt
         mPPP_Accum_Start_Date = L.f_PPP_Accum_Start_Date
         mCCC_Default_Only_Public = L.f_CCC_Default_Only_Public
+        ' WMI is not there under Mono: the messaging layer's MAC of this PC is taken then.
+        Try
         Using searcher = New ManagementObjectSearcher("SELECT * FROM Win32_NetworkAdapterConfiguration")
             For Each adapter As ManagementObject In searcher.Get()
                 If CType(adapter("IPEnabled"), Boolean) Then
@@ -123,6 +130,9 @@ Public Class Role
                 End If
             Next
         End Using
+        Catch ex As NotImplementedException
+            mMac = RALDATEC_Communication.Raldatec_Serv.MyMac
+        End Try
         mIP = Op.MyIP.ToString
         mBindIP = L.f_BindIP
         mBindMAC = L.f_BindMac

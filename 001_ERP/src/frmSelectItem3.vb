@@ -10,9 +10,13 @@ Public Class frmSelectItem3
     Inherits System.Windows.Forms.Form
 
     Dim B As Bu, BSIO As en_Bu_Select_Item_Option, Para() As Long
-    ''' <summary>The option's list as a derived table X, with the parameters it needs.</summary>
+
+    ''' <summary>
+    ''' The option's list, queried as the derived table X. Its values are BaseValues, passed as @p0, @p1, ...
+    ''' in that order (@p0 is always the company).
+    ''' </summary>
     Dim BaseSQL As String
-    Dim BaseParams As List(Of SqlClient.SqlParameter)
+    Dim BaseValues As List(Of Object)
     Dim mIV_ID As Integer
     Dim mPS_ID As Integer
     Dim _ShowItemImage As Boolean = True
@@ -24,7 +28,7 @@ Public Class frmSelectItem3
     Private Const ItemSelect As String = "Select 0 As PS_ID, Item.Item_ID, Item.IV_ID, Item.Item As 物料编码, Item.Item_Name As 名称," &
                                          " Item.Item_Spec2 As 规格, Item.Item_DrawNo As 图号, Item_Version.Item_Version As 版本, Item.Item_Unit As 单位" &
                                          " From Item Left Join Item_Version On Item_Version.IV_ID=Item.IV_ID" &
-                                         " Where Item.Company_ID=@Company_ID"
+                                         " Where Item.Company_ID=@p0"
 
 #Region "初始化"
     Public Sub New(ByVal xB As Bu, ByVal xBSIO As en_Bu_Select_Item_Option, ByVal ParamArray xPara() As Long)
@@ -32,7 +36,7 @@ Public Class frmSelectItem3
         B = xB
         BSIO = xBSIO
         Para = xPara
-        BaseParams = New List(Of SqlClient.SqlParameter)
+        BaseValues = New List(Of Object) From {B.Company.ID}
         Select Case BSIO
             Case en_Bu_Select_Item_Option.All
                 BaseSQL = ItemSelect
@@ -44,20 +48,19 @@ Public Class frmSelectItem3
                           " From Product Inner Join PS_Version On Product.Current_PS=PS_Version.PS_ID" &
                           " Inner Join Program On Product.Program_ID=Program.Program_ID" &
                           " Left Join Item On Item.Item_ID=Product.Item_ID" &
-                          " Where Program.Bu_ID=@Bu_ID Or Program.Bu_ID=@Share_Bu_ID" &
+                          " Where Program.Bu_ID=@p1 Or Program.Bu_ID=@p2" &
                           " Union All " & ItemSelect
-                BaseParams.Add(New SqlClient.SqlParameter("@Bu_ID", B.ID))
-                BaseParams.Add(New SqlClient.SqlParameter("@Share_Bu_ID", B.Share_Bu_ID))
+                BaseValues.Add(B.ID)
+                BaseValues.Add(B.Share_Bu_ID)
             Case en_Bu_Select_Item_Option.WMR_Edit_To_Add_Part
                 ' Para(0) is the WR_ID of the warehouse month report being edited.
-                BaseSQL = ItemSelect & " And Item.Item_ID Not In (Select Item_ID From WMR_Item Where WR_ID=@Report_ID And Not Item_ID Is Null)"
-                BaseParams.Add(New SqlClient.SqlParameter("@Report_ID", Para(0)))
+                BaseSQL = ItemSelect & " And Item.Item_ID Not In (Select Item_ID From WMR_Item Where WR_ID=@p1 And Not Item_ID Is Null)"
+                BaseValues.Add(Para(0))
             Case en_Bu_Select_Item_Option.WMRi_Edit_To_Add_Part
                 ' Para(0) is the MR_ID of the stock month report being edited.
-                BaseSQL = ItemSelect & " And Item.Item_ID Not In (Select Item_ID From WMRi_Item Where MR_ID=@Report_ID And Not Item_ID Is Null)"
-                BaseParams.Add(New SqlClient.SqlParameter("@Report_ID", Para(0)))
+                BaseSQL = ItemSelect & " And Item.Item_ID Not In (Select Item_ID From WMRi_Item Where MR_ID=@p1 And Not Item_ID Is Null)"
+                BaseValues.Add(Para(0))
         End Select
-        BaseParams.Add(New SqlClient.SqlParameter("@Company_ID", B.Company.ID))
         ShowTable("")
     End Sub
 #End Region
@@ -93,21 +96,18 @@ Public Class frmSelectItem3
     ''' of Filter (split on spaces), at most 500, ordered by code.
     ''' </summary>
     Private Sub ShowTable(ByVal Filter As String)
-        Dim P As New List(Of SqlClient.SqlParameter)
-        For Each x In BaseParams
-            P.Add(New SqlClient.SqlParameter(x.ParameterName, x.Value))
-        Next
+        Dim V As New List(Of Object)(BaseValues)
         Dim W As String = ""
         Dim Words() As String = Filter.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         For i As Integer = 0 To Words.Length - 1
-            Dim pn As String = "@W" & i
+            Dim pn As String = "@p" & V.Count
             W &= " And (X.物料编码 Like " & pn & " Or X.名称 Like " & pn & " Or X.规格 Like " & pn &
                  " Or X.图号 Like " & pn & " Or X.版本 Like " & pn & ")"
-            P.Add(New SqlClient.SqlParameter(pn, "%" & Words(i) & "%"))
+            V.Add("%" & Words(i) & "%")
         Next
         Dim dt As DataTable = Nothing
         Try
-            dt = DC.GetTable("Select Top 500 " & ListCols & " From (" & BaseSQL & ") As X Where 1=1" & W & " Order By X.物料编码", P)
+            dt = ERP_Sql.PTable("Select Top 500 " & ListCols & " From (" & BaseSQL & ") As X Where 1=1" & W & " Order By X.物料编码", V.ToArray())
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -130,8 +130,7 @@ Public Class frmSelectItem3
             Dim Item_ID As Integer = DC.Isnull(dgvItem.Rows(e.RowIndex).Cells("Item_ID").Value, 0)
             Dim dt As DataTable = Nothing
             If Item_ID > 0 Then
-                Dim P As New List(Of SqlClient.SqlParameter) From {New SqlClient.SqlParameter("@Item_ID", Item_ID)}
-                dt = DC.GetTable("Select Img_ID As ID,Img_Name As Name,Img_Description As Description,[Image],'' As DML From Item_Image Where Exist=1 And Item_ID=@Item_ID", P)
+                dt = ERP_Sql.PTable("Select Img_ID As ID,Img_Name As Name,Img_Description As Description,[Image],'' As DML From Item_Image Where Exist=1 And Item_ID=@p0", Item_ID)
             End If
             uc.DataSource = dt
             uc.Editable = False

@@ -166,6 +166,6 @@ Public Class t_CC
     End Function
     Private Shared Function Get_Pay_Union(ByVal CC_ID As Integer) As DataTable
         Return PTable("Select CC.CC_ID, CC.Company_ID From CC Where CC.CC_ID=@p0 Or (CC.Pay_Union Is Not Null " &
-                      "And CC.Pay_Union=(Select Pay_Union From CC As U Where U.CC_ID=@p0))", CC_ID)
+                      "And CC.Pay_Union=(Select Pay_Union From CC As U Where U.CC_ID=@p0)) Order By CC.CC_ID", CC_ID)
     End Function
 End Class

@@ -247,7 +247,7 @@ Public Class ResultColumn
         Dim bits = Decimal.GetBits(d)
         Dim valueScale = (bits(3) >> 16) And &HFF
         Dim negative = (bits(3) And &H80000000) <> 0
-        Dim mag = (New BigInteger(CUInt(bits(2))) << 64) Or (New BigInteger(CUInt(bits(1))) << 32) Or New BigInteger(CUInt(bits(0)))
+        Dim mag = (New BigInteger(bits(2) And &HFFFFFFFFL) << 64) Or (New BigInteger(bits(1) And &HFFFFFFFFL) << 32) Or New BigInteger(bits(0) And &HFFFFFFFFL)
         If valueScale < Scale Then
             mag *= BigInteger.Pow(10, Scale - valueScale)
         ElseIf valueScale > Scale Then

@@ -35,10 +35,14 @@ Public Module Program
         listener.Start()
         Console.WriteLine("SqlServer stand-in listening on 127.0.0.1:" & port & ", database " & MainDatabase)
         Do
-            Dim client = listener.AcceptTcpClient()
-            Dim s As New Session(client)
-            Dim t As New Thread(AddressOf s.Run) With {.IsBackground = True}
-            t.Start()
+            Try
+                Dim client = listener.AcceptTcpClient()
+                Dim s As New Session(client)
+                Dim t As New Thread(AddressOf s.Run) With {.IsBackground = True}
+                t.Start()
+            Catch ex As SocketException
+                Log("accept: " & ex.Message)
+            End Try
         Loop
     End Sub
 

@@ -70,6 +70,7 @@ Public Class Session
                 Try
                     mCurrent.Cancel()
                 Catch ex As Exception
+                    Log("cancel: " & ex.Message)
                 End Try
             End If
         End SyncLock
@@ -294,6 +295,11 @@ Public Class Session
             w.Done(doneToken, DONE_ERROR, 0, 0)
             Return
         End Try
+        If String.IsNullOrWhiteSpace(pgsql) Then
+            ' Nothing to run here (SET NOCOUNT, a comment): done as SQL Server is.
+            w.Done(doneToken, DONE_FINAL, 0, 0)
+            Return
+        End If
         Dim savepoint = (mTransaction <> 0)
         Dim total As Long = -1
         Dim failed = False
@@ -307,7 +313,10 @@ Public Class Session
                     Do
                         If rdr.FieldCount > 0 Then
                             Dim rs = ResultSet.Read(rdr, words)
-                            rs.Write(w)
+                            ' Written apart first, so that a value that fails leaves no half result set behind.
+                            Dim part As New TokenWriter
+                            rs.Write(part)
+                            w.WriteBytes(part.ToArray())
                             w.Done(doneToken, DONE_COUNT Or DONE_MORE, CMD_SELECT, rs.Rows.Count)
                         End If
                     Loop While rdr.NextResult()

@@ -109,6 +109,28 @@ EXCEPTION WHEN others THEN RETURN 0;
 END
 $f$;
 
+-- SCOPE_IDENTITY(): the last identity value made in the session, NULL before the first.
+CREATE OR REPLACE FUNCTION tsql_scope_identity() RETURNS bigint LANGUAGE plpgsql VOLATILE AS $f$
+BEGIN
+ RETURN lastval();
+EXCEPTION WHEN others THEN RETURN NULL;
+END
+$f$;
+
+-- OBJECT_ID('name'), with [brackets], dbo., tempdb.. or Db.dbo. as T-SQL writes them.
+DROP FUNCTION IF EXISTS tsql_object_id(text);
+CREATE FUNCTION tsql_object_id(n text) RETURNS bigint LANGUAGE plpgsql STABLE AS $f$
+DECLARE parts text[]; base text; db text;
+BEGIN
+ IF n IS NULL THEN RETURN NULL; END IF;
+ parts := string_to_array(replace(replace(n, '[', ''), ']', ''), '.');
+ base := lower(parts[array_length(parts, 1)]);
+ db := CASE WHEN array_length(parts, 1) >= 3 THEN lower(parts[1]) END;
+ IF db IS NULL OR db = '' OR db = 'tempdb' THEN RETURN to_regclass(quote_ident(base))::oid::bigint; END IF;
+ RETURN to_regclass(quote_ident(db) || '.' || quote_ident(base))::oid::bigint;
+END
+$f$;
+
 -- An identity column accepts an explicitly inserted key and then goes on above it, as SQL Server
 -- reseeds after IDENTITY_INSERT.
 CREATE OR REPLACE FUNCTION tsql_identity_sync() RETURNS trigger LANGUAGE plpgsql AS $f$

@@ -71,10 +71,14 @@ Partial Public Class Translator
         Return Sb.ToString()
     End Function
 
-    ''' <summary>The type of a parameter or result: text rather than citext, so that any text fits.</summary>
+    ''' <summary>
+    ''' The type of a parameter or result: text rather than citext and bigint for every integer
+    ''' type, so that any text or whole number fits, as T-SQL converts arguments silently.
+    ''' </summary>
     Private Shared Function ParameterType(D As DataTypeReference) As String
         Dim T As String = MapType(D, True)
         If T = "citext" Then Return "text"
+        If T = "integer" OrElse T = "smallint" Then Return "bigint"
         Return T
     End Function
 
@@ -159,11 +163,11 @@ Partial Public Class Translator
         If TypeOf S Is DeallocateCursorStatement Then Return ""
         If TypeOf S Is WhileStatement Then
             Dim W As WhileStatement = S
-            Return "WHILE " & Render(W.Predicate) & " LOOP" & vbLf & ProcStatement(W.Statement) & "END LOOP;" & vbLf
+            Return "WHILE " & Condition(W.Predicate) & " LOOP" & vbLf & ProcStatement(W.Statement) & "END LOOP;" & vbLf
         End If
         If TypeOf S Is IfStatement Then
             Dim I As IfStatement = S
-            Dim Sb As New StringBuilder("IF " & Render(I.Predicate) & " THEN" & vbLf & ProcStatement(I.ThenStatement))
+            Dim Sb As New StringBuilder("IF " & Condition(I.Predicate) & " THEN" & vbLf & ProcStatement(I.ThenStatement))
             If I.ElseStatement IsNot Nothing Then Sb.Append("ELSE" & vbLf).Append(ProcStatement(I.ElseStatement))
             Return Sb.Append("END IF;" & vbLf).ToString()
         End If
@@ -204,7 +208,7 @@ Partial Public Class Translator
             End If
             ' A SELECT of a body only counts its rows here (for @@ROWCOUNT).
             Dim Text As String = Statement(S)
-            Return "PERFORM " & Text.Substring("SELECT ".Length) & ";" & vbLf & RowCount
+            Return "PERFORM 1 FROM (" & Text & ") AS tsql_rows;" & vbLf & RowCount
         End If
         If TypeOf S Is PredicateSetStatement OrElse TypeOf S Is PrintStatement Then Return ""
         Dim Other As String = Statement(S)

@@ -19,8 +19,12 @@ Partial Public Class Translator
         Dim Top As Boolean = TopLevel.Contains(Q)
         Dim Elements As New List(Of String)
         For Each E As SelectElement In Q.SelectElements
-            If TypeOf E Is SelectScalarExpression Then
-                Elements.Add(SelectElement(CType(E, SelectScalarExpression), Top))
+            Dim SE As SelectScalarExpression = TryCast(E, SelectScalarExpression)
+            If SE IsNot Nothing AndAlso Q Is IntoSpec AndAlso TypeOf SE.Expression Is NullLiteral AndAlso SE.ColumnName IsNot Nothing Then
+                ' SELECT NULL AS x INTO #t makes an int column in SQL Server.
+                Elements.Add("CAST(NULL AS integer) AS " & Name(SE.ColumnName.Value))
+            ElseIf SE IsNot Nothing Then
+                Elements.Add(SelectElement(SE, Top))
             Else
                 Elements.Add(Render(E))
             End If
@@ -201,6 +205,9 @@ Partial Public Class Translator
 
         Select Case FName
             Case "isnull"
+                ' A number as the fallback goes as an untyped literal, so that it takes the type of
+                ' the first value, as in T-SQL (ISNULL(bit, 0) is false, ISNULL(decimal, 0) is 0.00).
+                If Args.Count = 2 AndAlso IsNumberLiteral(F.Parameters(1)) Then Args(1) = "'" & Args(1).Replace(" ", "") & "'"
                 Return "COALESCE(" & String.Join(", ", Args) & ")"
             Case "getdate", "sysdatetime", "current_timestamp"
                 Return "CAST(clock_timestamp() AS timestamp(3))"
@@ -226,11 +233,9 @@ Partial Public Class Translator
             Case "newid"
                 Return "gen_random_uuid()"
             Case "scope_identity", "ident_current"
-                Return "lastval()"
+                Return "tsql_scope_identity()"
             Case "object_id"
-                Dim L As StringLiteral = TryCast(F.Parameters(0), StringLiteral)
-                If L IsNot Nothing Then Return "to_regclass('" & RegName(L.Value).Replace("'", "''") & "')"
-                Return "to_regclass(" & Args(0) & ")"
+                Return "tsql_object_id(" & Args(0) & ")"
             Case "isnumeric"
                 Return "tsql_isnumeric(CAST(" & Args(0) & " AS text))"
             Case "isdate"
@@ -248,9 +253,45 @@ Partial Public Class Translator
             Case "str"
                 Return "lpad(CAST(round(CAST(" & Args(0) & " AS numeric), " & If(Args.Count >= 3, Args(2), "0") & ") AS text), " & If(Args.Count >= 2, Args(1), "10") & ")"
         End Select
+        ' COUNT is int in T-SQL (bigint in PostgreSQL).
+        If FName = "count" Then Return "CAST(" & RenderRange(F.FirstTokenIndex, F.LastTokenIndex, F) & " AS integer)"
         ' Any other function keeps its name and gets its arguments translated (aggregates, OVER,
         ' DISTINCT inside COUNT are rendered token by token).
         Return RenderRange(F.FirstTokenIndex, F.LastTokenIndex, F)
+    End Function
+
+    ''' <summary>
+    ''' LIKE: a one-character class of T-SQL's patterns ([%], [_], [[]) becomes that character
+    ''' escaped; a backslash, plain in T-SQL, is escaped for PostgreSQL.
+    ''' </summary>
+    Private Function LikeText(L As LikePredicate) As String
+        Dim Pattern As String = Render(L.SecondExpression)
+        Dim P As StringLiteral = TryCast(L.SecondExpression, StringLiteral)
+        If P IsNot Nothing AndAlso L.EscapeExpression Is Nothing Then
+            Dim V As String = P.Value
+            Dim Sb As New StringBuilder
+            Dim i As Integer = 0
+            While i < V.Length
+                If V(i) = "["c AndAlso i + 2 < V.Length AndAlso V(i + 2) = "]"c Then
+                    Dim C As Char = V(i + 1)
+                    Sb.Append(If(C = "%"c OrElse C = "_"c OrElse C = "\"c, "\" & C, CStr(C)))
+                    i += 3
+                Else
+                    Sb.Append(If(V(i) = "\"c, "\\", CStr(V(i))))
+                    i += 1
+                End If
+            End While
+            Pattern = "'" & Sb.ToString().Replace("'", "''") & "'"
+        End If
+        Dim S As String = Render(L.FirstExpression) & If(L.NotDefined, " NOT LIKE ", " LIKE ") & Pattern
+        If L.EscapeExpression IsNot Nothing Then S &= " ESCAPE " & Render(L.EscapeExpression)
+        Return S
+    End Function
+
+    Private Shared Function IsNumberLiteral(E As ScalarExpression) As Boolean
+        Dim U As UnaryExpression = TryCast(E, UnaryExpression)
+        If U IsNot Nothing AndAlso U.UnaryExpressionType = UnaryExpressionType.Negative Then E = U.Expression
+        Return TypeOf E Is IntegerLiteral OrElse TypeOf E Is NumericLiteral
     End Function
 
     ''' <summary>

@@ -95,6 +95,7 @@ Partial Public Class Translator
         If S.Into IsNot Nothing Then
             Dim Target As String = ObjectName(S.Into)
             Dim Temp As Boolean = S.Into.BaseIdentifier.Value.StartsWith("#")
+            IntoSpec = TryCast(Q, QuerySpecification)
             Return "CREATE " & If(Temp, "TEMP ", "") & "TABLE " & Target & " AS " & Render(Q)
         End If
         Dim Top As QuerySpecification = FirstSpec(Q)
@@ -188,7 +189,7 @@ Partial Public Class Translator
     ''' </summary>
     Private Function Update(U As UpdateSpecification) As String
         Dim TargetRef As NamedTableReference = TryCast(U.Target, NamedTableReference)
-        Dim Where As String = If(U.WhereClause Is Nothing, "", Render(U.WhereClause.SearchCondition))
+        Dim Where As String = If(U.WhereClause Is Nothing, "", Condition(U.WhereClause.SearchCondition))
         Dim InFrom As NamedTableReference = Nothing
         If U.FromClause IsNot Nothing AndAlso TargetRef IsNot Nothing Then
             For Each T As TableReference In U.FromClause.TableReferences
@@ -252,7 +253,7 @@ Partial Public Class Translator
     ''' </summary>
     Private Function Delete(D As DeleteSpecification) As String
         Dim TargetRef As NamedTableReference = TryCast(D.Target, NamedTableReference)
-        Dim Where As String = If(D.WhereClause Is Nothing, "", Render(D.WhereClause.SearchCondition))
+        Dim Where As String = If(D.WhereClause Is Nothing, "", Condition(D.WhereClause.SearchCondition))
         Dim Sb As New StringBuilder("DELETE FROM ")
         Dim InFrom As NamedTableReference = Nothing
         If D.FromClause IsNot Nothing AndAlso TargetRef IsNot Nothing Then
@@ -347,7 +348,7 @@ Partial Public Class Translator
                 Continue For
             End If
             Dim CK As CheckConstraintDefinition = TryCast(K, CheckConstraintDefinition)
-            If CK IsNot Nothing Then Sb.Append(" CHECK (").Append(Render(CK.CheckCondition)).Append(")")
+            If CK IsNot Nothing Then Sb.Append(" CHECK (").Append(Condition(CK.CheckCondition)).Append(")")
             Dim D As DefaultConstraintDefinition = TryCast(K, DefaultConstraintDefinition)
             If D IsNot Nothing Then Sb.Append(" DEFAULT ").Append(Render(D.Expression))
         Next
@@ -361,7 +362,7 @@ Partial Public Class Translator
             Return If(U.IsPrimaryKey, "PRIMARY KEY (", "UNIQUE (") & String.Join(", ", U.Columns.Select(Function(c) ColumnName(c.Column))) & ")"
         End If
         Dim CK As CheckConstraintDefinition = TryCast(K, CheckConstraintDefinition)
-        If CK IsNot Nothing Then Return "CHECK (" & Render(CK.CheckCondition) & ")"
+        If CK IsNot Nothing Then Return "CHECK (" & Condition(CK.CheckCondition) & ")"
         Dim FK As ForeignKeyConstraintDefinition = TryCast(K, ForeignKeyConstraintDefinition)
         If FK IsNot Nothing Then
             Return "FOREIGN KEY (" & String.Join(", ", FK.Columns.Select(Function(c) Name(c.Value))) & ") REFERENCES " &
@@ -426,7 +427,7 @@ Partial Public Class Translator
             If Not P.IsNot AndAlso TypeOf Inner Is CreateTableStatement Then Return CreateTable(CType(Inner, CreateTableStatement), True)
         End If
         Dim Sb As New StringBuilder("DO $tsql$ BEGIN IF ")
-        Sb.Append(Render(I.Predicate)).Append(" THEN ").Append(Statement(I.ThenStatement)).Append(";")
+        Sb.Append(Condition(I.Predicate)).Append(" THEN ").Append(Statement(I.ThenStatement)).Append(";")
         If I.ElseStatement IsNot Nothing Then Sb.Append(" ELSE ").Append(Statement(I.ElseStatement)).Append(";")
         Sb.Append(" END IF; END $tsql$")
         Return Sb.ToString()

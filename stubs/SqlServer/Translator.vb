@@ -10,7 +10,7 @@
 '   gives the case of CREATE TABLE to the columns of SELECT *).
 ' - Text is compared case-insensitively: nvarchar, varchar, char and ntext columns are citext.
 ' - #temp tables are PostgreSQL temporary tables named "#name"; IF OBJECT_ID('tempdb..#x') and
-'   OBJECT_ID('T') become to_regclass; another database's Db.dbo.T is the schema "db" (USE [Db]
+'   OBJECT_ID('T') look the table up in PostgreSQL's catalogue; another database's Db.dbo.T is the schema "db" (USE [Db]
 '   sets the search path to it); hierarchyid is ltree.
 ' - Batch variables (DECLARE @v / SELECT @v = ...) that are not parameters are replaced by their
 '   value where they are used; @name parameters stay @name for Npgsql.
@@ -26,6 +26,9 @@ Public Class Translator
     Private ReadOnly TopLevel As New HashSet(Of QuerySpecification)
     Private ReadOnly Variables As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
+    ''' <summary>The query of a SELECT ... INTO (not a UNION), whose bare NULL columns get a type.</summary>
+    Private IntoSpec As QuerySpecification
+
     ''' <summary>The output names of the query being rendered, for its ORDER BY.</summary>
     Private OutputNames As Dictionary(Of String, String)
 
@@ -39,9 +42,10 @@ Public Class Translator
         Dim Parser As New TSql160Parser(True)
         Dim Errors As IList(Of ParseError) = Nothing
         Dim Script As TSqlFragment = Parser.Parse(New IO.StringReader(tsql), Errors)
-        If Errors IsNot Nothing AndAlso Errors.Count > 0 Then
+        If Script Is Nothing OrElse (Errors IsNot Nothing AndAlso Errors.Count > 0) Then
             ' Not T-SQL that the parser knows: translate it word by word and let PostgreSQL judge.
-            Dim Fallback As New Translator(Script.ScriptTokenStream)
+            Dim TokenErrors As IList(Of ParseError) = Nothing
+            Dim Fallback As New Translator(Parser.GetTokenStream(New IO.StringReader(tsql), TokenErrors))
             Return Fallback.RenderTokens(0, Fallback.Tokens.Count - 1)
         End If
         Dim T As New Translator(Script.ScriptTokenStream)
@@ -91,6 +95,15 @@ Public Class Translator
         Dim S As String = Special(F)
         If S IsNot Nothing Then Return S
         Return RenderRange(F.FirstTokenIndex, F.LastTokenIndex, F)
+    End Function
+
+    ''' <summary>
+    ''' Renders a condition taken out of its statement (the EXISTS keyword lies outside the range
+    ''' of an EXISTS predicate, so it is put back here).
+    ''' </summary>
+    Private Function Condition(B As BooleanExpression) As String
+        If TypeOf B Is ExistsPredicate Then Return "EXISTS " & Render(B)
+        Return Render(B)
     End Function
 
     ''' <summary>
@@ -174,7 +187,8 @@ Public Class Translator
                TypeOf F Is DataTypeReference OrElse TypeOf F Is GlobalVariableExpression OrElse
                TypeOf F Is BinaryLiteral OrElse TypeOf F Is SchemaObjectName OrElse
                TypeOf F Is LeftFunctionCall OrElse TypeOf F Is RightFunctionCall OrElse
-               TypeOf F Is ColumnReferenceExpression OrElse TypeOf F Is QueryDerivedTable
+               TypeOf F Is ColumnReferenceExpression OrElse TypeOf F Is QueryDerivedTable OrElse
+               TypeOf F Is LikePredicate
     End Function
 
     ''' <summary>The rendering rule of a fragment, or Nothing to render it token by token.</summary>
@@ -224,10 +238,11 @@ Public Class Translator
             Return "CASE WHEN " & Render(I.Predicate) & " THEN " & Render(I.ThenExpression) & " ELSE " & Render(I.ElseExpression) & " END"
         End If
         If TypeOf F Is ScalarSubquery Then Return Subquery(CType(F, ScalarSubquery))
+        If TypeOf F Is LikePredicate Then Return LikeText(CType(F, LikePredicate))
         If TypeOf F Is DataTypeReference Then Return CastType(CType(F, DataTypeReference))
         If TypeOf F Is GlobalVariableExpression Then
             Select Case CType(F, GlobalVariableExpression).Name.ToUpperInvariant()
-                Case "@@IDENTITY" : Return "lastval()"
+                Case "@@IDENTITY" : Return "tsql_scope_identity()"
                 Case "@@ROWCOUNT" : Return If(Procedural, "tsql_rowcount", Nothing)
                 Case "@@FETCH_STATUS" : Return If(Procedural, "tsql_fetch", Nothing)
                 Case Else : Return Nothing
@@ -292,17 +307,6 @@ Public Class Translator
             Return Name(N.SchemaIdentifier.Value) & "." & Base
         End If
         Return Base
-    End Function
-
-    ''' <summary>The PostgreSQL name (for to_regclass) of the object an OBJECT_ID('...') string names.</summary>
-    Private Shared Function RegName(S As String) As String
-        Dim Parts As String() = S.Split("."c)
-        Dim Base As String = Parts(Parts.Length - 1)
-        Dim N As String = Quote(Unbracket(Base).ToLowerInvariant())
-        If Parts.Length >= 3 AndAlso Parts(0) <> "" AndAlso Not Parts(0).Equals("tempdb", StringComparison.OrdinalIgnoreCase) Then
-            N = Quote(Unbracket(Parts(0)).ToLowerInvariant()) & "." & N
-        End If
-        Return N
     End Function
 
     Private Function TableReference(T As NamedTableReference) As String

@@ -18,6 +18,7 @@ Namespace C1.Win.C1FlexGrid
         Private _scrollX As Integer
         Private _scrollY As Integer
         Private _layoutValid As Boolean
+        Private _scrollDirty As Boolean = True
         Private _rowTop() As Integer
         Private _rowH() As Integer
         Private _colLeft() As Integer
@@ -126,6 +127,7 @@ Namespace C1.Win.C1FlexGrid
         Private Sub UpdateScrollBars()
             _layoutValid = False
             If _vbar Is Nothing OrElse _initializing Then Return
+            _scrollDirty = False
             EnsureLayout()
             Dim i As Integer = Inset
             Dim always As Boolean = (ScrollOptions And ScrollFlags.AlwaysVisible) <> 0
@@ -171,6 +173,7 @@ Namespace C1.Win.C1FlexGrid
 
         ''' <summary>Screen rectangle of one cell (empty for a hidden one).</summary>
         Public Function GetCellRect(row As Integer, col As Integer) As Rectangle
+            If _scrollDirty Then UpdateScrollBars()
             EnsureLayout()
             If row < 0 OrElse col < 0 OrElse row >= _rows.Count OrElse col >= _cols.Count Then Return Rectangle.Empty
             Dim a As Rectangle = CellArea
@@ -187,6 +190,7 @@ Namespace C1.Win.C1FlexGrid
 
         ''' <summary>Row and column under a point (-1 where none).</summary>
         Private Sub HitTest(pt As Point, ByRef row As Integer, ByRef col As Integer)
+            If _scrollDirty Then UpdateScrollBars()
             EnsureLayout()
             row = -1 : col = -1
             Dim a As Rectangle = CellArea
@@ -344,6 +348,7 @@ Namespace C1.Win.C1FlexGrid
 #Region "Drawing"
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            If _scrollDirty Then UpdateScrollBars()
             EnsureLayout()
             Dim g As Graphics = e.Graphics
             g.Clear(BackColor)
@@ -431,7 +436,7 @@ Namespace C1.Win.C1FlexGrid
                 If s Is Nothing Then Continue For
                 If Not s.BackColor.IsEmpty Then back = s.BackColor
                 If Not s.ForeColor.IsEmpty Then fore = s.ForeColor
-                If s.Font IsNot Nothing Then font = s.Font
+                If s.OwnFont IsNot Nothing Then font = s.OwnFont
             Next
         End Sub
 

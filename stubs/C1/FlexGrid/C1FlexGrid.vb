@@ -316,7 +316,8 @@ Namespace C1.Win.C1FlexGrid
         Friend Sub LayoutChanged()
             If _initializing Then Return
             If _curCol >= _cols.Count Then _curCol = _cols.Count - 1 : _selCol = _curCol
-            UpdateScrollBars()
+            _layoutValid = False
+            _scrollDirty = True
             Invalidate()
         End Sub
 
@@ -353,6 +354,7 @@ Namespace C1.Win.C1FlexGrid
             _bindingList = TryCast(_list, IBindingList)
             If _bindingList IsNot Nothing Then AddHandler _bindingList.ListChanged, AddressOf List_ListChanged
             _merged._list.Clear()
+            If _rows._list.Count > _rows.Fixed Then _rows._list.RemoveRange(_rows.Fixed, _rows._list.Count - _rows.Fixed)
             RebuildColumns()
             RebuildRows()
             Dim r As Integer = If(_rows.Count > _rows.Fixed, _rows.Fixed, -1)
@@ -390,17 +392,27 @@ Namespace C1.Win.C1FlexGrid
             _cols.Reindex()
         End Sub
 
-        ''' <summary>Makes one row per item of the bound list after the fixed rows (subtotal rows go).</summary>
+        ''' <summary>
+        ''' Makes one row per item of the bound list after the fixed rows (subtotal and added rows go); an
+        ''' item that already had a row keeps it, with its styles and settings.
+        ''' </summary>
         Private Sub RebuildRows()
             Dim keep As List(Of Row) = _rows._list.Take(_rows.Fixed).ToList()
+            Dim old As New Dictionary(Of Object, Row)
+            For Each r As Row In _rows._list.Skip(_rows.Fixed)
+                If r._dataSource IsNot Nothing AndAlso Not old.ContainsKey(r._dataSource) Then old(r._dataSource) = r
+            Next
             _rows._list.Clear()
             _rows._list.AddRange(keep)
             If _list IsNot Nothing Then
                 For Each item As Object In _list
                     Dim drv As DataRowView = TryCast(item, DataRowView)
                     If drv IsNot Nothing AndAlso drv.IsNew Then Continue For
-                    Dim r As New Row(Me)
-                    r._dataSource = item
+                    Dim r As Row = Nothing
+                    If Not old.TryGetValue(item, r) Then
+                        r = New Row(Me)
+                        r._dataSource = item
+                    End If
                     _rows._list.Add(r)
                 Next
                 If _allowAddNew AndAlso _bindingList IsNot Nothing AndAlso _bindingList.AllowNew Then

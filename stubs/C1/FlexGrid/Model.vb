@@ -741,13 +741,21 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
+        ''' <summary>The style's font; one not set reads as the grid's font.</summary>
         Public Property Font As Font
             Get
-                Return _font
+                Return If(_font, _owner?.Font)
             End Get
             Set(value As Font)
                 _font = value : Changed()
             End Set
+        End Property
+
+        ''' <summary>The font set on this style itself, or Nothing.</summary>
+        Friend ReadOnly Property OwnFont As Font
+            Get
+                Return _font
+            End Get
         End Property
 
         Private Sub Changed()

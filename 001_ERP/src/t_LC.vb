@@ -1,0 +1,183 @@
+Imports DataControl
+
+''' <summary>
+''' Table: LC (t_LC). A logistics company that carries deliveries (Account_Delivery.LC_ID).
+''' </summary>
+Public Class t_LC
+    Inherits BaseTable
+
+    ''' <summary>
+    ''' Each value is an index into Cols (GetColName), so the order must stay that of mCols.
+    ''' </summary>
+    Public Enum en_LC
+        e_LC_ID
+        e_LC_Name
+    End Enum
+
+    Public Const c_LC_ID As String = "LC_ID"
+    Public Const c_LC_Name As String = "LC_Name"
+
+    Public Const cl_Field As String = "LC_ID,LC_Name"
+    Public Const cl_Field_C As String = "LC_ID,LC_Name"
+
+    Dim mDefault_ConnectionString As String
+    Dim mDefault_DataBase As String
+    Dim mTable As String = "LC"
+
+    Private Shared ReadOnly mIDCol As String = c_LC_ID
+    Private Shared ReadOnly mCols As New List(Of String)(New String() {
+        "lc_id", "lc_name"
+        })
+
+#Region "3.Field lists"
+    Public Overrides ReadOnly Property s_FDot2 As String
+        Get
+            Return ""
+        End Get
+    End Property
+    Public Overrides ReadOnly Property s_FDot2_C As String
+        Get
+            Return ""
+        End Get
+    End Property
+    Public Overrides ReadOnly Property s_FDot4 As String
+        Get
+            Return ""
+        End Get
+    End Property
+    Public Overrides ReadOnly Property s_FDot4_C As String
+        Get
+            Return ""
+        End Get
+    End Property
+    Public Overrides ReadOnly Property s_FDot10 As String
+        Get
+            Return ""
+        End Get
+    End Property
+    Public Overrides ReadOnly Property s_FDot10_C As String
+        Get
+            Return ""
+        End Get
+    End Property
+    Public Overrides ReadOnly Property s_FSum As String
+        Get
+            Return ""
+        End Get
+    End Property
+    Public Overrides ReadOnly Property s_FSum_C As String
+        Get
+            Return ""
+        End Get
+    End Property
+    Public Overrides ReadOnly Property s_F As String
+        Get
+            Return "LC_ID,LC_Name"
+        End Get
+    End Property
+    Public Overrides ReadOnly Property s_F_C As String
+        Get
+            Return "LC_ID,LC_Name"
+        End Get
+    End Property
+#End Region
+
+    Public Overrides Property Default_ConnectionString() As String
+        Get
+            Return mDefault_ConnectionString
+        End Get
+        Set(ByVal Value As String)
+            mDefault_ConnectionString = Value
+        End Set
+    End Property
+
+    Public Overrides Property Default_DataBase() As String
+        Get
+            Return mDefault_DataBase
+        End Get
+        Set(ByVal Value As String)
+            mDefault_DataBase = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' An empty name (the base constructors run before mTable is initialised) falls back to LC.
+    ''' </summary>
+    Public Overrides ReadOnly Property Table As String
+        Get
+            If mTable = "" Then
+                mTable = "LC"
+            End If
+            Return mTable
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property IDCol As String
+        Get
+            Return mIDCol
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property Cols As List(Of String)
+        Get
+            Return mCols
+        End Get
+    End Property
+
+    Public Function GetColName(index As en_LC) As String
+        Return Cols(index)
+    End Function
+
+    Public Property f_LC_ID() As Integer
+        Get
+            Return GetValue(c_LC_ID)
+        End Get
+        Set(ByVal Value As Integer)
+            SetValue(c_LC_ID, Value)
+            NewDirtyCol(c_LC_ID)
+        End Set
+    End Property
+    Public Property f_LC_Name() As String
+        Get
+            Return GetValue(c_LC_Name)
+        End Get
+        Set(ByVal Value As String)
+            SetValue(c_LC_Name, Value)
+            NewDirtyCol(c_LC_Name)
+        End Set
+    End Property
+
+#Region "9.Constructors"
+    Public Sub New()
+        MyBase.New()
+    End Sub
+    Public Sub New(ByVal ID As Long)
+        MyBase.New(ID)
+    End Sub
+    Public Sub New(ByVal Dr As DataRow)
+        MyBase.New(Dr)
+    End Sub
+    Public Sub New(ByVal mop As Op, ByVal ID As Long)
+        MyBase.New(mop, ID)
+    End Sub
+    Public Sub New(ByVal T As SqlClient.SqlTransaction, ByVal ID As Long)
+        MyBase.New(T, ID)
+    End Sub
+    ''' <summary>
+    ''' A new record whose SQL runs through mop; no row is loaded.
+    ''' </summary>
+    Public Sub New(ByVal mop As Op)
+        MyBase.New()
+        MyBase.Op = mop
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Fills the combo box with every logistics company (LC_Name shown, LC_ID as value).
+    ''' </summary>
+    Public Shared Sub Bind_Combobox_Logistics_Company(ByVal cbo As ComboBox)
+        cbo.DataSource = PTable("Select LC_ID, LC_Name From LC Order By LC_ID")
+        cbo.DisplayMember = "LC_Name"
+        cbo.ValueMember = "LC_ID"
+    End Sub
+End Class
