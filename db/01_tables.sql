@@ -21,6 +21,10 @@ CREATE TABLE [dbo].[Ac_Title](
 	[Ac_Title_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Ac_Title] [nvarchar](200) NULL,
 	[Ac_IO] [int] NULL,
+	[Entity] [int] NULL,
+	[Entity_Name] [nvarchar](50) NULL,
+	[Positive] [bit] NULL DEFAULT 1,
+	[Real_IO] [bit] NULL,
 	CONSTRAINT [PK_Ac_Title] PRIMARY KEY CLUSTERED ([Ac_Title_ID] ASC)
 ) ON [PRIMARY]
 GO
@@ -34,61 +38,91 @@ CREATE TABLE [dbo].[Ac_Title_Combine](
 ) ON [PRIMARY]
 GO
 
+CREATE TABLE [dbo].[Access](
+	[Access_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[File_Lib_ID] [int] NULL,
+	[FI_ID] [bigint] NULL,
+	[HR_ID] [int] NULL,
+	[Access] [int] NULL,
+	[LocalPath] [nvarchar](1000) NULL,
+	[PC] [nvarchar](200) NULL,
+	[Access_Time] [datetime] NULL,
+	CONSTRAINT [PK_Access] PRIMARY KEY CLUSTERED ([Access_ID] ASC)
+) ON [PRIMARY]
+GO
+
 CREATE TABLE [dbo].[Account_Delivery](
 	[Delivery_ID] [bigint] IDENTITY(1,1) NOT NULL,
-	[Mass] [int] NULL,
-	[DT_ID] [int] NULL,
-	[Delivery_Date] [datetime] NULL,
-	[Bu_ID] [int] NULL,
-	[Done] [bit] NULL,
-	[Abroad] [int] NULL,
-	[Dc_No] [nvarchar](200) NULL,
-	[Contract_No] [nvarchar](200) NULL,
 	[TrackNo] [nvarchar](50) NULL,
-	[CF_ID] [int] NULL,
-	[LC_ID] [int] NULL,
-	[Ac_Book_ID] [int] NULL,
-	[Company_ID] [int] NULL,
-	[Ac_Title_ID] [smallint] NULL,
-	[Arrive_Date] [datetime] NULL,
-	[Fee] [decimal](18, 4) NULL,
+	[Delivery_Date] [datetime] NULL,
 	[Shiping_Date] [datetime] NULL,
-	[SID] [bigint] NULL,
+	[LoadTime] [datetime] NULL,
+	[Company_ID] [int] NULL,
+	[Bu_ID] [int] NULL,
+	[MixedCompany] [bit] NULL,
+	[Sender_Remark] [nvarchar](500) NULL,
+	[Abroad] [bit] NULL,
+	[Mass] [bit] NULL,
+	[IsReplenishment] [bit] NULL,
+	[DT_ID] [int] NULL,
+	[LC_ID] [int] NULL,
+	[Dc_No] [nvarchar](200) NULL,
+	[ETA] [int] NULL,
+	[CheckNo] [nvarchar](100) NULL,
+	[Contract_No] [nvarchar](200) NULL,
+	[Driver] [nvarchar](50) NULL,
+	[DriverTel] [nvarchar](50) NULL,
+	[LicencePlateNo] [nvarchar](50) NULL,
+	[TruckLeft] [bit] NULL,
+	[Delivery_Remark] [nvarchar](500) NULL,
+	[CF_Address] [nvarchar](200) NULL,
+	[MixedCF] [bit] NULL,
+	[Receiver_Remark] [nvarchar](500) NULL,
+	[AWarehouse] [bit] NULL,
 	[AW_ID] [int] NULL,
-	[AWarehouse] [nvarchar](200) NULL,
-	[FeeMethod] [decimal](18, 4) NULL,
+	[Editor] [int] NULL,
+	[FeeMethod] [nvarchar](50) NULL,
+	[Fee] [decimal](18, 4) NULL,
+	[Arrive_Date] [datetime] NULL,
+	[CF_ID] [int] NULL,
+	[Done] [bit] NULL,
+	[Part_Done] [bit] NULL,
+	[Ac_Book_ID] [int] NULL,
+	[Ac_Title_ID] [int] NULL,
+	[SID] [bigint] NULL,
 	[IsReturn] [bit] NULL,
-	[MixedCF] [nvarchar](200) NULL,
-	[MixedCompany] [nvarchar](200) NULL,
+	[IsBackUp] [bit] NULL,
+	[EditorName] [nvarchar](50) NULL,
+	[Insert_Time] [datetime] NULL,
 	[Arrive_Ac_Book_ID] [int] NULL,
 	[Arrive_Inventory_Type] [int] NULL,
-	[Editor] [int] NULL,
-	[EditorName] [nvarchar](200) NULL,
-	[ETA] [nvarchar](200) NULL,
-	[Insert_Time] [datetime] NULL,
-	[IsBackUp] [bit] NULL,
-	[Part_Done] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Account_Delivery] PRIMARY KEY CLUSTERED ([Delivery_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Account_Delivery_Sheet](
+	[ADS_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[Delivery_ID] [bigint] NULL,
 	[CF_ID] [int] NULL,
 	[Ac_Book_ID] [int] NULL,
-	[Ac_Title_ID] [smallint] NULL,
+	[Ac_Title_ID] [int] NULL,
 	[SID] [bigint] NULL,
 	[Done] [bit] NULL,
 	[Arrive_Date] [datetime] NULL,
+	[Arrive_Inventory_Type] [int] NULL,
+	[Arrive_AW_ID] [int] NULL,
 	[Arrive_Ac_Book_ID] [int] NULL,
-	[Arrive_SID] [int] NULL
+	[Arrive_SID] [bigint] NULL,
+	[op_Done_By] [int] NULL,
+	[op_Done_Time] [datetime] NULL,
+	CONSTRAINT [PK_Account_Delivery_Sheet] PRIMARY KEY CLUSTERED ([ADS_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Account_Pallet](
 	[Pallet_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Bu_ID] [int] NULL,
-	[Status_ID] [smallint] NULL,
+	[Status_ID] [int] NULL,
 	CONSTRAINT [PK_Account_Pallet] PRIMARY KEY CLUSTERED ([Pallet_ID] ASC)
 ) ON [PRIMARY]
 GO
@@ -187,29 +221,92 @@ CREATE TABLE [dbo].[Account_Storage_Pallet_Inv](
 GO
 
 CREATE TABLE [dbo].[Account_Storage_Part2_Definition](
+	[Bu_ID] [int] NOT NULL,
 	[Table_Storage_Inv] [nvarchar](200) NULL,
+	[Table_Storage_Account] [nvarchar](200) NULL,
 	[IST_ID] [int] NULL,
 	[Qty] [decimal](19, 4) NULL,
-	[Sub_IST_ID] [int] NULL
+	[Sub_IST_ID] [int] NULL,
+	CONSTRAINT [PK_Account_Storage_Part2_Definition] PRIMARY KEY CLUSTERED ([Bu_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Account_Storage_Part2_Inv](
+	[ASI_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[IST_ID] [int] NULL,
+	[Sub_IST_ID] [int] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
 	[LotID] [bigint] NULL,
 	[Qty] [decimal](19, 4) NULL,
-	[Sub_IST_ID] [int] NULL
+	CONSTRAINT [PK_Account_Storage_Part2_Inv] PRIMARY KEY CLUSTERED ([ASI_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Account_Storage_Part2_IO](
+	[ASA_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Ac_Date] [datetime] NULL,
+	[Item_ID] [bigint] NULL,
+	[IV_ID] [bigint] NULL,
+	[Ac_ID] [bigint] NULL,
+	[LotID] [bigint] NULL,
+	[Qty] [decimal](19, 4) NULL,
+	[Ist_ID] [bigint] NULL,
+	[Sub_Ist_ID] [bigint] NULL,
+	[Ac_IO] [int] NULL,
+	[Company_ID] [int] NULL,
+	[Bu_ID] [int] NULL,
+	[Recorder] [int] NULL,
+	[Source] [int] NULL,
+	CONSTRAINT [PK_Account_Storage_Part2_IO] PRIMARY KEY CLUSTERED ([ASA_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Account_Storage_Part_Definition](
-	[Table_Storage_Inv] [nvarchar](200) NULL
+	[Bu_ID] [int] NOT NULL,
+	[Table_Storage_Inv] [nvarchar](200) NULL,
+	[Table_Storage_Account] [nvarchar](200) NULL,
+	CONSTRAINT [PK_Account_Storage_Part_Definition] PRIMARY KEY CLUSTERED ([Bu_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Account_Storage_Part_IO](
+	[ASA_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Ac_Date] [datetime] NULL,
+	[Item_ID] [bigint] NULL,
+	[IV_ID] [bigint] NULL,
+	[Ac_ID] [bigint] NULL,
+	[LotID] [bigint] NULL,
+	[Qty] [decimal](19, 4) NULL,
+	[Ist_ID] [bigint] NULL,
+	[Ac_IO] [int] NULL,
+	[Company_ID] [int] NULL,
+	[Bu_ID] [int] NULL,
+	[Recorder] [int] NULL,
+	[Source] [int] NULL,
+	CONSTRAINT [PK_Account_Storage_Part_IO] PRIMARY KEY CLUSTERED ([ASA_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Assembly_Line_Design](
+	[Assembly_Line_Design_ID] [int] IDENTITY(1,1) NOT NULL,
+	[Assembly_Line_Design_Name] [nvarchar](200) NULL,
+	CONSTRAINT [PK_Assembly_Line_Design] PRIMARY KEY CLUSTERED ([Assembly_Line_Design_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Au_File](
 	[FI_ID] [int] NULL,
 	[File_Lib_ID] [int] NULL
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Audit](
+	[Audit_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[File_Lib_ID] [int] NULL,
+	[FI_ID] [bigint] NULL,
+	[HR_ID] [int] NULL,
+	CONSTRAINT [PK_Audit] PRIMARY KEY CLUSTERED ([Audit_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -320,54 +417,110 @@ CREATE TABLE [dbo].[Bu_Half](
 GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Basic](
-	[Left_Qty] [decimal](18, 2) NULL,
-	[Box_Name] [nvarchar](200) NULL,
-	[Box_Qty] [decimal](19, 4) NULL,
-	[Empty] [nvarchar](200) NULL,
-	[Ist_ID] [int] NULL,
+	[SMLI_ID] [bigint] NOT NULL,
+	[SMT_ID] [bigint] NULL,
+	[SMM_ID] [bigint] NULL,
 	[LotID] [bigint] NULL,
-	[ManuLot] [nvarchar](200) NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
+	[Box_Name] [nvarchar](200) NULL,
 	[No] [int] NULL,
-	[SMLI_ID] [bigint] NULL,
-	[Sub_Ist_ID] [int] NULL
+	[ManuLot] [nvarchar](200) NULL,
+	[Box_Qty] [decimal](19, 4) NULL,
+	[Left_Qty] [decimal](19, 4) NULL,
+	[Ist_ID] [int] NULL,
+	[Sub_Ist_ID] [int] NULL,
+	[Freezed] [bit] NULL,
+	[Empty] [bit] NULL,
+	CONSTRAINT [PK_Bu_Part_Box_Basic] PRIMARY KEY CLUSTERED ([SMLI_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Basic_IO](
-	[Qty] [decimal](19, 4) NULL
+	[IO_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[SMLI_ID] [bigint] NULL,
+	[SMM_ID] [bigint] NULL,
+	[SMT_ID] [bigint] NULL,
+	[LotID] [bigint] NULL,
+	[Ac_ID] [bigint] NULL,
+	[Ac_IO] [int] NULL,
+	[Qty] [decimal](19, 4) NULL,
+	CONSTRAINT [PK_Bu_Part_Box_Basic_IO] PRIMARY KEY CLUSTERED ([IO_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Definition](
-	[Bu_Part_Box_Basic] [nvarchar](200) NULL
+	[Bu_ID] [int] NOT NULL,
+	[Bu_Part_Box_Basic] [nvarchar](200) NULL,
+	[Bu_Part_Box_Middle] [nvarchar](200) NULL,
+	[Bu_Part_Box_Top] [nvarchar](200) NULL,
+	[Bu_Part_Box_Basic_IO] [nvarchar](200) NULL,
+	[Bu_Part_Box_Middle_IO] [nvarchar](200) NULL,
+	[Bu_Part_Box_Top_IO] [nvarchar](200) NULL,
+	CONSTRAINT [PK_Bu_Part_Box_Definition] PRIMARY KEY CLUSTERED ([Bu_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Middle](
-	[Left_Qty] [decimal](18, 2) NULL,
+	[SMM_ID] [bigint] NOT NULL,
+	[SMT_ID] [bigint] NULL,
+	[LotID] [bigint] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
+	[Box_Name] [nvarchar](200) NULL,
+	[No] [int] NULL,
+	[ManuLot] [nvarchar](200) NULL,
+	[Box_Qty] [decimal](19, 4) NULL,
+	[Left_Qty] [decimal](19, 4) NULL,
 	[Ist_ID] [int] NULL,
 	[Sub_Ist_ID] [int] NULL,
-	[Box_Qty] [decimal](19, 4) NULL,
-	[Empty] [nvarchar](200) NULL
+	[Freezed] [bit] NULL,
+	[Empty] [bit] NULL,
+	CONSTRAINT [PK_Bu_Part_Box_Middle] PRIMARY KEY CLUSTERED ([SMM_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Middle_IO](
-	[Qty] [decimal](19, 4) NULL
+	[IO_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[SMLI_ID] [bigint] NULL,
+	[SMM_ID] [bigint] NULL,
+	[SMT_ID] [bigint] NULL,
+	[LotID] [bigint] NULL,
+	[Ac_ID] [bigint] NULL,
+	[Ac_IO] [int] NULL,
+	[Qty] [decimal](19, 4) NULL,
+	CONSTRAINT [PK_Bu_Part_Box_Middle_IO] PRIMARY KEY CLUSTERED ([IO_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Top](
-	[Left_Qty] [decimal](18, 2) NULL,
+	[SMT_ID] [bigint] NOT NULL,
+	[LotID] [bigint] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
+	[Box_Name] [nvarchar](200) NULL,
+	[No] [int] NULL,
+	[ManuLot] [nvarchar](200) NULL,
+	[Box_Qty] [decimal](19, 4) NULL,
+	[Left_Qty] [decimal](19, 4) NULL,
 	[Ist_ID] [int] NULL,
 	[Sub_Ist_ID] [int] NULL,
-	[Box_Qty] [decimal](19, 4) NULL,
-	[Empty] [nvarchar](200) NULL
+	[Freezed] [bit] NULL,
+	[Empty] [bit] NULL,
+	CONSTRAINT [PK_Bu_Part_Box_Top] PRIMARY KEY CLUSTERED ([SMT_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Bu_Part_Box_Top_IO](
-	[Qty] [decimal](19, 4) NULL
+	[IO_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[SMLI_ID] [bigint] NULL,
+	[SMM_ID] [bigint] NULL,
+	[SMT_ID] [bigint] NULL,
+	[LotID] [bigint] NULL,
+	[Ac_ID] [bigint] NULL,
+	[Ac_IO] [int] NULL,
+	[Qty] [decimal](19, 4) NULL,
+	CONSTRAINT [PK_Bu_Part_Box_Top_IO] PRIMARY KEY CLUSTERED ([IO_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -388,78 +541,102 @@ CREATE TABLE [dbo].[CC](
 	[CC_Name] [nvarchar](200) NULL,
 	[Company_ID] [int] NULL,
 	[CC_Enabled] [int] NULL,
-	[Pay_Union] [nvarchar](200) NULL,
+	[Pay_Union] [int] NULL,
 	CONSTRAINT [PK_CC] PRIMARY KEY CLUSTERED ([CC_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[CF_AW](
-	[CF_ID] [int] IDENTITY(1,1) NOT NULL,
-	[AW_ID] [int] NULL,
-	CONSTRAINT [PK_CF_AW] PRIMARY KEY CLUSTERED ([CF_ID] ASC)
+	[CF_ID] [int] NOT NULL,
+	[AW_ID] [int] NULL
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[CF_Base](
-	[CFB_ID] [int] NULL,
+	[CFB_ID] [int] IDENTITY(1,1) NOT NULL,
 	[CF_Base_Name] [nvarchar](200) NULL,
-	[CF_ID] [int] NULL
+	[CF_ID] [int] NULL,
+	CONSTRAINT [PK_CF_Base] PRIMARY KEY CLUSTERED ([CFB_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[CF_Base_Program](
+	[CFBP_ID] [int] IDENTITY(1,1) NOT NULL,
 	[CFB_ID] [int] NULL,
-	[Program_ID] [int] NULL
+	[Program_ID] [int] NULL,
+	CONSTRAINT [PK_CF_Base_Program] PRIMARY KEY CLUSTERED ([CFBP_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[CheckInventory](
+	[CI_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[CI_Name] [nvarchar](100) NULL,
 	[Ac_Type] [int] NULL,
 	[Bu_ID] [int] NULL,
-	[CheckDate] [datetime] NULL,
-	[CI_Name] [nvarchar](200) NULL,
-	[Editor] [int] NULL,
-	[Editor_name] [nvarchar](200) NULL,
-	[Frozen] [nvarchar](200) NULL,
-	[InLine] [nvarchar](200) NULL,
-	[Insert_Time] [datetime] NULL,
-	[Selected] [nvarchar](200) NULL,
 	[Warehouse_ID] [int] NULL,
-	[FronzenBy] [nvarchar](200) NULL,
-	[FrozenTime] [datetime] NULL
+	[WC_ID] [int] NULL,
+	[CheckDate] [datetime] NULL,
+	[Editor] [int] NULL,
+	[Editor_name] [nvarchar](50) NULL,
+	[Insert_Time] [datetime] NULL,
+	[Selected] [bit] NULL,
+	[InLine] [bit] NULL,
+	[Frozen] [bit] NULL,
+	[FronzenBy] [int] NULL,
+	[FrozenTime] [datetime] NULL,
+	CONSTRAINT [PK_CheckInventory] PRIMARY KEY CLUSTERED ([CI_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[CheckInventoryItem](
-	[IV_ID] [int] NULL,
-	[Qty] [decimal](19, 4) NULL,
-	[IsCounting] [bit] NULL,
-	[Item_ID] [int] NULL,
-	[CI_ID] [int] NULL,
-	[PS_ID] [int] NULL,
-	[CheckerName] [nvarchar](200) NULL,
-	[DiscreteQty] [decimal](19, 4) NULL,
-	[Insert_Time] [datetime] NULL,
-	[IsSame] [bit] NULL,
-	[Ist_ID] [int] NULL,
-	[Item_ID_PS] [int] NULL,
-	[Item_PS] [nvarchar](200) NULL,
-	[ManuLotNo] [nvarchar](200) NULL,
+	[CII_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[CI_ID] [bigint] NULL,
 	[No] [int] NULL,
-	[PackageN] [nvarchar](200) NULL,
+	[Ist_ID] [int] NULL,
+	[Sub_Ist_ID] [int] NULL,
+	[StoreArea] [nvarchar](100) NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
 	[Product_ID] [int] NULL,
-	[Remark] [ntext] NULL,
-	[SinglePackageQty] [decimal](19, 4) NULL,
-	[SingleWeight] [decimal](18, 4) NULL,
+	[PS_ID] [int] NULL,
+	[Item_Version] [nvarchar](50) NULL,
+	[PS_Version] [nvarchar](50) NULL,
+	[Item_ID_PS] [int] NULL,
+	[Item_PS] [nvarchar](100) NULL,
 	[Status_ID] [smallint] NULL,
-	[StoreArea] [nvarchar](200) NULL,
+	[LotID] [bigint] NULL,
+	[ManuLotNo] [nvarchar](100) NULL,
+	[PackageN] [decimal](18, 4) NULL,
+	[SinglePackageQty] [decimal](18, 4) NULL,
+	[DiscreteQty] [decimal](18, 4) NULL,
+	[SingleWeight] [decimal](18, 4) NULL,
+	[Qty] [decimal](18, 4) NULL,
+	[IsCounting] [bit] NULL,
+	[IsSame] [bit] NULL,
+	[CheckerName] [nvarchar](50) NULL,
+	[Insert_Time] [datetime] NULL,
+	[Remark] [ntext] NULL,
 	[Deleted] [bit] NULL,
 	[DeletedByName] [nvarchar](50) NULL,
 	[DeletedTime] [datetime] NULL,
-	[Item_Version] [nvarchar](50) NULL,
+	CONSTRAINT [PK_CheckInventoryItem] PRIMARY KEY CLUSTERED ([CII_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[CheckInventoryLot](
+	[CIL_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[CI_ID] [bigint] NULL,
+	[CII_ID] [bigint] NULL,
 	[LotID] [bigint] NULL,
-	[PS_Version] [nvarchar](50) NULL,
-	[Sub_Ist_ID] [int] NULL
+	[Bu_ID] [int] NULL,
+	[Ac_Type] [int] NULL,
+	[IV_ID] [int] NULL,
+	[Ist_ID] [int] NULL,
+	[LotStatus_ID] [int] NULL,
+	[LotDate] [datetime] NULL,
+	[LotNo] [nvarchar](50) NULL,
+	[Qty] [decimal](18, 4) NULL,
+	CONSTRAINT [PK_CheckInventoryLot] PRIMARY KEY CLUSTERED ([CIL_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -509,6 +686,8 @@ GO
 
 CREATE TABLE [dbo].[Cu_Invoice](
 	[CI_ID] [int] IDENTITY(1,1) NOT NULL,
+	[Invoice_Limit] [bigint] NULL,
+	[Pay_Status] [int] NULL DEFAULT 0,
 	[CI_Date] [datetime] NULL,
 	[CF_ID] [int] NULL,
 	[Company_ID] [int] NULL,
@@ -518,7 +697,6 @@ CREATE TABLE [dbo].[Cu_Invoice](
 	[Bu_ID] [int] NULL,
 	[SubjectCompany_ID] [int] NULL,
 	[Customer_ID] [int] NULL,
-	[Pay_Status] [int] NULL,
 	[Ci_Remark] [nvarchar](max) NULL,
 	[SubjectCC_ID] [int] NULL,
 	[Expect_Pay_Date] [datetime] NULL,
@@ -531,7 +709,6 @@ CREATE TABLE [dbo].[Cu_Invoice](
 	[Editor] [int] NULL,
 	[Editor_Name] [nvarchar](200) NULL,
 	[Insert_Time] [datetime] NULL,
-	[Invoice_Limit] [nvarchar](200) NULL,
 	[Payed_Money] [decimal](19, 4) NULL,
 	[Program_ID] [int] NULL,
 	CONSTRAINT [PK_Cu_Invoice] PRIMARY KEY CLUSTERED ([CI_ID] ASC)
@@ -567,19 +744,23 @@ CREATE TABLE [dbo].[Cu_Pay_Invoice](
 GO
 
 CREATE TABLE [dbo].[Cu_Pm](
+	[Cu_PM_ID] [int] IDENTITY(1,1) NOT NULL,
+	[CF_PM_NO] [int] NULL,
 	[CF_ID] [int] NULL,
 	[Program_ID] [int] NULL,
-	[CF_PM_NO] [nvarchar](200) NULL
+	CONSTRAINT [PK_Cu_Pm] PRIMARY KEY CLUSTERED ([Cu_PM_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Cu_Pr](
+	[CPR_ID] [int] IDENTITY(1,1) NOT NULL,
+	[ContractPriceIncludeTax] [int] NULL,
+	[MaxPayDays_Invoiced] [int] NULL,
 	[PricePlusTax] [decimal](19, 4) NULL,
 	[CF_ID] [int] NULL,
 	[BackupPlusTax] [decimal](18, 4) NULL,
 	[Product_ID] [int] NULL,
 	[Price] [decimal](19, 4) NULL,
-	[ContractPriceIncludeTax] [decimal](19, 4) NULL,
 	[TaxRate] [decimal](10, 4) NULL,
 	[PS_ID] [int] NULL,
 	[EffectiveDate] [datetime] NULL,
@@ -589,7 +770,7 @@ CREATE TABLE [dbo].[Cu_Pr](
 	[Program_ID] [int] NULL,
 	[Currency] [int] NULL,
 	[Bu_ID] [int] NULL,
-	[MaxPayDays_Invoiced] [nvarchar](200) NULL
+	CONSTRAINT [PK_Cu_Pr] PRIMARY KEY CLUSTERED ([CPR_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -633,15 +814,18 @@ CREATE TABLE [dbo].[Customer](
 GO
 
 CREATE TABLE [dbo].[Customer_Facility](
-	[CF_ID] [int] NULL,
+	[CF_ID] [int] IDENTITY(1,1) NOT NULL,
+	[OutInvDays] [int] NULL,
+	[BelongToRaldatec] [bit] NULL,
+	[CF_Currency] [int] NULL,
 	[Customer_ID] [int] NULL,
 	[CF_Chinese_Name] [nvarchar](200) NULL,
-	[CF_Currency] [nvarchar](200) NULL,
 	[CF_English_Name] [nvarchar](200) NULL,
 	[CF_Country] [int] NULL,
 	[CF_Address] [nvarchar](200) NULL,
 	[Invoice_Pay_Days] [int] NULL,
-	[NameHelperPY] [nvarchar](200) NULL
+	[NameHelperPY] [nvarchar](200) NULL,
+	CONSTRAINT [PK_Customer_Facility] PRIMARY KEY CLUSTERED ([CF_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -675,63 +859,100 @@ GO
 
 CREATE TABLE [dbo].[DS_Item_Income](
 	[DII_ID] [bigint] IDENTITY(1,1) NOT NULL,
-	[DII_Package_Qty] [decimal](19, 4) NULL,
-	[DII_Date] [datetime] NULL,
-	[Supplier_Name] [nvarchar](200) NULL,
-	[DII_Unit] [nvarchar](200) NULL,
-	[DII_LotNo] [nvarchar](200) NULL,
-	[Logis_Warehouse_Accept_Commited_Time] [datetime] NULL,
+	[Bu_ID] [int] NULL,
+	[Company_ID] [int] NULL,
 	[Supplier_ID] [int] NULL,
+	[Supplier_Name] [nvarchar](200) NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
+	[SML_ID] [bigint] NULL,
+	[DSIM_ID] [bigint] NULL,
+	[WSS_Case] [int] NULL,
+	[DII_Status] [int] NULL,
 	[DIS_ID] [int] NULL,
+	[DII_Date] [datetime] NULL,
+	[DII_LotNo] [nvarchar](200) NULL,
+	[DII_Unit] [nvarchar](200) NULL,
+	[DII_Qty] [decimal](19, 4) NULL,
+	[DII_SingleQty] [decimal](19, 4) NULL,
+	[DII_Package_Qty] [decimal](19, 4) NULL,
 	[Discrete_Qty] [decimal](19, 4) NULL,
-	[Logis_Warehouse_Accept_Commited] [nvarchar](200) NULL,
-	[Logis_Warehouse_Accept_Commited_By_Who] [nvarchar](200) NULL,
-	[Logis_Warehouse_Accept_Commited_By_Who_Name] [nvarchar](200) NULL,
-	[Logis_Warehouse_All_Sent] [nvarchar](200) NULL,
-	[Income_Check_Report_Sample_Qty] [decimal](19, 4) NULL,
-	[DII_Logis_Accept] [nvarchar](200) NULL,
-	[DII_Logis_Accept_By_Who] [nvarchar](200) NULL,
+	[DII_Remark] [nvarchar](max) NULL,
+	[IBS_ID] [int] NULL,
+	[IBS_N1] [decimal](19, 4) NULL,
+	[IBS_N2] [decimal](19, 4) NULL,
+	[IBS_N3] [decimal](19, 4) NULL,
+	[IBS_Total_Qty] [decimal](19, 4) NULL,
+	[DII_Commited_BySupplier] [bit] NULL,
+	[DII_Commited_By_Who] [int] NULL,
+	[DII_Warehouse_Manager] [int] NULL,
+	[DII_Logis_Accept] [bit] NULL,
+	[DII_Logis_Accept_By_Who] [int] NULL,
 	[DII_Logis_Accept_By_Who_Name] [nvarchar](200) NULL,
 	[DII_Logis_Accept_Date] [datetime] NULL,
 	[DII_Logis_Accept_Time] [datetime] NULL,
-	[DII_Qty] [decimal](19, 4) NULL,
-	[DII_Rework_Require] [nvarchar](200) NULL,
-	[DII_Reworked] [nvarchar](200) NULL,
-	[DII_Reworked_Done_Time] [datetime] NULL,
-	[DII_Warehouse_Manager] [nvarchar](200) NULL,
-	[IBS_N1] [nvarchar](200) NULL,
-	[IBS_N2] [nvarchar](200) NULL,
-	[Income_Check_Report_Commited] [nvarchar](200) NULL,
-	[Income_Check_Report_Commited_By_Who] [nvarchar](200) NULL,
+	[Income_Check_Man_HR_ID] [int] NULL,
+	[Income_Check_Man_HR_Name] [nvarchar](200) NULL,
+	[Income_Check_Report_Commited] [bit] NULL,
+	[Income_Check_Report_Commited_By_Who] [int] NULL,
 	[Income_Check_Report_Commited_By_Who_Name] [nvarchar](200) NULL,
 	[Income_Check_Report_Commited_Time] [datetime] NULL,
+	[Income_Check_Report_Commited_Remark] [nvarchar](max) NULL,
+	[Income_Check_Report_Done_Time] [datetime] NULL,
+	[Income_Check_Report_Sample_Qty] [decimal](19, 4) NULL,
+	[Income_Check_Result_Good] [bit] NULL,
+	[Income_Check_Result_Good_Description] [nvarchar](200) NULL,
+	[Tech_NGReview_Need] [bit] NULL,
+	[Tech_NGReview_Done] [bit] NULL,
+	[Tech_NGReview_Done_By_Who] [int] NULL,
+	[Tech_NGReview_Done_By_Who_Name] [nvarchar](200) NULL,
+	[Tech_NGReview_Done_Time] [datetime] NULL,
+	[Tech_NGReview_Done_OP_Time] [datetime] NULL,
+	[Tech_NGReview_NG_Handle_Way] [int] NULL,
+	[Tech_NGReview_NG_Handle_Way_Description] [nvarchar](200) NULL,
+	[Tech_NGReview_Remark] [nvarchar](max) NULL,
+	[DII_Rework_Require] [bit] NULL,
+	[DII_Reworked] [bit] NULL,
+	[DII_Reworked_Done_Time] [datetime] NULL,
+	[Outer_Done] [bit] NULL,
+	[Outer_Done_Time] [datetime] NULL,
+	[Logis_Warehouse_Accept_Commited] [bit] NULL,
+	[Logis_Warehouse_Accept_Commited_By_Who] [int] NULL,
+	[Logis_Warehouse_Accept_Commited_By_Who_Name] [nvarchar](200) NULL,
+	[Logis_Warehouse_Accept_Commited_Time] [datetime] NULL,
 	[Logis_Warehouse_Accept_Qty] [decimal](19, 4) NULL,
 	[Logis_Warehouse_Accept_Remark] [nvarchar](max) NULL,
+	[Logis_Warehouse_Accept_Time] [datetime] NULL,
+	[Logis_Warehouse_Accept_W_Man_HR_ID] [int] NULL,
 	[Logis_Warehouse_Accept_W_Man_HR_Name] [nvarchar](200) NULL,
-	[Tech_NGReview_Done] [nvarchar](200) NULL,
-	[Tech_NGReview_Done_By_Who] [nvarchar](200) NULL,
-	[Tech_NGReview_Done_By_Who_Name] [nvarchar](200) NULL,
-	[Tech_NGReview_Done_OP_Time] [datetime] NULL,
+	[Logis_Warehouse_All_Sent] [bit] NULL,
+	[Warehouse_Accounted] [bit] NULL,
+	[Deleted] [bit] NULL,
+	[Deleted_By_Who] [int] NULL,
+	[Deleted_Time] [datetime] NULL,
 	CONSTRAINT [PK_DS_Item_Income] PRIMARY KEY CLUSTERED ([DII_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[DS_Item_Income_Item](
 	[DIII_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[DII_ID] [bigint] NULL,
+	[Bu_ID] [int] NULL,
+	[Supplier_ID] [int] NULL,
+	[SMT_ID] [bigint] NULL,
+	[SMM_ID] [bigint] NULL,
+	[SMLI_ID] [bigint] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
 	[No] [int] NULL,
 	[Box_Name] [nvarchar](200) NULL,
 	[Box_Qty] [decimal](19, 4) NULL,
-	[Bu_ID] [int] NULL,
-	[SMT_ID] [bigint] NULL,
-	[DII_ID] [bigint] NULL,
-	[SMLI_ID] [bigint] NULL,
-	[Item_ID] [int] NULL,
-	[SMM_ID] [bigint] NULL,
-	[IV_ID] [int] NULL,
 	[ManuLot] [nvarchar](200) NULL,
-	[LotID] [bigint] NULL,
 	[ManuDate] [datetime] NULL,
-	[DIIS] [int] NULL,
+	[LotID] [bigint] NULL,
+	[Code] [nvarchar](200) NULL,
+	[DIIS] [bigint] NULL,
+	[WarehouseIn] [bit] NULL,
 	CONSTRAINT [PK_DS_Item_Income_Item] PRIMARY KEY CLUSTERED ([DIII_ID] ASC)
 ) ON [PRIMARY]
 GO
@@ -743,27 +964,57 @@ CREATE TABLE [dbo].[DS_Item_Income_List](
 ) ON [PRIMARY]
 GO
 
+CREATE TABLE [dbo].[DS_Item_Income_Manifest](
+	[DSIM_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[DSIM_No] [nvarchar](200) NULL,
+	[Supplier_ID] [int] NULL,
+	[Supplier_Name] [nvarchar](200) NULL,
+	[Supplier_Contact] [nvarchar](200) NULL,
+	[Supplier_Contact_Tel] [nvarchar](200) NULL,
+	[Source_Address] [nvarchar](200) NULL,
+	[Des_Address] [nvarchar](200) NULL,
+	[Logis_Company] [nvarchar](200) NULL,
+	[Logis_Contact] [nvarchar](200) NULL,
+	[Logis_Tel] [nvarchar](200) NULL,
+	[Logis_No] [nvarchar](200) NULL,
+	[Logis_Send_Time] [datetime] NULL,
+	[Logis_Hours] [decimal](19, 4) NULL,
+	[RALDATEC_Contact] [nvarchar](200) NULL,
+	[RALDATEC_Contact_Tel] [nvarchar](200) NULL,
+	[Remark] [nvarchar](max) NULL,
+	CONSTRAINT [PK_DS_Item_Income_Manifest] PRIMARY KEY CLUSTERED ([DSIM_ID] ASC)
+) ON [PRIMARY]
+GO
+
 CREATE TABLE [dbo].[DS_Item_Income_POI](
-	[DIP_ID] [int] IDENTITY(1,1) NOT NULL,
-	[DII_Date] [datetime] NULL,
+	[DIP_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[DII_ID] [bigint] NULL,
-	[DII_Qty] [decimal](19, 4) NULL,
-	[Link_Qty] [decimal](19, 4) NULL,
+	[POI_ID] [bigint] NULL,
 	[POI_Due_Date] [datetime] NULL,
 	[POI_Qty] [decimal](19, 4) NULL,
+	[DII_Date] [datetime] NULL,
+	[DII_Qty] [decimal](19, 4) NULL,
+	[Link_Qty] [decimal](19, 4) NULL,
 	CONSTRAINT [PK_DS_Item_Income_POI] PRIMARY KEY CLUSTERED ([DIP_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[DS_Item_Income_Send](
-	[OP_Done] [nvarchar](200) NULL
+	[DIIS_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Sender] [int] NULL,
+	[Sender_Name] [nvarchar](200) NULL,
+	[Company_ID] [int] NULL,
+	[Send_Time] [datetime] NULL,
+	[Done_Time] [datetime] NULL,
+	[OP_Done] [bit] NULL,
+	CONSTRAINT [PK_DS_Item_Income_Send] PRIMARY KEY CLUSTERED ([DIIS_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[DT](
-	[Dt_ID] [int] IDENTITY(1,1) NOT NULL,
+	[DT_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Delivery] [nvarchar](200) NULL,
-	CONSTRAINT [PK_DT] PRIMARY KEY CLUSTERED ([Dt_ID] ASC)
+	CONSTRAINT [PK_DT] PRIMARY KEY CLUSTERED ([DT_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -885,6 +1136,7 @@ GO
 
 CREATE TABLE [dbo].[File_Lib](
 	[File_Lib_ID] [int] IDENTITY(1,1) NOT NULL,
+	[Deleted] [bit] NULL,
 	[Db_Name] [nvarchar](200) NULL,
 	[File_Lib_Type_ID] [int] NULL,
 	[Owner_ID] [int] NULL,
@@ -896,19 +1148,47 @@ GO
 
 CREATE TABLE [dbo].[File_lib_Storage](
 	[FLS_ID] [int] IDENTITY(1,1) NOT NULL,
+	[File_Lib_ID] [int] NULL,
+	[FileHost_ID] [int] NULL,
+	[FileDB] [nvarchar](200) NULL,
 	CONSTRAINT [PK_File_lib_Storage] PRIMARY KEY CLUSTERED ([FLS_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[File_Limit_Folder](
+	[FLF_ID] [int] IDENTITY(1,1) NOT NULL,
 	[FI_ID] [int] NULL,
-	[File_Lib_ID] [int] NULL
+	[File_Lib_ID] [int] NULL,
+	[HR_ID] [int] NULL,
+	[Access] [int] NULL,
+	CONSTRAINT [PK_File_Limit_Folder] PRIMARY KEY CLUSTERED ([FLF_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[File_Share_Folder](
+	[FSF_ID] [int] IDENTITY(1,1) NOT NULL,
 	[FI_ID] [int] NULL,
-	[File_Lib_ID] [int] NULL
+	[File_Lib_ID] [int] NULL,
+	[HR_ID] [int] NULL,
+	[Access] [int] NULL,
+	CONSTRAINT [PK_File_Share_Folder] PRIMARY KEY CLUSTERED ([FSF_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[FileData](
+	[FD_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[FV_ID] [bigint] NULL,
+	[Data] [varbinary](max) NULL,
+	CONSTRAINT [PK_FileData] PRIMARY KEY CLUSTERED ([FD_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[FileHost](
+	[FileHost_ID] [int] IDENTITY(1,1) NOT NULL,
+	[FileHostIP] [nvarchar](200) NULL,
+	[FileHostPort] [nvarchar](50) NULL,
+	[FileHostPW] [nvarchar](50) NULL,
+	CONSTRAINT [PK_FileHost] PRIMARY KEY CLUSTERED ([FileHost_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -938,7 +1218,7 @@ CREATE TABLE [dbo].[FM_Permit](
 	[FP_ID] [int] IDENTITY(1,1) NOT NULL,
 	[HR_ID] [int] NULL,
 	[Fun_ID] [int] NULL,
-	[FA_Scope_ID] [nvarchar](200) NULL,
+	[FA_Scope_ID] [int] NULL,
 	[XID] [int] NULL,
 	[xIDCol] [nvarchar](200) NULL,
 	[xIDValue] [decimal](19, 4) NULL,
@@ -1008,7 +1288,7 @@ CREATE TABLE [dbo].[HR](
 	[HR_Telephone] [nvarchar](200) NULL,
 	[HR_Cellphone] [nvarchar](200) NULL,
 	[HR_Email] [nvarchar](200) NULL,
-	[HR_Photo] [nvarchar](200) NULL,
+	[HR_Photo] [image] NULL,
 	CONSTRAINT [PK_HR] PRIMARY KEY CLUSTERED ([HR_ID] ASC)
 ) ON [PRIMARY]
 GO
@@ -1047,7 +1327,7 @@ CREATE TABLE [dbo].[Item](
 	[Item_Unit] [nvarchar](200) NULL,
 	[Item_Unit2] [nvarchar](200) NULL,
 	[Item_Unit_Exchange] [float] NULL,
-	[Item_Unit_Integer] [nvarchar](200) NULL,
+	[Item_Unit_Integer] [bit] NULL,
 	[Item_Make_Buy] [nvarchar](50) NULL,
 	[Warehouse_ID] [int] NULL,
 	[Item_Remark] [nvarchar](max) NULL,
@@ -1056,15 +1336,15 @@ CREATE TABLE [dbo].[Item](
 	[KisCode] [nvarchar](50) NULL,
 	[Item_Net_Weight] [decimal](18, 4) NULL,
 	[Item_Package_Weight] [decimal](18, 4) NULL,
-	[Item_Package_Net_Weight] [nvarchar](200) NULL,
-	[Item_Package_Unit] [nvarchar](200) NULL,
+	[Item_Package_Net_Weight] [decimal](18, 4) NULL,
+	[Item_Package_Unit] [decimal](18, 4) NULL,
 	[Quality_Guarantee_Days] [int] NULL,
 	[Item_Alias] [nvarchar](200) NULL,
 	[Class1] [nvarchar](200) NULL,
 	[Class2] [nvarchar](200) NULL,
 	[Class3] [nvarchar](200) NULL,
 	[Paper] [nvarchar](200) NULL,
-	[Drawer] [nvarchar](200) NULL,
+	[Drawer] [int] NULL,
 	[Standard] [nvarchar](200) NULL,
 	[Grades] [nvarchar](200) NULL,
 	[Title] [int] NULL,
@@ -1075,6 +1355,17 @@ GO
 CREATE TABLE [dbo].[Item_Assist](
 	[Item_ID] [int] NULL,
 	[PItem_ID] [int] NULL
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Item_Box_Style](
+	[IBS_ID] [int] NOT NULL,
+	[IBS_Name] [nvarchar](200) NULL,
+	[IBS_Layer] [int] NULL,
+	[Layer1] [nvarchar](200) NULL,
+	[Layer2] [nvarchar](200) NULL,
+	[Layer3] [nvarchar](200) NULL,
+	CONSTRAINT [PK_Item_Box_Style] PRIMARY KEY CLUSTERED ([IBS_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1093,21 +1384,42 @@ CREATE TABLE [dbo].[Item_Info_Audit](
 	[Item_ID] [int] NULL,
 	[Initor] [int] NULL,
 	[Init_Time] [datetime] NULL,
-	[Audit_Done] [nvarchar](200) NULL,
+	[Audit_Done] [bit] NULL,
 	[Done_Time] [datetime] NULL,
 	CONSTRAINT [PK_Item_Info_Audit] PRIMARY KEY CLUSTERED ([IA_ID] ASC)
 ) ON [PRIMARY]
 GO
 
-CREATE TABLE [dbo].[Item_Storage](
-	[Ist_ID] [int] NULL,
-	[Ist_Name] [nvarchar](200) NULL,
+CREATE TABLE [dbo].[Item_Info_Audit_HR](
+	[IAH_ID] [int] IDENTITY(1,1) NOT NULL,
+	[IA_ID] [int] NULL,
+	[HR_ID] [int] NULL,
+	[Accepted] [bit] NULL,
+	[Accept_Time] [datetime] NULL,
+	CONSTRAINT [PK_Item_Info_Audit_HR] PRIMARY KEY CLUSTERED ([IAH_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Item_Rework](
+	[RI_ID] [int] IDENTITY(1,1) NOT NULL,
+	[Company_ID] [int] NULL,
 	[Bu_ID] [int] NULL,
-	[Sub_Ist_ID] [int] NULL,
+	[Item_ID] [int] NULL,
+	[Insert_Time] [datetime] NULL,
+	CONSTRAINT [PK_Item_Rework] PRIMARY KEY CLUSTERED ([RI_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Item_Storage](
+	[Ist_ID] [int] IDENTITY(1,1) NOT NULL,
+	[Ist_Name] [nvarchar](200) NULL,
 	[Ist_No] [nvarchar](200) NULL,
-	[Obsolete] [int] NULL,
+	[Bu_ID] [int] NULL,
 	[Ac_Type] [int] NULL,
-	[Mark] [int] NULL
+	[Obsolete] [bit] NULL,
+	[Mark] [int] NULL,
+	[Sub_Ist_ID] [int] NULL,
+	CONSTRAINT [PK_Item_Storage] PRIMARY KEY CLUSTERED ([Ist_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1125,10 +1437,12 @@ CREATE TABLE [dbo].[Item_Storage_Layout_Item](
 GO
 
 CREATE TABLE [dbo].[Item_Storage_Sub](
-	[Ist_Name] [nvarchar](200) NULL,
-	[Sub_Ist_ID] [int] NULL,
+	[Sub_Ist_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Ist_ID] [int] NULL,
-	[Ist_Deleted] [bit] NULL
+	[Ist_Name] [nvarchar](200) NULL,
+	[Bu_ID] [int] NULL,
+	[Ist_Deleted] [bit] NULL,
+	CONSTRAINT [PK_Item_Storage_Sub] PRIMARY KEY CLUSTERED ([Sub_Ist_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1238,8 +1552,29 @@ CREATE TABLE [dbo].[LoginPC](
 	[Active] [bit] NULL,
 	[LoginTime] [datetime] NULL,
 	[User_Name] [nvarchar](200) NULL,
-	[Program_PC] [nvarchar](200) NULL,
+	[Program_PC] [bit] NULL,
 	CONSTRAINT [PK_LoginPC] PRIMARY KEY CLUSTERED ([LPID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Logistics_Fee_Price_Type](
+	[CLO_PT_ID] [int] IDENTITY(1,1) NOT NULL,
+	[CLO_Price_Type] [nvarchar](50) NULL,
+	CONSTRAINT [PK_Logistics_Fee_Price_Type] PRIMARY KEY CLUSTERED ([CLO_PT_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Logistics_Sheet_Item](
+	[CLOD_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Delivery_ID] [bigint] NULL,
+	[Title] [nvarchar](100) NULL,
+	[CLO_PT_ID] [int] NULL,
+	[Price] [decimal](18, 4) NULL,
+	[Qty] [int] NULL,
+	[Item_Value] [decimal](18, 4) NULL,
+	[Remark] [nvarchar](500) NULL,
+	[Fee_Date] [datetime] NULL,
+	CONSTRAINT [PK_Logistics_Sheet_Item] PRIMARY KEY CLUSTERED ([CLOD_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1306,59 +1641,104 @@ GO
 
 CREATE TABLE [dbo].[MPI_WC](
 	[MPIWC_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Bu_ID] [int] NULL,
 	[WC_ID] [int] NULL,
 	[PShift_ID] [int] NULL,
-	[Bu_ID] [int] NULL,
-	[MPI_Date] [datetime] NULL,
-	[Deleted] [bit] NULL,
 	[Shift_No] [nvarchar](200) NULL,
+	[MPI_Date] [datetime] NULL,
+	[Product_ID] [int] NULL,
+	[PS_ID] [int] NULL,
 	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
 	[MPI_Quantity] [decimal](19, 4) NULL,
 	[MPI_Remark] [nvarchar](max) NULL,
-	[PS_ID] [int] NULL,
-	[IV_ID] [int] NULL,
-	[Product_ID] [int] NULL,
+	[Deleted] [bit] NULL,
 	CONSTRAINT [PK_MPI_WC] PRIMARY KEY CLUSTERED ([MPIWC_ID] ASC)
 ) ON [PRIMARY]
 GO
 
-CREATE TABLE [dbo].[Mpiwc_iss](
-	[MI_ID] [int] IDENTITY(1,1) NOT NULL,
-	[WC_ID] [int] NULL,
-	[IV_ID] [int] NULL,
-	[ISS_Moment] [datetime] NULL,
-	[Item_ID] [int] NULL,
-	[LotID] [bigint] NULL,
-	[MPIWC_ID] [bigint] NULL,
-	[LotNo] [nvarchar](50) NULL,
-	[No] [int] NULL,
-	[Accepted] [bit] NULL,
-	[Box_Name] [nvarchar](200) NULL,
+CREATE TABLE [dbo].[MPI_WC_Option](
+	[Bu_ID] [int] NOT NULL,
+	[Select_PS_Name] [int] NULL,
+	CONSTRAINT [PK_MPI_WC_Option] PRIMARY KEY CLUSTERED ([Bu_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[MPIWC_ISS](
+	[MI_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[MIS_ID] [bigint] NULL,
 	[Bu_ID] [int] NULL,
-	[Issuer] [bit] NULL,
-	[Issuer_name] [nvarchar](200) NULL,
+	[WC_ID] [int] NULL,
+	[MPIWC_ID] [bigint] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
+	[LotID] [bigint] NULL,
+	[LotNo] [nvarchar](200) NULL,
 	[Ist_ID] [int] NULL,
-	[MIS_ID] [int] NULL,
-	[Qty] [decimal](19, 4) NULL,
-	[SMLI_ID] [bigint] NULL,
-	[SMM_ID] [bigint] NULL,
-	[SMT_ID] [bigint] NULL,
 	[Sub_Ist_ID] [int] NULL,
-	[Unit] [nvarchar](10) NULL,
-	CONSTRAINT [PK_Mpiwc_iss] PRIMARY KEY CLUSTERED ([MI_ID] ASC)
+	[Qty] [decimal](19, 4) NULL,
+	[Unit] [nvarchar](200) NULL,
+	[SMT_ID] [bigint] NULL,
+	[SMM_ID] [bigint] NULL,
+	[SMLI_ID] [bigint] NULL,
+	[No] [int] NULL,
+	[Box_Name] [nvarchar](200) NULL,
+	[ISS_Moment] [datetime] NULL,
+	[Issuer] [int] NULL,
+	[Issuer_name] [nvarchar](200) NULL,
+	[Accepted] [bit] NULL,
+	[Accepted_Moment] [datetime] NULL,
+	CONSTRAINT [PK_MPIWC_ISS] PRIMARY KEY CLUSTERED ([MI_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[MPIWC_ISS_Sheet](
-	[MIS_ID] [int] IDENTITY(1,1) NOT NULL,
-	[Accepted] [bit] NULL,
+	[MIS_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[Bu_ID] [int] NULL,
-	[ISS_Moment] [bit] NULL,
-	[Issuer] [bit] NULL,
-	[Issuer_name] [nvarchar](200) NULL,
-	[MPIWC_ID] [bigint] NULL,
 	[WC_ID] [int] NULL,
+	[MPIWC_ID] [bigint] NULL,
+	[ISS_Moment] [datetime] NULL,
+	[Issuer] [int] NULL,
+	[Issuer_name] [nvarchar](200) NULL,
+	[Accepted] [bit] NULL,
+	[Accepted_Moment] [datetime] NULL,
 	CONSTRAINT [PK_MPIWC_ISS_Sheet] PRIMARY KEY CLUSTERED ([MIS_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Msg](
+	[Msg_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Msg_Type] [int] NULL,
+	[Sender] [bigint] NULL,
+	[Sender_IP] [nvarchar](50) NULL,
+	[Sender_Name] [nvarchar](50) NULL,
+	[Title] [nvarchar](200) NULL,
+	[Important] [bit] NULL,
+	[Receipt] [bit] NULL,
+	[Msg_Text] [nvarchar](max) NULL,
+	[Msg] [nvarchar](max) NULL,
+	[Compressed] [bit] NULL,
+	[Compress_Msg] [varbinary](max) NULL,
+	[Send_Time] [datetime] NULL,
+	CONSTRAINT [PK_Msg] PRIMARY KEY CLUSTERED ([Msg_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[MsgReader](
+	[MR_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Msg_ID] [bigint] NOT NULL,
+	[Receiver] [bigint] NULL,
+	[ReceiverName] [nvarchar](50) NULL,
+	CONSTRAINT [PK_MsgReader] PRIMARY KEY CLUSTERED ([MR_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[NR](
+	[NR_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[File_Lib_ID] [int] NULL,
+	[FI_ID] [bigint] NULL,
+	[HR_ID] [int] NULL,
+	CONSTRAINT [PK_NR] PRIMARY KEY CLUSTERED ([NR_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1400,10 +1780,11 @@ CREATE TABLE [dbo].[P_PWC](
 GO
 
 CREATE TABLE [dbo].[P_WC](
-	[WC_ID] [int] NULL,
+	[WC_ID] [int] IDENTITY(1,1) NOT NULL,
 	[WC_Name] [nvarchar](200) NULL,
 	[Bu_ID] [int] NULL,
-	[company_ID] [int] NULL
+	[Company_ID] [int] NULL,
+	CONSTRAINT [PK_P_WC] PRIMARY KEY CLUSTERED ([WC_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1547,7 +1928,7 @@ CREATE TABLE [dbo].[Product](
 	[Certificate_Product_Name_Remark] [nvarchar](max) NULL,
 	[stp_id] [int] NULL,
 	[P_KIsCODE] [nvarchar](50) NULL,
-	[Assembly_Line_Design_ID] [nvarchar](200) NULL,
+	[Assembly_Line_Design_ID] [int] NULL,
 	[ID] [int] NULL,
 	[Product_Name] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Product] PRIMARY KEY CLUSTERED ([Product_ID] ASC)
@@ -1567,7 +1948,7 @@ CREATE TABLE [dbo].[Program](
 	[Program_Name] [nvarchar](200) NULL,
 	[Customer_ID] [int] NULL,
 	[CD_ID] [int] NULL,
-	[Program_Status] [nvarchar](200) NULL,
+	[Program_Status] [int] NULL,
 	[Start_Date] [datetime] NULL,
 	[Manager] [int] NULL,
 	[Program_Phrase] [int] NULL,
@@ -1577,7 +1958,7 @@ CREATE TABLE [dbo].[Program](
 	[Program_Contact_Person] [nvarchar](200) NULL,
 	[Program_Delivery_Plant] [nvarchar](200) NULL,
 	[Program_BillTo] [nvarchar](200) NULL,
-	[Root] [nvarchar](200) NULL,
+	[Root] [int] NULL,
 	[Remark] [ntext] NULL,
 	[ZenleVo] [int] NULL,
 	[Ac_ID] [int] NULL,
@@ -1594,7 +1975,7 @@ CREATE TABLE [dbo].[PS_Version](
 	[PS_EffectiveDate] [datetime] NULL,
 	[Version_Description] [nvarchar](max) NULL,
 	[Active] [bit] NULL,
-	[Dirty] [nvarchar](200) NULL,
+	[Dirty] [bit] NULL,
 	CONSTRAINT [PK_PS_Version] PRIMARY KEY CLUSTERED ([PS_ID] ASC)
 ) ON [PRIMARY]
 GO
@@ -1710,17 +2091,39 @@ CREATE TABLE [dbo].[Sale_Need_Plan_Month](
 GO
 
 CREATE TABLE [dbo].[Sale_Report](
-	[Editor_Name] [nvarchar](200) NULL,
-	[Insert_Time] [datetime] NULL
+	[SR_ID] [int] IDENTITY(1,1) NOT NULL,
+	[Company_ID] [int] NULL,
+	[AW_ID] [int] NULL,
+	[CC_ID] [int] NULL,
+	[Bu_ID] [int] NULL,
+	[Ac_Book_ID] [int] NULL,
+	[SR_Year] [int] NULL,
+	[SR_Month] [int] NULL,
+	[SR_Type] [int] NULL,
+	[Product_Data] [nvarchar](max) NULL,
+	[Currency_List] [nvarchar](200) NULL,
+	[Editor] [int] NULL,
+	[Editor_Name] [nvarchar](50) NULL,
+	[Insert_Time] [datetime] NULL,
+	CONSTRAINT [PK_Sale_Report] PRIMARY KEY CLUSTERED ([SR_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[Sale_Report_Col_Des](
+	[ID] [int] IDENTITY(1,1) NOT NULL,
+	[Col_Name] [nvarchar](200) NULL,
+	[Col_Des] [nvarchar](max) NULL,
+	CONSTRAINT [PK_Sale_Report_Col_Des] PRIMARY KEY CLUSTERED ([ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Sale_Report_Sub](
-	[SR_ID] [int] IDENTITY(1,1) NOT NULL,
+	[SRS_ID] [int] IDENTITY(1,1) NOT NULL,
+	[SR_ID] [int] NULL,
 	[Bu_ID] [int] NULL,
 	[CC_ID] [int] NULL,
 	[Company_ID] [int] NULL,
-	CONSTRAINT [PK_Sale_Report_Sub] PRIMARY KEY CLUSTERED ([SR_ID] ASC)
+	CONSTRAINT [PK_Sale_Report_Sub] PRIMARY KEY CLUSTERED ([SRS_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1788,67 +2191,128 @@ CREATE TABLE [dbo].[Sale_Value](
 GO
 
 CREATE TABLE [dbo].[Sheet_Template](
+	[ST_ID] [int] IDENTITY(1,1) NOT NULL,
 	[CF_ID] [int] NULL,
 	[Template_Name] [nvarchar](200) NULL,
 	[Bu_ID] [int] NULL,
 	[Company_ID] [int] NULL,
 	[Deleted] [bit] NULL,
 	[Editor] [int] NULL,
-	[Insert_Time] [datetime] NULL
+	[Insert_Time] [datetime] NULL,
+	CONSTRAINT [PK_Sheet_Template] PRIMARY KEY CLUSTERED ([ST_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Sheet_Template_Item](
-	[ST_ID] [int] IDENTITY(1,1) NOT NULL,
+	[STI_ID] [int] IDENTITY(1,1) NOT NULL,
+	[ST_ID] [int] NULL,
 	[No] [int] NULL,
 	[PS_ID] [int] NULL,
-	CONSTRAINT [PK_Sheet_Template_Item] PRIMARY KEY CLUSTERED ([ST_ID] ASC)
+	CONSTRAINT [PK_Sheet_Template_Item] PRIMARY KEY CLUSTERED ([STI_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[SMR](
-	[Month] [int] NULL,
-	[Year] [int] NULL,
+	[MR_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[Company_ID] [int] NULL,
-	[MR_ID] [int] NULL
+	[Year] [int] NULL,
+	[Month] [int] NULL,
+	[Title] [nvarchar](200) NULL,
+	CONSTRAINT [PK_SMR] PRIMARY KEY CLUSTERED ([MR_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[SMR_CC](
-	[Month] [int] NULL,
-	[Year] [int] NULL,
+	[MR_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[CC_ID] [int] NULL,
-	[MR_ID] [int] NULL
+	[Company_ID] [int] NULL,
+	[Year] [int] NULL,
+	[Month] [int] NULL,
+	[Title] [nvarchar](200) NULL,
+	CONSTRAINT [PK_SMR_CC] PRIMARY KEY CLUSTERED ([MR_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[SMR_CC_Item](
-	[MR_ID] [int] NULL
+	[MRI_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[MR_ID] [int] NULL,
+	[Supplier_ID] [int] NULL,
+	[LNotPay] [decimal](19, 4) NULL,
+	[LNotInvoice] [decimal](19, 4) NULL,
+	[LNotP_I] [decimal](19, 4) NULL,
+	[MPQ] [decimal](19, 4) NULL,
+	[MPV] [decimal](19, 4) NULL,
+	[MPayable] [decimal](19, 4) NULL,
+	[MInvoice] [decimal](19, 4) NULL,
+	[MPay] [decimal](19, 4) NULL,
+	[MNotPay] [decimal](19, 4) NULL,
+	[MNotInvoice] [decimal](19, 4) NULL,
+	[MNotP_I] [decimal](19, 4) NULL,
+	[YPV] [decimal](19, 4) NULL,
+	[YInvoice] [decimal](19, 4) NULL,
+	[YPay] [decimal](19, 4) NULL,
+	[Remark] [ntext] NULL,
+	CONSTRAINT [PK_SMR_CC_Item] PRIMARY KEY CLUSTERED ([MRI_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[SMR_Item](
-	[MR_ID] [int] NULL
+	[MRI_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[MR_ID] [int] NULL,
+	[Supplier_ID] [int] NULL,
+	[LNotPay] [decimal](19, 4) NULL,
+	[LNotInvoice] [decimal](19, 4) NULL,
+	[LNotP_I] [decimal](19, 4) NULL,
+	[MPQ] [decimal](19, 4) NULL,
+	[MPV] [decimal](19, 4) NULL,
+	[MPayable] [decimal](19, 4) NULL,
+	[MInvoice] [decimal](19, 4) NULL,
+	[MPay] [decimal](19, 4) NULL,
+	[MNotPay] [decimal](19, 4) NULL,
+	[MNotInvoice] [decimal](19, 4) NULL,
+	[MNotP_I] [decimal](19, 4) NULL,
+	[YPV] [decimal](19, 4) NULL,
+	[YInvoice] [decimal](19, 4) NULL,
+	[YPay] [decimal](19, 4) NULL,
+	[Remark] [ntext] NULL,
+	CONSTRAINT [PK_SMR_Item] PRIMARY KEY CLUSTERED ([MRI_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[SO_Need_Plan](
-	[LastUpdateTime] [datetime] NULL,
-	[FutureUse] [nvarchar](200) NULL,
+	[SOP_ID] [int] IDENTITY(1,1) NOT NULL,
+	[SOPM_ID] [int] NULL,
+	[CF_ID] [int] NULL,
+	[Program_ID] [int] NULL,
+	[CF_PM_NO] [int] NULL,
+	[Product_ID] [int] NULL,
+	[PS_ID] [int] NULL,
+	[No] [int] NULL,
+	[InvQty] [decimal](18, 4) NULL,
+	[ThisMonthUse] [decimal](18, 4) NULL,
+	[FutureUse] [decimal](18, 4) NULL,
+	[NextMonthPredict] [decimal](18, 4) NULL,
+	[NextMonthSuggest] [decimal](18, 4) NULL,
+	[Remark] [nvarchar](max) NULL,
 	[Deleted] [bit] NULL,
-	[NextMonthPredict] [nvarchar](200) NULL,
-	[NextMonthSuggest] [nvarchar](200) NULL,
-	[Remark] [ntext] NULL,
-	[SOPM_ID] [int] NULL
+	[LastUpdateTime] [datetime] NULL,
+	CONSTRAINT [PK_SO_Need_Plan] PRIMARY KEY CLUSTERED ([SOP_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[SO_Need_Plan_Month](
-	[Plan_Month] [int] NULL,
-	[Released] [int] NULL,
-	[Deleted] [bit] NULL,
+	[SOPM_ID] [int] IDENTITY(1,1) NOT NULL,
+	[Company_ID] [int] NULL,
+	[AW_ID] [int] NULL,
+	[Bu_ID] [int] NULL,
 	[Plan_Year] [int] NULL,
-	[SOPM_ID] [int] NULL
+	[Plan_Month] [int] NULL,
+	[Released] [bit] NULL,
+	[Deleted] [bit] NULL,
+	[Editor] [int] NULL,
+	[Editor_Name] [nvarchar](50) NULL,
+	[Create_Time] [datetime] NULL,
+	CONSTRAINT [PK_SO_Need_Plan_Month] PRIMARY KEY CLUSTERED ([SOPM_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1867,8 +2331,8 @@ GO
 CREATE TABLE [dbo].[Supplier](
 	[Supplier_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Name] [nvarchar](200) NULL,
-	[DeputyService] [int] NULL,
 	[BriefName] [nvarchar](200) NULL,
+	[DeputyService] [int] NULL,
 	[Hide] [bit] NULL,
 	[Si_Type] [int] NULL,
 	CONSTRAINT [PK_Supplier] PRIMARY KEY CLUSTERED ([Supplier_ID] ASC)
@@ -1887,46 +2351,112 @@ CREATE TABLE [dbo].[Supplier_Invoice](
 GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Lot](
-	[SML_ID] [int] IDENTITY(1,1) NOT NULL,
+	[SML_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[DII_ID] [bigint] NULL,
+	[WSS_Case] [int] NULL,
+	[Supplier_ID] [int] NULL,
 	[Supplier_Name] [nvarchar](200) NULL,
+	[PWC_ID] [int] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
+	[ManuLot] [nvarchar](200) NULL,
+	[ManuDate] [datetime] NULL,
+	[IBS_ID] [int] NULL,
+	[IBS_N1] [int] NULL,
+	[IBS_N2] [int] NULL,
+	[IBS_N3] [int] NULL,
+	[IBS_Total_Qty] [decimal](19, 4) NULL,
+	[Package_Description] [nvarchar](max) NULL,
+	[Qty] [decimal](19, 4) NULL,
+	[Remark] [nvarchar](max) NULL,
+	[Insert_Time] [datetime] NULL,
 	CONSTRAINT [PK_Supplier_Manu_Lot] PRIMARY KEY CLUSTERED ([SML_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Lot_Item](
 	[SMLI_ID] [bigint] IDENTITY(1,1) NOT NULL,
-	[Box_name] [nvarchar](200) NULL,
-	[ManuLot] [nvarchar](200) NULL,
+	[SML_ID] [bigint] NULL,
 	[No] [int] NULL,
-	[iQty] [decimal](19, 4) NULL,
-	[smm_ID] [bigint] NULL,
-	[LotID] [bigint] NULL,
+	[IQty] [decimal](19, 4) NULL,
+	[Code] [nvarchar](200) NULL,
+	[Supplier_ID] [int] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
+	[ManuLot] [nvarchar](200) NULL,
+	[ManuDate] [datetime] NULL,
+	[IsFull] [bit] NULL,
+	[Used] [bit] NULL,
+	[UsedDate] [datetime] NULL,
+	[SMM_ID] [bigint] NULL,
 	[SMT_ID] [bigint] NULL,
+	[LotID] [bigint] NULL,
+	[DII_ID] [bigint] NULL,
+	[DII_Date] [datetime] NULL,
+	[Freezed] [bit] NULL,
+	[Box_Name] [nvarchar](200) NULL,
+	[PWC_ID] [int] NULL,
+	[MPIWC_ID] [bigint] NULL,
+	[Code2] [nvarchar](200) NULL,
+	[IsReworked] [bit] NULL,
 	[MI_ID] [int] NULL,
 	[MIS_ID] [int] NULL,
-	[SML_ID] [int] NULL,
 	CONSTRAINT [PK_Supplier_Manu_Lot_Item] PRIMARY KEY CLUSTERED ([SMLI_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Middle_Box](
-	[SMM_ID] [bigint] NULL,
-	[Box_Name] [nvarchar](200) NULL,
+	[SMM_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[SML_ID] [bigint] NULL,
 	[No] [int] NULL,
-	[iQty] [decimal](19, 4) NULL,
-	[LotID] [bigint] NULL,
+	[IQty] [decimal](19, 4) NULL,
+	[Code] [nvarchar](200) NULL,
+	[Supplier_ID] [int] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
 	[ManuLot] [nvarchar](200) NULL,
-	[smt_ID] [bigint] NULL
+	[ManuDate] [datetime] NULL,
+	[IsFull] [bit] NULL,
+	[Used] [bit] NULL,
+	[UsedDate] [datetime] NULL,
+	[SMT_ID] [bigint] NULL,
+	[LotID] [bigint] NULL,
+	[DII_ID] [bigint] NULL,
+	[DII_Date] [datetime] NULL,
+	[Freezed] [bit] NULL,
+	[Box_Name] [nvarchar](200) NULL,
+	[PWC_ID] [int] NULL,
+	[MPIWC_ID] [bigint] NULL,
+	[Code2] [nvarchar](200) NULL,
+	[IsReworked] [bit] NULL,
+	CONSTRAINT [PK_Supplier_Manu_Middle_Box] PRIMARY KEY CLUSTERED ([SMM_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Top_Box](
-	[SMT_ID] [bigint] NULL,
-	[LotID] [bigint] NULL,
-	[Box_Name] [nvarchar](200) NULL,
+	[SMT_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[SML_ID] [bigint] NULL,
+	[No] [int] NULL,
+	[IQty] [decimal](19, 4) NULL,
+	[Code] [nvarchar](200) NULL,
+	[Supplier_ID] [int] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
 	[ManuLot] [nvarchar](200) NULL,
-	[No] [int] NULL
+	[ManuDate] [datetime] NULL,
+	[IsFull] [bit] NULL,
+	[Used] [bit] NULL,
+	[UsedDate] [datetime] NULL,
+	[LotID] [bigint] NULL,
+	[DII_ID] [bigint] NULL,
+	[DII_Date] [datetime] NULL,
+	[Freezed] [bit] NULL,
+	[Box_Name] [nvarchar](200) NULL,
+	[PWC_ID] [int] NULL,
+	[MPIWC_ID] [bigint] NULL,
+	[Code2] [nvarchar](200) NULL,
+	[IsReworked] [bit] NULL,
+	CONSTRAINT [PK_Supplier_Manu_Top_Box] PRIMARY KEY CLUSTERED ([SMT_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1991,22 +2521,26 @@ CREATE TABLE [dbo].[Warehouse](
 	[Warehouse_Name] [nvarchar](200) NULL,
 	[AW_ID] [int] NULL,
 	[Is_Wujin] [bit] NULL,
+	[Ac_Table] [nvarchar](100) NULL,
 	CONSTRAINT [PK_Warehouse] PRIMARY KEY CLUSTERED ([Warehouse_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[WC_List](
-	[Ac_Type] [int] NULL,
+	[LID] [int] IDENTITY(1,1) NOT NULL,
 	[Bu_ID] [int] NULL,
-	[LID] [int] NULL,
-	[ListName] [nvarchar](200) NULL
+	[Ac_Type] [int] NULL,
+	[ListName] [nvarchar](200) NULL,
+	CONSTRAINT [PK_WC_List] PRIMARY KEY CLUSTERED ([LID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[WC_List_Item](
+	[LIID] [int] IDENTITY(1,1) NOT NULL,
 	[LID] [int] NULL,
+	[WC_ID] [int] NULL,
 	[List_No] [nvarchar](200) NULL,
-	[WC_ID] [int] NULL
+	CONSTRAINT [PK_WC_List_Item] PRIMARY KEY CLUSTERED ([LIID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -2019,66 +2553,151 @@ CREATE TABLE [dbo].[WM_Application](
 GO
 
 CREATE TABLE [dbo].[WMR](
+	[WR_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[Bu_ID] [int] NULL,
-	[WR_ID] [int] NULL
+	[Year] [int] NULL,
+	[Month] [int] NULL,
+	[Title] [nvarchar](200) NULL,
+	[Deleted] [bit] NULL,
+	CONSTRAINT [PK_WMR] PRIMARY KEY CLUSTERED ([WR_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[WMR_Item](
+	[WRI_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[WR_ID] [bigint] NULL,
 	[Item_ID] [int] NULL,
-	[WRI_ID] [int] NULL,
-	[WR_ID] [int] NULL
+	[IV_ID] [int] NULL,
+	[Inv_lm] [decimal](19, 4) NULL,
+	[PurIn_Qty] [decimal](19, 4) NULL,
+	[ManuIn_Qty] [decimal](19, 4) NULL,
+	[OtherIn_Qty] [decimal](19, 4) NULL,
+	[In_Qty] [decimal](19, 4) NULL,
+	[Out_Inside] [decimal](19, 4) NULL,
+	[Out_Outside] [decimal](19, 4) NULL,
+	[Out_Sample] [decimal](19, 4) NULL,
+	[Out_Other] [decimal](19, 4) NULL,
+	[Out_Qty] [decimal](19, 4) NULL,
+	[Inv_Qty] [decimal](19, 4) NULL,
+	[Y_ManuIn_Qty] [decimal](19, 4) NULL,
+	[Y_OtherIn_Qty] [decimal](19, 4) NULL,
+	[Y_IN] [decimal](19, 4) NULL,
+	[Y_Out] [decimal](19, 4) NULL,
+	[P_LM] [decimal](19, 4) NULL,
+	[V_LM] [decimal](19, 4) NULL,
+	[ManuIn_V] [decimal](19, 4) NULL,
+	[OtherIn_V] [decimal](19, 4) NULL,
+	[In_P] [decimal](19, 4) NULL,
+	[In_V] [decimal](19, 4) NULL,
+	[Out_Inside_V] [decimal](19, 4) NULL,
+	[Out_Outside_V] [decimal](19, 4) NULL,
+	[Out_Sample_V] [decimal](19, 4) NULL,
+	[Out_Other_V] [decimal](19, 4) NULL,
+	[Out_V] [decimal](19, 4) NULL,
+	[P] [decimal](19, 4) NULL,
+	[Inv_V] [decimal](19, 4) NULL,
+	[P2] [decimal](19, 4) NULL,
+	[Inv_V2] [decimal](19, 4) NULL,
+	[Y_ManuIn_V] [decimal](19, 4) NULL,
+	[Y_OtherIn_V] [decimal](19, 4) NULL,
+	[Y_In_V] [decimal](19, 4) NULL,
+	[Y_Out_V] [decimal](19, 4) NULL,
+	[Remark] [ntext] NULL,
+	CONSTRAINT [PK_WMR_Item] PRIMARY KEY CLUSTERED ([WRI_ID] ASC)
+) ON [PRIMARY]
+GO
+
+CREATE TABLE [dbo].[WMR_SO](
+	[MR_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Title] [nvarchar](200) NULL,
+	[Year] [int] NULL,
+	[Month] [int] NULL,
+	[Insert_Time] [datetime] NULL,
+	[IP] [nvarchar](50) NULL,
+	[Mac] [nvarchar](50) NULL,
+	[EditorName] [nvarchar](50) NULL,
+	[Remark] [nvarchar](500) NULL,
+	[Ac_Type] [int] NULL,
+	[AW_ID] [int] NULL,
+	[Bu_ID] [int] NULL,
+	[Deleted] [bit] NULL,
+	CONSTRAINT [PK_WMR_SO] PRIMARY KEY CLUSTERED ([MR_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[WMR_SO_Item](
-	[AfterMarket_Qty] [decimal](19, 4) NULL,
-	[Customer_Backup_Qty] [decimal](19, 4) NULL,
-	[Customer_Take_Qty] [decimal](19, 4) NULL,
-	[ECR_Back_Qty] [decimal](19, 4) NULL,
+	[MRI_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[MR_ID] [int] NULL,
+	[Program_ID] [int] NULL,
+	[Product_ID] [int] NULL,
+	[PS_ID] [int] NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
+	[Inv_LM] [decimal](19, 4) NULL,
+	[InvNG_LM] [decimal](19, 4) NULL,
 	[In_Qty] [decimal](19, 4) NULL,
 	[InNG_Qty] [decimal](19, 4) NULL,
-	[Inv_LM] [decimal](18, 4) NULL,
-	[Inv_Qty] [decimal](24, 4) NULL,
-	[InvNG_LM] [decimal](18, 4) NULL,
-	[InvNG_Qty] [decimal](19, 4) NULL,
-	[MR_ID] [int] NULL,
 	[OtherIn_Qty] [decimal](19, 4) NULL,
-	[OtherOut_Qty] [decimal](19, 4) NULL,
+	[Customer_Take_Qty] [decimal](19, 4) NULL,
+	[Customer_Backup_Qty] [decimal](19, 4) NULL,
+	[AfterMarket_Qty] [decimal](19, 4) NULL,
+	[ECR_Back_Qty] [decimal](19, 4) NULL,
+	[Zero_Back_Qty] [decimal](19, 4) NULL,
 	[Warranty_Back_Qty] [decimal](19, 4) NULL,
-	[Zero_Back_Qty] [decimal](19, 4) NULL
+	[OtherOut_Qty] [decimal](19, 4) NULL,
+	[Inv_Qty] [decimal](19, 4) NULL,
+	[InvNG_Qty] [decimal](19, 4) NULL,
+	CONSTRAINT [PK_WMR_SO_Item] PRIMARY KEY CLUSTERED ([MRI_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[WMRi](
-	[Month] [int] NULL,
-	[Year] [int] NULL,
-	[MR_ID] [int] NULL,
-	[Ac_Type] [int] NULL,
+	[MR_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[Bu_ID] [int] NULL,
-	[Title] [int] NULL,
-	[Deleted] [bit] NULL
+	[Ac_Type] [int] NULL,
+	[Year] [int] NULL,
+	[Month] [int] NULL,
+	[Title] [nvarchar](200) NULL,
+	[Deleted] [bit] NULL,
+	CONSTRAINT [PK_WMRi] PRIMARY KEY CLUSTERED ([MR_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[WMRi_Item](
-	[MRI_ID] [int] IDENTITY(1,1) NOT NULL,
+	[MRI_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[MR_ID] [int] NULL,
 	[Item_ID] [int] NULL,
 	[IV_ID] [int] NULL,
-	[PS_ID] [int] NULL,
 	[Product_ID] [int] NULL,
-	[Inv_lm] [decimal](18, 4) NULL,
-	[Inv_Qty] [decimal](24, 4) NULL,
-	[Remark] [ntext] NULL,
-	[Y_IN] [nvarchar](200) NULL,
-	[Y_Out] [nvarchar](200) NULL,
+	[PS_ID] [int] NULL,
+	[Inv_lm] [decimal](19, 4) NULL,
+	[Inv_Lm_Re] [decimal](19, 4) NULL,
+	[InvNG_LM] [decimal](19, 4) NULL,
+	[PurIn_Qty] [decimal](19, 4) NULL,
+	[PurBuIn_Qty] [decimal](19, 4) NULL,
+	[SelfIn_Qty] [decimal](19, 4) NULL,
+	[ManuIn_Qty] [decimal](19, 4) NULL,
+	[WWIn_Qty] [decimal](19, 4) NULL,
+	[OtherIn_Qty] [decimal](19, 4) NULL,
 	[In_Qty] [decimal](19, 4) NULL,
-	[Out_Inside] [nvarchar](200) NULL,
-	[Out_Other] [nvarchar](200) NULL,
-	[Out_Outside] [nvarchar](200) NULL,
+	[ManuOut_Qty] [decimal](19, 4) NULL,
+	[SellBuOut_Qty] [decimal](19, 4) NULL,
+	[WWOut_Qty] [decimal](19, 4) NULL,
+	[OtherOut_Qty] [decimal](19, 4) NULL,
+	[Out_Inside] [decimal](19, 4) NULL,
+	[Out_Outside] [decimal](19, 4) NULL,
+	[Out_Sample] [decimal](19, 4) NULL,
+	[Out_Other] [decimal](19, 4) NULL,
 	[Out_Qty] [decimal](19, 4) NULL,
-	[Out_Sample] [nvarchar](200) NULL,
+	[Inv_Qty] [decimal](19, 4) NULL,
+	[InvNG_Qty] [decimal](19, 4) NULL,
+	[Y_ManuIn_Qty] [decimal](19, 4) NULL,
+	[Y_OtherIn_Qty] [decimal](19, 4) NULL,
+	[Y_IN] [decimal](19, 4) NULL,
+	[Y_Out] [decimal](19, 4) NULL,
+	[InvWWK_Lm] [decimal](19, 4) NULL,
+	[InvWWK_Qty] [decimal](19, 4) NULL,
+	[Remark] [ntext] NULL,
 	CONSTRAINT [PK_WMRi_Item] PRIMARY KEY CLUSTERED ([MRI_ID] ASC)
 ) ON [PRIMARY]
 GO

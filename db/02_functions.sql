@@ -243,3 +243,13 @@ BEGIN
 	                      FOR XML PATH('')), 1, 1, ''))
 END
 GO
+
+-- PS(@Table): the rows of the parts-list table named @Table. Company.Update_PS_Function rewrites it
+-- with one line per PS_Version row (ALTER FUNCTION), so it exists from the start, with no table yet.
+CREATE FUNCTION [dbo].[PS](@Table nvarchar(20))
+RETURNS @PS TABLE (ID int, ParentRowID int, PIV_ID int, CIV_ID int, Quantity real, OrderID smallint, Remark ntext)
+AS
+BEGIN
+	RETURN
+END
+GO

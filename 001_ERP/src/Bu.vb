@@ -552,13 +552,539 @@ Public Class Bu
     ''' Query_Date_End), to append to a Where clause; "" when Opt sets no limit. SD and ED are used
     ''' by 自定义 only.
     ''' </summary>
-    Public Shared Function MakeUp_Query_Date(ByVal Field As String, ByVal Opt As DateOption, ByVal SD As Date, ByVal ED As Date) As String
+    Public Shared Function MakeUp_Query_Date(ByVal Field As String, ByVal Opt As DateOption, Optional ByVal SD As Date = #1/1/1900#, Optional ByVal ED As Date = #1/1/1900#) As String
         Dim S As Date = Query_Date_Start(Opt, SD)
         Dim E As Date = Query_Date_End(Opt, ED)
         Dim Str As String = ""
         If S > #1/1/1900# Then Str &= " And " & Field & ">=" & DC.Date_Y(S)
         If E < #12/31/9999# Then Str &= " And " & Field & "<" & DC.Date_Y(E)
         Return Str
+    End Function
+#End Region
+#Region "Monthly reports (frmMR_Editor)"
+    ''' <summary>
+    ''' Display columns of the part stock report lines (WMRi_Item) in the editor, with the field each
+    ''' one stands for; RowID, ID, Item_ID, IV_ID, 物料编码 and 名称 come before them, State after.
+    ''' </summary>
+    Private Shared ReadOnly mWMRi_Part_Cols As String(,) = {
+        {"上月数量", "Inv_lm"}, {"重算上月库存", "Inv_Lm_Re"}, {"上月待处理数量", "InvNG_LM"}, {"本月采购数量", "PurIn_Qty"},
+        {"集团内采购数量", "PurBuIn_Qty"}, {"自制车间入库", "SelfIn_Qty"}, {"生产入库", "ManuIn_Qty"}, {"委外入库", "WWIn_Qty"},
+        {"其它入库", "OtherIn_Qty"}, {"本月入库数量", "In_Qty"}, {"生产出库", "ManuOut_Qty"}, {"集团内销售数量", "SellBuOut_Qty"},
+        {"委外出库", "WWOut_Qty"}, {"其它出库数量", "OtherOut_Qty"}, {"本月出库数量", "Out_Qty"}, {"结转数量", "Inv_Qty"},
+        {"本月待处理数量", "InvNG_Qty"}, {"本年累计入库", "Y_IN"}, {"本年累计出库", "Y_Out"}, {"上月委外库存结余", "InvWWK_Lm"},
+        {"本月委外库存结余", "InvWWK_Qty"}, {"备注", "Remark"}}
+    ''' <summary>
+    ''' The lines of part stock report MR_ID for editing, in item-code order: RowID (MRI_ID), ID and
+    ''' Item_ID (the item), IV_ID, 物料编码, 名称, the quantities under their display names, 备注 and
+    ''' State ("" for a stored line). Fields is filled with the field of each column, in column order,
+    ''' so that an edit of column n is logged under Fields(n).
+    ''' </summary>
+    Public Function WMRi_Get_Month_Report_Part_For_Edit(ByVal MR_ID As Long, ByVal Fields As List(Of String)) As DataTable
+        Dim Sel As New List(Of String)(New String() {"I.MRI_ID As RowID", "I.Item_ID As ID", "I.Item_ID", "I.IV_ID", "Item.Item As 物料编码", "Item.Item_Name As 名称"})
+        Dim F As New List(Of String)(New String() {"MRI_ID", "Item_ID", "Item_ID", "IV_ID", "Item", "Item_Name"})
+        For i As Integer = 0 To mWMRi_Part_Cols.GetUpperBound(0)
+            Sel.Add("I." & mWMRi_Part_Cols(i, 1) & " As " & mWMRi_Part_Cols(i, 0))
+            F.Add(mWMRi_Part_Cols(i, 1))
+        Next
+        Sel.Add("'' As State")
+        F.Add("State")
+        Dim dt As DataTable = PTable("Select " & String.Join(",", Sel) & " From WMRi_Item As I Left Join Item On Item.Item_ID=I.Item_ID " &
+                                     "Where I.MR_ID=@p0 Order By Item.Item, I.MRI_ID", MR_ID)
+        If Fields IsNot Nothing Then
+            Fields.Clear()
+            Fields.AddRange(F)
+        End If
+        Return dt
+    End Function
+    ''' <summary>
+    ''' Saves the edited financial report WR_ID (WMR_Item lines, see frmMR_Editor): its title, the
+    ''' deleted, inserted and updated lines, and the edit log, in one transaction.
+    ''' </summary>
+    Public Sub Update_MR_WMR(ByVal WR_ID As Long, ByVal Title As String, ByVal dt As DataTable, ByVal Deleted As ArrayList, ByVal opEdits As Edits)
+        Dim Map As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {{"ID", "Item_ID"}}
+        Save_MR(New t_WMR_Item().Cols, "WMR_Item", "WRI_ID", "WR_ID", WR_ID, dt, Deleted, opEdits, Map, "WMR", Title)
+    End Sub
+    ''' <summary>
+    ''' Saves the edited stock report MR_ID, which must be a report of books of type AcType
+    ''' (WMRi_Item lines; the part view shows display names, the product view field names): title,
+    ''' deleted, inserted and updated lines and the edit log, in one transaction.
+    ''' </summary>
+    Public Sub Update_MR(ByVal MT As MR_Type, ByVal MR_ID As Long, ByVal Title As String, ByVal dt As DataTable, ByVal Deleted As ArrayList, ByVal opEdits As Edits, ByVal AcType As Ac_Book_Type)
+        Dim Map As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        If MT = MR_Type.仓库库存月报_成品_仅数量 Then
+            Map.Add("ID", "PS_ID")
+        Else
+            Map.Add("ID", "Item_ID")
+            For i As Integer = 0 To mWMRi_Part_Cols.GetUpperBound(0)
+                Map.Add(mWMRi_Part_Cols(i, 0), mWMRi_Part_Cols(i, 1))
+            Next
+        End If
+        Dim R As DataRow = PRow("Select Ac_Type From WMRi Where MR_ID=@p0", MR_ID)
+        If R Is Nothing OrElse CInt(DC.Isnull(R("Ac_Type"), 0)) <> CInt(AcType) Then
+            Throw New ApplicationException("月报" & MR_ID & "不是这个帐套类型的月报。")
+        End If
+        Save_MR(New t_WMRi_Item().Cols, "WMRi_Item", "MRI_ID", "MR_ID", MR_ID, dt, Deleted, opEdits, Map, "WMRi", Title)
+    End Sub
+    ''' <summary>
+    ''' Saves the edited months of supplier Supplier_ID (SMR_Item lines) and the edit log.
+    ''' </summary>
+    Public Sub Update_SMR_Supplier(ByVal Supplier_ID As Integer, ByVal dt As DataTable, ByVal opEdits As Edits)
+        Save_MR(New t_SMR_Item().Cols, "SMR_Item", "MRI_ID", "", 0, dt, Nothing, opEdits, Nothing, "", Nothing)
+    End Sub
+    ''' <summary>
+    ''' Saves the edited months of supplier Supplier_ID in the cost centre reports (SMR_CC_Item
+    ''' lines) and the edit log.
+    ''' </summary>
+    Public Sub Update_SMR_CC_Supplier(ByVal Supplier_ID As Integer, ByVal dt As DataTable, ByVal opEdits As Edits)
+        Save_MR(New t_SMR_CC_Item().Cols, "SMR_CC_Item", "MRI_ID", "", 0, dt, Nothing, opEdits, Nothing, "", Nothing)
+    End Sub
+    ''' <summary>
+    ''' Saves the edited months of one part (WMRi_Item lines of several reports) and the edit log.
+    ''' </summary>
+    Public Sub Update_MR_Part_Item(ByVal Item_ID As Integer, ByVal dt As DataTable, ByVal opEdits As Edits)
+        Save_MR(New t_WMRi_Item().Cols, "WMRi_Item", "MRI_ID", "", 0, dt, Nothing, opEdits, Nothing, "", Nothing)
+    End Sub
+    ''' <summary>
+    ''' Saves the edited months of one product version (WMRi_Item lines of several reports) and the
+    ''' edit log.
+    ''' </summary>
+    Public Sub Update_MR_Product_PS(ByVal PS_ID As Integer, ByVal dt As DataTable, ByVal opEdits As Edits)
+        Save_MR(New t_WMRi_Item().Cols, "WMRi_Item", "MRI_ID", "", 0, dt, Nothing, opEdits, Nothing, "", Nothing)
+    End Sub
+    ''' <summary>
+    ''' One transaction: deletes the lines whose keys are in Deleted, inserts the rows of dt with
+    ''' RowID 0 or State "Insert" (under ParentCol = ParentID when a parent is given), updates in each
+    ''' row with State "Update" the fields its edits name, sets the title of report ParentID in
+    ''' HeadTable when one is given, and writes the edits to EditMsg. A column of dt stands for the
+    ''' field Map gives, else for the field of its own name; only fields of Cols are written. On
+    ''' success the rows are marked stored (State "", RowID the new key).
+    ''' </summary>
+    Private Sub Save_MR(ByVal Cols As List(Of String), ByVal Table As String, ByVal IDCol As String, ByVal ParentCol As String, ByVal ParentID As Long,
+                        ByVal dt As DataTable, ByVal Deleted As ArrayList, ByVal opEdits As Edits, ByVal Map As Dictionary(Of String, String),
+                        ByVal HeadTable As String, ByVal Title As String)
+        Dim IsField = Function(F As String) F <> "" AndAlso Cols.Contains(F.ToLower) AndAlso String.Compare(F, IDCol, True) <> 0
+        Dim FieldOf = Function(C As String) If(Map IsNot Nothing AndAlso Map.ContainsKey(C), Map(C), C)
+        Dim mop As New Op(0, Table, False, False, "")
+        Try
+            If Deleted IsNot Nothing Then
+                For Each K As Object In Deleted
+                    If CLng(DC.Isnull(K, 0)) > 0 Then mop.Delete(Table, IDCol, CLng(K))
+                Next
+            End If
+            Dim NewIDs As New Dictionary(Of DataRow, Long)
+            If dt IsNot Nothing Then
+                For Each R As DataRow In dt.Rows
+                    If R.RowState = DataRowState.Deleted Then Continue For
+                    Dim State As String = If(dt.Columns.Contains("State"), DC.NotNull(R("State")), "")
+                    Dim RowID As Long = CLng(DC.Isnull(R("RowID"), 0))
+                    Dim F As New List(Of String)
+                    Dim V As New List(Of Object)
+                    If RowID = 0 OrElse State = "Insert" Then
+                        For Each C As DataColumn In dt.Columns
+                            Dim Fd As String = FieldOf(C.ColumnName)
+                            If Not IsField(Fd) OrElse IsDBNull(R(C)) OrElse F.Exists(Function(x) String.Compare(x, Fd, True) = 0) Then Continue For
+                            F.Add(Fd)
+                            V.Add(R(C))
+                        Next
+                        If ParentCol <> "" AndAlso Not F.Exists(Function(x) String.Compare(x, ParentCol, True) = 0) Then
+                            F.Add(ParentCol)
+                            V.Add(ParentID)
+                        End If
+                        NewIDs(R) = mop.Insert(Table, String.Join(",", F), V.ToArray, IDCol)
+                    ElseIf State = "Update" AndAlso opEdits IsNot Nothing Then
+                        For Each E As t_EditMsg In opEdits
+                            If E.f_DML <> "Update" OrElse E.f_IDVal <> RowID Then Continue For
+                            Dim Fd As String = E.f_Field
+                            If Not IsField(Fd) OrElse F.Exists(Function(x) String.Compare(x, Fd, True) = 0) Then Continue For
+                            Dim C As String = If(dt.Columns.Contains(E.f_FieldAlias), E.f_FieldAlias, Fd)
+                            If Not dt.Columns.Contains(C) Then Continue For
+                            F.Add(Fd)
+                            V.Add(R(C))
+                        Next
+                        If F.Count > 0 Then mop.Update(Table, String.Join(",", F), V.ToArray, IDCol, RowID)
+                    End If
+                Next
+            End If
+            If HeadTable <> "" AndAlso Title IsNot Nothing Then mop.Update(HeadTable, "Title", New Object() {Title}, ParentCol, ParentID)
+            If opEdits IsNot Nothing Then
+                For Each E As t_EditMsg In opEdits
+                    E.SetValue(t_EditMsg.c_OP_Time, Now)
+                    E.Insert(mop)
+                Next
+            End If
+            mop.Commit()
+            For Each KV As KeyValuePair(Of DataRow, Long) In NewIDs
+                KV.Key("RowID") = KV.Value
+            Next
+            If dt IsNot Nothing AndAlso dt.Columns.Contains("State") Then
+                For Each R As DataRow In dt.Rows
+                    If R.RowState <> DataRowState.Deleted Then R("State") = ""
+                Next
+            End If
+        Catch ex As Exception
+            Op.AfterFail(mop)
+            Throw
+        End Try
+    End Sub
+    ''' <summary>
+    ''' First day of each month from Ye0-Mo0 to Ye1-Mo1 (both included).
+    ''' </summary>
+    Private Shared Function MR_Months(ByVal Ye0 As Integer, ByVal Mo0 As Integer, ByVal Ye1 As Integer, ByVal Mo1 As Integer) As List(Of Date)
+        Dim L As New List(Of Date)
+        Dim D As New Date(Ye0, Mo0, 1)
+        Dim E As New Date(Ye1, Mo1, 1)
+        Do While D <= E
+            L.Add(D)
+            D = D.AddMonths(1)
+        Loop
+        Return L
+    End Function
+    ''' <summary>
+    ''' Quantities of KeyCol = KeyValue in the unit's books of type BT open in the month starting
+    ''' SD, summed over those books: LM (stock before the month, with the month's stock-taking rows
+    ''' of title 800), InQ and OutQ (the month's other rows in and out), PurQ (the month's arrivals,
+    ''' titles 801 and 804), YIn and YOut (rows in and out from 1 January to the month's end). These
+    ''' count rows of status 正常使用; NG_LM and NG_Qty are the stock of the other statuses before and
+    ''' at the end of the month.
+    ''' </summary>
+    Private Function MR_Ledger_Month(ByVal BT As Ac_Book_Type, ByVal KeyCol As String, ByVal KeyValue As Long, ByVal SD As Date) As Dictionary(Of String, Decimal)
+        Dim ED As Date = SD.AddMonths(1)
+        Dim YS As New Date(SD.Year, 1, 1)
+        Dim Names() As String = {"LM", "InQ", "OutQ", "PurQ", "YIn", "YOut", "NG_LM", "NG_Qty"}
+        Dim Sum As New Dictionary(Of String, Decimal)
+        For Each N As String In Names
+            Sum(N) = 0
+        Next
+        Dim Init As String = CStr(CInt(Ac_Title.Title_No.Title_800_Stock_Init))
+        Dim Mv As String = " And Ac_Title_ID<>" & Init
+        Dim Ok As String = "Isnull(Status_ID," & CInt(LotStatus.正常使用) & ")=" & CInt(LotStatus.正常使用)
+        Dim Arrive As String = CInt(Ac_Title.Title_No.Title_801_Material_Arrive) & "," & CInt(Ac_Title.Title_No.Title_804_Material_Arrive_Manual)
+        For Each B As Ac_Book In Get_Ac_Books_byType(BT, SD, ED.AddDays(-1))
+            If DC.NotNull(B.Ac_Table) = "" Then Continue For
+            Dim Sql As String = "Select " &
+                "Sum(Case When " & Ok & " And (Ac_Date<@p1 Or (Ac_Title_ID=" & Init & " And Ac_Date<@p2)) Then Ac_IO*Ac_Quantity Else 0 End) As LM, " &
+                "Sum(Case When " & Ok & " And Ac_Date>=@p1 And Ac_Date<@p2 And Ac_IO=1" & Mv & " Then Ac_Quantity Else 0 End) As InQ, " &
+                "Sum(Case When " & Ok & " And Ac_Date>=@p1 And Ac_Date<@p2 And Ac_IO=-1" & Mv & " Then Ac_Quantity Else 0 End) As OutQ, " &
+                "Sum(Case When " & Ok & " And Ac_Date>=@p1 And Ac_Date<@p2 And Ac_IO=1 And Ac_Title_ID In (" & Arrive & ") Then Ac_Quantity Else 0 End) As PurQ, " &
+                "Sum(Case When " & Ok & " And Ac_Date>=@p3 And Ac_Date<@p2 And Ac_IO=1" & Mv & " Then Ac_Quantity Else 0 End) As YIn, " &
+                "Sum(Case When " & Ok & " And Ac_Date>=@p3 And Ac_Date<@p2 And Ac_IO=-1" & Mv & " Then Ac_Quantity Else 0 End) As YOut, " &
+                "Sum(Case When Not " & Ok & " And Ac_Date<@p1 Then Ac_IO*Ac_Quantity Else 0 End) As NG_LM, " &
+                "Sum(Case When Not " & Ok & " And Ac_Date<@p2 Then Ac_IO*Ac_Quantity Else 0 End) As NG_Qty " &
+                "From [" & B.Ac_Table & "] Where " & KeyCol & "=@p0"
+            Dim R As DataRow = PRow(Sql, KeyValue, SD, ED, YS)
+            If R Is Nothing Then Continue For
+            For Each N As String In Names
+                Sum(N) += CDec(DC.Isnull(R(N), 0))
+            Next
+        Next
+        Return Sum
+    End Function
+    ''' <summary>
+    ''' The part stock report figures of item Item_ID recalculated from the unit's parts books, one
+    ''' row per month from Ye0-Mo0 to Ye1-Mo1: 年, 月 and the WMRi_Item quantities under their display
+    ''' names (DC.TSL): last month's stock, arrivals, other receipts, receipts, issues, closing stock,
+    ''' the year's receipts and issues, and the stock held under other statuses.
+    ''' </summary>
+    Public Function WMRi_Part_Generate_Item(ByVal Item_ID As Integer, ByVal Ye0 As Integer, ByVal Mo0 As Integer, ByVal Ye1 As Integer, ByVal Mo1 As Integer) As DataTable
+        Return MR_Generate_Qty(Ac_Book_Type.零部件帐, "Item_ID", Item_ID, Ye0, Mo0, Ye1, Mo1, True)
+    End Function
+    ''' <summary>
+    ''' The finished-goods stock report figures of product version PS_ID recalculated from the
+    ''' unit's finished-goods books, one row per month from Ye0-Mo0 to Ye1-Mo1: 年, 月 and the
+    ''' WMRi_Item quantities under their display names (last month's stock, receipts, issues, closing
+    ''' stock, the year's receipts and issues).
+    ''' </summary>
+    Public Function WMRi_Product_Generate_PS_ID_V2019(ByVal PS_ID As Integer, ByVal Ye0 As Integer, ByVal Mo0 As Integer, ByVal Ye1 As Integer, ByVal Mo1 As Integer) As DataTable
+        Return MR_Generate_Qty(Ac_Book_Type.成品帐, "PS_ID", PS_ID, Ye0, Mo0, Ye1, Mo1, False)
+    End Function
+    Private Function MR_Generate_Qty(ByVal BT As Ac_Book_Type, ByVal KeyCol As String, ByVal KeyValue As Long,
+                                     ByVal Ye0 As Integer, ByVal Mo0 As Integer, ByVal Ye1 As Integer, ByVal Mo1 As Integer, ByVal Part As Boolean) As DataTable
+        Dim T As String = New t_WMRi_Item().Table
+        Dim Cols As New List(Of String()) From {
+            New String() {"Inv_lm", "LM"}, New String() {"In_Qty", "InQ"}, New String() {"Out_Qty", "OutQ"},
+            New String() {"Inv_Qty", "Inv"}, New String() {"Y_IN", "YIn"}, New String() {"Y_Out", "YOut"}}
+        If Part Then
+            Cols.Add(New String() {"PurIn_Qty", "PurQ"})
+            Cols.Add(New String() {"OtherIn_Qty", "OtherQ"})
+            Cols.Add(New String() {"InvNG_LM", "NG_LM"})
+            Cols.Add(New String() {"InvNG_Qty", "NG_Qty"})
+        End If
+        Dim dt As New DataTable
+        dt.Columns.Add("年", GetType(Integer))
+        dt.Columns.Add("月", GetType(Integer))
+        For Each C As String() In Cols
+            dt.Columns.Add(DC.TSL(T, C(0)), GetType(Decimal))
+        Next
+        For Each SD As Date In MR_Months(Ye0, Mo0, Ye1, Mo1)
+            Dim S As Dictionary(Of String, Decimal) = MR_Ledger_Month(BT, KeyCol, KeyValue, SD)
+            S("Inv") = S("LM") + S("InQ") - S("OutQ")
+            S("OtherQ") = S("InQ") - S("PurQ")
+            Dim R As DataRow = dt.NewRow
+            R("年") = SD.Year
+            R("月") = SD.Month
+            For Each C As String() In Cols
+                R(DC.TSL(T, C(0))) = S(C(1))
+            Next
+            dt.Rows.Add(R)
+        Next
+        Return dt
+    End Function
+    ''' <summary>
+    ''' The supplier monthly report lines (SMR_Item columns with Year and Month) of supplier
+    ''' Supplier_ID over the company, recalculated for each month from Ye0-Mo0 to Ye1-Mo1. The
+    ''' balances carried in are those of the company's stored report of the month before Ye0-Mo0.
+    ''' </summary>
+    Public Function SMR_Generate_Supplier(ByVal Supplier_ID As Integer, ByVal Ye0 As Integer, ByVal Mo0 As Integer, ByVal Ye1 As Integer, ByVal Mo1 As Integer) As DataTable
+        Dim LM As Date = New Date(Ye0, Mo0, 1).AddMonths(-1)
+        Dim Prev As DataRow = PRow("Select Top 1 I.* From SMR_Item As I Inner Join SMR On SMR.MR_ID=I.MR_ID " &
+                                   "Where SMR.Company_ID=@p0 And SMR.[Year]=@p1 And SMR.[Month]=@p2 And I.Supplier_ID=@p3 Order By I.MRI_ID Desc",
+                                   mCompany.ID, LM.Year, LM.Month, Supplier_ID)
+        Return SMR_Generate(New t_SMR_Item().Cols, Prev, Supplier_ID, "Company_ID=@p1", mCompany.ID, False, Ye0, Mo0, Ye1, Mo1)
+    End Function
+    ''' <summary>
+    ''' The same over the units of cost centre CC_ID (table CB), by the rules of May 2012: the
+    ''' purchases leave out the items the supplier's materials mark as not reported
+    ''' (Supplier_Material.SMR = 0). The balances carried in are those of the stored SMR_CC report of
+    ''' the month before Ye0-Mo0.
+    ''' </summary>
+    Public Function SMR_CC_Generate_Supplier_2012_05(ByVal CC_ID As Integer, ByVal Supplier_ID As Integer, ByVal Ye0 As Integer, ByVal Mo0 As Integer, ByVal Ye1 As Integer, ByVal Mo1 As Integer) As DataTable
+        Dim LM As Date = New Date(Ye0, Mo0, 1).AddMonths(-1)
+        Dim Prev As DataRow = PRow("Select Top 1 I.* From SMR_CC_Item As I Inner Join SMR_CC On SMR_CC.MR_ID=I.MR_ID " &
+                                   "Where SMR_CC.CC_ID=@p0 And SMR_CC.[Year]=@p1 And SMR_CC.[Month]=@p2 And I.Supplier_ID=@p3 Order By I.MRI_ID Desc",
+                                   CC_ID, LM.Year, LM.Month, Supplier_ID)
+        Return SMR_Generate(New t_SMR_CC_Item().Cols, Prev, Supplier_ID, "Bu_ID In (Select BU_ID From CB Where CC_ID=@p1)", CC_ID, True, Ye0, Mo0, Ye1, Mo1)
+    End Function
+    ''' <summary>
+    ''' Month by month: MPQ and MPV (purchases), MPayable (= MPV), MInvoice (invoices received),
+    ''' MPay (payments); the balances MNotPay = LNotPay + MInvoice - MPay (invoiced, not paid),
+    ''' MNotInvoice = LNotInvoice + MPV - MInvoice (received, not invoiced) and MNotP_I = LNotP_I +
+    ''' MPayable - MPay (payable), each carried into the next month's L column; YPV, YInvoice and YPay
+    ''' from 1 January. Scope is the condition on the rows' unit or company, its value being @p1.
+    ''' </summary>
+    Private Function SMR_Generate(ByVal Cols As List(Of String), ByVal Prev As DataRow, ByVal Supplier_ID As Integer, ByVal Scope As String, ByVal ScopeValue As Integer,
+                                  ByVal SkipNotReported As Boolean, ByVal Ye0 As Integer, ByVal Mo0 As Integer, ByVal Ye1 As Integer, ByVal Mo1 As Integer) As DataTable
+        Dim dt As New DataTable
+        For Each C As String In Cols
+            If C = "remark" Then
+                dt.Columns.Add(C, GetType(String))
+            Else
+                dt.Columns.Add(C, If(C.EndsWith("_id"), GetType(Long), GetType(Decimal)))
+            End If
+        Next
+        dt.Columns.Add("Year", GetType(Integer))
+        dt.Columns.Add("Month", GetType(Integer))
+        Dim LNotPay As Decimal = If(Prev Is Nothing, 0D, CDec(DC.Isnull(Prev("MNotPay"), 0)))
+        Dim LNotInvoice As Decimal = If(Prev Is Nothing, 0D, CDec(DC.Isnull(Prev("MNotInvoice"), 0)))
+        Dim LNotP_I As Decimal = If(Prev Is Nothing, 0D, CDec(DC.Isnull(Prev("MNotP_I"), 0)))
+        Dim PvScope As String = Scope.Replace("Bu_ID In", "Purchase_Value.Bu_ID In").Replace("Company_ID=", "Purchase_Value.Company_ID=")
+        Dim NoSMR As String = ""
+        If SkipNotReported Then
+            NoSMR = " And Not Exists (Select 1 From Supplier_Material As SM Where SM.Company_ID=@p4 And SM.Supplier_ID=@p0 And SM.SMR=0 And SM.Item_ID=Purchase_Value.Item_ID)"
+        End If
+        For Each SD As Date In MR_Months(Ye0, Mo0, Ye1, Mo1)
+            Dim ED As Date = SD.AddMonths(1)
+            Dim YS As New Date(SD.Year, 1, 1)
+            Dim P As DataRow = PRow("Select " &
+                "(Select Sum(P_Qty) From Purchase_Value Where Supplier_ID=@p0 And " & PvScope & " And P_Date>=@p2 And P_Date<@p3" & NoSMR & ") As MPQ, " &
+                "(Select Sum(P_Value) From Purchase_Value Where Supplier_ID=@p0 And " & PvScope & " And P_Date>=@p2 And P_Date<@p3" & NoSMR & ") As MPV, " &
+                "(Select Sum(P_Value) From Purchase_Value Where Supplier_ID=@p0 And " & PvScope & " And P_Date>=@p5 And P_Date<@p3" & NoSMR & ") As YPV, " &
+                "(Select Sum(SI_MoneyPlusTax) From Supplier_Invoice Where Supplier_ID=@p0 And " & Scope & " And SI_RecDate>=@p2 And SI_RecDate<@p3) As MInvoice, " &
+                "(Select Sum(SI_MoneyPlusTax) From Supplier_Invoice Where Supplier_ID=@p0 And " & Scope & " And SI_RecDate>=@p5 And SI_RecDate<@p3) As YInvoice, " &
+                "(Select Sum(SP_Pay) From Supplier_Pay Where Supplier_ID=@p0 And " & Scope & " And SP_Date>=@p2 And SP_Date<@p3) As MPay, " &
+                "(Select Sum(SP_Pay) From Supplier_Pay Where Supplier_ID=@p0 And " & Scope & " And SP_Date>=@p5 And SP_Date<@p3) As YPay",
+                Supplier_ID, ScopeValue, SD, ED, mCompany.ID, YS)
+            Dim R As DataRow = dt.NewRow
+            For Each N As String In New String() {"MPQ", "MPV", "YPV", "MInvoice", "YInvoice", "MPay", "YPay"}
+                R(N) = CDec(DC.Isnull(P(N), 0))
+            Next
+            R("Supplier_ID") = Supplier_ID
+            R("MPayable") = R("MPV")
+            R("LNotPay") = LNotPay
+            R("LNotInvoice") = LNotInvoice
+            R("LNotP_I") = LNotP_I
+            LNotPay += CDec(R("MInvoice")) - CDec(R("MPay"))
+            LNotInvoice += CDec(R("MPV")) - CDec(R("MInvoice"))
+            LNotP_I += CDec(R("MPayable")) - CDec(R("MPay"))
+            R("MNotPay") = LNotPay
+            R("MNotInvoice") = LNotInvoice
+            R("MNotP_I") = LNotP_I
+            R("Year") = SD.Year
+            R("Month") = SD.Month
+            dt.Rows.Add(R)
+        Next
+        Return dt
+    End Function
+#End Region
+#Region "Parts stock by storage place and package"
+    ''' <summary>
+    ''' The select list and From clause of the part stock in the unit's storage places
+    ''' (Storage_Part2_Definition.f_Table_Storage_Inv, alias V) with the quantity still in the new
+    ''' packages (the unit's basic boxes, Part_Box_Definition.f_Bu_Part_Box_Basic, by lot, place and
+    ''' sub-place), grouped by the columns of GroupBy: 库存, 新包装库存 and 旧包装库存 (库存 less
+    ''' 新包装库存, below zero when the boxes hold more than the place). Nothing when the unit keeps
+    ''' no storage places.
+    ''' </summary>
+    Private Function Part_Inv_Package_Sql(ByVal Sel As String, ByVal GroupBy As String, ByVal Where As String, ByVal Having As String, ByVal OrderBy As String) As String
+        If mStorage_Part2_Definition Is Nothing OrElse DC.NotNull(mStorage_Part2_Definition.f_Table_Storage_Inv) = "" Then Return Nothing
+        Dim Box As String = "Convert(decimal(19,4),0)"
+        If mPart_Box_Definition IsNot Nothing AndAlso DC.NotNull(mPart_Box_Definition.f_Bu_Part_Box_Basic) <> "" Then
+            Box = "IsNull((Select Sum(B.Left_Qty) From [" & mPart_Box_Definition.f_Bu_Part_Box_Basic & "] As B Where B.Left_Qty>0 And B.LotID=V.LotID " &
+                  "And B.IV_ID=V.IV_ID And IsNull(B.Ist_ID,0)=IsNull(V.Ist_ID,0) And IsNull(B.Sub_Ist_ID,0)=IsNull(V.Sub_Ist_ID,0)),0)"
+        End If
+        Return "Select " & Sel & " From (Select V.*, " & Box & " As BoxQty From [" & mStorage_Part2_Definition.f_Table_Storage_Inv & "] As V) As V " &
+               "Inner Join Item On Item.Item_ID=V.Item_ID Left Join Item_Version On Item_Version.IV_ID=V.IV_ID " &
+               "Left Join Lot On Lot.LotID=V.LotID " &
+               "Left Join Item_Storage On Item_Storage.Ist_ID=V.Ist_ID Left Join Item_Storage_Sub On Item_Storage_Sub.Sub_Ist_ID=V.Sub_Ist_ID " &
+               "Where " & Where & " Group By " & GroupBy & If(Having = "", "", " Having " & Having) & " Order By " & OrderBy
+    End Function
+    ''' <summary>
+    ''' Part stock summed by item version for the versions Where selects (a condition on V.IV_ID):
+    ''' Item_ID, IV_ID, Item, Item_Name, 规格, 版本, 库存, 新包装库存, 旧包装库存, in item-code order.
+    ''' </summary>
+    Private Function Part_Inv_Package_ByIV(ByVal Where As String, ByVal ParamArray Values() As Object) As DataTable
+        Dim Sql As String = Part_Inv_Package_Sql("V.Item_ID, V.IV_ID, Item.Item, Item.Item_Name, Item.Item_Spec2 As 规格, Item_Version.Item_Version As 版本, " &
+                                                 "Sum(V.Qty) As 库存, Sum(V.BoxQty) As 新包装库存, Sum(V.Qty)-Sum(V.BoxQty) As 旧包装库存",
+                                                 "V.Item_ID, V.IV_ID, Item.Item, Item.Item_Name, Item.Item_Spec2, Item_Version.Item_Version",
+                                                 Where, "Sum(V.Qty)<>0", "Item.Item, V.IV_ID")
+        If Sql Is Nothing Then Sql = "Select Convert(int,0) As Item_ID, Convert(int,0) As IV_ID, '' As Item, '' As Item_Name, '' As 规格, '' As 版本, " &
+                                     "Convert(decimal(19,4),0) As 库存, Convert(decimal(19,4),0) As 新包装库存, Convert(decimal(19,4),0) As 旧包装库存 Where 1=0"
+        Return PTable(Sql, Values)
+    End Function
+    ''' <summary>
+    ''' Stock of part version IV_ID in the unit's storage places, one row per place and lot (oldest
+    ''' lot first): ASI_ID, Ist_ID, Sub_Ist_ID, IV_ID, LotID, Item_ID, Item, Item_Name, 规格, 版本,
+    ''' 单元 (place.sub-place), 库存, 新包装库存 (left in the lot's boxes at the place), 旧包装库存
+    ''' (the rest), 入库日期 (lot date) and 已打印 (a label of the lot was printed).
+    ''' </summary>
+    Public Function Get_Part_Inv_IV_ID(ByVal IV_ID As Integer) As DataTable
+        Dim Sql As String = Part_Inv_Package_Sql("Min(V.ASI_ID) As ASI_ID, V.Ist_ID, V.Sub_Ist_ID, V.IV_ID, V.LotID, V.Item_ID, Item.Item, Item.Item_Name, Item.Item_Spec2 As 规格, " &
+                                                 "Item_Version.Item_Version As 版本, Item_Storage.Ist_Name + '.' + IsNull(Item_Storage_Sub.Ist_Name,'') As 单元, " &
+                                                 "Sum(V.Qty) As 库存, Sum(V.BoxQty) As 新包装库存, Sum(V.Qty)-Sum(V.BoxQty) As 旧包装库存, Lot.LotDate As 入库日期, " &
+                                                 "Convert(bit,Case When Exists(Select 1 From LotPrint Where LotPrint.LotID=V.LotID) Then 1 Else 0 End) As 已打印",
+                                                 "V.Ist_ID, V.Sub_Ist_ID, V.IV_ID, V.LotID, V.Item_ID, Item.Item, Item.Item_Name, Item.Item_Spec2, Item_Version.Item_Version, " &
+                                                 "Item_Storage.Ist_Name, Item_Storage_Sub.Ist_Name, Lot.LotDate",
+                                                 "V.IV_ID=@p0", "Sum(V.Qty)<>0", "Lot.LotDate, V.LotID, V.Ist_ID, V.Sub_Ist_ID")
+        If Sql Is Nothing Then Return Part_Inv_Package_ByIV("1=0")
+        Return PTable(Sql, IV_ID)
+    End Function
+    ''' <summary>
+    ''' Stock (see Part_Inv_Package_ByIV) of the parts that the bills of materials of the unit's
+    ''' production plans (MPI_WC, not deleted) of today and tomorrow use.
+    ''' </summary>
+    Public Function Get_Part_Inv_TodayTomorrow() As DataTable
+        Dim T As Date = DC.Get_Db_Today()
+        Return Part_Inv_Package_ByIV("V.IV_ID In (Select Abom.IV_ID From MPI_WC Inner Join Abomv On Abomv.IV_ID=MPI_WC.IV_ID And Abomv.Active=1 " &
+                                     "Inner Join Abom On Abom.Abv_ID=Abomv.Abv_ID Where MPI_WC.Bu_ID=@p0 And IsNull(MPI_WC.Deleted,0)=0 " &
+                                     "And MPI_WC.MPI_Date>=@p1 And MPI_WC.MPI_Date<@p2)", mID, T, T.AddDays(2))
+    End Function
+    ''' <summary>
+    ''' Stock (see Part_Inv_Package_ByIV) of the parts of plan MW's bill of materials.
+    ''' </summary>
+    Public Function Get_Part_Inv_MPIWC(ByVal MW As t_MPI_WC) As DataTable
+        Return Part_Inv_Package_ByIV("V.IV_ID In (Select Abom.IV_ID From Abomv Inner Join Abom On Abom.Abv_ID=Abomv.Abv_ID Where Abomv.Active=1 And Abomv.IV_ID=@p0)", MW.f_IV_ID)
+    End Function
+    ''' <summary>
+    ''' Stock by place, sub-place and part version: Ist_ID, Sub_Ist_ID, IV_ID, Item_ID, 库存,
+    ''' 新包装库存 (what the boxes there hold, at most 库存) and 旧包装库存 (the rest). A place whose
+    ''' boxes hold more than its stock shows 新包装库存 below the boxes' own total.
+    ''' </summary>
+    Public Function Get_Part_Inv_Old_New() As DataTable
+        Dim Sql As String = Part_Inv_Package_Sql("V.Ist_ID, V.Sub_Ist_ID, V.IV_ID, V.Item_ID, Sum(V.Qty) As 库存, " &
+                                                 "(Case When Sum(V.BoxQty)>Sum(V.Qty) Then Sum(V.Qty) Else Sum(V.BoxQty) End) As 新包装库存, " &
+                                                 "(Case When Sum(V.BoxQty)>Sum(V.Qty) Then Convert(decimal(19,4),0) Else Sum(V.Qty)-Sum(V.BoxQty) End) As 旧包装库存",
+                                                 "V.Ist_ID, V.Sub_Ist_ID, V.IV_ID, V.Item_ID", "1=1", "Sum(V.Qty)<>0", "V.IV_ID, V.Ist_ID, V.Sub_Ist_ID")
+        If Sql Is Nothing Then Sql = "Select Convert(int,0) As Ist_ID, Convert(int,0) As Sub_Ist_ID, Convert(int,0) As IV_ID, Convert(int,0) As Item_ID, " &
+                                     "Convert(decimal(19,4),0) As 库存, Convert(decimal(19,4),0) As 新包装库存, Convert(decimal(19,4),0) As 旧包装库存 Where 1=0"
+        Return PTable(Sql)
+    End Function
+#End Region
+#Region "Outside warehouse monthly report"
+    ''' <summary>
+    ''' The monthly report of outside warehouse AW_ID for the month of D (table WMR_SO_Item), from
+    ''' the ledgers of unit B's books of that warehouse open in the month (Bu_W_Ac) and of Book: one
+    ''' row per product version with Program_ID, Product_ID, PS_ID, Item_ID, IV_ID, 项目代码, 客户零件号,
+    ''' 名称, 版本 and the quantities 上月库存 / 上月不合格库存 (good / other-status stock before the
+    ''' month), 本月合格入库 (good stock replenished, title 805), 本月不合格入库 (received under another
+    ''' status), 其它入库 (other good receipts), 配套出库 (802), 备品出库 (811), 卖售后 (810), 退工程变更
+    ''' (830), 退零公里退货 (820), 退三包索赔 (817), 其它出库 (other good issues), 本月合格结余 and
+    ''' 本月不合格结余 (stock at the month's end). Stock-taking rows (title 800) count as stock
+    ''' brought in.
+    ''' </summary>
+    Public Function Generate_SO_WR(ByVal AW_ID As Integer, ByVal Book As Ac_Book, ByVal B As Bu, ByVal D As Date) As DataTable
+        Dim SD As New Date(D.Year, D.Month, 1)
+        Dim ED As Date = SD.AddMonths(1)
+        Dim Books As New List(Of Ac_Book)
+        For Each r As DataRow In PTable("Select Distinct Bu_Ac.Ac_Book_ID From Bu_Ac Inner Join Bu_W_Ac On Bu_W_Ac.Ac_Book_ID=Bu_Ac.Ac_Book_ID " &
+                                        "Inner Join Awarehouse On Awarehouse.Warehouse_ID=Bu_W_Ac.Warehouse_ID Where Bu_Ac.Bu_ID=@p0 And Awarehouse.AW_ID=@p1",
+                                        B.ID, AW_ID).Rows
+            Dim Bk As Ac_Book = B.Get_Ac_Book_ByID(CLng(r("Ac_Book_ID")))
+            If Bk Is Nothing Then Continue For
+            Dim BkEnd As Date = If(Bk.EndDate = Date.MinValue, Date.MaxValue, Bk.EndDate)
+            If Bk.StartDate < ED AndAlso BkEnd >= SD Then Books.Add(Bk)
+        Next
+        If Book IsNot Nothing AndAlso Not Books.Exists(Function(x) x.ID = Book.ID) Then Books.Add(Book)
+        Dim Ok As String = "IsNull(L.Status_ID," & CInt(LotStatus.正常使用) & ")=" & CInt(LotStatus.正常使用)
+        Dim Init As Integer = CInt(Ac_Title.Title_No.Title_800_Stock_Init)
+        Dim InM As String = " And L.Ac_Date>=@p0 And L.Ac_Date<@p1 And L.Ac_Title_ID<>" & Init
+        Dim Named As String = String.Join(",", New Integer() {802, 811, 810, 830, 820, 817})
+        Dim Q As New List(Of String()) From {
+            New String() {"上月库存", Ok & " And (L.Ac_Date<@p0 Or (L.Ac_Title_ID=" & Init & " And L.Ac_Date<@p1))", "L.Ac_IO*L.Ac_Quantity"},
+            New String() {"上月不合格库存", "Not " & Ok & " And L.Ac_Date<@p0", "L.Ac_IO*L.Ac_Quantity"},
+            New String() {"本月合格入库", Ok & InM & " And L.Ac_IO=1 And L.Ac_Title_ID=" & CInt(Ac_Title.Title_No.Title_805_Replinish), "L.Ac_Quantity"},
+            New String() {"本月不合格入库", "Not " & Ok & InM & " And L.Ac_IO=1", "L.Ac_Quantity"},
+            New String() {"其它入库", Ok & InM & " And L.Ac_IO=1 And L.Ac_Title_ID<>" & CInt(Ac_Title.Title_No.Title_805_Replinish), "L.Ac_Quantity"},
+            New String() {"配套出库", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=802", "L.Ac_Quantity"},
+            New String() {"备品出库", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=811", "L.Ac_Quantity"},
+            New String() {"卖售后", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=810", "L.Ac_Quantity"},
+            New String() {"退工程变更", "1=1" & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=830", "L.Ac_Quantity"},
+            New String() {"退零公里退货", "1=1" & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=820", "L.Ac_Quantity"},
+            New String() {"退三包索赔", "1=1" & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=817", "L.Ac_Quantity"},
+            New String() {"其它出库", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID Not In (" & Named & ")", "L.Ac_Quantity"},
+            New String() {"本月合格结余", Ok & " And L.Ac_Date<@p1", "L.Ac_IO*L.Ac_Quantity"},
+            New String() {"本月不合格结余", "Not " & Ok & " And L.Ac_Date<@p1", "L.Ac_IO*L.Ac_Quantity"}}
+        Dim Parts As New List(Of String)
+        For Each Bk As Ac_Book In Books
+            If DC.NotNull(Bk.Ac_Table) = "" Then Continue For
+            Dim S As String = "Select L.Product_ID, L.PS_ID, L.Item_ID, L.IV_ID"
+            For Each C As String() In Q
+                S &= ", Sum(Case When " & C(1) & " Then " & C(2) & " Else 0 End) As [" & C(0) & "]"
+            Next
+            Parts.Add(S & " From [" & Bk.Ac_Table & "] As L Where L.PS_ID Is Not Null Group By L.Product_ID, L.PS_ID, L.Item_ID, L.IV_ID")
+        Next
+        Dim Sums As String = ""
+        For Each C As String() In Q
+            Sums &= ", Convert(decimal(19,4),Sum(T.[" & C(0) & "])) As [" & C(0) & "]"
+        Next
+        Dim dt As DataTable
+        If Parts.Count = 0 Then
+            dt = New DataTable
+            For Each C As String In New String() {"Program_ID", "Product_ID", "PS_ID", "Item_ID", "IV_ID"}
+                dt.Columns.Add(C, GetType(Integer))
+            Next
+            For Each C As String In New String() {"项目代码", "客户零件号", "名称", "版本"}
+                dt.Columns.Add(C, GetType(String))
+            Next
+            For Each C As String() In Q
+                dt.Columns.Add(C(0), GetType(Decimal))
+            Next
+            Return dt
+        End If
+        dt = PTable("Select Product.Program_ID, T.Product_ID, T.PS_ID, Max(T.Item_ID) As Item_ID, Max(T.IV_ID) As IV_ID, Program.Pm_Code As 项目代码, " &
+                    "Product.Product_PartNo As 客户零件号, Product.Product_Chinese_Name As 名称, PS_Version.PS_Version As 版本" & Sums &
+                    " From (" & String.Join(" Union All ", Parts) & ") As T Left Join Product On Product.Product_ID=T.Product_ID " &
+                    "Left Join Program On Program.Program_ID=Product.Program_ID Left Join PS_Version On PS_Version.PS_ID=T.PS_ID " &
+                    "Group By Product.Program_ID, T.Product_ID, T.PS_ID, Program.Pm_Code, Product.Product_PartNo, Product.Product_Chinese_Name, PS_Version.PS_Version " &
+                    "Order By Program.Pm_Code, Product.Product_PartNo, T.PS_ID", SD, ED)
+        ' Versions with neither stock nor movement in the month are left out.
+        For i As Integer = dt.Rows.Count - 1 To 0 Step -1
+            Dim Any As Boolean = False
+            For Each C As String() In Q
+                If CDec(DC.Isnull(dt.Rows(i)(C(0)), 0)) <> 0 Then Any = True : Exit For
+            Next
+            If Not Any Then dt.Rows.RemoveAt(i)
+        Next
+        dt.AcceptChanges()
+        Return dt
     End Function
 #End Region
 End Class

@@ -102,7 +102,7 @@ Public Class frmCheckInventory
         ' The record is inserted before the entry page opens, so the page receives a stored count.
         ' The list is reloaded afterwards to show it.
         tCI.Insert()
-        Dim tCiForm As New frmCheckInventoryPage(tCI)
+        Dim tCiForm As New frmCheckInvPage2017(tCI)
         tCiForm.ShowDialog()
         '重新载入
         Load_CI()
@@ -129,7 +129,7 @@ Public Class frmCheckInventory
             MsgBox("本盘存表已冻结", MsgBoxStyle.OkOnly, "仓库管理")
             Exit Sub
         End If
-        Dim tCiForm As New frmCheckInventoryPage(tCI)
+        Dim tCiForm As New frmCheckInvPage2017(tCI)
         tCiForm.ShowDialog()
     End Sub
 

@@ -108,7 +108,7 @@ Partial Class t_PFT
     ''' The two arrays must have the same length. An exception inside the loop is swallowed, so
     ''' columns set before it keep their values. This path never calls NewDirtyCol.
     ''' </summary>
-    Public Sub SetValue(F() As en_PFT, FV() As Object)
+    Public Overloads Sub SetValue(F() As en_PFT, FV() As Object)
         If F.GetLength(0) <> FV.GetLength(0) Then Throw New Exception("赋值列个数与值个数不等。")
         Try
             For i As Integer = 0 To F.GetLength(0) - 1
@@ -119,22 +119,22 @@ Partial Class t_PFT
 
         End Try
     End Sub
-    Public Sub Update(F() As en_PFT)
+    Public Overloads Sub Update(F() As en_PFT)
         Update(FS(F))
     End Sub
-    Public Sub Update(T As SqlClient.SqlTransaction, F() As en_PFT)
+    Public Overloads Sub Update(T As SqlClient.SqlTransaction, F() As en_PFT)
         MyBase.Update(T, FS(F))
     End Sub
-    Public Sub Update(mop As DataControl.Op, F() As en_PFT)
+    Public Overloads Sub Update(mop As DataControl.Op, F() As en_PFT)
         MyBase.Update(mop, FS(F))
     End Sub
-    Public Sub Update(F As en_PFT)
+    Public Overloads Sub Update(F As en_PFT)
         Update(GetColName(F))
     End Sub
-    Public Sub Update(T As SqlClient.SqlTransaction, F As en_PFT)
+    Public Overloads Sub Update(T As SqlClient.SqlTransaction, F As en_PFT)
         Update(T, GetColName(F))
     End Sub
-    Public Sub Update(mop As DataControl.Op, F As en_PFT)
+    Public Overloads Sub Update(mop As DataControl.Op, F As en_PFT)
         Update(mop, GetColName(F))
     End Sub
     ''' <summary>

@@ -348,7 +348,7 @@ Partial Public Class t_PFT
         mop.Update("PFT", c_Active_FV, New Object() {NewFV.f_FV_ID}, c_FI_ID, f_FI_ID, File_Lib.f_Db_Name)
     End Sub
 #End Region
-    Public Sub Update(F As String)
+    Public Overloads Sub Update(F As String)
         MyBase.Update(F)
     End Sub
 #Region "属性修改"

@@ -143,7 +143,7 @@ Partial Public Class t_sale_value
     ''' <summary>
     ''' Assigns FV(i) to the column of F(i), so both arrays must be in the same order.
     ''' </summary>
-    Public Sub SetValue(ByVal F As en_Sale_Value(),ByVal FV As Object())
+    Public Overloads Sub SetValue(ByVal F As en_Sale_Value(),ByVal FV As Object())
         ' The count check runs before any assignment, so a mismatch changes no field.
         If F.GetLength(0) <> FV.GetLength(0) Then
             Throw New Exception("赋值列个数与值个数不等。")

@@ -9,10 +9,5 @@ Public Enum BarcodePrintCase
 End Enum
 Public Enum enTouchSelectItem
     生产线退回
-End Enum
-Public Enum ucDeliveryContent_Usage
-    ShowDeliveryAllContent
-    ShowDeliveryOnWay
-    ShowDeliveryOnWay_For_Selection
-    ShowDeliveryOnWay_For_Selection_AW
+    ETS_WC_Return = 生产线退回
 End Enum

@@ -10,7 +10,7 @@ Module Module1
 
         ' Only the machine with this address opens the test form; on any other machine Main does
         ' nothing.
-        If Op.MyIP.ToString = "172.16.2.18" Then
+        If Op.MyIP.ToString = My.Settings.Start_PC_IP Then
 
             DC.Ini(True)
 
@@ -23,7 +23,7 @@ Module Module1
 
             Company.Login(45, 29, 249, "<password>")
 
-            Dim fmGYS As New frmLogisIncomeManage
+            Dim fmGYS As Form = Start_Form(My.Application.CommandLineArgs)
 
             fmGYS.ShowDialog()
 

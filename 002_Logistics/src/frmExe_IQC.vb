@@ -267,7 +267,7 @@ Public Class frmExe_IQC
         End If
     End Sub
 
-    Private Sub rbQueryDII_ToBeAudit_Inner_Click(sender As Object, e As EventArgs)
+    Private Sub rbQueryDII_ToBeAudit_Inner_Click(sender As Object, e As EventArgs) Handles rbDII_Refresh1.Click
         Load_To_Be_Audit()
     End Sub
 

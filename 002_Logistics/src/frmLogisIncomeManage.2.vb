@@ -126,7 +126,7 @@ Partial Public Class frmLogisIncomeManage
         If Equals(Me.cbbItemIncome.SelectedTab, Me.rtOuterJob) Then '外协返回检验
             SetTabPageVisible(False, False, False, False, False, False, False, True, False)
             Me.cdtII.SelectedTab = Me.dtpOuterJob
-            If Me.fgII_Rework.DataSource Is Nothing Then
+            If Me.fgII_Outer.DataSource Is Nothing Then
                 rbOuterDIIQuery_Outering_Click(Nothing, Nothing)
             End If
         End If
@@ -134,7 +134,7 @@ Partial Public Class frmLogisIncomeManage
         If Equals(Me.cbbItemIncome.SelectedTab, Me.rtTakeToWarehouse) Then  '入库
             SetTabPageVisible(False, False, False, False, False, False, False, False, True)
             Me.cdtII.SelectedTab = Me.dtpToWarehouse
-            If Me.fgII_Rework.DataSource Is Nothing Then
+            If Me.fgII_Warehosue.DataSource Is Nothing Then
                 rbQueryToWarehouse_Click(Nothing, Nothing)
             End If
         End If

@@ -22,7 +22,7 @@ Partial Class frmPrintDII
     '不要使用代码编辑器修改它。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.ucPrint = New ucDIIPrint()
+        Me.ucPrint = New ucBarcodePrint()
         Me.SuspendLayout()
         '
         'ucPrint
@@ -46,5 +46,5 @@ Partial Class frmPrintDII
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ucPrint As ucDIIPrint
+    Friend WithEvents ucPrint As ucBarcodePrint
 End Class

@@ -393,5 +393,5 @@ Partial Public Class SaleReport2018_AW
     End Function
 #End Region
 
-    Public Property fgDetail() As C1FlexGrid
+    ' Public Property fgDetail() As C1FlexGrid  ' repeat; declared in SaleReport2018_AW.vb
 End Class

@@ -9,14 +9,14 @@ Imports SaleOffice.SharedClass
 
 Partial Public Class SaleReport2018_AW
 
-    Public Property Ye() As Integer
-        Get
-            Return _Ye
-        End Get
-        Set(ByVal value As Integer)
-            _Ye = value
-        End Set
-    End Property
+    ' Public Property Ye() As Integer  ' repeat; declared in SaleReport2018_AW.vb
+        ' Get
+            ' Return _Ye
+        ' End Get
+        ' Set(ByVal value As Integer)
+            ' _Ye = value
+        ' End Set
+    ' End Property
 
     Public Function GetDetail_Invoiced_Accu(ByVal CF_ID As Integer, ByVal PS_ID As Integer) As System.Data.DataTable
         Dim Sta_d As Date

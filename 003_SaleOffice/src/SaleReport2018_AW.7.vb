@@ -12,7 +12,7 @@ Imports C1_Common.CCommon
 Imports DataControl
 
 Partial Public Class SaleReport2018_AW
-    Private Property fgCF As C1.Win.C1FlexGrid.C1FlexGrid
+    ' Private Property fgCF As C1.Win.C1FlexGrid.C1FlexGrid  ' repeat; declared in SaleReport2018_AW.vb (WithEvents)
 
 
     Public Shared Sub RenameColCaption(f As C1.Win.C1FlexGrid.C1FlexGrid)

@@ -5,7 +5,7 @@ Imports C1_Common.CCommon
 
 Partial Public Class SaleReport2018_AW
 
-    Public WithEvents PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel
+    ' Public WithEvents PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel  ' repeat; declared in SaleReport2018_AW.vb (property)
 
     Public Sub MainSubTotal(ByVal f As C1FlexGrid)
         ' Existing subtotal rows are cleared first so repeated calls don't stack totals.

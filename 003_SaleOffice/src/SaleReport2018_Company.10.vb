@@ -7,7 +7,7 @@ Partial Public Class SaleReport2018_Company
 
 #Region "变量"
 
-    Public WithEvents fgTotal As C1FlexGrid
+    ' Public WithEvents fgTotal As C1FlexGrid  ' repeat; declared in SaleReport2018_Company.vb (property)
 
 #End Region
 #Region "SQL 和 数据处理"

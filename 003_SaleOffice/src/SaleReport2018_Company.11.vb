@@ -6,9 +6,9 @@ Imports System.Collections.Generic
 
 Partial Public Class SaleReport2018_Company
 
-    Public WithEvents fgDetail As C1.Win.C1FlexGrid.C1FlexGrid
-    Public WithEvents fgDetail_Single As C1.Win.C1FlexGrid.C1FlexGrid
-    Public WithEvents PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel
+    ' Public WithEvents fgDetail As C1.Win.C1FlexGrid.C1FlexGrid  ' repeat; declared in SaleReport2018_Company.vb (properties)
+    ' Public WithEvents fgDetail_Single As C1.Win.C1FlexGrid.C1FlexGrid
+    ' Public WithEvents PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel
 
     ''' <summary>
     ''' Subtotals are cleared first so each call rebuilds them instead of stacking new total rows on

@@ -6,7 +6,7 @@ Imports C1_Common.CCommon
 
 Partial Public Class SaleReport2018_Company
 
-    Public WithEvents fgReport As C1FlexGrid
+    ' Public WithEvents fgReport As C1FlexGrid  ' repeat; declared in SaleReport2018_Company.vb (property)
 
     ''' <summary>
     ''' Year-to-date issue quantities for one customer and product, grouped by month and

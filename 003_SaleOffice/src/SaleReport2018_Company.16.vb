@@ -74,7 +74,7 @@ Partial Public Class SaleReport2018_Company
             MsgBox("报表已经保存", , "销售月报")
         End If
     End Sub
-    Public Delegate Sub SR_ShownEventHandler()
+    ' Public Delegate Sub SR_ShownEventHandler()  ' repeat; declared in the SR_Shown event of SaleReport2018_Company.vb
 
     Friend Function Load() As Boolean
         Dim sr As New ERP.t_Sale_Report

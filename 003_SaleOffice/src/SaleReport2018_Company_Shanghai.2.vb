@@ -70,7 +70,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                 rCF("客户集团") = CF.Customer.Show_Name
                 rCF("CF_ID") = iCFList(i)
                 rCF("客户") = CF.f_CF_Chinese_Name
-                Dim iGroupCols() As Object = SaleReport2018_AW.GroupSumCols()
+                Dim iGroupCols() As Object = SaleReport2018_AW.GroupSumCols().Split(",")
 
                 ' Adds up the group columns over this site's rows in the chosen currency.
                 GroupSum(rCF, dtCurrency, "CF_ID=" & iCFList(i), iGroupCols)

@@ -10,8 +10,8 @@ Partial Public Class SaleReport2018_Company_Shanghai
 
 
 #Region "定义工作表 "
-    Private Property fgCF As C1FlexGrid
-    Private Property fgPro As C1FlexGrid
+    ' Private Property fgCF As C1FlexGrid  ' repeat; declared in SaleReport2018_Company_Shanghai.vb (WithEvents)
+    ' Private Property fgPro As C1FlexGrid
 #End Region
 
 #Region "查找两个日期之间的已结算金额"
@@ -365,7 +365,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
 
     End Sub
     Public Sub SetMoneyColStyle(ByVal f As C1FlexGrid)
-        cfg_Set_Cols_Style(f, MoneyCols(), "MoneyCol")
+        cfg_Set_Cols_Style(f, SaleReport2018_AW.MoneyCols, "MoneyCol")
     End Sub
     Public Sub MainSubTotal(ByVal f As C1FlexGrid)
         ' Old subtotals are cleared first so repeated calls do not stack extra total rows. With

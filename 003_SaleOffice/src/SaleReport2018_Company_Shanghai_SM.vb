@@ -4,8 +4,8 @@ Imports DataControl
 Imports C1_Common.CCommon
 Partial Public Class SaleReport2018_Company_Shanghai
 
-    Public WithEvents fgReport As C1.Win.C1FlexGrid.C1FlexGrid
-    Public WithEvents PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel
+    ' Public WithEvents fgReport As C1.Win.C1FlexGrid.C1FlexGrid  ' repeat; declared in SaleReport2018_Company_Shanghai.vb
+    ' Public WithEvents PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel
 
 
 #Region "列注释"

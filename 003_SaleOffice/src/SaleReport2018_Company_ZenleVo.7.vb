@@ -11,14 +11,14 @@ Partial Public Class SaleReport2018_Company_ZenleVo
 
 #Region "字段"
 
-    Public Property Ye As Integer
-    Public Property Mo As Integer
-    Public Property CurrencyList As List(Of t_Currency)
-    Public Property ShowCurrency As t_Currency
-    Public Property SR_Company As SaleReport2018_Company
-    Public Property SC As t_Sale_Report.SettleScope
-    Public WithEvents fgReport As C1FlexGrid
-    Public WithEvents PanelDetailDes As C1SplitterPanel
+    ' Public Property Ye As Integer  ' repeat; declared in SaleReport2018_Company_ZenleVo.vb
+    ' Public Property Mo As Integer
+    ' Public Property CurrencyList As List(Of t_Currency)
+    ' Public Property ShowCurrency As t_Currency
+    ' Public Property SR_Company As SaleReport2018_Company
+    ' Public Property SC As t_Sale_Report.SettleScope
+    ' Public WithEvents fgReport As C1FlexGrid  ' repeat; declared in SaleReport2018_Company_ZenleVo.vb (properties)
+    ' Public WithEvents PanelDetailDes As C1SplitterPanel
 
     Public Delegate Sub SR_ShownEventHandler()
 #End Region

@@ -2,7 +2,7 @@ Imports C1.Win.C1FlexGrid
 
 Partial Public Class SaleReport_ByCF
 
-    Public Property fgReport As C1FlexGrid
+    ' Public Property fgReport As C1FlexGrid  ' repeat; declared in SaleReport_ByCF.vb
 
 #Region " 验证单元格 "
 

@@ -1017,7 +1017,7 @@ Public Class SaleReport_ByCF_ManySHB_Product
                 Dim Qty_Out_Rem As Decimal = Isnull(fgReport(Ri, "结算本月结余"), 0)
 
                 ' A pair with no return row is treated as 0 by Isnull.
-                Dim Qty_Return_As_Month As Decimal = Isnull(Find_In_Table(DT, "CF_ID,Product_ID", Array(CF_ID, Product_ID), "Qty"), 0)
+                Dim Qty_Return_As_Month As Decimal = Isnull(Find_In_Table(DT, "CF_ID,Product_ID", New Object() {CF_ID, Product_ID}, "Qty"), 0)
 
                 ' Example: 20 + 100 + 5 − 90 = 35. A 结算本月结余 of 33 is marked, and the note spells
                 ' out the same terms.

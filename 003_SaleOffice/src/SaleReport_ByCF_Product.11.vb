@@ -3,7 +3,7 @@ Imports DataControl
 Imports CellNotesVB
 Partial Public Class SaleReport_ByCF_Product
 #Region "属性"
-    Public Property fgReport As C1.Win.C1FlexGrid.C1FlexGrid
+    ' Public Property fgReport As C1.Win.C1FlexGrid.C1FlexGrid  ' repeat; declared in SaleReport_ByCF_Product.vb
 #End Region
 
 #Region "逐月"

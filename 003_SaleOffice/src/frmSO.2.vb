@@ -164,7 +164,7 @@ Partial Public Class frmSO
                 If fg(f_r, "Ac_ID") = Ac_ID Then
                     If fg.Cols.Contains("日期") Then fg(f_r, "日期") = dtnew.Rows(r)("Ac_Date")
                     If fg.Cols.Contains("结存") Then fg(f_r, "结存") = dtnew.Rows(r)("Ac_Left")
-                    If fg.Cols.Contains("批次") Then fg(f_r, "批次") = New t_Lot(iBook.Bu.Lot_Table, dtnew.Rows(r)("LotID")).f_LotNo
+                    If fg.Cols.Contains("批次") Then fg(f_r, "批次") = New t_Lot(iBook.Bu.Lot_Table, CLng(dtnew.Rows(r)("LotID"))).f_LotNo
                     If fg.Cols.Contains("发生方") Then fg(f_r, "发生方") = dtnew.Rows(r)("Ac_entity_name")
                     If fg.Cols.Contains("单据号") Then fg(f_r, "单据号") = dtnew.Rows(r)("Ac_RecordNo")
                     If fg.Cols.Contains("备注") Then fg(f_r, "备注") = dtnew.Rows(r)("Ac_Remark")
@@ -325,11 +325,11 @@ Partial Public Class frmSO
             Next
         Next
     End Sub
-    Private Sub btnGenerateReport_Click(sender As Object, e As EventArgs)
+    Private Sub btnGenerateReport_Click(sender As Object, e As EventArgs) Handles rbGenerateSOMR.Click
         Dim frm As New frmGenerateSOMR(Wa, iBook, iBook.Bu, 4)
         frm.ShowDialog()
     End Sub
-    Private Sub btnLoad_InvMR_Click(sender As Object, e As EventArgs)
+    Private Sub btnLoad_InvMR_Click(sender As Object, e As EventArgs) Handles rbLoad_InvMR.Click
         Dim MR As t_WMR_SO = t_WMR_SO.Get_Lastest_MR(Wa.AW_ID, iBook.Bu.ID)
         ' If there is no report yet, the grid is emptied so an older report is not left on screen.
         If MR Is Nothing Then

@@ -749,93 +749,93 @@ Partial Class frmSO
         Me.btnOnWayQuery.Text = "检索"
         Me.btnOnWayQuery.UseVisualStyleBackColor = True
         '
-        'tpCheckRALDATEC
+        'tpCheckSHB
         '
-        Me.tpCheckRALDATEC.Controls.Add(Me.cdCheckRALDATEC)
-        Me.tpCheckRALDATEC.Location = New System.Drawing.Point(4, 22)
-        Me.tpCheckRALDATEC.Name = "tpCheckRALDATEC"
-        Me.tpCheckRALDATEC.Size = New System.Drawing.Size(1268, 497)
-        Me.tpCheckRALDATEC.TabIndex = 10
-        Me.tpCheckRALDATEC.Text = "与工厂对账"
-        Me.tpCheckRALDATEC.UseVisualStyleBackColor = True
+        Me.tpCheckSHB.Controls.Add(Me.cdCheckSHB)
+        Me.tpCheckSHB.Location = New System.Drawing.Point(4, 22)
+        Me.tpCheckSHB.Name = "tpCheckSHB"
+        Me.tpCheckSHB.Size = New System.Drawing.Size(1268, 497)
+        Me.tpCheckSHB.TabIndex = 10
+        Me.tpCheckSHB.Text = "与工厂对账"
+        Me.tpCheckSHB.UseVisualStyleBackColor = True
         '
-        'cdCheckRALDATEC
+        'cdCheckSHB
         '
-        Me.cdCheckRALDATEC.Controls.Add(Me.tpCheckBySum)
-        Me.cdCheckRALDATEC.Controls.Add(Me.tpCheckByDelivery)
-        Me.cdCheckRALDATEC.Controls.Add(Me.tpNullDelivery)
-        Me.cdCheckRALDATEC.Controls.Add(Me.tpDeliveryWrongDate)
-        Me.cdCheckRALDATEC.Controls.Add(Me.tpCheckReturnToFactory)
-        Me.cdCheckRALDATEC.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.cdCheckRALDATEC.Location = New System.Drawing.Point(0, 0)
-        Me.cdCheckRALDATEC.Name = "cdCheckRALDATEC"
-        Me.cdCheckRALDATEC.SelectedIndex = 3
-        Me.cdCheckRALDATEC.Size = New System.Drawing.Size(1268, 497)
-        Me.cdCheckRALDATEC.TabIndex = 0
-        Me.cdCheckRALDATEC.TabsSpacing = 0
+        Me.cdCheckSHB.Controls.Add(Me.tpCheckBySum)
+        Me.cdCheckSHB.Controls.Add(Me.tpCheckByDelivery)
+        Me.cdCheckSHB.Controls.Add(Me.tpNullDelivery)
+        Me.cdCheckSHB.Controls.Add(Me.tpDeliveryWrongDate)
+        Me.cdCheckSHB.Controls.Add(Me.tpCheckReturnToFactory)
+        Me.cdCheckSHB.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cdCheckSHB.Location = New System.Drawing.Point(0, 0)
+        Me.cdCheckSHB.Name = "cdCheckSHB"
+        Me.cdCheckSHB.SelectedIndex = 3
+        Me.cdCheckSHB.Size = New System.Drawing.Size(1268, 497)
+        Me.cdCheckSHB.TabIndex = 0
+        Me.cdCheckSHB.TabsSpacing = 0
         '
         'tpCheckBySum
         '
-        Me.tpCheckBySum.Controls.Add(Me.scCheckSumWithRALDATEC)
-        Me.tpCheckBySum.Controls.Add(Me.Panel_CheckRALDATEC_Sum1)
+        Me.tpCheckBySum.Controls.Add(Me.scCheckSumWithSHB)
+        Me.tpCheckBySum.Controls.Add(Me.Panel_CheckSHB_Sum1)
         Me.tpCheckBySum.Location = New System.Drawing.Point(1, 25)
         Me.tpCheckBySum.Name = "tpCheckBySum"
         Me.tpCheckBySum.Size = New System.Drawing.Size(1266, 471)
         Me.tpCheckBySum.TabIndex = 0
         Me.tpCheckBySum.Text = "发货汇总对比"
         '
-        'scCheckSumWithRALDATEC
+        'scCheckSumWithSHB
         '
-        Me.scCheckSumWithRALDATEC.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.scCheckSumWithRALDATEC.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.scCheckSumWithRALDATEC.Location = New System.Drawing.Point(0, 30)
-        Me.scCheckSumWithRALDATEC.Name = "scCheckSumWithRALDATEC"
+        Me.scCheckSumWithSHB.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.scCheckSumWithSHB.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.scCheckSumWithSHB.Location = New System.Drawing.Point(0, 30)
+        Me.scCheckSumWithSHB.Name = "scCheckSumWithSHB"
         '
-        'scCheckSumWithRALDATEC.Panel1
+        'scCheckSumWithSHB.Panel1
         '
-        Me.scCheckSumWithRALDATEC.Panel1.Controls.Add(Me.fgCheckSumRALDATEC)
-        Me.scCheckSumWithRALDATEC.Panel1.Controls.Add(Me.Panel_CheckRALDATEC_Sum2)
+        Me.scCheckSumWithSHB.Panel1.Controls.Add(Me.fgCheckSumSHB)
+        Me.scCheckSumWithSHB.Panel1.Controls.Add(Me.Panel_CheckSHB_Sum2)
         '
-        'scCheckSumWithRALDATEC.Panel2
+        'scCheckSumWithSHB.Panel2
         '
-        Me.scCheckSumWithRALDATEC.Panel2.Controls.Add(Me.fgCheckSumSO)
-        Me.scCheckSumWithRALDATEC.Panel2.Controls.Add(Me.Panel_CheckRALDATEC_Sum3)
-        Me.scCheckSumWithRALDATEC.Size = New System.Drawing.Size(1266, 441)
-        Me.scCheckSumWithRALDATEC.SplitterDistance = 609
-        Me.scCheckSumWithRALDATEC.TabIndex = 1
+        Me.scCheckSumWithSHB.Panel2.Controls.Add(Me.fgCheckSumSO)
+        Me.scCheckSumWithSHB.Panel2.Controls.Add(Me.Panel_CheckSHB_Sum3)
+        Me.scCheckSumWithSHB.Size = New System.Drawing.Size(1266, 441)
+        Me.scCheckSumWithSHB.SplitterDistance = 609
+        Me.scCheckSumWithSHB.TabIndex = 1
         '
-        'fgCheckSumRALDATEC
+        'fgCheckSumSHB
         '
-        Me.fgCheckSumRALDATEC.AllowDragging = C1.Win.C1FlexGrid.AllowDraggingEnum.None
-        Me.fgCheckSumRALDATEC.AllowEditing = False
-        Me.fgCheckSumRALDATEC.AllowFiltering = True
-        Me.fgCheckSumRALDATEC.AutoClipboard = True
-        Me.fgCheckSumRALDATEC.ColumnInfo = "10,1,0,0,0,100,Columns:"
-        Me.fgCheckSumRALDATEC.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.fgCheckSumRALDATEC.Font = New System.Drawing.Font("宋体", 9.0!)
-        Me.fgCheckSumRALDATEC.Location = New System.Drawing.Point(0, 30)
-        Me.fgCheckSumRALDATEC.Name = "fgCheckSumRALDATEC"
-        Me.fgCheckSumRALDATEC.Rows.DefaultSize = 20
-        Me.fgCheckSumRALDATEC.ScrollOptions = C1.Win.C1FlexGrid.ScrollFlags.AlwaysVisible
-        Me.fgCheckSumRALDATEC.Size = New System.Drawing.Size(607, 409)
-        Me.fgCheckSumRALDATEC.StyleInfo = resources.GetString("fgCheckSumRALDATEC.StyleInfo")
-        Me.fgCheckSumRALDATEC.SubtotalPosition = C1.Win.C1FlexGrid.SubtotalPositionEnum.BelowData
-        Me.fgCheckSumRALDATEC.TabIndex = 2
-        Me.fgCheckSumRALDATEC.Tree.Indent = 18
-        Me.fgCheckSumRALDATEC.VisualStyle = C1.Win.C1FlexGrid.VisualStyle.Custom
+        Me.fgCheckSumSHB.AllowDragging = C1.Win.C1FlexGrid.AllowDraggingEnum.None
+        Me.fgCheckSumSHB.AllowEditing = False
+        Me.fgCheckSumSHB.AllowFiltering = True
+        Me.fgCheckSumSHB.AutoClipboard = True
+        Me.fgCheckSumSHB.ColumnInfo = "10,1,0,0,0,100,Columns:"
+        Me.fgCheckSumSHB.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.fgCheckSumSHB.Font = New System.Drawing.Font("宋体", 9.0!)
+        Me.fgCheckSumSHB.Location = New System.Drawing.Point(0, 30)
+        Me.fgCheckSumSHB.Name = "fgCheckSumSHB"
+        Me.fgCheckSumSHB.Rows.DefaultSize = 20
+        Me.fgCheckSumSHB.ScrollOptions = C1.Win.C1FlexGrid.ScrollFlags.AlwaysVisible
+        Me.fgCheckSumSHB.Size = New System.Drawing.Size(607, 409)
+        Me.fgCheckSumSHB.StyleInfo = resources.GetString("fgCheckSumSHB.StyleInfo")
+        Me.fgCheckSumSHB.SubtotalPosition = C1.Win.C1FlexGrid.SubtotalPositionEnum.BelowData
+        Me.fgCheckSumSHB.TabIndex = 2
+        Me.fgCheckSumSHB.Tree.Indent = 18
+        Me.fgCheckSumSHB.VisualStyle = C1.Win.C1FlexGrid.VisualStyle.Custom
         '
-        'Panel_CheckRALDATEC_Sum2
+        'Panel_CheckSHB_Sum2
         '
-        Me.Panel_CheckRALDATEC_Sum2.Controls.Add(Me.Label19)
-        Me.Panel_CheckRALDATEC_Sum2.Controls.Add(Me.dtpCheckSumRALDATECEnd)
-        Me.Panel_CheckRALDATEC_Sum2.Controls.Add(Me.dtpCheckSumRALDATECStart)
-        Me.Panel_CheckRALDATEC_Sum2.Controls.Add(Me.Label20)
-        Me.Panel_CheckRALDATEC_Sum2.Controls.Add(Me.Label17)
-        Me.Panel_CheckRALDATEC_Sum2.Dock = System.Windows.Forms.DockStyle.Top
-        Me.Panel_CheckRALDATEC_Sum2.Location = New System.Drawing.Point(0, 0)
-        Me.Panel_CheckRALDATEC_Sum2.Name = "Panel_CheckRALDATEC_Sum2"
-        Me.Panel_CheckRALDATEC_Sum2.Size = New System.Drawing.Size(607, 30)
-        Me.Panel_CheckRALDATEC_Sum2.TabIndex = 1
+        Me.Panel_CheckSHB_Sum2.Controls.Add(Me.Label19)
+        Me.Panel_CheckSHB_Sum2.Controls.Add(Me.dtpCheckSumSHBEnd)
+        Me.Panel_CheckSHB_Sum2.Controls.Add(Me.dtpCheckSumSHBStart)
+        Me.Panel_CheckSHB_Sum2.Controls.Add(Me.Label20)
+        Me.Panel_CheckSHB_Sum2.Controls.Add(Me.Label17)
+        Me.Panel_CheckSHB_Sum2.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Panel_CheckSHB_Sum2.Location = New System.Drawing.Point(0, 0)
+        Me.Panel_CheckSHB_Sum2.Name = "Panel_CheckSHB_Sum2"
+        Me.Panel_CheckSHB_Sum2.Size = New System.Drawing.Size(607, 30)
+        Me.Panel_CheckSHB_Sum2.TabIndex = 1
         '
         'Label19
         '
@@ -846,19 +846,19 @@ Partial Class frmSO
         Me.Label19.TabIndex = 14
         Me.Label19.Text = "日期范围"
         '
-        'dtpCheckSumRALDATECEnd
+        'dtpCheckSumSHBEnd
         '
-        Me.dtpCheckSumRALDATECEnd.Location = New System.Drawing.Point(335, 3)
-        Me.dtpCheckSumRALDATECEnd.Name = "dtpCheckSumRALDATECEnd"
-        Me.dtpCheckSumRALDATECEnd.Size = New System.Drawing.Size(126, 21)
-        Me.dtpCheckSumRALDATECEnd.TabIndex = 17
+        Me.dtpCheckSumSHBEnd.Location = New System.Drawing.Point(335, 3)
+        Me.dtpCheckSumSHBEnd.Name = "dtpCheckSumSHBEnd"
+        Me.dtpCheckSumSHBEnd.Size = New System.Drawing.Size(126, 21)
+        Me.dtpCheckSumSHBEnd.TabIndex = 17
         '
-        'dtpCheckSumRALDATECStart
+        'dtpCheckSumSHBStart
         '
-        Me.dtpCheckSumRALDATECStart.Location = New System.Drawing.Point(180, 3)
-        Me.dtpCheckSumRALDATECStart.Name = "dtpCheckSumRALDATECStart"
-        Me.dtpCheckSumRALDATECStart.Size = New System.Drawing.Size(126, 21)
-        Me.dtpCheckSumRALDATECStart.TabIndex = 16
+        Me.dtpCheckSumSHBStart.Location = New System.Drawing.Point(180, 3)
+        Me.dtpCheckSumSHBStart.Name = "dtpCheckSumSHBStart"
+        Me.dtpCheckSumSHBStart.Size = New System.Drawing.Size(126, 21)
+        Me.dtpCheckSumSHBStart.TabIndex = 16
         '
         'Label20
         '
@@ -898,18 +898,18 @@ Partial Class frmSO
         Me.fgCheckSumSO.Tree.Indent = 18
         Me.fgCheckSumSO.VisualStyle = C1.Win.C1FlexGrid.VisualStyle.Custom
         '
-        'Panel_CheckRALDATEC_Sum3
+        'Panel_CheckSHB_Sum3
         '
-        Me.Panel_CheckRALDATEC_Sum3.Controls.Add(Me.Label21)
-        Me.Panel_CheckRALDATEC_Sum3.Controls.Add(Me.dtpCheckSumSOEnd)
-        Me.Panel_CheckRALDATEC_Sum3.Controls.Add(Me.dtpCheckSumSOStart)
-        Me.Panel_CheckRALDATEC_Sum3.Controls.Add(Me.Label22)
-        Me.Panel_CheckRALDATEC_Sum3.Controls.Add(Me.Label18)
-        Me.Panel_CheckRALDATEC_Sum3.Dock = System.Windows.Forms.DockStyle.Top
-        Me.Panel_CheckRALDATEC_Sum3.Location = New System.Drawing.Point(0, 0)
-        Me.Panel_CheckRALDATEC_Sum3.Name = "Panel_CheckRALDATEC_Sum3"
-        Me.Panel_CheckRALDATEC_Sum3.Size = New System.Drawing.Size(651, 30)
-        Me.Panel_CheckRALDATEC_Sum3.TabIndex = 1
+        Me.Panel_CheckSHB_Sum3.Controls.Add(Me.Label21)
+        Me.Panel_CheckSHB_Sum3.Controls.Add(Me.dtpCheckSumSOEnd)
+        Me.Panel_CheckSHB_Sum3.Controls.Add(Me.dtpCheckSumSOStart)
+        Me.Panel_CheckSHB_Sum3.Controls.Add(Me.Label22)
+        Me.Panel_CheckSHB_Sum3.Controls.Add(Me.Label18)
+        Me.Panel_CheckSHB_Sum3.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Panel_CheckSHB_Sum3.Location = New System.Drawing.Point(0, 0)
+        Me.Panel_CheckSHB_Sum3.Name = "Panel_CheckSHB_Sum3"
+        Me.Panel_CheckSHB_Sum3.Size = New System.Drawing.Size(651, 30)
+        Me.Panel_CheckSHB_Sum3.TabIndex = 1
         '
         'Label21
         '
@@ -952,27 +952,27 @@ Partial Class frmSO
         Me.Label18.TabIndex = 1
         Me.Label18.Text = "收货数据"
         '
-        'Panel_CheckRALDATEC_Sum1
+        'Panel_CheckSHB_Sum1
         '
-        Me.Panel_CheckRALDATEC_Sum1.Controls.Add(Me.cboCheckRALDATECSum)
-        Me.Panel_CheckRALDATEC_Sum1.Controls.Add(Me.Label48)
-        Me.Panel_CheckRALDATEC_Sum1.Controls.Add(Me.btnLoadAcx_Sum)
-        Me.Panel_CheckRALDATEC_Sum1.Controls.Add(Me.btnLoadAcx)
-        Me.Panel_CheckRALDATEC_Sum1.Controls.Add(Me.btnCheckAcx)
-        Me.Panel_CheckRALDATEC_Sum1.Dock = System.Windows.Forms.DockStyle.Top
-        Me.Panel_CheckRALDATEC_Sum1.Location = New System.Drawing.Point(0, 0)
-        Me.Panel_CheckRALDATEC_Sum1.Name = "Panel_CheckRALDATEC_Sum1"
-        Me.Panel_CheckRALDATEC_Sum1.Size = New System.Drawing.Size(1266, 30)
-        Me.Panel_CheckRALDATEC_Sum1.TabIndex = 0
+        Me.Panel_CheckSHB_Sum1.Controls.Add(Me.cboCheckSHBSum)
+        Me.Panel_CheckSHB_Sum1.Controls.Add(Me.Label48)
+        Me.Panel_CheckSHB_Sum1.Controls.Add(Me.btnLoadAcx_Sum)
+        Me.Panel_CheckSHB_Sum1.Controls.Add(Me.btnLoadAcx)
+        Me.Panel_CheckSHB_Sum1.Controls.Add(Me.btnCheckAcx)
+        Me.Panel_CheckSHB_Sum1.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Panel_CheckSHB_Sum1.Location = New System.Drawing.Point(0, 0)
+        Me.Panel_CheckSHB_Sum1.Name = "Panel_CheckSHB_Sum1"
+        Me.Panel_CheckSHB_Sum1.Size = New System.Drawing.Size(1266, 30)
+        Me.Panel_CheckSHB_Sum1.TabIndex = 0
         '
-        'cboCheckRALDATECSum
+        'cboCheckSHBSum
         '
-        Me.cboCheckRALDATECSum.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cboCheckRALDATECSum.FormattingEnabled = True
-        Me.cboCheckRALDATECSum.Location = New System.Drawing.Point(774, 3)
-        Me.cboCheckRALDATECSum.Name = "cboCheckRALDATECSum"
-        Me.cboCheckRALDATECSum.Size = New System.Drawing.Size(173, 20)
-        Me.cboCheckRALDATECSum.TabIndex = 25
+        Me.cboCheckSHBSum.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cboCheckSHBSum.FormattingEnabled = True
+        Me.cboCheckSHBSum.Location = New System.Drawing.Point(774, 3)
+        Me.cboCheckSHBSum.Name = "cboCheckSHBSum"
+        Me.cboCheckSHBSum.Size = New System.Drawing.Size(173, 20)
+        Me.cboCheckSHBSum.TabIndex = 25
         '
         'Label48
         '

@@ -10,7 +10,7 @@ Partial Public Class frmSOSheet
     End Property
 
 #Region "Variable"
-    Private fm As DataControl.OP_Mode = DataControl.OP_Mode.Add
+    Private mFm As DataControl.OP_Mode = DataControl.OP_Mode.Add
     Private MsgTitle As String = "驻外办事处辅助管理系统"
     Private Deleted As New ArrayList
     Private Suspend As Boolean = False

@@ -243,7 +243,7 @@ Partial Public Class frmSOSheet
                 If Sheet.Ac_Title.Is_Real_In Then
                     dt = Get_Sheet_In_Data_Table()
                 Else
-                    If fm = OP_Mode.ADDNEW Then
+                    If fm = OP_Mode.Insert Then
                         dt = Get_Sheet_Out_Data_Table()
                     Else
                         dt = fg.DataSource
@@ -269,11 +269,11 @@ Partial Public Class frmSOSheet
             Dim mSale As New WExe_SO
             ' Edit mode also passes the Deleted list, so rows removed in the grid can be handled
             ' by the update.
-            If fm = OP_Mode.ADDNEW Then
+            If fm = OP_Mode.Insert Then
                 mOp = mSale.SO_Exe_Act_Data(Sheet, dt)
             End If
 
-            If fm = OP_Mode.Edit Then
+            If fm = OP_Mode.Update Then
                 mOp = mSale.SO_Update_Act_Data(Sheet, dt, Deleted)
             End If
 
@@ -297,7 +297,7 @@ Partial Public Class frmSOSheet
 
             ' The combined sheets are inserted only in ADDNEW mode, but DialogResult is set to OK
             ' in either mode.
-            If fm = OP_Mode.ADDNEW Then
+            If fm = OP_Mode.Insert Then
                 Dim mSale As New WExe_SO
                 mOp = mSale.Insert_CT_Many(Asc)
             End If

@@ -53,6 +53,15 @@ Public Module Program
                 Using cmd As New NpgsqlCommand(Translator.Prelude, cn)
                     cmd.ExecuteNonQuery()
                 End Using
+                Dim Hierarchy As New List(Of String)
+                Using cmd As New NpgsqlCommand("SELECT DISTINCT attname::text FROM pg_attribute WHERE atttypid = 'ltree'::regtype AND attnum > 0 AND NOT attisdropped", cn)
+                    Using rdr = cmd.ExecuteReader()
+                        While rdr.Read()
+                            Hierarchy.Add(rdr.GetString(0))
+                        End While
+                    End Using
+                End Using
+                Translator.LearnHierarchyColumns(Hierarchy)
             End Using
         Catch ex As PostgresException
             Log("prelude failed: " & ex.MessageText & " (" & ex.SqlState & ")")

@@ -359,7 +359,7 @@ Public Class Session
         Dim number = 50000
         Select Case ex.SqlState
             Case "23505" : number = 2627
-            Case "23503" : number = 547
+            Case "23503", "23514" : number = 547
             Case "23502" : number = 515
             Case "42P01" : number = 208
             Case "42703" : number = 207

@@ -37,6 +37,66 @@ DO $p$ BEGIN
  END IF;
 END $p$;
 
+-- T-SQL compares text with a number as numbers: the text is converted ('' is 0, spaces around
+-- are ignored, text that is no number fails), whether the column is text or the number is.
+CREATE OR REPLACE FUNCTION tsql_num(text) RETURNS numeric LANGUAGE sql IMMUTABLE AS
+ 'SELECT CASE WHEN btrim($1) = '''' THEN 0 ELSE CAST(btrim($1) AS numeric) END';
+DO $p$
+DECLARE o text; f text; ops text[] := ARRAY['=', '<>', '<', '>', '<=', '>='];
+ names text[] := ARRAY['eq', 'ne', 'lt', 'gt', 'le', 'ge']; i integer;
+BEGIN
+ FOR i IN 1 .. 6 LOOP
+  o := ops[i];
+  f := 'tsql_text_' || names[i] || '_num';
+  EXECUTE format('CREATE OR REPLACE FUNCTION %I(text, numeric) RETURNS boolean LANGUAGE sql IMMUTABLE AS %L',
+                 f, 'SELECT tsql_num($1) ' || o || ' $2');
+  IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = o AND oprleft = 'text'::regtype AND oprright = 'numeric'::regtype) THEN
+   EXECUTE format('CREATE OPERATOR %s (LEFTARG = text, RIGHTARG = numeric, FUNCTION = %I)', o, f);
+  END IF;
+  f := 'tsql_num_' || names[i] || '_text';
+  EXECUTE format('CREATE OR REPLACE FUNCTION %I(numeric, text) RETURNS boolean LANGUAGE sql IMMUTABLE AS %L',
+                 f, 'SELECT $1 ' || o || ' tsql_num($2)');
+  IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = o AND oprleft = 'numeric'::regtype AND oprright = 'text'::regtype) THEN
+   EXECUTE format('CREATE OPERATOR %s (LEFTARG = numeric, RIGHTARG = text, FUNCTION = %I)', o, f);
+  END IF;
+ END LOOP;
+END $p$;
+
+-- SUM keeps T-SQL's result types: int for int, smallint and tinyint, bigint for bigint (PostgreSQL
+-- widens them), float for real; decimal and float as they are.
+CREATE OR REPLACE FUNCTION tsql_sum_small(integer, smallint) RETURNS integer LANGUAGE sql IMMUTABLE AS
+ 'SELECT CASE WHEN $2 IS NULL THEN $1 ELSE COALESCE($1, 0) + $2 END';
+CREATE OR REPLACE AGGREGATE tsql_sum(smallint) (SFUNC = tsql_sum_small, STYPE = integer);
+CREATE OR REPLACE AGGREGATE tsql_sum(integer) (SFUNC = int4pl, STYPE = integer);
+CREATE OR REPLACE AGGREGATE tsql_sum(bigint) (SFUNC = int8pl, STYPE = bigint);
+CREATE OR REPLACE AGGREGATE tsql_sum(numeric) (SFUNC = numeric_add, STYPE = numeric);
+CREATE OR REPLACE FUNCTION tsql_sum_real(double precision, real) RETURNS double precision LANGUAGE sql IMMUTABLE AS
+ 'SELECT CASE WHEN $2 IS NULL THEN $1 ELSE COALESCE($1, 0) + $2 END';
+DO $p$ BEGIN
+ IF EXISTS (SELECT 1 FROM pg_proc WHERE proname = 'tsql_sum' AND proargtypes[0] = 'real'::regtype AND prorettype = 'real'::regtype) THEN
+  DROP AGGREGATE tsql_sum(real);
+ END IF;
+END $p$;
+CREATE OR REPLACE AGGREGATE tsql_sum(real) (SFUNC = tsql_sum_real, STYPE = double precision);
+CREATE OR REPLACE AGGREGATE tsql_sum(double precision) (SFUNC = float8pl, STYPE = double precision);
+
+-- ISNULL(x, 'text') has the type of x: the text is converted to it ('' is 0 for a number, 1900-01-01
+-- for a date and false for a bit, as T-SQL converts it).
+CREATE OR REPLACE FUNCTION tsql_isnull(v anyelement, d text) RETURNS anyelement LANGUAGE plpgsql IMMUTABLE AS $f$
+DECLARE r ALIAS FOR $0; t text;
+BEGIN
+ IF v IS NOT NULL OR d IS NULL THEN RETURN v; END IF;
+ IF btrim(d) = '' THEN
+  t := pg_typeof(v)::text;
+  IF t IN ('smallint', 'integer', 'bigint', 'numeric', 'real', 'double precision') THEN r := 0; RETURN r; END IF;
+  IF t = 'boolean' THEN r := false; RETURN r; END IF;
+  IF t LIKE 'timestamp%' OR t = 'date' THEN r := '1900-01-01'; RETURN r; END IF;
+ END IF;
+ r := d;
+ RETURN r;
+END
+$f$;
+
 -- CONVERT(bit, x).
 CREATE OR REPLACE FUNCTION tsql_bit(integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT $1 <> 0';
 CREATE OR REPLACE FUNCTION tsql_bit(numeric) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT $1 <> 0';
@@ -128,6 +188,22 @@ BEGIN
  db := CASE WHEN array_length(parts, 1) >= 3 THEN lower(parts[1]) END;
  IF db IS NULL OR db = '' OR db = 'tempdb' THEN RETURN to_regclass(quote_ident(base))::oid::bigint; END IF;
  RETURN to_regclass(quote_ident(db) || '.' || quote_ident(base))::oid::bigint;
+END
+$f$;
+
+-- OBJECT_ID('name', 'type'): a trigger ('TR') or function ('FN', 'IF', 'TF') by its name; a table otherwise.
+CREATE OR REPLACE FUNCTION tsql_object_id(n text, kind text) RETURNS bigint LANGUAGE plpgsql STABLE AS $f$
+DECLARE parts text[]; base text;
+BEGIN
+ IF n IS NULL THEN RETURN NULL; END IF;
+ parts := string_to_array(replace(replace(n, '[', ''), ']', ''), '.');
+ base := lower(parts[array_length(parts, 1)]);
+ IF upper(btrim(kind)) = 'TR' THEN
+  RETURN (SELECT min(p.oid)::bigint FROM pg_proc p JOIN pg_trigger t ON t.tgfoid = p.oid WHERE p.proname = base);
+ ELSIF upper(btrim(kind)) IN ('FN', 'IF', 'TF', 'P') THEN
+  RETURN (SELECT min(p.oid)::bigint FROM pg_proc p WHERE p.proname = base);
+ END IF;
+ RETURN tsql_object_id(n);
 END
 $f$;
 

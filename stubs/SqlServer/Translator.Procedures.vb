@@ -17,17 +17,26 @@ Partial Public Class Translator
     Private ReadOnly Declarations As New List(Of String)
     ''' <summary>The query of each cursor of the body, by cursor name.</summary>
     Private ReadOnly Cursors As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    ''' <summary>
+    ''' In a multi-statement table-valued function: the table variable of RETURNS @t TABLE (...) and
+    ''' the types of its columns; Nothing elsewhere.
+    ''' </summary>
+    Private ReturnTable As String
+    Private ReadOnly ReturnTypes As New List(Of String)
+    ''' <summary>In a trigger body: the setting that marks the trigger as running; Nothing elsewhere.</summary>
+    Private TriggerGuard As String
 
     Private Shared Function BodyVariable(V As String) As String
         Return "v_" & V.TrimStart("@"c).ToLowerInvariant()
     End Function
 
     ''' <summary>
-    ''' CREATE FUNCTION. An inline table-valued function (RETURNS TABLE AS RETURN (SELECT ...))
+    ''' CREATE (or ALTER) FUNCTION. An inline table-valued function (RETURNS TABLE AS RETURN (SELECT ...))
     ''' becomes a SQL function returning the rows of a view of the same SELECT (which gives the
-    ''' column types); a scalar function a PL/pgSQL function.
+    ''' column types); a scalar function a PL/pgSQL function; a multi-statement table-valued function
+    ''' (RETURNS @t TABLE (...)) a PL/pgSQL function returning a table, whose INSERT INTO @t gives rows.
     ''' </summary>
-    Private Function CreateFunction(F As CreateFunctionStatement) As String
+    Private Function CreateFunction(F As FunctionStatementBody) As String
         Dim FName As String = ObjectName(F.Name)
         Dim Params As New List(Of String)
         Dim ParamTypes As New List(Of String)
@@ -61,6 +70,31 @@ Partial Public Class Translator
             Return Sb.ToString()
         End If
 
+        Dim Multi As TableValuedFunctionReturnType = TryCast(F.ReturnType, TableValuedFunctionReturnType)
+        If Multi IsNot Nothing Then
+            Dim Columns As New List(Of String)
+            ReturnTypes.Clear()
+            For Each Col As ColumnDefinition In Multi.DeclareTableVariableBody.Definition.ColumnDefinitions
+                Dim T As String = MapType(Col.DataType, False)
+                If T = "text" OrElse T.StartsWith("varchar") Then T = "citext"
+                Columns.Add(Name(Col.ColumnIdentifier.Value) & " " & T)
+                ReturnTypes.Add(T)
+            Next
+            ReturnTable = Multi.DeclareTableVariableBody.VariableName.Value
+            Dim Rows As String
+            Try
+                Rows = ProcedureBody(F.StatementList)
+            Finally
+                ReturnTable = Nothing
+            End Try
+            Sb.Append("DROP FUNCTION IF EXISTS ").Append(FName).Append(" CASCADE;" & vbLf)
+            Sb.Append("CREATE FUNCTION ").Append(Signature).Append(" RETURNS TABLE (").Append(String.Join(", ", Columns)).Append(")")
+            ' The result columns are variables of the body too: a name in a query means the column.
+            Sb.Append(" LANGUAGE plpgsql STABLE AS $tsql$" & vbLf & "#variable_conflict use_column" & vbLf).Append(DeclareSection()).Append("BEGIN" & vbLf)
+            Sb.Append(Rows).Append("RETURN;" & vbLf & "END $tsql$")
+            Return Sb.ToString()
+        End If
+
         Dim Scalar As ScalarFunctionReturnType = TryCast(F.ReturnType, ScalarFunctionReturnType)
         If Scalar Is Nothing Then Return Render(F)
         Dim Statements As String = ProcedureBody(F.StatementList)
@@ -85,14 +119,29 @@ Partial Public Class Translator
     ''' <summary>
     ''' CREATE TRIGGER ... ON t FOR INSERT/UPDATE/DELETE AS body: a PL/pgSQL function and one
     ''' statement-level AFTER trigger per event, with the statement's rows as inserted/deleted.
+    ''' As in SQL Server (recursive triggers off), a trigger does not fire again from its own body: a
+    ''' transaction-local setting marks it as running (PostgreSQL fires statement triggers even for
+    ''' no rows, so a trigger that changes its own table would never end).
     ''' </summary>
     Private Function CreateTrigger(T As CreateTriggerStatement) As String
         Dim TName As String = Name(T.Name.BaseIdentifier.Value)
         Dim Table As String = ObjectName(T.TriggerObject.Name)
-        Dim Statements As String = ProcedureBody(T.StatementList)
+        Dim Guard As String = "tsql.trigger_" & Text.RegularExpressions.Regex.Replace(T.Name.BaseIdentifier.Value.ToLowerInvariant(), "[^a-z0-9_]", "_")
+        TriggerGuard = Guard
+        Dim Statements As String
+        Try
+            Statements = ProcedureBody(T.StatementList)
+        Finally
+            TriggerGuard = Nothing
+        End Try
         Dim Sb As New StringBuilder
         Sb.Append("CREATE OR REPLACE FUNCTION ").Append(TName).Append("() RETURNS trigger LANGUAGE plpgsql AS $tsql$" & vbLf)
-        Sb.Append(DeclareSection()).Append("BEGIN" & vbLf).Append(Statements).Append("RETURN NULL;" & vbLf & "END $tsql$")
+        Sb.Append(DeclareSection()).Append("BEGIN" & vbLf)
+        Sb.Append("IF current_setting('").Append(Guard).Append("', true) = 'on' THEN RETURN NULL; END IF;" & vbLf)
+        Sb.Append("PERFORM set_config('").Append(Guard).Append("', 'on', true);" & vbLf)
+        Sb.Append(Statements)
+        Sb.Append("PERFORM set_config('").Append(Guard).Append("', 'off', true);" & vbLf)
+        Sb.Append("RETURN NULL;" & vbLf & "END $tsql$")
         For Each A As TriggerAction In T.TriggerActions
             Dim Ev As String = Nothing
             Dim Refs As String = Nothing
@@ -178,8 +227,27 @@ Partial Public Class Translator
             Next
             Return Sb.ToString()
         End If
+        If TypeOf S Is InsertStatement AndAlso ReturnTable IsNot Nothing Then
+            ' INSERT INTO @t SELECT/VALUES in a table-valued function: the rows are the function's result.
+            Dim I As InsertSpecification = CType(S, InsertStatement).InsertSpecification
+            Dim V As VariableTableReference = TryCast(I.Target, VariableTableReference)
+            If V IsNot Nothing AndAlso V.Variable.Name.Equals(ReturnTable, StringComparison.OrdinalIgnoreCase) Then
+                Dim Source As String
+                Dim Sel As SelectInsertSource = TryCast(I.InsertSource, SelectInsertSource)
+                If Sel IsNot Nothing Then Source = Render(Sel.Select) Else Source = Render(I.InsertSource)
+                Dim Cols As New List(Of String)
+                Dim Casts As New List(Of String)
+                For k As Integer = 0 To ReturnTypes.Count - 1
+                    Cols.Add("c" & k)
+                    Casts.Add("CAST(q.c" & k & " AS " & ReturnTypes(k) & ")")
+                Next
+                Return "RETURN QUERY SELECT " & String.Join(", ", Casts) & " FROM (" & Source & ") AS q(" & String.Join(", ", Cols) & ");" & vbLf
+            End If
+        End If
         If TypeOf S Is ReturnStatement Then
             Dim R As ReturnStatement = S
+            If R.Expression Is Nothing AndAlso ReturnTable IsNot Nothing Then Return "RETURN;" & vbLf
+            If TriggerGuard IsNot Nothing Then Return "PERFORM set_config('" & TriggerGuard & "', 'off', true);" & vbLf & "RETURN NULL;" & vbLf
             If R.Expression Is Nothing Then Return "RETURN NULL;" & vbLf
             Return "RETURN " & Render(R.Expression) & ";" & vbLf
         End If

@@ -208,6 +208,12 @@ Partial Public Class Translator
                 ' A number as the fallback goes as an untyped literal, so that it takes the type of
                 ' the first value, as in T-SQL (ISNULL(bit, 0) is false, ISNULL(decimal, 0) is 0.00).
                 If Args.Count = 2 AndAlso IsNumberLiteral(F.Parameters(1)) Then Args(1) = "'" & Args(1).Replace(" ", "") & "'"
+                ' Text as the fallback of a column or expression is converted to its type (a literal or
+                ' a parameter has no type of its own here).
+                If Args.Count = 2 AndAlso TypeOf F.Parameters(1) Is StringLiteral AndAlso
+                   Not TypeOf F.Parameters(0) Is Literal AndAlso Not TypeOf F.Parameters(0) Is VariableReference Then
+                    Return "tsql_isnull(" & Args(0) & ", " & Args(1) & ")"
+                End If
                 Return "COALESCE(" & String.Join(", ", Args) & ")"
             Case "getdate", "sysdatetime", "current_timestamp"
                 Return "CAST(clock_timestamp() AS timestamp(3))"
@@ -233,9 +239,10 @@ Partial Public Class Translator
             Case "newid"
                 Return "gen_random_uuid()"
             Case "scope_identity", "ident_current"
-                Return "tsql_scope_identity()"
+                ' numeric(38,0) in T-SQL.
+                Return "CAST(tsql_scope_identity() AS numeric(38,0))"
             Case "object_id"
-                Return "tsql_object_id(" & Args(0) & ")"
+                Return "tsql_object_id(" & String.Join(", ", Args) & ")"
             Case "isnumeric"
                 Return "tsql_isnumeric(CAST(" & Args(0) & " AS text))"
             Case "isdate"
@@ -255,6 +262,8 @@ Partial Public Class Translator
         End Select
         ' COUNT is int in T-SQL (bigint in PostgreSQL).
         If FName = "count" Then Return "CAST(" & RenderRange(F.FirstTokenIndex, F.LastTokenIndex, F) & " AS integer)"
+        ' SUM of int is int in T-SQL (the prelude's tsql_sum keeps the types).
+        If FName = "sum" Then Return "tsql_sum" & RenderRange(F.FunctionName.LastTokenIndex + 1, F.LastTokenIndex, F)
         ' Any other function keeps its name and gets its arguments translated (aggregates, OVER,
         ' DISTINCT inside COUNT are rendered token by token).
         Return RenderRange(F.FirstTokenIndex, F.LastTokenIndex, F)

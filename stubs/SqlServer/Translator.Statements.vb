@@ -59,7 +59,9 @@ Partial Public Class Translator
         If TypeOf S Is RollbackTransactionStatement Then Return "ROLLBACK"
         If TypeOf S Is PredicateSetStatement OrElse TypeOf S Is SetIdentityInsertStatement OrElse
            TypeOf S Is PrintStatement OrElse TypeOf S Is SetRowCountStatement Then Return ""
-        If TypeOf S Is CreateFunctionStatement Then Return CreateFunction(CType(S, CreateFunctionStatement))
+        If TypeOf S Is CreateFunctionStatement OrElse TypeOf S Is AlterFunctionStatement OrElse TypeOf S Is CreateOrAlterFunctionStatement Then
+            Return CreateFunction(CType(S, FunctionStatementBody))
+        End If
         If TypeOf S Is CreateTriggerStatement Then Return CreateTrigger(CType(S, CreateTriggerStatement))
         If TypeOf S Is DropTriggerStatement Then
             Return String.Join(";" & vbLf, CType(S, DropTriggerStatement).Objects.Select(Function(o) "DROP FUNCTION IF EXISTS " & ObjectName(o) & "() CASCADE"))
@@ -131,8 +133,15 @@ Partial Public Class Translator
                 Function(c) Name(c.MultiPartIdentifier.Identifiers(c.MultiPartIdentifier.Count - 1).Value)))).Append(")")
         End If
         Dim Source As SelectInsertSource = TryCast(I.InsertSource, SelectInsertSource)
+        Dim Rows As ValuesInsertSource = TryCast(I.InsertSource, ValuesInsertSource)
         If Source IsNot Nothing Then
             Sb.Append(" ").Append(Render(Source.Select))
+        ElseIf Rows IsNot Nothing AndAlso I.Columns.Count > 0 AndAlso Not Rows.IsDefaultValues Then
+            ' VALUES row by row, so that a value for a hierarchyid column is parsed.
+            Dim Cols As List(Of String) = I.Columns.Select(Function(c) c.MultiPartIdentifier.Identifiers(c.MultiPartIdentifier.Count - 1).Value).ToList()
+            Sb.Append(" VALUES ").Append(String.Join(", ", Rows.RowValues.Select(
+                Function(r) "(" & String.Join(", ", r.ColumnValues.Select(
+                    Function(v, k) If(k < Cols.Count, HierarchyValue(Cols(k), Render(v)), Render(v)))) & ")")))
         Else
             Sb.Append(" ").Append(Render(I.InsertSource))
         End If
@@ -208,6 +217,7 @@ Partial Public Class Translator
                 Case AssignmentKind.AddEquals : Value = Col & " + " & Value
                 Case AssignmentKind.SubtractEquals : Value = Col & " - " & Value
             End Select
+            Value = HierarchyValue(A.Column.MultiPartIdentifier.Identifiers(A.Column.MultiPartIdentifier.Count - 1).Value, Value)
             If Joined AndAlso ReadsColumns(A.NewValue) Then
                 SourceValues.Add(Value & " AS ""v" & SourceValues.Count & """")
                 Value = """upd_source"".""v" & (SourceValues.Count - 1) & """"
@@ -329,6 +339,7 @@ Partial Public Class Translator
             Return N & " " & "numeric GENERATED ALWAYS AS (" & Render(Col.ComputedColumnExpression) & ") STORED"
         End If
         Dim Sb As New StringBuilder(N & " " & MapType(Col.DataType, True))
+        If MapType(Col.DataType, True) = "ltree" Then HierarchyColumns(Col.ColumnIdentifier.Value.ToLowerInvariant()) = True
         If Col.IdentityOptions IsNot Nothing Then
             Dim Seed As String = If(Col.IdentityOptions.IdentitySeed Is Nothing, "1", Render(Col.IdentityOptions.IdentitySeed))
             Dim Inc As String = If(Col.IdentityOptions.IdentityIncrement Is Nothing, "1", Render(Col.IdentityOptions.IdentityIncrement))
@@ -424,6 +435,7 @@ Partial Public Class Translator
             Dim Block As BeginEndBlockStatement = TryCast(Inner, BeginEndBlockStatement)
             If Block IsNot Nothing AndAlso Block.StatementList.Statements.Count = 1 Then Inner = Block.StatementList.Statements(0)
             If P.IsNot AndAlso TypeOf Inner Is DropTableStatement Then Return DropTable(CType(Inner, DropTableStatement), True)
+            If P.IsNot AndAlso TypeOf Inner Is DropTriggerStatement Then Return Statement(Inner)
             If Not P.IsNot AndAlso TypeOf Inner Is CreateTableStatement Then Return CreateTable(CType(Inner, CreateTableStatement), True)
         End If
         Dim Sb As New StringBuilder("DO $tsql$ BEGIN IF ")

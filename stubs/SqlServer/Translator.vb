@@ -26,6 +26,26 @@ Public Class Translator
     Private ReadOnly TopLevel As New HashSet(Of QuerySpecification)
     Private ReadOnly Variables As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
+    ''' <summary>
+    ''' The names (lower case) of the hierarchyid columns of the databases: a value written into one
+    ''' ('/1/3/' as text or a parameter) is parsed into the path. Learnt from CREATE TABLE and, at
+    ''' the server's start, from the columns PostgreSQL holds (LearnHierarchyColumns).
+    ''' </summary>
+    Private Shared ReadOnly HierarchyColumns As New Concurrent.ConcurrentDictionary(Of String, Boolean)
+
+    ''' <summary>Records hierarchyid columns that exist already (their names, any case).</summary>
+    Public Shared Sub LearnHierarchyColumns(ColumnNames As IEnumerable(Of String))
+        For Each N As String In ColumnNames
+            HierarchyColumns(N.ToLowerInvariant()) = True
+        Next
+    End Sub
+
+    ''' <summary>A value written into a hierarchyid column: text such as '/1/3/' made a path.</summary>
+    Private Shared Function HierarchyValue(ColumnName As String, Value As String) As String
+        If Not HierarchyColumns.ContainsKey(Unbracket(ColumnName).ToLowerInvariant()) Then Return Value
+        Return "hid_parse(CAST(" & Value & " AS text))"
+    End Function
+
     ''' <summary>The query of a SELECT ... INTO (not a UNION), whose bare NULL columns get a type.</summary>
     Private IntoSpec As QuerySpecification
 
@@ -242,7 +262,7 @@ Public Class Translator
         If TypeOf F Is DataTypeReference Then Return CastType(CType(F, DataTypeReference))
         If TypeOf F Is GlobalVariableExpression Then
             Select Case CType(F, GlobalVariableExpression).Name.ToUpperInvariant()
-                Case "@@IDENTITY" : Return "tsql_scope_identity()"
+                Case "@@IDENTITY" : Return "CAST(tsql_scope_identity() AS numeric(38,0))"
                 Case "@@ROWCOUNT" : Return If(Procedural, "tsql_rowcount", Nothing)
                 Case "@@FETCH_STATUS" : Return If(Procedural, "tsql_fetch", Nothing)
                 Case Else : Return Nothing

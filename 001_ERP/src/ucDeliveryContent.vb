@@ -69,7 +69,7 @@ Public Class ucDeliveryContent
 
         Select Case Usage
 
-            Case ucDeliveryContent_Usage.ShowDeliveryAllContent
+            Case ucDeliveryContent_Usage.ShowDeliveryAllContent, ucDeliveryContent_Usage.单据
 
                 Load_Devliery_All_Sheet()
 

@@ -1,0 +1,204 @@
+Imports DataControl
+Imports ERP
+Imports Xunit
+
+''' <summary>
+''' Sales jobs (issue 13) through the library's own classes, on a company, unit, facility and sales each
+''' test makes in the stand-in database: reconcile sales (E6), invoice them and refresh their invoiced
+''' quantity and status (E9, t_Cu_Invoice), the list of sales open for invoicing (E8), customer payments
+''' against invoices (t_Cu_pay), and the normal/non-normal sale titles (E14).
+''' </summary>
+Public Class SalesTests
+
+    Private Shared Function Tag() As String
+        Return Guid.NewGuid.ToString("N").Substring(0, 8)
+    End Function
+
+    ''' <summary>A company with one unit, loaded as the current company, and a signed-in role.</summary>
+    Private Shared Function NewBu(ByVal Name As String) As Bu
+        Dim C As Integer = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
+                                          New Object() {Name, "Co " & Name, "B" & Name, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & Name, C, True}, "Bu_ID"))
+        ERP_RALDATEC.RALDATECGroup = New Group(True)
+        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(C))
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "销售测试"}
+        Return ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
+    End Function
+
+    ''' <summary>A customer with one facility; returns the facility's CF_ID.</summary>
+    Private Shared Function NewFacility(ByVal Name As String, ByRef Customer_ID As Integer) As Integer
+        Customer_ID = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name", New Object() {"客户" & Name, "Cu " & Name}, "Customer_ID"))
+        Dim CF_ID As Integer = CInt(DC.Isnull(DC.GetRow("Select Max(CF_ID) As M From Customer_Facility")("M"), 0)) + 1000
+        DC.ExecuteNonQuery("Insert Into Customer_Facility (CF_ID, Customer_ID, CF_Chinese_Name) Values (" & CF_ID & ", " & Customer_ID & ", " & DC.Str_Y("工厂" & Name) & ")")
+        Return CF_ID
+    End Function
+
+    ''' <summary>A stored sale of Qty at Price (tax 0.13) from unit B to facility CF_ID.</summary>
+    Private Shared Function NewSale(ByVal B As Bu, ByVal Customer_ID As Integer, ByVal CF_ID As Integer, ByVal Qty As Integer, ByVal Price As Decimal, ByVal Remark As String) As t_sale_value
+        Dim SV As New t_sale_value
+        SV.f_Bu_ID = B.ID
+        SV.f_Company_ID = B.Company.ID
+        SV.f_Customer_ID = Customer_ID
+        SV.f_CF_ID = CF_ID
+        SV.f_Ac_Title_ID = Ac_Title_SV.主营业务收入
+        SV.f_Ac_IO = 1
+        SV.f_S_Date = Today
+        SV.f_S_Qty = Qty
+        SV.f_S_Price = Price
+        SV.f_S_TaxRate = 0.13D
+        SV.Recal_Value_By_Price()
+        SV.f_S_Invoice = 0
+        SV.f_Checked = False
+        SV.f_SV_Remark = Remark
+        SV.Insert()
+        Return SV
+    End Function
+
+    ''' <summary>An invoice of unit B to the facility with one line invoicing Qty of sale SV.</summary>
+    Private Shared Function NewInvoice(ByVal B As Bu, ByVal SV As t_sale_value, ByVal Qty As Decimal) As t_Cu_Invoice
+        Dim CI As New t_Cu_Invoice
+        CI.f_Bu_ID = B.ID
+        CI.f_Company_ID = B.Company.ID
+        CI.f_Customer_ID = SV.f_Customer_ID
+        CI.f_CF_ID = SV.f_CF_ID
+        CI.f_CI_No = "INV" & Tag()
+        CI.f_CI_Date = Today
+        CI.f_CI_Money = Qty * SV.f_S_Price
+        CI.f_CI_Tax = CI.f_CI_Money * 0.13D
+        CI.f_CI_MoneyPlusTax = CI.f_CI_Money + CI.f_CI_Tax
+        CI.ListOf_CII = New List(Of t_CII)
+        Dim Line As New t_CII
+        Line.f_Qty = Qty
+        Line.f_Price = SV.f_S_Price
+        Line.f_Money = CI.f_CI_Money
+        Line.f_TaxRate = 0.13D
+        Line.f_Tax = CI.f_CI_Tax
+        Line.f_MoneyPlusTax = CI.f_CI_MoneyPlusTax
+        Line.ListOf_SV_CII = New List(Of t_SV_CII)
+        Dim L As New t_SV_CII
+        L.f_SV_ID = SV.IDValue
+        L.f_Qty = Qty
+        L.f_Price = SV.f_S_Price
+        L.f_TaxRate = 0.13D
+        L.f_Money = CI.f_CI_Money
+        Line.ListOf_SV_CII.Add(L)
+        CI.ListOf_CII.Add(Line)
+        Assert.NotNull(CI.op_Customer_Invoice_Insert())
+        Return CI
+    End Function
+
+    <Fact>
+    Public Sub E6_unreconciled_sales_are_listed_by_filter_and_move_to_the_checked_list()
+        DC.Ini(True)
+        Dim T As String = Tag()
+        Dim B As Bu = NewBu("对账" & T)
+        Dim Cu As Integer
+        Dim CF As Integer = NewFacility("对账" & T, Cu)
+        Dim A As t_sale_value = NewSale(B, Cu, CF, 10, 5D, "甲" & T)
+        Dim Other As t_sale_value = NewSale(B, Cu, CF, 3, 5D, "乙" & T)
+
+        ' Every word of the filter must match; a number also matches the SV_ID.
+        Dim L As DataTable = t_sale_value._Sale_Get_Authorized_To_Be_Checked(B.ID, DateOption.不限, "甲" & T, Cu, CF)
+        Assert.Equal(1, L.Rows.Count)
+        Assert.Equal(CLng(A.IDValue), CLng(L.Rows(0)("SV_ID")))
+        Assert.Equal(2, t_sale_value._Sale_Get_Authorized_To_Be_Checked(B.ID, DateOption.不限, "", Cu, CF).Rows.Count)
+        Assert.Equal(1, t_sale_value._Sale_Get_Authorized_To_Be_Checked(B.ID, DateOption.不限, CStr(Other.IDValue), Cu, CF).Rows.Count)
+
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {A.IDValue})
+        Assert.True(New t_sale_value(A.IDValue).f_Checked)
+        Assert.Equal(1, t_sale_value._Sale_Get_Authorized_To_Be_Checked(B.ID, DateOption.不限, "", Cu, CF).Rows.Count)
+        Dim Checked As DataTable = t_sale_value._Sale_Get_Authorized_Checked(B.ID, DateOption.不限, "", Cu, CF)
+        Assert.Equal(1, Checked.Rows.Count)
+        Assert.Equal(CLng(A.IDValue), CLng(Checked.Rows(0)("SV_ID")))
+    End Sub
+
+    <Fact>
+    Public Sub E9_an_invoice_sets_the_invoiced_quantity_and_status_of_its_sales()
+        DC.Ini(True)
+        Dim T As String = Tag()
+        Dim B As Bu = NewBu("开票" & T)
+        Dim Cu As Integer
+        Dim CF As Integer = NewFacility("开票" & T, Cu)
+        Dim SV As t_sale_value = NewSale(B, Cu, CF, 10, 8D, "")
+
+        Dim CI As t_Cu_Invoice = NewInvoice(B, SV, 4D)
+        Dim S As New t_sale_value(SV.IDValue)
+        Assert.Equal(4, S.f_S_Real_Invoiced_Qty)
+        Assert.Equal(CByte(1), S.f_S_Invoice)
+
+        ' The library's own refresh agrees; invoicing the rest makes the sale fully invoiced.
+        S.Update_Real_Invoiced_Status()
+        Assert.Equal(CByte(1), New t_sale_value(SV.IDValue).f_S_Invoice)
+        NewInvoice(B, SV, 6D)
+        Assert.Equal(CByte(2), New t_sale_value(SV.IDValue).f_S_Invoice)
+
+        ' The invoice reads back with its line and link.
+        Dim Back As New t_Cu_Invoice(CI.IDValue)
+        Assert.Equal(1, Back.ListOf_CII.Count)
+        Assert.Equal(CLng(SV.IDValue), Back.ListOf_CII(0).ListOf_SV_CII(0).f_SV_ID)
+        Assert.Equal(1, Back._Sale_Invoice_Get_SV_Associate().Rows.Count)
+        Assert.Equal(2, t_Cu_Invoice._Sale_Invoice_Get_Authorize(B, DateOption.不限, Cu, CF, "").Rows.Count)
+        Assert.Equal(1, t_Cu_Invoice._Sale_Invoice_Get_Authorize(B, DateOption.不限, Cu, CF, CI.f_CI_No).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub E8_a_partly_invoiced_sale_stays_open_for_invoicing()
+        DC.Ini(True)
+        Dim T As String = Tag()
+        Dim B As Bu = NewBu("待开" & T)
+        Dim Cu As Integer
+        Dim CF As Integer = NewFacility("待开" & T, Cu)
+        Dim SV As t_sale_value = NewSale(B, Cu, CF, 10, 2D, "")
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {SV.IDValue})
+        NewInvoice(B, SV, 4D)
+
+        Dim L As DataTable = t_sale_value._Sale_Get_Not_Complete_Invoiced(B, CF)
+        Dim R() As DataRow = L.Select("SV_ID=" & SV.IDValue)
+        Assert.Equal(1, R.Length)
+    End Sub
+
+    <Fact>
+    Public Sub Payments_linked_to_an_invoice_set_what_it_has_been_paid()
+        DC.Ini(True)
+        Dim T As String = Tag()
+        Dim B As Bu = NewBu("付款" & T)
+        Dim Cu As Integer
+        Dim CF As Integer = NewFacility("付款" & T, Cu)
+        Dim CI As t_Cu_Invoice = NewInvoice(B, NewSale(B, Cu, CF, 10, 10D, ""), 10D)
+        Dim CP_ID As Long = DC.Insert("Cu_Pay", "Bu_ID,Customer_ID,CF_ID,Pay_Date,Pay_Money,Currency", New Object() {B.ID, Cu, CF, Today, 200D, 1}, "CP_ID")
+        Dim Pay As New t_Cu_pay(CP_ID)
+
+        Dim PI As New t_Cu_Pay_Invoice
+        PI.Fill_All(CP_ID, CI.IDValue, 50D, "首付")
+        PI.EditState = VbEditState.Insert
+        Assert.NotNull(t_Cu_pay.op_Associate_Pay_And_Invoice(Pay, New List(Of t_Cu_Pay_Invoice) From {PI}))
+        Dim I1 As New t_Cu_Invoice(CI.IDValue)
+        Assert.Equal(50D, I1.f_Payed_Money)
+        Assert.Equal(1, CInt(I1.GetValue(t_Cu_Invoice.c_Pay_Status)))
+
+        Dim Rest As New t_Cu_Pay_Invoice(PI.IDValue)
+        Rest.f_PI_Money = CI.f_CI_MoneyPlusTax
+        Rest.EditState = VbEditState.Update
+        t_Cu_pay.op_Associate_Pay_And_Invoice(Pay, New List(Of t_Cu_Pay_Invoice) From {Rest})
+        Assert.Equal(2, CInt(New t_Cu_Invoice(CI.IDValue).GetValue(t_Cu_Invoice.c_Pay_Status)))
+        Assert.Equal(1, New t_Cu_Invoice(CI.IDValue).Query_Who_Pay_Me().Rows.Count)
+
+        Dim Gone As New t_Cu_Pay_Invoice(PI.IDValue)
+        Gone.EditState = VbEditState.Delete
+        t_Cu_pay.op_Associate_Pay_And_Invoice(Pay, New List(Of t_Cu_Pay_Invoice) From {Gone})
+        Assert.Equal(0, CInt(New t_Cu_Invoice(CI.IDValue).GetValue(t_Cu_Invoice.c_Pay_Status)))
+    End Sub
+
+    <Fact>
+    Public Sub E14_allowances_tooling_other_receipts_and_opening_balances_are_not_normal_sales()
+        Dim SV As New t_sale_value
+        For Each Title As Integer In New Integer() {2305, 2349, 2351, 2399}
+            SV.f_Ac_Title_ID = Title
+            Assert.False(SV.IsNormalTitle())
+            Assert.Contains(CStr(Title), t_sale_value.SQL_No_NotNormal_Title())
+        Next
+        SV.f_Ac_Title_ID = Ac_Title_SV.主营业务收入
+        Assert.True(SV.IsNormalTitle())
+        Assert.StartsWith(" Not X.Ac_Title_ID In (", t_sale_value.SQL_No_NotNormal_Title("X"))
+    End Sub
+End Class
