@@ -299,7 +299,7 @@ Public MustInherit Class BaseTable
 
     Public Sub New(mop As Op, Dr As DataRow)
         Ini()
-        mOp = mop
+        Me.mOp = mop
         FillObject_ByDataRow(Dr)
     End Sub
 
@@ -323,13 +323,13 @@ Public MustInherit Class BaseTable
     ''' <summary>Loads the record with this ID through mop, and keeps mop.</summary>
     Public Sub New(mop As Op, ID As Long)
         Ini()
-        mOp = mop
+        Me.mOp = mop
         LoadBy(Nothing, Table, IDWhere(ID))
     End Sub
 
     Public Sub New(mop As Op, UserDefineTableName As String, ID As Long)
         Ini()
-        mOp = mop
+        Me.mOp = mop
         LoadBy(Nothing, UserDefineTableName, IDWhere(ID))
     End Sub
 
@@ -341,7 +341,7 @@ Public MustInherit Class BaseTable
 
     Public Sub New(mop As Op, WhereField As String, WhereFieldValue() As Object)
         Ini()
-        mOp = mop
+        Me.mOp = mop
         LoadBy(Nothing, Table, FieldsWhere(WhereField, WhereFieldValue))
     End Sub
 

@@ -3,17 +3,20 @@
 -- created by the programs' own scripts, not here.
 
 CREATE TABLE [dbo].[Abom](
+	[AB_ID] [int] IDENTITY(1,1) NOT NULL,
 	[IV_ID] [int] NULL,
 	[Item_ID] [int] NULL,
 	[Abv_ID] [int] NULL,
-	[Qty] [decimal](19, 4) NULL
+	[Qty] [decimal](19, 4) NULL,
+	CONSTRAINT [PK_Abom] PRIMARY KEY CLUSTERED ([AB_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[Abomv](
-	[Abv_ID] [int] NULL,
+	[Abv_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Active] [bit] NULL,
-	[IV_ID] [int] NULL
+	[IV_ID] [int] NULL,
+	CONSTRAINT [PK_Abomv] PRIMARY KEY CLUSTERED ([Abv_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -359,6 +362,7 @@ GO
 
 CREATE TABLE [dbo].[Bu](
 	[Bu_ID] [int] IDENTITY(1,1) NOT NULL,
+	[IO] [int] NULL,
 	[Bu_Name] [nvarchar](200) NULL,
 	[Company_ID] [int] NULL,
 	[CC_ID] [int] NULL,
@@ -1075,18 +1079,20 @@ GO
 
 CREATE TABLE [dbo].[Facility_Type](
 	[Facility_Type_ID] [int] IDENTITY(1,1) NOT NULL,
+	[Facility_Type] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Facility_Type] PRIMARY KEY CLUSTERED ([Facility_Type_ID] ASC)
 ) ON [PRIMARY]
 GO
 
 CREATE TABLE [dbo].[FacilityDefinition](
+	[ID] [int] IDENTITY(1,1) NOT NULL,
 	[Facility_Definition] [nvarchar](200) NULL,
 	[Facility_Definition_No] [nvarchar](200) NULL,
 	[Facility_Supplier] [nvarchar](200) NULL,
 	[Facility_Type] [int] NULL,
 	[Facility_Usage] [nvarchar](200) NULL,
-	[ID] [int] NULL,
-	[Remark] [ntext] NULL
+	[Remark] [ntext] NULL,
+	CONSTRAINT [PK_FacilityDefinition] PRIMARY KEY CLUSTERED ([ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1511,8 +1517,6 @@ CREATE TABLE [dbo].[Login](
 	[BindIP] [nvarchar](200) NULL,
 	[BindMac] [nvarchar](200) NULL,
 	[File_ShowHide] [bit] NULL,
-	[Description] [ntext] NULL,
-	[Role] [nvarchar](50) NULL,
 	CONSTRAINT [PK_Login] PRIMARY KEY CLUSTERED ([Login_ID] ASC)
 ) ON [PRIMARY]
 GO
@@ -1809,13 +1813,23 @@ CREATE TABLE [dbo].[Package_Bom](
 GO
 
 CREATE TABLE [dbo].[PartScanOut](
-	[Entity_ID] [int] IDENTITY(1,1) NOT NULL,
-	[Ac_Title_ID] [smallint] NULL,
-	[IV_ID] [int] NULL,
-	[Iss_Moment] [datetime] NULL,
+	[PSO_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Ac_Title_ID] [int] NULL,
+	[Entity_ID] [int] NULL,
+	[Entity_Name] [nvarchar](200) NULL,
+	[Bu_ID] [int] NULL,
 	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
 	[LotID] [bigint] NULL,
-	CONSTRAINT [PK_PartScanOut] PRIMARY KEY CLUSTERED ([Entity_ID] ASC)
+	[Qty] [decimal](19, 4) NULL,
+	[Ist_ID] [int] NULL,
+	[Sub_Ist_ID] [int] NULL,
+	[SMT_ID] [bigint] NULL,
+	[SMM_ID] [bigint] NULL,
+	[SMLI_ID] [bigint] NULL,
+	[Ac_ID] [bigint] NULL,
+	[Iss_Moment] [datetime] NULL,
+	CONSTRAINT [PK_PartScanOut] PRIMARY KEY CLUSTERED ([PSO_ID] ASC)
 ) ON [PRIMARY]
 GO
 
@@ -1989,6 +2003,9 @@ GO
 
 CREATE TABLE [dbo].[Purchase_Value](
 	[PV_ID] [int] IDENTITY(1,1) NOT NULL,
+	[Supplier_ID] [int] NULL,
+	[P_Qty] [decimal](19, 4) NULL,
+	[RecDate] [datetime] NULL,
 	[Item_ID] [int] NULL,
 	[P_Price] [decimal](19, 4) NULL,
 	[P_Date] [datetime] NULL,
@@ -2406,7 +2423,7 @@ CREATE TABLE [dbo].[Supplier_Manu_Lot_Item](
 GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Middle_Box](
-	[SMM_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[SMLI_ID] [bigint] NULL,
 	[SML_ID] [bigint] NULL,
 	[No] [int] NULL,
 	[IQty] [decimal](19, 4) NULL,
@@ -2419,6 +2436,7 @@ CREATE TABLE [dbo].[Supplier_Manu_Middle_Box](
 	[IsFull] [bit] NULL,
 	[Used] [bit] NULL,
 	[UsedDate] [datetime] NULL,
+	[SMM_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[SMT_ID] [bigint] NULL,
 	[LotID] [bigint] NULL,
 	[DII_ID] [bigint] NULL,
@@ -2434,7 +2452,7 @@ CREATE TABLE [dbo].[Supplier_Manu_Middle_Box](
 GO
 
 CREATE TABLE [dbo].[Supplier_Manu_Top_Box](
-	[SMT_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[SMLI_ID] [bigint] NULL,
 	[SML_ID] [bigint] NULL,
 	[No] [int] NULL,
 	[IQty] [decimal](19, 4) NULL,
@@ -2447,6 +2465,8 @@ CREATE TABLE [dbo].[Supplier_Manu_Top_Box](
 	[IsFull] [bit] NULL,
 	[Used] [bit] NULL,
 	[UsedDate] [datetime] NULL,
+	[SMM_ID] [bigint] NULL,
+	[SMT_ID] [bigint] IDENTITY(1,1) NOT NULL,
 	[LotID] [bigint] NULL,
 	[DII_ID] [bigint] NULL,
 	[DII_Date] [datetime] NULL,
@@ -2470,9 +2490,9 @@ CREATE TABLE [dbo].[Supplier_Material](
 GO
 
 CREATE TABLE [dbo].[Supplier_Pay](
+	[SP_Pay] [decimal](19, 4) NULL,
 	[SP_Date] [datetime] NULL,
 	[Company_ID] [int] NULL,
-	[SP_Pay] [nvarchar](200) NULL,
 	[Supplier_ID] [int] NULL,
 	[Bu_ID] [int] NULL
 ) ON [PRIMARY]

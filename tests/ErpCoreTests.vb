@@ -66,10 +66,15 @@ Public Class ErpCoreTests
         Dep = CInt(DC.Insert("Department", "Department_Name,Company_ID", New Object() {"部门" & T, C}, "Department_ID"))
         Role_ID = CInt(DC.Insert("Role", "Role,Description,Department_ID,IsMaster", New Object() {"角色" & T, "", Dep, False}, "Role_ID"))
         HR_ID = CInt(DC.Insert("HR", "HR_Name", New Object() {"员工" & T}, "HR_ID"))
-        ' Login keeps a copy of the role's name and description (Select * over Login and Role reads
-        ' Login's first).
-        Login_ID = CInt(DC.Insert("Login", "HR_ID,Role_ID,Department_ID,Password,Date_Limit,DL_Unit,RecordInsert,RecordUpdate,RecordDelete,FileReadScope,FileModifyScope,FileDeleteScope,Role,Description",
-                                  New Object() {HR_ID, Role_ID, Dep, New Simple3Des().EncryptData(PW), 30, "d", True, True, False, 1, 1, 0, "角色" & T, ""}, "Login_ID"))
+        Dim F As String = "HR_ID,Role_ID,Department_ID,Password,Date_Limit,DL_Unit,RecordInsert,RecordUpdate,RecordDelete,FileReadScope,FileModifyScope,FileDeleteScope"
+        Dim V As New List(Of Object) From {HR_ID, Role_ID, Dep, New Simple3Des().EncryptData(PW), 30, "d", True, True, False, 1, 1, 0}
+        ' Where the stand-in's Login also has Role and Description columns, Role's Select * over
+        ' Login and Role reads Login's: they then carry the role's own values.
+        If DC.GetTable("Select * From Login Where 1=0", True).Columns.Contains("Role") Then
+            F &= ",Role,Description"
+            V.AddRange(New Object() {"角色" & T, ""})
+        End If
+        Login_ID = CInt(DC.Insert("Login", F, V.ToArray, "Login_ID"))
     End Sub
 
     <Fact>
@@ -114,5 +119,326 @@ Public Class ErpCoreTests
         Assert.True(Company.Login(Dep, Role_ID, HR_ID, Master))
         Log = DC.GetTable("Select IO From LoginLog Where HR_ID=" & HR_ID & " Order By LID", True)
         Assert.Equal(New Integer() {1, 0, 1}, Log.Rows.Cast(Of DataRow).Select(Function(x) CInt(x("IO"))).ToArray)
+    End Sub
+    ''' <summary>
+    ''' Lot status 101 (正常使用) and 102, with the numbers the code compares with.
+    ''' </summary>
+    Private Shared Sub EnsureLotStatus()
+        For Each S As Integer In New Integer() {CInt(LotStatus.正常使用), 102}
+            DC.ExecuteNonQuery("SET IDENTITY_INSERT LotStatus ON; Insert Into LotStatus (LotStatus_ID, LotStatus) Select " & S & ", " & DC.Str_Y("状态" & S) &
+                               " Where Not Exists (Select 1 From LotStatus Where LotStatus_ID=" & S & "); SET IDENTITY_INSERT LotStatus OFF")
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' An outside-warehouse book (Bu_Ac, Ac_Type 4) of unit Bu_ID with its ledger (made by the book's own
+    ''' script), its stock table and the unit's lot table Lot_&lt;Bu_ID&gt;.
+    ''' </summary>
+    Private Shared Function NewOutsideBook(ByVal C As Integer, ByVal Bu_ID As Integer, ByVal T As String) As Integer
+        Dim Ac As String = "Ac_SO_" & T, Inv As String = "Inv_SO_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
+        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotID] bigint NULL, [Product_ID] int NULL, [PS_ID] int NULL, " &
+                           "[Item_ID] int NULL, [IV_ID] int NULL, [Status_ID] int NULL, [Inv_Qty] decimal(19,4) NULL)")
+        If Not DC.Check_Table_Exist("Lot_" & Bu_ID) Then
+            DC.ExecuteNonQuery("Create Table [Lot_" & Bu_ID & "] ([LotID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotNo] nvarchar(200) NULL, [LotDate] datetime NULL, " &
+                               "[LotStatus_ID] int NULL, [IV_ID] int NULL, [Des_ID] bigint NULL, [Source_ID] bigint NULL, [LotDescription] nvarchar(200) NULL, [LotQty] decimal(19,4) NULL)")
+        End If
+        Return CInt(DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                              New Object() {Bu_ID, C, "外库帐" & T, CInt(Ac_Book_Type.在外仓库帐), Ac, Inv, True, #1/1/2026#}, "Ac_Book_ID"))
+    End Function
+
+    <Fact>
+    Public Sub C1_D1_D2_outside_warehouse_book_opens_and_gives_a_customers_good_stock_and_lots()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("外库测试" & T, Bu_ID)
+        EnsureLotStatus()
+        Dim Book_ID As Integer = NewOutsideBook(C, Bu_ID, T)
+        Dim Co As Company = LoadGroup(C)
+
+        ' C1: the book by its ID, with the unit the group holds.
+        Dim B As New Ac_Book(CLng(Book_ID))
+        Assert.Equal("外库帐" & T, B.Name)
+        Assert.Equal(Ac_Book_Type.在外仓库帐, B.Ac_Type)
+        Assert.Equal("Ac_SO_" & T, B.Ac_Table)
+        Assert.Equal("Inv_SO_" & T, B.Inv_Table)
+        Assert.True(B.Active)
+        Assert.Same(Co.GetBu(CLng(Bu_ID)), B.Bu)
+        Assert.Equal(New Long() {Book_ID}, B.Bu.Get_Ac_Books_byType(Ac_Book_Type.在外仓库帐).Select(Function(x) x.ID).ToArray)
+        Assert.Empty(B.Bu.Get_Ac_Books_byType(Ac_Book_Type.零部件帐))
+
+        ' Lots at customer facility CF: two good ones (the older one listed first), one of another
+        ' status; one good lot at another facility; stock of two versions.
+        Dim CF As Integer = New Random().Next(100000, 900000)
+        Dim PS As Integer = CF + 7
+        Dim NewLot = Function(No As String, D As Date, St As Integer, Des As Integer) CLng(DC.Insert("Lot_" & Bu_ID, "LotNo,LotDate,LotStatus_ID,Des_ID",
+                                                                                                     New Object() {No, D, St, Des}, "LotID"))
+        Dim LA As Long = NewLot("A" & T, #1/5/2026#, 101, CF)
+        Dim LB As Long = NewLot("B" & T, #1/3/2026#, 101, CF)
+        Dim LX As Long = NewLot("X" & T, #1/1/2026#, 102, CF)
+        Dim LO As Long = NewLot("O" & T, #1/1/2026#, 101, CF + 1)
+        For Each R As Object() In New Object()() {New Object() {LA, PS, 10D}, New Object() {LB, PS, 5D}, New Object() {LX, PS, 7D},
+                                                   New Object() {LO, PS, 100D}, New Object() {LA, PS + 1, 3D}}
+            DC.Insert("Inv_SO_" & T, "LotID,PS_ID,Inv_Qty", R, "Inv_ID")
+        Next
+
+        ' D1: the good stock of the version at the facility.
+        Assert.Equal(15D, B.Get_SO_Inv_Good(CF, PS))
+        Assert.Equal(3D, B.Get_SO_Inv_Good(CF, PS + 1))
+        Assert.Equal(100D, B.Get_SO_Inv_Good(CF + 1, PS))
+        Assert.Equal(0D, B.Get_SO_Inv_Good(CF + 2, PS))
+
+        ' D2: the good lots to pick from, oldest first, nothing picked yet; the picked lots as text.
+        Dim dt As DataTable = B.dtGet_SO_Inv_Good(CF, PS)
+        Assert.Equal(New Long() {LB, LA}, dt.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("LotID"))).ToArray)
+        Assert.Equal(New Decimal() {5D, 10D}, dt.Rows.Cast(Of DataRow).Select(Function(x) CDec(x("库存数量"))).ToArray)
+        Assert.Equal("B" & T, CStr(dt.Rows(0)("批次号")))
+        Assert.Equal(0D, CDec(dt.Rows(1)("批次出库数")))
+        Assert.Equal("", B.dtGet_SO_Inv_String(dt))
+        dt.Rows(1)("批次出库数") = 4
+        Assert.Equal("A" & T & " 4", B.dtGet_SO_Inv_String(dt))
+    End Sub
+    ''' <summary>A title of fixed number ID (the numbers the SQL and the enums use).</summary>
+    Private Shared Sub EnsureTitle(ByVal ID As Integer, ByVal Name As String, ByVal IO As Integer)
+        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO) Select " & ID & ", " & DC.Str_Y(Name) & ", " & IO &
+                           " Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & ID & "); SET IDENTITY_INSERT Ac_Title OFF")
+    End Sub
+
+    <Fact>
+    Public Sub C5_C6_parts_book_shows_its_recent_good_entries_and_finds_them_by_text_and_date()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("零件帐测试" & T, Bu_ID)
+        EnsureLotStatus()
+        EnsureTitle(CInt(Ac_Title.Title_No.Title_801_Material_Arrive), "来料入库", 1)
+        EnsureTitle(CInt(Ac_Title.Title_No.出库), "出库", -1)
+        Dim Ac As String = "Ac_Part_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ac))
+        Dim Book_ID As Integer = CInt(DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,wujin,StartDate",
+                                                New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), Ac, "Inv_Part_" & T, True, False, #1/1/2026#}, "Ac_Book_ID"))
+
+        Dim Ty As Integer = CInt(DC.Insert("Item_Type", "Item_Type_Name", New Object() {"类型" & T}, "Item_Type_ID"))
+        Dim NewItem = Function(Code As String)
+                          Dim I As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_Spec2,Item_Type_ID", New Object() {Code, "名称" & Code, "规格", Ty}, "Item_ID"))
+                          Dim V As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {I, "A"}, "IV_ID"))
+                          Return New Integer() {I, V}
+                      End Function
+        Dim IA() As Integer = NewItem("PA" & T), IB() As Integer = NewItem("PB" & T)
+        Dim HR_ID As Integer = CInt(DC.Insert("HR", "HR_Name", New Object() {"仓管" & T}, "HR_ID"))
+        Dim SID As Long = DC.Insert("Account_Sheet", "IO,Date,Title,Warehouse,Ac_Book_ID,Bu_ID", New Object() {1, #3/2/2026#, 801, HR_ID, Book_ID, Bu_ID}, "SID")
+        Dim Lot As Long = DC.Insert("Lot", "LotNo,LotDate,LotStatus_ID,IV_ID", New Object() {"L" & T, #3/2/2026#, 101, IA(1)}, "LotID")
+        Dim Row = Function(D As Date, IO As Integer, Title As Integer, It() As Integer, Q As Decimal, St As Integer, No As String)
+                      Return DC.Insert(Ac, "Ac_Date,Ac_IO,Ac_Title_ID,Item_ID,IV_ID,LotID,Ac_Quantity,Ac_RecordNo,SID,Status_ID,Ac_Entity_Name",
+                                       New Object() {D, IO, Title, It(0), It(1), Lot, Q, No, SID, St, "供应商" & T}, "Ac_ID")
+                  End Function
+        Dim R1 As Long = Row(#3/2/2026#, 1, 801, IA, 10D, 101, "R1" & T)
+        Dim R2 As Long = Row(#3/5/2026#, -1, 657, IA, 4D, 101, "R2" & T)
+        Row(#3/6/2026#, 1, 801, IB, 6D, 102, "R3" & T)
+        Dim R4 As Long = Row(#2/10/2026#, 1, 801, IB, 2D, 101, "R4" & T)
+
+        LoadGroup(C)
+        Dim B As New Ac_Book(CLng(Book_ID))
+        Assert.Equal(Ac_Book_Type.零部件帐, B.Ac_Type)
+        Assert.False(B.Wujin)
+
+        ' C5: the newest good entries first; the entry of another status is left out.
+        Dim Recent As DataTable = B.DB_Get_Recent_50_With_SA()
+        Assert.Equal(New Long() {R4, R2, R1}, Recent.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("Ac_ID"))).ToArray)
+        Assert.Equal("PA" & T, CStr(Recent.Rows(1)("物料编码")))
+        Assert.Equal(4D, CDec(Recent.Rows(1)("出库")))
+        Assert.True(IsDBNull(Recent.Rows(1)("入库")))
+        Assert.Equal("仓管" & T, CStr(Recent.Rows(2)("仓管员")))
+
+        ' C6: by text (item code, record number) and by a date range, in date order.
+        Dim ByItem As DataTable = B.Get_Ac_Good_For_Warehouse("PA" & T, DateOption.不限)
+        Assert.Equal(New Long() {R1, R2}, ByItem.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("Ac_ID"))).ToArray)
+        Dim ByNo As DataTable = B.Get_Ac_Good_For_Warehouse("R4" & T, DateOption.不限)
+        Assert.Equal(New Long() {R4}, ByNo.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("Ac_ID"))).ToArray)
+        Dim March As DataTable = B.Get_Ac_Good_For_Warehouse(T, DateOption.自定义, #3/3/2026#, #3/31/2026#)
+        Assert.Equal(New Long() {R2}, March.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("Ac_ID"))).ToArray)
+    End Sub
+    <Fact>
+    Public Sub I5_part_stock_report_edits_are_saved_with_their_log_and_only_to_a_report_of_that_book_type()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("月报测试" & T, Bu_ID)
+        Dim Co As Company = LoadGroup(C)
+        Dim B As Bu = Co.GetBu(CLng(Bu_ID))
+        Dim NewItem = Function(Code As String) CInt(DC.Insert("Item", "Item,Item_Name", New Object() {Code & T, "名称" & Code}, "Item_ID"))
+        Dim IA As Integer = NewItem("MA"), IB As Integer = NewItem("MB"), IC As Integer = NewItem("MC")
+        Dim MR As Long = DC.Insert("WMRi", "Bu_ID,Ac_Type,Year,Month,Title,Deleted", New Object() {Bu_ID, CInt(Ac_Book_Type.零部件帐), 2026, 3, "旧" & T, False}, "MR_ID")
+        Dim LA As Long = DC.Insert("WMRi_Item", "MR_ID,Item_ID,IV_ID,Inv_lm,Inv_Qty", New Object() {MR, IA, IA, 5D, 5D}, "MRI_ID")
+        Dim LB As Long = DC.Insert("WMRi_Item", "MR_ID,Item_ID,IV_ID,Inv_lm,Inv_Qty", New Object() {MR, IB, IB, 1D, 1D}, "MRI_ID")
+
+        ' The lines as the editor shows them, each column with the field it stands for.
+        Dim Fields As New List(Of String)
+        Dim dt As DataTable = B.WMRi_Get_Month_Report_Part_For_Edit(MR, Fields)
+        Assert.Equal(dt.Columns.Count, Fields.Count)
+        Assert.Equal(New Long() {LA, LB}, dt.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("RowID"))).ToArray)
+        Assert.Equal("Inv_Qty", Fields(dt.Columns("结转数量").Ordinal))
+        Assert.Equal(5D, CDec(dt.Rows(0)("上月数量")))
+        Assert.Equal("", CStr(dt.Rows(0)("State")))
+
+        ' The editor's three kinds of change: a cell of line A, line B deleted, a line of item C added.
+        Dim Edits As New Edits
+        Dim Msg = Function(DML As String, RowID As Long, Content As Long, Field As String, FieldAlias As String)
+                      Return New t_EditMsg With {.f_ObID = 1, .f_DT = "WMRi_Item", .f_DML = DML, .f_IDCol = "MRI_ID", .f_IDVal = RowID, .f_SubIDCol = "MR_ID",
+                                                 .f_SubIDVal = MR, .f_ContentID = Content, .f_Field = Field, .f_FieldAlias = FieldAlias, .f_OLDValue = "5", .f_OPer = 1,
+                                                 .f_OPIP = "127.0.0.1", .f_OPPC = "PC"}
+                  End Function
+        dt.Rows(0)("结转数量") = 8D
+        dt.Rows(0)("备注") = "不存"
+        dt.Rows(0)("State") = "Update"
+        Edits.Add(Msg("Update", LA, IA, "Inv_Qty", "结转数量"))
+        Dim Deleted As New ArrayList From {LB}
+        Edits.Add(Msg("Delete", LB, IB, "", ""))
+        dt.Rows.RemoveAt(1)
+        Dim N As DataRow = dt.NewRow
+        N("RowID") = 0 : N("ID") = IC : N("IV_ID") = IC : N("上月数量") = 0 : N("本月采购数量") = 3D : N("结转数量") = 3D : N("备注") = "" : N("State") = "Insert"
+        dt.Rows.Add(N)
+        Edits.Add(Msg("Insert", 0, IC, "", ""))
+
+        ' A report of another book type is refused and nothing is written.
+        Assert.ThrowsAny(Of ApplicationException)(Sub() B.Update_MR(MR_Type.仓库库存月报_零件_仅数量, MR, "新" & T, dt, Deleted, Edits, Ac_Book_Type.成品帐))
+        Assert.Equal(2, CInt(DC.GetRow("Select Count(*) As N From WMRi_Item Where MR_ID=" & MR)("N")))
+
+        B.Update_MR(MR_Type.仓库库存月报_零件_仅数量, MR, "新" & T, dt, Deleted, Edits, Ac_Book_Type.零部件帐)
+        Assert.Equal("新" & T, CStr(DC.GetRow("Select Title From WMRi Where MR_ID=" & MR)("Title")))
+        Dim Lines As DataTable = DC.GetTable("Select * From WMRi_Item Where MR_ID=" & MR & " Order By MRI_ID", True)
+        Assert.Equal(2, Lines.Rows.Count)
+        ' Only the logged field of line A is written, not its other cells.
+        Assert.Equal(LA, CLng(Lines.Rows(0)("MRI_ID")))
+        Assert.Equal(8D, CDec(Lines.Rows(0)("Inv_Qty")))
+        Assert.Equal(5D, CDec(Lines.Rows(0)("Inv_lm")))
+        Assert.True(IsDBNull(Lines.Rows(0)("Remark")))
+        Assert.Equal(IC, CInt(Lines.Rows(1)("Item_ID")))
+        Assert.Equal(3D, CDec(Lines.Rows(1)("PurIn_Qty")))
+        Assert.Equal(3D, CDec(Lines.Rows(1)("Inv_Qty")))
+        Assert.Equal(CLng(Lines.Rows(1)("MRI_ID")), CLng(dt.Rows(1)("RowID")))
+        Assert.Equal("", CStr(dt.Rows(1)("State")))
+        Assert.Equal(3, CInt(DC.GetRow("Select Count(*) As N From EditMsg Where DT='WMRi_Item' And SubIDVal=" & MR)("N")))
+    End Sub
+
+    <Fact>
+    Public Sub I5_part_stock_figures_are_recalculated_month_by_month_from_the_parts_ledger()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("重算测试" & T, Bu_ID)
+        Dim Ac As String = "Ac_PartMR_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ac))
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,wujin,StartDate",
+                  New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), Ac, "Inv_PartMR_" & T, True, False, #1/1/2026#}, "Ac_Book_ID")
+        Dim Item As Integer = New Random().Next(100000, 900000)
+        Dim Row = Sub(D As Date, IO As Integer, Title As Integer, Q As Decimal, St As Integer)
+                      DC.Insert(Ac, "Ac_Date,Ac_IO,Ac_Title_ID,Item_ID,IV_ID,Ac_Quantity,Status_ID", New Object() {D, IO, Title, Item, Item, Q, St}, "Ac_ID")
+                  End Sub
+        Row(#1/1/2026#, 1, 800, 20D, 101)     ' stock taken when the book opened
+        Row(#2/3/2026#, 1, 801, 10D, 101)     ' arrival
+        Row(#2/9/2026#, -1, 657, 4D, 101)     ' issue
+        Row(#2/12/2026#, 1, 801, 3D, 102)     ' arrival held under another status
+        Row(#3/1/2026#, 1, 809, 5D, 101)      ' other receipt
+        Row(#3/2/2026#, 1, 801, 9D, 101)      ' another item's arrival
+        DC.ExecuteNonQuery("Update [" & Ac & "] Set Item_ID=" & (Item + 1) & " Where Ac_Quantity=9")
+        Dim B As Bu = LoadGroup(C).GetBu(CLng(Bu_ID))
+
+        Dim dt As DataTable = B.WMRi_Part_Generate_Item(Item, 2026, 2, 2026, 3)
+        Dim F = Function(R As Integer, Field As String) CDec(dt.Rows(R)(DC.TSL("WMRi_Item", Field)))
+        Assert.Equal(2, dt.Rows.Count)
+        Assert.Equal(New Integer() {2, 3}, New Integer() {CInt(dt.Rows(0)("月")), CInt(dt.Rows(1)("月"))})
+        ' February: 20 brought in, 10 arrived, 4 issued, 26 carried; 3 held under another status.
+        Assert.Equal(New Decimal() {20D, 10D, 10D, 0D, 4D, 26D, 10D, 4D, 0D, 3D},
+                     New String() {"Inv_lm", "In_Qty", "PurIn_Qty", "OtherIn_Qty", "Out_Qty", "Inv_Qty", "Y_IN", "Y_Out", "InvNG_LM", "InvNG_Qty"}.Select(Function(x) F(0, x)).ToArray)
+        ' March carries February's stock on; the year's totals go on adding up.
+        Assert.Equal(New Decimal() {26D, 5D, 0D, 5D, 0D, 31D, 15D, 4D, 3D, 3D},
+                     New String() {"Inv_lm", "In_Qty", "PurIn_Qty", "OtherIn_Qty", "Out_Qty", "Inv_Qty", "Y_IN", "Y_Out", "InvNG_LM", "InvNG_Qty"}.Select(Function(x) F(1, x)).ToArray)
+    End Sub
+    <Fact>
+    Public Sub Outside_warehouse_monthly_report_sums_each_versions_stock_and_movements_of_the_month()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("外库月报" & T, Bu_ID)
+        Dim Book_ID As Integer = NewOutsideBook(C, Bu_ID, T)
+        Dim W As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name", New Object() {C, "外库" & T}, "Warehouse_ID"))
+        Dim AW As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W, C, "外库" & T}, "AW_ID"))
+        DC.ExecuteNonQuery("Insert Into Bu_W_Ac (Ac_Book_ID, Warehouse_ID) Values (" & Book_ID & ", " & W & ")")
+        Dim PS As Integer = New Random().Next(100000, 900000)
+        Dim Row = Sub(D As Date, IO As Integer, Title As Integer, P As Integer, Q As Decimal, St As Integer)
+                      DC.Insert("Ac_SO_" & T, "Ac_Date,Ac_IO,Ac_Title_ID,Product_ID,PS_ID,Item_ID,IV_ID,Ac_Quantity,Status_ID",
+                                New Object() {D, IO, Title, P + 1, P, P + 2, P + 3, Q, St}, "Ac_ID")
+                  End Sub
+        Row(#1/1/2026#, 1, 800, PS, 50D, 101)     ' stock taken when the book opened
+        Row(#1/20/2026#, 1, 821, PS, 5D, 102)     ' a return held as not good
+        Row(#2/2/2026#, 1, 805, PS, 20D, 101)     ' replenished
+        Row(#2/3/2026#, 1, 809, PS, 4D, 101)      ' other receipt
+        Row(#2/5/2026#, -1, 802, PS, 30D, 101)    ' taken by the customer
+        Row(#2/6/2026#, -1, 811, PS, 2D, 101)     ' spare parts
+        Row(#2/7/2026#, -1, 817, PS, 1D, 102)     ' sent back under warranty
+        Row(#3/2/2026#, 1, 805, PS, 100D, 101)    ' next month
+        Row(#4/2/2026#, 1, 805, PS + 10, 9D, 101) ' a version with nothing before April
+        Dim B As Bu = LoadGroup(C).GetBu(CLng(Bu_ID))
+
+        Dim dt As DataTable = B.Generate_SO_WR(AW, New Ac_Book(CLng(Book_ID)), B, #2/15/2026#)
+        Assert.Equal(1, dt.Rows.Count)
+        Dim R As DataRow = dt.Rows(0)
+        Assert.Equal(New Integer() {PS + 1, PS, PS + 2, PS + 3}, New String() {"Product_ID", "PS_ID", "Item_ID", "IV_ID"}.Select(Function(x) CInt(R(x))).ToArray)
+        Dim Names() As String = {"上月库存", "上月不合格库存", "本月合格入库", "本月不合格入库", "其它入库", "配套出库", "备品出库", "卖售后",
+                                 "退工程变更", "退零公里退货", "退三包索赔", "其它出库", "本月合格结余", "本月不合格结余"}
+        Assert.Equal(New Decimal() {50D, 5D, 20D, 0D, 4D, 30D, 2D, 0D, 0D, 0D, 1D, 0D, 42D, 4D}, Names.Select(Function(x) CDec(R(x))).ToArray)
+        ' The saved report takes the version's keys from the row (frmGenerateSOMR.btnSave_Click).
+        Dim Item As New t_WMR_SO_Item
+        Item.FillObject_ByDataRow(R)
+        Assert.Equal(PS, CInt(Item.f_PS_ID))
+    End Sub
+    <Fact>
+    Public Sub Part_stock_by_place_and_lot_splits_what_is_left_in_new_packages_from_the_rest()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("库位测试" & T, Bu_ID)
+        Dim Inv As String = "ASP2_Inv_" & T, Box As String = "Box_Basic_" & T
+        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([ASI_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [IST_ID] int NULL, [Sub_IST_ID] int NULL, [Item_ID] int NULL, [IV_ID] int NULL, [LotID] bigint NULL, [Qty] decimal(19,4) NULL)")
+        DC.ExecuteNonQuery("Create Table [" & Box & "] ([SMLI_ID] bigint NOT NULL PRIMARY KEY, [LotID] bigint NULL, [Item_ID] int NULL, [IV_ID] int NULL, [Left_Qty] decimal(19,4) NULL, [Ist_ID] int NULL, [Sub_Ist_ID] int NULL)")
+        DC.Insert("Account_Storage_Part2_Definition", "Bu_ID,Table_Storage_Inv", New Object() {Bu_ID, Inv}, "Bu_ID")
+        DC.Insert("Bu_Part_Box_Definition", "Bu_ID,Bu_Part_Box_Basic", New Object() {Bu_ID, Box}, "Bu_ID")
+        Dim It As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_Spec2", New Object() {"S" & T, "零件" & T, "M6"}, "Item_ID"))
+        Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {It, "B"}, "IV_ID"))
+        Dim S As Integer = CInt(DC.Insert("Item_Storage", "Ist_Name,Bu_ID", New Object() {"A区", Bu_ID}, "Ist_ID"))
+        Dim SS As Integer = CInt(DC.Insert("Item_Storage_Sub", "Ist_ID,Ist_Name,Bu_ID", New Object() {S, "01", Bu_ID}, "Sub_Ist_ID"))
+        Dim L1 As Long = DC.Insert("Lot", "LotNo,LotDate,LotStatus_ID,IV_ID", New Object() {"L1" & T, #1/5/2026#, 101, IV}, "LotID")
+        Dim L2 As Long = DC.Insert("Lot", "LotNo,LotDate,LotStatus_ID,IV_ID", New Object() {"L2" & T, #1/3/2026#, 101, IV}, "LotID")
+        DC.Insert("LotPrint", "LotID,Printer_Name,PrintTime", New Object() {L1, "P", Now}, "LP_ID")
+        For Each R As Object() In New Object()() {New Object() {L1, 10D}, New Object() {L2, 6D}}
+            DC.Insert(Inv, "IST_ID,Sub_IST_ID,Item_ID,IV_ID,LotID,Qty", New Object() {S, SS, It, IV, R(0), R(1)}, "ASI_ID")
+        Next
+        ' Boxes of lot 1 hold 7 of its 10; lot 2's box holds more than the place has; an empty box counts nothing.
+        Dim No As Long = CLng(New Random().Next(1, 100000000)) * 10
+        For Each R As Object() In New Object()() {New Object() {L1, 4D}, New Object() {L1, 3D}, New Object() {L2, 8D}, New Object() {L1, 0D}}
+            No += 1
+            DC.ExecuteNonQuery("Insert Into [" & Box & "] (SMLI_ID, LotID, Item_ID, IV_ID, Left_Qty, Ist_ID, Sub_Ist_ID) Values (" & No & ", " & R(0) & ", " & It & ", " & IV & ", " & R(1) & ", " & S & ", " & SS & ")")
+        Next
+        Dim B As Bu = LoadGroup(C).GetBu(CLng(Bu_ID))
+
+        Dim dt As DataTable = B.Get_Part_Inv_IV_ID(IV)
+        Assert.Equal(New Long() {L2, L1}, dt.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("LotID"))).ToArray)
+        Assert.Equal(New Decimal() {6D, 8D, -2D}, New String() {"库存", "新包装库存", "旧包装库存"}.Select(Function(x) CDec(dt.Rows(0)(x))).ToArray)
+        Assert.Equal(New Decimal() {10D, 7D, 3D}, New String() {"库存", "新包装库存", "旧包装库存"}.Select(Function(x) CDec(dt.Rows(1)(x))).ToArray)
+        Assert.Equal("A区.01", CStr(dt.Rows(0)("单元")))
+        Assert.False(CBool(dt.Rows(0)("已打印")))
+        Assert.True(CBool(dt.Rows(1)("已打印")))
+
+        ' By place, the boxes count at most the stock there.
+        Dim ON_ As DataRow = B.Get_Part_Inv_Old_New().Select("IV_ID=" & IV).Single
+        Assert.Equal(New Decimal() {16D, 15D, 1D}, New String() {"库存", "新包装库存", "旧包装库存"}.Select(Function(x) CDec(ON_(x))).ToArray)
+
+        ' The parts a plan's bill of materials uses.
+        Dim PIV As Integer = IV + 1000000
+        Dim Abv As Integer = CInt(DC.Insert("Abomv", "Active,IV_ID", New Object() {True, PIV}, "Abv_ID"))
+        DC.Insert("Abom", "IV_ID,Item_ID,Abv_ID,Qty", New Object() {IV, It, Abv, 2D}, "AB_ID")
+        Dim MW As New t_MPI_WC
+        MW.f_IV_ID = PIV
+        Dim ByPlan As DataTable = B.Get_Part_Inv_MPIWC(MW)
+        Assert.Equal(1, ByPlan.Rows.Count)
+        Assert.Equal(New Decimal() {16D, 15D, 1D}, New String() {"库存", "新包装库存", "旧包装库存"}.Select(Function(x) CDec(ByPlan.Rows(0)(x))).ToArray)
+        MW.f_IV_ID = PIV + 1
+        Assert.Equal(0, B.Get_Part_Inv_MPIWC(MW).Rows.Count)
     End Sub
 End Class

@@ -29,7 +29,7 @@ Public Class ProductBomTests
     ''' Saves a new product of a new program in version A, with its material, through
     ''' Company.Product_New.
     ''' </summary>
-    Private Shared Function NewProduct() As Product
+    Private Shared Function NewProduct_ByCompany() As Product
         Dim P As New Product
         P.Program = NewProgram()
         P.Name = NewName("支架")
@@ -49,6 +49,34 @@ Public Class ProductBomTests
         M.WareHouse = NewWareHouse()
         M.Company_ID = 1
         Assert.True(Company.Product_New(P, M, 0))
+        Return P
+    End Function
+
+    ''' <summary>
+    ''' A product of a new program in version A as the database holds one (Item, Item_Version,
+    ''' Product with Current_PS, PS_Version), loaded through Product, whose parts-list table
+    ''' Product.CreatePS_Table makes.
+    ''' </summary>
+    Private Shared Function NewProduct() As Product
+        Dim Name As String = NewName("支架")
+        Dim Item_ID As Long = DC.Insert("Item", "Item,Item_Name,Item_Spec2,Item_Unit,Item_Type_ID,Company_ID",
+                                        New Object() {NewName("10-"), Name, "2mm", "pc", CInt(Item_Type.生产物料), 1}, "Item_ID")
+        Dim IV_ID As Long = DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {Item_ID, "A"}, "IV_ID")
+        DC.Update("Item", "IV_ID,Item_Version", New Object() {IV_ID, "A"}, "Item_ID", Item_ID)
+        Dim PID As Long = DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Item_ID,Use_Exist_Product,Abb",
+                                    New Object() {NewProgram().ID, Name, NewName("PN"), "A", Item_ID, False, "小" & Name}, "Product_ID")
+        Dim PS_ID As Long = DC.Insert("PS_Version", "Product_ID,PS_Version,IV_ID,PS_Table,PS_EffectiveDate,Active",
+                                      New Object() {PID, "A", IV_ID, "PS_" & PID & "_A", Today, True}, "PS_ID")
+        DC.Update("Product", "Current_PS", New Object() {PS_ID}, "Product_ID", PID)
+        Dim P As New Product(PID)
+        DC.Connection.Open()
+        Dim T As SqlClient.SqlTransaction = DC.Connection.BeginTransaction
+        Try
+            P.CreatePS_Table(T, P.CurrentVersion)
+            T.Commit()
+        Finally
+            DC.Connection.Close()
+        End Try
         Return P
     End Function
 
@@ -85,22 +113,32 @@ Public Class ProductBomTests
 
     ' B3
     <Fact>
-    Public Sub Product_New_saves_product_item_and_version_and_makes_a_parts_list_table_that_marks_changes()
-        Dim P As Product = NewProduct()
+    Public Sub Product_New_saves_product_item_and_version_and_makes_its_parts_list_table()
+        Dim P As Product = NewProduct_ByCompany()
         Dim M As Material = P.Material
         Assert.True(P.ID > 0 AndAlso M.ID > 0 AndAlso M.IV_ID > 0)
         Dim I As New t_Item(M.ID)
         Assert.Equal(M.IV_ID, I.f_IV_ID)
         Assert.Equal(M.Item, I.f_Item)
-        Dim tP As New t_Product(P.ID)
-        Assert.Equal(CInt(M.ID), tP.f_Item_ID)
+        Assert.Equal(CInt(M.ID), New t_Product(P.ID).f_Item_ID)
         Dim V As DataRow = DC.GetRow("Select PS_ID,IV_ID,PS_Table From PS_Version Where Product_ID=" & P.ID)
         Assert.Equal(CLng(M.IV_ID), CLng(V("IV_ID")))
         Assert.Equal("PS_" & P.ID & "_A", CStr(V("PS_Table")))
         Assert.True(DC.Check_Table_Exist(CStr(V("PS_Table"))))
-        ' A new BOM line marks the version as needing its BOM updated.
-        NewBomLine(CStr(V("PS_Table")), 0, M.IV_ID, NewPart("螺栓"), 2, 1)
-        Assert.True(CBool(DC.GetRow("Select Dirty From PS_Version Where PS_ID=" & V("PS_ID"))("Dirty")))
+    End Sub
+
+    ' B5: the parts-list table of a version
+    <Fact>
+    Public Sub A_versions_parts_list_table_marks_the_version_when_its_lines_change()
+        Dim P As Product = NewProduct()
+        Dim V As PS_Version = P.CurrentVersion
+        Assert.True(DC.Check_Table_Exist(V.PS_Table))
+        DC.Update("PS_Version", "Dirty", New Object() {False}, "PS_ID", V.ID)
+        Dim Line As Long = NewBomLine(V.PS_Table, 0, CInt(V.IV_ID), NewPart("螺栓"), 2, 1)
+        Assert.True(CBool(DC.GetRow("Select Dirty From PS_Version Where PS_ID=" & V.ID)("Dirty")))
+        DC.Update("PS_Version", "Dirty", New Object() {False}, "PS_ID", V.ID)
+        DC.ExecuteNonQuery("Delete From [" & V.PS_Table & "] Where ID=" & Line)
+        Assert.True(CBool(DC.GetRow("Select Dirty From PS_Version Where PS_ID=" & V.ID)("Dirty")))
     End Sub
 
     ' B4, B6
@@ -115,6 +153,8 @@ Public Class ProductBomTests
         Dim L As New Product(P.ID)
         Assert.Equal(P.Name, L.Name)
         Assert.Equal(P.Program.ID, L.Program.ID)
+        Assert.True(L.Program.Name.StartsWith("项目"))
+        L.LoadProduct_Versions()
         Assert.Equal(1, L.PS_Versions.Count)
         Assert.Equal("A", L.CurrentVersion.Version)
         Assert.Equal(P.Material.Item, L.Material.Item)
@@ -138,7 +178,7 @@ Public Class ProductBomTests
         Assert.NotEqual(CLng(P.CurrentVersion.IV_ID), NewIV)
         Assert.Equal(CInt(NewIV), New t_Item(L.ItemID).f_IV_ID)
         Assert.Equal("B", New t_Product(P.ID).f_Product_Version)
-        Dim Lines As DataTable = DC.GetTable("Select PIV_ID,CIV_ID,Quantity From [" & L.CurrentVersion.PS_Table & "]")
+        Dim Lines As DataTable = DC.GetTable("Select PIV_ID,CIV_ID,Quantity From [" & L.CurrentVersion.PS_Table & "] Where ParentRowID=0")
         Assert.Equal(1, Lines.Rows.Count)
         Assert.Equal(NewIV, CLng(Lines.Rows(0)("PIV_ID")))
         Assert.Equal(CLng(Bolt), CLng(Lines.Rows(0)("CIV_ID")))
@@ -148,12 +188,99 @@ Public Class ProductBomTests
     <Fact>
     Public Sub Ids_convert_to_items_and_names()
         Dim P As Product = NewProduct()
-        DC.Update("Product", "Abb", New Object() {"小支架"}, "Product_ID", P.ID)
-        Dim PS_ID As Integer = CInt(DC.GetRow("Select PS_ID From PS_Version Where Product_ID=" & P.ID)("PS_ID"))
-        Assert.Equal(CInt(P.Material.ID), Product.Convert_PS_2_Item(PS_ID))
-        Assert.Equal(P.Material.Item & " " & P.Material.Name & " 2mm", Company.Item_Convert_ID_To_Name(P.Material.ID))
-        Assert.Equal("小支架 A", Company.PS_Convert_ID_To_Name(PS_ID))
+        Dim PS_ID As Integer = CInt(P.CurrentVersion.ID)
+        Assert.Equal(CInt(P.ItemID), Product.Convert_PS_2_Item(PS_ID))
+        Assert.Equal(P.Material.Item & " " & P.Name & " 2mm", Company.Item_Convert_ID_To_Name(P.ItemID))
+        Assert.Equal(P.Abb & " A", Company.PS_Convert_ID_To_Name(PS_ID))
         Assert.Equal("", Company.PS_Convert_ID_To_Name(0))
+    End Sub
+
+    ' B8
+    <Fact>
+    Public Sub A_saved_facility_definition_reads_back_and_sets_find_and_drop_definitions_by_id()
+        Dim No As String = NewName("FD")
+        Dim FD As New FacilityDefinition
+        FD.FacilityDifinition = "冲床"
+        FD.FacilityDefinitionNo = No
+        FD.FacilityType = 3
+        FD.Usage = "冲压"
+        FD.Supplier = "某厂"
+        FD.Remark = "二号线"
+        FD.Save()
+        Dim dr As DataRow = DC.GetRow("Select Isnull(ID,0) As ID,Facility_Definition,Remark From FacilityDefinition Where Facility_Definition_No='" & No & "'")
+        Dim Again As New FacilityDefinition(dr)
+        Assert.Equal("冲床", Again.FacilityDifinition)
+        Assert.Equal("二号线", Again.Remark)
+
+        Dim S As New FacilityDefinitionSet
+        Dim A As New FacilityDefinition With {.ID = 11}
+        Dim B As New FacilityDefinition With {.ID = 12}
+        S.Add(A)
+        S.Add(B)
+        Assert.Same(B, S.GetItemByID(12))
+        Assert.Null(S.GetItemByID(13))
+        S.Remove(A)
+        Assert.Equal(1, S.Count)
+        Assert.Same(B, S(1))
+    End Sub
+
+    ' I6
+    <Fact>
+    Public Sub The_material_form_shows_a_material_and_gives_it_back_with_the_edits()
+        Dim Com_ID As Long = DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Company_Address", New Object() {NewName("公司"), "Co", "Addr"}, "Company_ID")
+        Dim W_ID As Long = 0
+        For i As Integer = 1 To 9
+            Dim id As Long = DC.Insert("Warehouse", "Warehouse_Name,Company_ID", New Object() {NewName("仓库"), Com_ID}, "Warehouse_ID")
+            If i = 1 Then W_ID = id
+        Next
+        Dim Bu_ID As Long = DC.Insert("Bu", "Bu_Name,Company_ID", New Object() {NewName("车间"), Com_ID}, "Bu_ID")
+        Dim Item_ID As Long = DC.Insert("Item", "Item,Item_Name,Item_Spec2,Item_Unit,Item_Remark,Warehouse_ID,Company_ID,Quality_Guarantee_Days",
+                                        New Object() {NewName("30-"), "垫片", "Φ8", "pc", "旧备注", W_ID, Com_ID, 90}, "Item_ID")
+        Dim IV_ID As Long = DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {Item_ID, "C"}, "IV_ID")
+        DC.Update("Item", "IV_ID", New Object() {IV_ID}, "Item_ID", Item_ID)
+
+        Dim OldCom As Company = ERP_RALDATEC.RALDATEC, OldBu As Bu = ERP_RALDATEC.theBu
+        Try
+            ERP_RALDATEC.RALDATEC = New Company(DC.GetRow("Select * From Company Where Company_ID=" & Com_ID))
+            ERP_RALDATEC.theBu = New Bu(ERP_RALDATEC.RALDATEC, DC.GetRow("Select * From Bu Where Bu_ID=" & Bu_ID), Nothing, Nothing, Nothing)
+            Dim M As New Material(IV_ID)
+            Dim f As New frmMaterial
+            f.JustModify = True
+            f.Editing_Material = M
+            Dim N As Material = f.ToMaterial()
+            Assert.Equal(M.Item, N.Item)
+            Assert.Equal("垫片", N.Name)
+            Assert.Equal("Φ8", N.Spec2)
+            Assert.Equal("C", N.Version)
+            Assert.Equal("旧备注", N.Remark)
+            Assert.Equal(90, N.QualityGuaranteeDays)
+            Assert.Equal(CInt(W_ID), N.WareHouse.ID)
+            Assert.Equal(CInt(Com_ID), N.Company_ID)
+            ' The code is the material's own: editing it is no repeat, a new material with it is.
+            Assert.False(M.CheckRepeat(M.Item))
+            Assert.True(Material.CheckExisted(M.Item))
+            f.Dispose()
+        Finally
+            ERP_RALDATEC.RALDATEC = OldCom
+            ERP_RALDATEC.theBu = OldBu
+        End Try
+    End Sub
+
+    ' B9
+    <Fact>
+    Public Sub A_workshops_equipment_prototypes_are_listed_with_workshop_and_type()
+        Dim Bu_ID As Long = DC.Insert("Bu", "Bu_Name,Company_ID", New Object() {NewName("车间"), 1}, "Bu_ID")
+        Dim FT As Long = DC.Insert("Facility_Type", "Facility_Type", New Object() {"冲床"}, "Facility_Type_ID")
+        Dim E As New t_P_Equip_Prototype
+        E.Fill_All(1, CInt(Bu_ID), "200T冲床", "闭式冲床", "JH21-200", "200吨", "", CInt(FT))
+        E.Insert()
+        Assert.True(E.IDValue > 0)
+        Dim B As New Bu(Nothing, DC.GetRow("Select * From Bu Where Bu_ID=" & Bu_ID), Nothing, Nothing, Nothing)
+        Dim dt As DataTable = t_P_Equip_Prototype.Get_Bu_Equip_ProtoType(B)
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal("200T冲床", CStr(dt.Rows(0)("设备通称")))
+        Assert.Equal("冲床", CStr(dt.Rows(0)("类型")))
+        Assert.Equal(B.Name, CStr(dt.Rows(0)("车间")))
     End Sub
 
     ' I1

@@ -46,7 +46,8 @@ Public Class SalesTests
         SV.f_S_Qty = Qty
         SV.f_S_Price = Price
         SV.f_S_TaxRate = 0.13D
-        SV.Recal_Value_By_Price()
+        SV.f_S_Value = Price * Qty
+        SV.f_S_ValuePlusTax = SV.f_S_Value * 1.13D
         SV.f_S_Invoice = 0
         SV.f_Checked = False
         SV.f_SV_Remark = Remark
@@ -94,11 +95,13 @@ Public Class SalesTests
         Dim B As Bu = NewBu("对账" & T)
         Dim Cu As Integer
         Dim CF As Integer = NewFacility("对账" & T, Cu)
-        Dim A As t_sale_value = NewSale(B, Cu, CF, 10, 5D, "甲" & T)
-        Dim Other As t_sale_value = NewSale(B, Cu, CF, 3, 5D, "乙" & T)
+        ' Remarks without digits, so that a number in the filter can only match an ID.
+        Dim W As String = New String(T.Select(Function(ch) If(Char.IsDigit(ch), ChrW(AscW("g"c) + AscW(ch) - AscW("0"c)), ch)).ToArray())
+        Dim A As t_sale_value = NewSale(B, Cu, CF, 10, 5D, "甲" & W)
+        Dim Other As t_sale_value = NewSale(B, Cu, CF, 3, 5D, "乙" & W)
 
         ' Every word of the filter must match; a number also matches the SV_ID.
-        Dim L As DataTable = t_sale_value._Sale_Get_Authorized_To_Be_Checked(B.ID, DateOption.不限, "甲" & T, Cu, CF)
+        Dim L As DataTable = t_sale_value._Sale_Get_Authorized_To_Be_Checked(B.ID, DateOption.不限, "甲" & W, Cu, CF)
         Assert.Equal(1, L.Rows.Count)
         Assert.Equal(CLng(A.IDValue), CLng(L.Rows(0)("SV_ID")))
         Assert.Equal(2, t_sale_value._Sale_Get_Authorized_To_Be_Checked(B.ID, DateOption.不限, "", Cu, CF).Rows.Count)
@@ -152,7 +155,7 @@ Public Class SalesTests
         t_sale_value.Check_Sale_Value(New List(Of Long) From {SV.IDValue})
         NewInvoice(B, SV, 4D)
 
-        Dim L As DataTable = t_sale_value._Sale_Get_Not_Complete_Invoiced(B, CF)
+        Dim L As DataTable = t_sale_value._Sale_Get_Not_Complete_Invoiced(B.ID, CF)
         Dim R() As DataRow = L.Select("SV_ID=" & SV.IDValue)
         Assert.Equal(1, R.Length)
     End Sub

@@ -434,17 +434,22 @@ Public Class t_Cu_Invoice
     ''' saves S_Real_Invoiced_Qty and S_Invoice: 0 none, 1 less than S_Qty, 2 all, 3 more.
     ''' </summary>
     Public Shared Sub sub_Update_SV_Invoice_Status(ByVal mop As Op, ByVal SV_ID As Long)
-        Dim SV As New t_sale_value(mop, SV_ID)
-        If SV.IDValue <= 0 Then Exit Sub
+        ' The records are read through mop (Op set, then filled), so rows written earlier in the same
+        ' transaction are seen.
+        Dim SV As New t_sale_value
+        SV.Op = mop
+        If Not SV.IDExistAndFill(SV_ID) Then Exit Sub
         Dim L As New t_SV_CII
         L.Op = mop
         Dim Qty As Decimal = 0
         Dim Any As Boolean = False
         For Each r As DataRow In L.SmartQuery("*", t_SV_CII.c_SV_ID, SV_ID).Rows
-            Dim Line As New t_CII(mop, CLng(DC.Isnull(r(t_SV_CII.c_CII_ID), 0)))
-            If Line.IDValue <= 0 Then Continue For
-            Dim Inv As New t_Cu_Invoice(mop, Line.f_CI_ID)
-            If Inv.IDValue <= 0 Then Continue For
+            Dim Line As New t_CII
+            Line.Op = mop
+            If Not Line.IDExistAndFill(CLng(DC.Isnull(r(t_SV_CII.c_CII_ID), 0))) Then Continue For
+            Dim Inv As New t_Cu_Invoice
+            Inv.Op = mop
+            If Not Inv.IDExistAndFill(Line.f_CI_ID) Then Continue For
             Qty += CDec(DC.Isnull(r(t_SV_CII.c_Qty), 0))
             Any = True
         Next

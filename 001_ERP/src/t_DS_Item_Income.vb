@@ -589,6 +589,7 @@ Public Partial Class t_DS_Item_Income
         Set(ByVal Value As Boolean)
             MyBase.SetValue(c_Income_Check_Result_Good, Value)
             NewDirtyCol(c_Income_Check_Result_Good)
+            Step_After_Check()
         End Set
     End Property
     Public Property f_Income_Check_Result_Good_Description() As String
@@ -607,6 +608,7 @@ Public Partial Class t_DS_Item_Income
         Set(ByVal Value As Boolean)
             MyBase.SetValue(c_Tech_NGReview_Need, Value)
             NewDirtyCol(c_Tech_NGReview_Need)
+            Step_After_Check()
         End Set
     End Property
     Public Property f_Tech_NGReview_Done() As Boolean
@@ -661,6 +663,7 @@ Public Partial Class t_DS_Item_Income
         Set(ByVal Value As Integer)
             MyBase.SetValue(c_Tech_NGReview_NG_Handle_Way, Value)
             NewDirtyCol(c_Tech_NGReview_NG_Handle_Way)
+            Step_After_Review()
         End Set
     End Property
     Public Property f_Tech_NGReview_NG_Handle_Way_Description() As String
@@ -1050,6 +1053,43 @@ Public Partial Class t_DS_Item_Income
                 Return "报废"
         End Select
         Return ""
+    End Function
+    ''' <summary>
+    ''' Moves an inspected delivery on as its verdict is recorded (frmII_IQC sets f_Income_Check_Result_Good
+    ''' and f_Tech_NGReview_Need): a failed one waits for the NG review (enReview_Need), a passed one to be
+    ''' put in stock (待入库). Only a delivery still between inspection and stock moves, and only before its
+    ''' NG review; with no verdict (neither pass nor fail) it stays where it is.
+    ''' </summary>
+    Private Sub Step_After_Check()
+        If Not f_Income_Check_Report_Commited OrElse f_Tech_NGReview_Done Then Exit Sub
+        If Not Before_Stock(t_DS_Item_Income_Status.enDII_Status.待检验, t_DS_Item_Income_Status.enDII_Status.enReview_Need, t_DS_Item_Income_Status.enDII_Status.待入库) Then Exit Sub
+        If f_Tech_NGReview_Need Then
+            DII_Status = t_DS_Item_Income_Status.enDII_Status.enReview_Need
+        ElseIf f_Income_Check_Result_Good Then
+            DII_Status = t_DS_Item_Income_Status.enDII_Status.待入库
+        End If
+    End Sub
+    ''' <summary>
+    ''' Moves a reviewed delivery on as the NG review's decision is recorded (frmII_NG_Review sets
+    ''' f_Tech_NGReview_NG_Handle_Way): accepted as is it waits to be put in stock (待入库), to rework it waits
+    ''' for the rework (DII_Rework); returned or scrapped it goes to neither and stays at the review step.
+    ''' A later decision on the same delivery replaces the earlier one while nothing of it is in stock or reworked.
+    ''' </summary>
+    Private Sub Step_After_Review()
+        If Not f_Tech_NGReview_Need OrElse f_DII_Reworked Then Exit Sub
+        If Not Before_Stock(t_DS_Item_Income_Status.enDII_Status.enReview_Need, t_DS_Item_Income_Status.enDII_Status.DII_Rework, t_DS_Item_Income_Status.enDII_Status.待入库) Then Exit Sub
+        Select Case f_Tech_NGReview_NG_Handle_Way
+            Case t_DS_Sample_Item_Income.NG_Handle.NG_Accept
+                DII_Status = t_DS_Item_Income_Status.enDII_Status.待入库
+            Case t_DS_Sample_Item_Income.NG_Handle.Rework
+                DII_Status = t_DS_Item_Income_Status.enDII_Status.DII_Rework
+            Case t_DS_Sample_Item_Income.NG_Handle.[Return], t_DS_Sample_Item_Income.NG_Handle.Scrap
+                DII_Status = t_DS_Item_Income_Status.enDII_Status.enReview_Need
+        End Select
+    End Sub
+    ''' <summary>The delivery is in one of the steps St and nothing of it is in stock yet.</summary>
+    Private Function Before_Stock(ParamArray St() As t_DS_Item_Income_Status.enDII_Status) As Boolean
+        Return Not f_Logis_Warehouse_Accept_Commited AndAlso Array.IndexOf(St, DII_Status) >= 0
     End Function
     ''' <summary>Who accepted the delivery for inspection and when, as one line.</summary>
     Public Function Get_Commit_To_Check_Info() As String

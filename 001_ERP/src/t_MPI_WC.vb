@@ -435,6 +435,8 @@ Public Partial Class t_MPI_WC
         ElseIf ISS.f_Ist_ID > 0 Then
             Place = New t_Item_Storage(CLng(ISS.f_Ist_ID)).Get_Full_Name
         End If
+        ' What a rolled-back call must give back: the sheet and line stay new when this call made them.
+        Dim SH_New As Boolean = SH.IDValue <= 0, ISS_New As Boolean = ISS.IDValue <= 0, MIS_ID As Long = ISS.f_MIS_ID
         Dim mop As Op = Nothing
         Try
             mop = New Op(0, "op_Warehouse_Iss_To_MPI_Wc", False, False, "")
@@ -454,6 +456,10 @@ Public Partial Class t_MPI_WC
             Return mop
         Catch ex As Exception
             Op.AfterFail(mop)
+            ' The inserts were undone: the next call on the same sheet or line must insert them again.
+            If SH_New Then SH.IDValue = 0
+            If ISS_New Then ISS.IDValue = 0
+            ISS.f_MIS_ID = MIS_ID
             Return Nothing
         End Try
     End Function

@@ -189,7 +189,7 @@ Public Class t_P_Equip_Prototype
     ''' Names and values are paired by position. If the arrays differ in length, this throws before
     ''' any value is set.
     ''' </summary>
-    Public Sub SetValue(ByVal F() As en_P_Equip_ProtoType, ByVal FV() As Object)
+    Public Overloads Sub SetValue(ByVal F() As en_P_Equip_ProtoType, ByVal FV() As Object)
         If F.GetLength(0) <> FV.GetLength(0) Then Throw New Exception("赋值列个数与值个数不等。")
         Try
             For i = 0 To F.GetLength(0) - 1

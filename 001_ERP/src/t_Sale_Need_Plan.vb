@@ -511,7 +511,7 @@ Public Class t_Sale_Need_Plan
     ''' Assigns values pair by pair, in array order, through the base SetValue. Mismatched array
     ''' lengths throw before anything is assigned.
     ''' </summary>
-    Public Sub SetValue(F() As en_Sale_Need_Plan, FV() As Object)
+    Public Overloads Sub SetValue(F() As en_Sale_Need_Plan, FV() As Object)
         If F.GetLength(0) <> FV.GetLength(0) Then
             Throw New Exception("赋值列个数与值个数不等。")
         End If

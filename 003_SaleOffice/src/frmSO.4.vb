@@ -93,7 +93,7 @@ Partial Public Class frmSO
         If CI_ID <= 0 Then Exit Sub
         ' View permission is checked against ERP.theBu, not iBu; without it the three detail grids
         ' keep what they showed before.
-        If Not SHB.Check_Permit(en_Fun.SO_Invoice_View, ERP.theBu, "", 0, 0, False) Then Exit Sub
+        If Not SHB.Check_Permit(en_Fun.SO_Invoice_View, ERP.ERP_RALDATEC.theBu, "", 0, 0, False) Then Exit Sub
         Dim iInv As New t_Cu_Invoice(CI_ID), Data As DataTable
         Data = iInv._Sale_Invoice_Get_Detail()
         dgvCII.DataSource = Data

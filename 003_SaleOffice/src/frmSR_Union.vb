@@ -16,7 +16,7 @@ Public Class frmSR_Union
     ''' </summary>
     Dim SaleReport As t_Sale_Report.SaleReportType = t_Sale_Report.SaleReportType.AW
     '
-    Dim iBu As Bu = ERP.theBu
+    Dim iBu As Bu = ERP.ERP_RALDATEC.theBu
     '
     Dim DicMonthPage As New Dictionary(Of Date, C1.Win.C1Command.C1DockingTabPage)
     ''' <summary>
@@ -33,8 +33,8 @@ Public Class frmSR_Union
     Public Sub New()
         InitializeComponent()
 
-        Me.tssRole.Text = ERP.theRole.Department.Name & "." & ERP.theRole.HR_Name
-        Me.tssCompany.Text = ERP.SHB.ChineseName
+        Me.tssRole.Text = ERP.ERP_RALDATEC.theRole.Department.Name & "." & ERP.ERP_RALDATEC.theRole.HR_Name
+        Me.tssCompany.Text = ERP.ERP_RALDATEC.SHB.ChineseName
         Me.tssServer.Text = ""
         Me.lblSum.Text = ""
         Me.tssCompareShowInfo.Text = ""

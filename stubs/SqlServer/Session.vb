@@ -287,8 +287,13 @@ Public Class Session
         Dim words = Names.Words(tsql)
         Names.Learn(tsql, words)
         Dim pgsql As String
+        Dim written As New HashSet(Of String)
         Try
-            pgsql = Translator.Translate(tsql)
+            pgsql = Translator.Translate(tsql, written)
+            ' A result column the batch's SELECT names keeps the case written there.
+            For Each n In written
+                words(n.ToLowerInvariant()) = n
+            Next
         Catch ex As Exception
             Log("translation failed: " & ex.Message & vbLf & "  in: " & tsql)
             w.Error(102, 1, 15, "Incorrect syntax: " & ex.Message)

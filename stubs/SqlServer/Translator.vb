@@ -58,6 +58,14 @@ Public Class Translator
     ''' no effect here (SET NOCOUNT, SET IDENTITY_INSERT, PRINT) is left out.
     ''' </summary>
     Public Shared Function Translate(tsql As String) As String
+        Return Translate(tsql, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Translates a batch and adds to Written the result column names its own SELECTs write (alias or
+    ''' column), in the case they are written, so that the session names those columns so.
+    ''' </summary>
+    Public Shared Function Translate(tsql As String, Written As HashSet(Of String)) As String
         If String.IsNullOrWhiteSpace(tsql) Then Return ""
         Dim Parser As New TSql160Parser(True)
         Dim Errors As IList(Of ParseError) = Nothing
@@ -77,6 +85,13 @@ Public Class Translator
                 If S <> "" Then Out.Add(S)
             Next
         Next
+        If Written IsNot Nothing Then
+            For Each Q As QuerySpecification In T.TopLevel
+                For Each N As String In T.OutputNamesOf(Q).Values
+                    Written.Add(N)
+                Next
+            Next
+        End If
         Return String.Join(";" & vbLf, Out)
     End Function
 

@@ -1,0 +1,647 @@
+Imports System.Data
+Imports DataControl
+Imports ERP
+Imports Xunit
+Imports Cs = ERP.t_DS_Item_Income_Case.enWSS_Case
+Imports St = ERP.t_DS_Item_Income_Status.enDII_Status
+Imports LE = ERP.t_Bu_Part_Box_Definition.Label_Err
+Imports Inc = ERP.t_DS_Item_Income
+Imports BF = ERP.DI_Box.en_Supplier_Manu_Lot_Item
+
+''' <summary>
+''' Incoming goods (issue 11): lots, deliveries, inspection, put-away, holds, moves, adjustments and
+''' issues, through the Logistics forms where they build and otherwise through the ERP classes as the
+''' forms call them, on a unit, item, places and boxes each test makes in the stand-in database.
+''' </summary>
+Public Class IncomingGoodsTests
+
+    Private Shared ReadOnly Rnd As New Random()
+
+    Private Class Unit
+        Public Bu As Integer, Item As Integer, IV As Integer, Ledger As String
+        Public Def As t_Bu_Part_Box_Definition
+        Public S2 As t_Account_Storage_Part2_Definition
+        Public A As t_Item_Storage, A1 As t_Item_Storage_Sub, B As t_Item_Storage
+    End Class
+
+    ''' <summary>A unit with its box and storage definitions, an item, places A (with sub-place A1) and B, and a signed-in user.</summary>
+    Private Shared Function NewUnit(Optional ByVal WithBook As Boolean = True) As Unit
+        DC.Ini(True)
+        Dim U As New Unit With {.Bu = Rnd.Next(1000000, 2000000000)}
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = Rnd.Next(100000, 900000), .HR_Name = "测试" & U.Bu}
+        ' The unit's definitions name the plain stock tables (columns and tables share their names).
+        Dim Boxes As String = "Bu_Part_Box_Basic,Bu_Part_Box_Middle,Bu_Part_Box_Top,Bu_Part_Box_Basic_IO,Bu_Part_Box_Middle_IO,Bu_Part_Box_Top_IO"
+        DC.Insert("Bu_Part_Box_Definition", "Bu_ID," & Boxes, New Object() {U.Bu}.Concat(Boxes.Split(","c)).ToArray, "")
+        DC.Insert("Account_Storage_Part2_Definition", "Bu_ID,Table_Storage_Inv,Table_Storage_Account", New Object() {U.Bu, "Account_Storage_Part2_Inv", "Account_Storage_Part2_IO"}, "")
+        U.Def = New t_Bu_Part_Box_Definition(CLng(U.Bu))
+        U.S2 = New t_Account_Storage_Part2_Definition(CLng(U.Bu))
+        U.Item = CInt(DC.Insert("Item", "Item,Item_Name,Item_Spec2,Item_DrawNo,Item_Unit", New Object() {"P" & U.Bu, "垫片", "M8", "D" & U.Bu, "个"}, "Item_ID"))
+        U.IV = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {U.Item, "A"}, "IV_ID"))
+        U.A = New t_Item_Storage With {.f_Ist_Name = "A区", .f_Ist_No = "A01", .f_Bu_ID = U.Bu, .f_Ac_Type = 1}
+        U.A.Insert()
+        U.A1 = New t_Item_Storage_Sub With {.f_Ist_Name = "1层", .f_Ist_ID = CInt(U.A.IDValue), .f_Bu_ID = U.Bu}
+        U.A1.Insert()
+        U.B = New t_Item_Storage With {.f_Ist_Name = "B区", .f_Ist_No = "B01", .f_Bu_ID = U.Bu, .f_Ac_Type = 1}
+        U.B.Insert()
+        If WithBook Then AddBook(U)
+        Return U
+    End Function
+
+    ''' <summary>The unit's parts book: a ledger table made by Ac_Book's script, registered in Bu_Ac.</summary>
+    Private Shared Sub AddBook(ByVal U As Unit)
+        U.Ledger = "Ac_Part_T" & U.Bu
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", U.Ledger))
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Active", New Object() {U.Bu, 1, "零部件", CInt(Ac_Book_Type.零部件帐), U.Ledger, True}, "Ac_Book_ID")
+    End Sub
+
+    ''' <summary>A lot with one package per quantity (op_Insert_Supplier_Manu_Lot); its packages' IDs in label order.</summary>
+    Private Shared Function NewLot(ByVal U As Unit, ByVal Way As Cs, ByVal WC As t_P_WC, ByVal ParamArray Qtys() As Decimal) As List(Of Long)
+        Dim P As New List(Of Tuple(Of Integer, Decimal))
+        For Each q In Qtys
+            P.Add(New Tuple(Of Integer, Decimal)(1, q))
+        Next
+        Dim O As Op = t_Supplier_Manu_Lot.op_Insert_Supplier_Manu_Lot(Way, U.Item, U.IV, "M" & U.Bu, Today, t_Item_Box_Style.enBox_Style.标准箱, 0, 0, 0, 0, "箱",
+                                                                     Qtys.Sum(), Qtys.Length, P, "", WC)
+        Assert.NotNull(O)
+        Return DC.Column_To_ListOfLong(DC.GetTable("Select SMLI_ID From Supplier_Manu_Lot_Item Where SML_ID=" & CLng(O.OP_Result) & " Order By No", True), "SMLI_ID")
+    End Function
+
+    Private Class Delivery
+        Public DII As Long, Top As t_Supplier_Manu_Top_Box, Pk As List(Of Long)
+        Public Function Line(ByVal Col As String, ByVal ID As Long) As t_DS_Item_Income_Item
+            Return New t_DS_Item_Income_Item(DC.GetRow("Select * From DS_Item_Income_Item Where DII_ID=" & DII & " And " & Col & "=" & ID & " Order By DIII_ID"))
+        End Function
+    End Class
+
+    ''' <summary>A supplier delivery (op_Insert_Supplier_Income_Box) of packages Qtys, the first InPallet on one pallet.</summary>
+    Private Shared Function NewDelivery(ByVal U As Unit, ByVal InPallet As Integer, ByVal ParamArray Qtys() As Decimal) As Delivery
+        Dim D As New Delivery With {.Pk = NewLot(U, Cs.Supplier, Nothing, Qtys)}
+        Dim Tops As New List(Of Long)
+        If InPallet > 0 Then
+            D.Top = New t_Supplier_Manu_Top_Box With {.f_Item_ID = U.Item, .f_IV_ID = U.IV, .f_No = 1, .f_Box_Name = "托盘", .f_IQty = Qtys.Take(InPallet).Sum()}
+            D.Top.Insert()
+            For i = 0 To InPallet - 1
+                DC.Update("Supplier_Manu_Lot_Item", "SMT_ID", New Object() {D.Top.IDValue}, "SMLI_ID", D.Pk(i))
+            Next
+            Tops.Add(D.Top.IDValue)
+        End If
+        D.DII = Inc.op_Insert_Supplier_Income_Box(1, U.Bu, 0, U.Item, U.IV, Today, "L" & U.Bu, "M" & U.Bu, "箱", "个", Qtys.Length, Qtys.Sum(),
+                                                              D.Pk, New List(Of Long), Tops, "", Cs.Supplier, "供方" & U.Bu,
+                                                              Nothing, Nothing, Nothing, Nothing)
+        Assert.True(D.DII > 0)
+        If D.Top IsNot Nothing Then D.Top = New t_Supplier_Manu_Top_Box(D.Top.IDValue)
+        Return D
+    End Function
+
+    ''' <summary>A delivery whose pallet (all its packages) is put into stock at A / A1, as frmToWarehouse books a located row.</summary>
+    Private Shared Function Stocked(ByVal U As Unit, ByVal ParamArray Qtys() As Decimal) As Delivery
+        Dim D = NewDelivery(U, Qtys.Length, Qtys)
+        Assert.NotNull(Inc.op_Logis_Send_To_Warehouse(Nothing, D.Line("SMLI_ID", 0), CInt(U.A.IDValue), CInt(U.A1.IDValue)))
+        Return D
+    End Function
+
+    Private Shared Function Pkg(ByVal ID As Long) As t_Supplier_Manu_Lot_Item
+        Return New t_Supplier_Manu_Lot_Item(ID)
+    End Function
+
+    ''' <summary>The unit's storage-area stock of the item's lot at a place.</summary>
+    Private Shared Function Stock(ByVal U As Unit, ByVal Ist As Long, ByVal SubIst As Long, ByVal LotID As Long) As Decimal
+        Dim P As New t_Account_Storage_Part2_Inv With {.f_IST_ID = CInt(Ist), .f_Sub_IST_ID = CInt(SubIst), .f_IV_ID = U.IV, .f_LotID = LotID}
+        Return t_Account_Storage_Part2_Inv.Get_Ist_Lot_Inv(U.S2, P)
+    End Function
+
+    Private Shared Function Count(ByVal Sql As String) As Integer
+        Return CInt(DC.GetRow("Select Count(*) As N From " & Sql)("N"))
+    End Function
+
+    ''' <summary>The unit as the program holds it (Bu with its definitions, from the definitions' own loaders).</summary>
+    Private Shared Function BuOf(ByVal U As Unit) As Bu
+        Dim dt As New DataTable
+        dt.Columns.Add("Bu_ID", GetType(Integer))
+        dt.Columns.Add("Bu_Name", GetType(String))
+        dt.Rows.Add(U.Bu, "车间" & U.Bu)
+        Return New Bu(Nothing, dt.Rows(0), Nothing, t_Account_Storage_Part2_Definition.LoadAll(), t_Bu_Part_Box_Definition.LoadAll())
+    End Function
+
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+
+    Private Shared Function Ctl(ByVal F As Object, ByVal Name As String) As Object
+        Return F.GetType().GetProperty(Name, Flags).GetValue(F)
+    End Function
+
+    ''' <summary>Runs the form's handler Name as its control would.</summary>
+    Private Shared Sub Raise(ByVal F As Object, ByVal Name As String, Optional ByVal E As EventArgs = Nothing)
+        F.GetType().GetMethod(Name, Flags).Invoke(F, New Object() {F, If(E, EventArgs.Empty)})
+    End Sub
+
+    ''' <summary>A scanner's keystrokes (the text, then Enter) into the form's KeyPress handler Name.</summary>
+    Private Shared Sub Scan(ByVal F As Object, ByVal Name As String, ByVal Text As String)
+        For Each c As Char In Text & ChrW(13)
+            Raise(F, Name, New Windows.Forms.KeyPressEventArgs(c))
+        Next
+    End Sub
+
+#Region "New lots and deliveries (E5, frmInFromWc_PrintLabel; A4)"
+
+    <Fact>
+    Public Sub E5_a_line_return_lot_gets_numbered_labelled_packages_and_a_delivery_waiting_for_stock()
+        Dim U = NewUnit()
+        Dim WC As New t_P_WC With {.f_WC_Name = "线" & U.Bu, .f_Bu_ID = U.Bu}
+        WC.Insert()
+        Dim Pk = NewLot(U, Cs.生产线退回, WC, 5D, 5D, 3D)
+
+        Assert.Equal(New Decimal() {5D, 5D, 3D}, Pk.Select(Function(x) Pkg(x).f_IQty).ToArray)
+        ' Each package's label names it again.
+        Assert.Equal(Pk(2), RaldatecBarcode.DeCode_Supplier_Manu_Lot_Package(Pkg(Pk(2)).f_Code).f_SMLI_ID)
+
+        Dim DII As Long = Inc.op_Insert_Supplier_Income_Box(1, U.Bu, 0, U.Item, U.IV, Today, "L" & U.Bu, "M" & U.Bu, "箱", "个", 3, 13D, Pk,
+                                                                         New List(Of Long), New List(Of Long), "退回", Cs.生产线退回,
+                                                                         Nothing, Nothing, Nothing, WC, Nothing)
+        Dim D As New t_DS_Item_Income(DII)
+        Assert.Equal(St.待入库, D.DII_Status)
+        Assert.Equal("线" & U.Bu, D.f_Supplier_Name)
+        Assert.Equal(3, Inc.dtGetProcessingDII_ToWarehouse_Return_Boxes.Select("DII_ID=" & DII).Length)
+        Assert.Equal(DII, Pkg(Pk(0)).f_DII_ID)
+    End Sub
+
+    <Fact>
+    Public Sub A_lot_or_delivery_that_does_not_add_up_stores_nothing()
+        Dim U = NewUnit()
+        ' Packages 2 x 5 + 3 = 13, not 14: refused.
+        Dim P As New List(Of Tuple(Of Integer, Decimal)) From {New Tuple(Of Integer, Decimal)(2, 5D), New Tuple(Of Integer, Decimal)(1, 3D)}
+        Assert.Null(t_Supplier_Manu_Lot.op_Insert_Supplier_Manu_Lot(Cs.Supplier, U.Item, U.IV, "X" & U.Bu, Today,
+                                                                    t_Item_Box_Style.enBox_Style.标准箱, 0, 0, 0, 0, "箱", 14D, 3, P, "", Nothing))
+        Assert.Equal(0, Count("Supplier_Manu_Lot Where ManuLot='X" & U.Bu & "'"))
+
+        ' A delivery naming a package that does not exist is not stored, nor are its other packages tied to it.
+        Dim Pk = NewLot(U, Cs.Supplier, Nothing, 4D)
+        Dim Bad As New List(Of Long) From {Pk(0), Pk(0) + 100000000}
+        Assert.Equal(0L, Inc.op_Insert_Supplier_Income_Box(1, U.Bu, 0, U.Item, U.IV, Today, "BAD" & U.Bu, "", "箱", "个", 2, 8D, Bad,
+                                                                         Nothing, Nothing, "", Cs.Supplier, Nothing, Nothing, Nothing, Nothing, Nothing))
+        Assert.Equal(0, Count("DS_Item_Income Where DII_LotNo='BAD" & U.Bu & "'"))
+        Assert.Equal(0L, Pkg(Pk(0)).f_DII_ID)
+
+        ' A supplier's delivery waits for the receiving point and is named after the supplier.
+        Dim S As Long = DC.Insert("Supplier", "Name,BriefName,DeputyService,Hide", New Object() {"供方" & U.Bu, "供", 0, False}, "Supplier_ID")
+        Dim Ok As Long = Inc.op_Insert_Supplier_Income_Box(1, U.Bu, CInt(S), U.Item, U.IV, Today, "OK" & U.Bu, "", "箱", "个", 1, 4D, Pk,
+                                                                        Nothing, Nothing, "", Cs.Supplier, Nothing, Nothing, Nothing, Nothing, Nothing)
+        Dim D As New t_DS_Item_Income(Ok)
+        Assert.Equal(St.waitIncomeN, D.DII_Status)
+        Assert.Equal("供方" & U.Bu, D.f_Supplier_Name)
+        Assert.Equal(1D, D.f_DII_Package_Qty)
+    End Sub
+#End Region
+
+#Region "Delivery lists and steps (A2, A7, A8, A12)"
+
+    ''' <summary>A supplier delivery sent Days ago with a shipping note of the carrier.</summary>
+    Private Shared Function Sent(ByVal U As Unit, ByVal Days As Integer) As t_DS_Item_Income
+        Dim M As New t_DS_Item_Income_Manifest With {.f_DSIM_No = "SN" & U.Bu, .f_Logis_Company = "快运" & U.Bu, .f_Logis_Hours = 48, .f_Logis_Send_Time = Now.AddDays(-Days)}
+        M.Insert()
+        Dim D As New t_DS_Item_Income With {.f_Bu_ID = U.Bu, .f_Company_ID = 1, .f_Supplier_Name = "供方" & U.Bu, .f_Item_ID = U.Item, .f_IV_ID = U.IV,
+                                            .f_DII_Qty = 30, .f_DII_Date = Today.AddDays(-Days), .f_DII_LotNo = "L" & U.Bu, .f_DSIM_ID = M.IDValue,
+                                            .f_DII_Commited_BySupplier = True}
+        D.WSS_Case = Cs.Supplier
+        D.DII_Status = St.waitIncomeN
+        D.Insert()
+        Return D
+    End Function
+
+    <Fact>
+    Public Sub A2_A7_deliveries_on_the_way_are_listed_with_their_carrier_and_leave_the_list_once_handed_to_inspection()
+        Dim U = NewUnit()
+        Dim Fresh = Sent(U, 1), Old = Sent(U, 70)
+
+        Dim R = Inc.dtGetProcessingDII_SupplierOnWay.Select("DII_ID=" & Fresh.IDValue)
+        Assert.Single(R)
+        Assert.Equal("快运" & U.Bu, CStr(R(0)("物流公司")))
+        Assert.Equal(48, CInt(R(0)("需用时")))
+        ' frmExe_Logistics warns of what is more than 60 days on the way.
+        Dim Late = DC.Column_To_ListOfLong(Inc.dtGetProcessingDII_SupplierOnWay_Expire(60), "DII_ID")
+        Assert.Contains(Old.IDValue, Late)
+        Assert.DoesNotContain(Fresh.IDValue, Late)
+
+        ' 报检 (frmExe_Logistics): the selected deliveries go to inspection.
+        Inc.op_Commit_To_Change_Next_ToDo(New List(Of Long) From {Fresh.IDValue}, St.待检验)
+        Assert.Equal(1, Inc.dtGetProcessingDII_IQC(Fresh.IDValue).Rows.Count)
+        Assert.Empty(Inc.dtGetProcessingDII_SupplierOnWay.Select("DII_ID=" & Fresh.IDValue))
+        Assert.Equal(0, Inc.dtGetProcessingDII_IQC(Old.IDValue).Rows.Count)
+
+        ' A delivery label names its delivery; other text names none.
+        Assert.Equal(Fresh.IDValue, Inc.Get_DII_From_Barcode(RaldatecBarcode.Code_DII_Package_V1(Fresh, 2)))
+        Assert.Equal(0L, Inc.Get_DII_From_Barcode("垫片"))
+    End Sub
+
+    <Fact>
+    Public Sub A12_a_filter_needs_every_word_and_a_number_also_finds_the_delivery_by_its_ID()
+        Dim U = NewUnit()
+        Dim D = Sent(U, 1)
+        Dim Ids = Function(F As String) DC.Column_To_ListOfLong(Inc.dtGetProcessingDII_Supplier(F), "DII_ID")
+        Assert.Contains(D.IDValue, Ids("垫片 P" & U.Bu))
+        Assert.DoesNotContain(D.IDValue, Ids("垫片 无此词"))
+        Assert.Contains(D.IDValue, Ids(CStr(D.IDValue)))
+        ' By role and period (frmLogisIncomeManage / frmExe_Logistics): the receiving point sees it within the last week.
+        Dim ByRole = Inc.dtLoadProcessingDII_ArriveDate(New List(Of Cs) From {Cs.Supplier}, Inc.Logis_Role.Logistics, DateOption.近一周, "P" & U.Bu)
+        Assert.Contains(D.IDValue, DC.Column_To_ListOfLong(ByRole, "DII_ID"))
+    End Sub
+
+    <Fact>
+    Public Sub A8_deleting_a_logistics_registered_delivery_marks_it_deleted_by_the_user_and_drops_its_boxes()
+        Dim U = NewUnit()
+        Dim D = NewDelivery(U, 0, 4D, 6D)
+        Dim X As New t_DS_Item_Income(D.DII)
+        X.op_DSII_Insert_Logis_Initiate_Delete()
+
+        Dim Y As New t_DS_Item_Income(D.DII)
+        Assert.True(Y.f_Deleted)
+        Assert.Equal(ERP_RALDATEC.theRole.HR_ID, Y.f_Deleted_By_Who)
+        Assert.Equal(0, Count("DS_Item_Income_Item Where DII_ID=" & D.DII))
+        Assert.Equal(0, Inc.dtGetProcessingDII(D.DII).Rows.Count)
+        Assert.Equal(1, Inc.dtGetDII(D.DII).Rows.Count)
+    End Sub
+#End Region
+
+#Region "Inspection and NG review (C1, C2)"
+
+    ''' <summary>A supplier delivery handed to inspection.</summary>
+    Private Shared Function ToInspect(ByVal U As Unit) As t_DS_Item_Income
+        Dim D = Sent(U, 1)
+        Inc.op_Commit_To_Change_Next_ToDo(New List(Of Long) From {D.IDValue}, St.待检验)
+        Return New t_DS_Item_Income(D.IDValue)
+    End Function
+
+    ''' <summary>frmII_IQC's OK with the sample quantity and verdict given.</summary>
+    Private Shared Sub Inspect(ByVal D As t_DS_Item_Income, ByVal Pass As Boolean)
+        Using F As New Logistics.frmII_IQC(D)
+            Ctl(F, "txtSampleQty").Text = "5"
+            Ctl(F, If(Pass, "rbPass", "rbFail")).Checked = True
+            Raise(F, "btnOk_Click")
+            Assert.Equal(Windows.Forms.DialogResult.OK, F.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub C1_C2_an_inspection_and_the_NG_review_are_recorded_with_who_did_them()
+        Dim U = NewUnit()
+        Dim Good = ToInspect(U), Bad = ToInspect(U)
+        Inspect(Good, True)
+        Inspect(Bad, False)
+        Dim G As New t_DS_Item_Income(Good.IDValue), B As New t_DS_Item_Income(Bad.IDValue)
+        Assert.True(G.f_Income_Check_Report_Commited)
+        Assert.Equal(ERP_RALDATEC.theRole.HR_ID, G.f_Income_Check_Report_Commited_By_Who)
+        Assert.Equal(CInt(enuDegree.Standard), G.f_DIS_ID)
+        Assert.True(G.f_Income_Check_Result_Good)
+        Assert.Equal(CInt(enuDegree.Unacceptable_NG_Outside_Order), B.f_DIS_ID)
+        Assert.True(B.f_Tech_NGReview_Need)
+
+        ' 不合格评审: rework.
+        Using F As New Logistics.frmII_NG_Review(B)
+            Ctl(F, "rbRework").Checked = True
+            Raise(F, "btnOk_Click")
+            Assert.Equal(Windows.Forms.DialogResult.OK, F.DialogResult)
+        End Using
+        Dim R As New t_DS_Item_Income(Bad.IDValue)
+        Assert.True(R.f_Tech_NGReview_Done)
+        Assert.Equal(ERP_RALDATEC.theRole.HR_ID, R.f_Tech_NGReview_Done_By_Who)
+        Assert.Equal(4, R.f_DIS_ID)
+        Assert.True(R.f_DII_Rework_Require)
+        Assert.Equal(2, R.f_Tech_NGReview_NG_Handle_Way)
+    End Sub
+
+    <Fact>
+    Public Sub C1_an_inspected_delivery_moves_on_to_put_away_or_to_the_NG_review()
+        Dim U = NewUnit()
+        Dim Good = ToInspect(U), Bad = ToInspect(U)
+        Inspect(Good, True)
+        Inspect(Bad, False)
+        ' It leaves the inspection list (frmExe_IQC) ...
+        Assert.Equal(0, Inc.dtGetProcessingDII_IQC(Good.IDValue).Rows.Count)
+        Assert.Equal(0, Inc.dtGetProcessingDII_IQC(Bad.IDValue).Rows.Count)
+        ' ... the failed one waits for the NG review (frmExe_Audit_NG), the good one for put-away (frmToWarehouse loads only these).
+        Assert.Contains(Bad.IDValue, DC.Column_To_ListOfLong(Inc.dtLoadProcessingDII_State(St.enReview_Need, DateOption.enAll, "P" & U.Bu), "DII_ID"))
+        Assert.Contains(Good.IDValue, DC.Column_To_ListOfLong(Inc.dtGetProcessingDII_ToWarehouse_Income, "DII_ID"))
+    End Sub
+#End Region
+
+#Region "Sorting blacklist (C3)"
+
+    <Fact>
+    Public Sub C3_an_item_enters_the_rework_list_once_and_leaves_it_when_removed()
+        Dim U = NewUnit()
+        Dim R = t_Item_Rework.Item_Rework_Insert(1, U.Bu, U.Item)
+        Assert.NotNull(R)
+        Assert.Null(t_Item_Rework.Item_Rework_Insert(1, U.Bu, U.Item))
+        Assert.Single(t_Item_Rework.Query_Item_Rework.Select("RI_ID=" & R.IDValue))
+        R.Delete()
+        Assert.Empty(t_Item_Rework.Query_Item_Rework.Select("RI_ID=" & R.IDValue))
+    End Sub
+#End Region
+
+#Region "Put-away (E4, frmToWarehouse)"
+
+    <Fact>
+    Public Sub E4_a_run_puts_a_pallet_then_a_loose_package_into_stock_under_one_lot()
+        Dim U = NewUnit(WithBook:=False)
+        Dim D = NewDelivery(U, 2, 10D, 20D, 5D)
+        Dim Run As New t_DS_Item_Income_Send
+        Run.Fill_All(ERP_RALDATEC.theRole.HR_ID, ERP_RALDATEC.theRole.HR_Name, 1, Now, #1/1/1900#, False)
+        Run.SMT_List = New List(Of Long) From {D.Top.IDValue}
+        Run.SMLI_List = New List(Of Long) From {D.Pk(2)}
+        Assert.NotNull(Run.op_Save_New_Send())
+        Assert.Equal(Run.IDValue, t_DS_Item_Income_Send.Get_My_Last_Unfinished_Send().IDValue)
+        Dim Ist As Integer = CInt(U.A.IDValue), SubIst As Integer = CInt(U.A1.IDValue)
+
+        ' Without a parts book of the unit nothing is booked.
+        Assert.Null(Inc.op_Logis_Send_To_Warehouse(Run, D.Line("SMLI_ID", 0), Ist, SubIst))
+        Assert.False(D.Line("SMLI_ID", 0).f_WarehouseIn)
+        AddBook(U)
+
+        ' The pallet: it and its two packages come into the box stock; the loose package is still out.
+        Assert.NotNull(Inc.op_Logis_Send_To_Warehouse(Run, D.Line("SMLI_ID", 0), Ist, SubIst))
+        Assert.Equal(St.部分入库, New t_DS_Item_Income(D.DII).DII_Status)
+        Assert.False(New t_DS_Item_Income_Send(Run.IDValue).f_OP_Done)
+        Assert.Equal(30D, U.Def.Get_Box_Inv_Info(D.Top).f_Left_Qty)
+        Dim P2 = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1)))
+        Assert.Equal(20D, P2.f_Left_Qty)
+        Assert.True(Inc.Check_Box_Storage_Info_Oneness(P2))
+        Dim Lot As Long = P2.f_LotID
+        Assert.True(Lot > 0)
+
+        ' The loose package: the delivery is all in, the run done, both entries under the delivery's one lot.
+        Assert.NotNull(Inc.op_Logis_Send_To_Warehouse(Run, D.Line("SMLI_ID", D.Pk(2)), Ist, SubIst))
+        Dim X As New t_DS_Item_Income(D.DII)
+        Assert.True(X.f_Logis_Warehouse_All_Sent)
+        Assert.Equal(35D, X.f_Logis_Warehouse_Accept_Qty)
+        Assert.True(New t_DS_Item_Income_Send(Run.IDValue).f_OP_Done)
+        Assert.Equal(2, Count(U.Ledger & " Where DIIS_ID=" & Run.IDValue & " And Ac_IO=1 And Ac_Title_ID=1 And LotID=" & Lot))
+        Assert.Equal(35D, Stock(U, Ist, SubIst, Lot))
+        Assert.Empty(Inc.dtGetProcessingDII_ToWarehouse_Boxes.Select("DII_ID=" & D.DII))
+
+        ' A box already in stock is not booked twice.
+        Assert.Null(Inc.op_Logis_Send_To_Warehouse(Run, D.Line("SMLI_ID", D.Pk(2)), Ist, SubIst))
+        Assert.Equal(2, Count(U.Ledger & " Where DII_ID=" & D.DII))
+    End Sub
+
+    <Fact>
+    Public Sub E2_each_put_away_screen_lists_the_deliveries_of_its_source_until_all_is_in()
+        Dim U = NewUnit()
+        Dim Mk = Function(Way As Cs, S As St, AllSent As Boolean) As Long
+                     Dim D As New t_DS_Item_Income With {.f_Bu_ID = U.Bu, .f_Item_ID = U.Item, .f_IV_ID = U.IV, .f_DII_Qty = 5, .f_DII_Date = Today,
+                                                         .f_Logis_Warehouse_All_Sent = AllSent}
+                     D.WSS_Case = Way
+                     D.DII_Status = S
+                     D.Insert()
+                     Return D.IDValue
+                 End Function
+        Dim Bought = Mk(Cs.Supplier, St.待入库, False)
+        Dim Partly = Mk(Cs.Outer, St.部分入库, False)
+        Dim Made = Mk(Cs.Inner, St.待入库, False)
+        Dim Back = Mk(Cs.生产线退回, St.待入库, False)
+        Dim Fixed = Mk(Cs.ReworkedDone, St.待入库, False)
+        Dim Done = Mk(Cs.Supplier, St.部分入库, True)
+        Dim Checking = Mk(Cs.Supplier, St.待检验, False)
+        Dim Mine = Function(dt As DataTable) dt.Select("Bu_ID=" & U.Bu, "DII_ID").Select(Function(r) CLng(r("DII_ID"))).ToList
+        Assert.Equal({Bought, Partly}, Mine(Inc.dtGetProcessingDII_ToWarehouse_Income))
+        Assert.Equal({Made}, Mine(Inc.dtGetProcessingDII_ToWarehouse_ManuIn))
+        Assert.Equal({Back}, Mine(Inc.dtGetProcessingDII_ToWarehouse_Return))
+        Assert.Equal({Fixed}, Mine(Inc.dtGetProcessingDII_ToWarehouse_Rework))
+        Assert.Equal({Bought, Partly, Made, Back, Fixed}, Mine(Inc.dtGetProcessingDII_ToWarehouse))
+    End Sub
+
+    <Fact>
+    Public Sub E4_a_delivery_is_spread_over_its_order_lines_earliest_due_first()
+        Dim U = NewUnit()
+        Dim D As New t_DS_Item_Income With {.f_Bu_ID = U.Bu, .f_Item_ID = U.Item, .f_IV_ID = U.IV, .f_DII_Qty = 30, .f_DII_Date = Today}
+        D.Insert()
+        Dim Link = Function(Days As Integer, Q As Decimal) DC.Insert("DS_Item_Income_POI", "DII_ID,POI_ID,POI_Due_Date,POI_Qty", New Object() {D.IDValue, Days, Today.AddDays(Days), Q}, "DIP_ID")
+        Dim Later = Link(20, 20D), First = Link(5, 18D), Last = Link(40, 9D)
+        D.Adjust_POI()
+        Assert.Equal(New Decimal() {18D, 12D, 0D}, {First, Later, Last}.Select(Function(x) New t_DS_Item_Income_POI(x).f_Link_Qty).ToArray)
+        Assert.Equal(30D, New t_DS_Item_Income_POI(Last).f_DII_Qty)
+    End Sub
+#End Region
+
+#Region "Stock of boxes: hold, adjust, move (C6, C7, G6, G8)"
+
+    <Fact>
+    Public Sub C6_C7_a_pallet_hold_freezes_everything_in_it_and_its_release_frees_it_again()
+        Dim U = NewUnit()
+        Dim D = Stocked(U, 10D, 20D)
+        Dim T = U.Def.Get_Box_Inv_Info(D.Top)
+        Assert.NotNull(Inc.op_Logis_Freeze(U.Def, T))
+        Assert.True(U.Def.Get_Box_Inv_Info(D.Top).f_Freezed)
+        Assert.True(U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1))).f_Freezed)
+
+        Inc.op_Logis_Freeze_Undo(U.Def, T)
+        Assert.False(U.Def.Get_Box_Inv_Info(D.Top).f_Freezed)
+        Assert.False(U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1))).f_Freezed)
+
+        ' A single package's hold leaves its neighbour free.
+        Assert.NotNull(Inc.op_Logis_Freeze(U.Def, U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0)))))
+        Assert.True(U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_Freezed)
+        Assert.False(U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1))).f_Freezed)
+    End Sub
+
+    <Fact>
+    Public Sub G6_a_pallet_is_taken_out_in_label_order_and_its_outgoing_movements_can_be_undone()
+        Dim U = NewUnit()
+        Dim D = Stocked(U, 10D, 20D)
+        ' 部分出库 of frmAdjustBoxTop: 15.
+        U.Def.Box_AdjustOut(D.Top, 15D)
+        Dim P1 = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))), P2 = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1))), T = U.Def.Get_Box_Inv_Info(D.Top)
+        Assert.Equal(New Decimal() {0D, 15D, 15D}, New Decimal() {P1.f_Left_Qty, P2.f_Left_Qty, T.f_Left_Qty})
+        Assert.True(P1.f_Empty)
+        ' The stock records agree with their movements; an empty package is reported out of stock.
+        Assert.Equal(LE.Err_Box_Inv_Not_In_Stock, Inc.Check_Box_Storage_Info_Oneness_Status(P1))
+        Assert.Equal(LE.资料正常, Inc.Check_Box_Storage_Info_Oneness_Status(P2))
+        Assert.Single(U.Def.dtLoad_Inv_IV(U.IV).Rows)
+
+        Using F As New Logistics.frmAdjustBoxTop(BuOf(U), D.Top)
+            Raise(F, "rbAllOut_Click")
+            Assert.True(U.Def.Get_Box_Inv_Info(D.Top).f_Empty)
+            Assert.Empty(U.Def.dtLoad_Inv_IV(U.IV).Rows)
+            ' 删除出库: the pallet and its packages are full again and agree with their movements.
+            Raise(F, "rbDeleteOut_Click")
+        End Using
+        P2 = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1)))
+        Assert.Equal(20D, P2.f_Left_Qty)
+        Assert.True(Inc.Check_Box_Storage_Info_Oneness(P2))
+        Assert.Equal(LE.资料正常, Inc.Check_Box_Storage_Info_Oneness_Status(U.Def.Get_Box_Inv_Info(D.Top)))
+        ' A record changed by hand no longer agrees with its movements.
+        DC.Update("Bu_Part_Box_Basic", "Left_Qty", New Object() {14D}, "SMLI_ID", D.Pk(1))
+        Assert.Equal(LE.Inv_Info_Null, Inc.Check_Box_Storage_Info_Oneness_Status(U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1)))))
+    End Sub
+
+    <Fact>
+    Public Sub G8_moving_a_pallet_moves_its_packages_and_their_stock_to_the_new_place()
+        Dim U = NewUnit()
+        Dim D = Stocked(U, 10D, 20D)
+        Dim Lot As Long = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_LotID
+        Assert.True(Inc.op_Logis_Move(U.Def, U.Def.Get_Box_Inv_Info(D.Top), CInt(U.B.IDValue), 0))
+        Assert.Equal(CInt(U.B.IDValue), U.Def.Get_Box_Inv_Info(D.Top).f_Ist_ID)
+        Assert.Equal(CInt(U.B.IDValue), U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1))).f_Ist_ID)
+        Assert.Equal(0D, Stock(U, U.A.IDValue, U.A1.IDValue, Lot))
+        Assert.Equal(30D, Stock(U, U.B.IDValue, 0, Lot))
+
+        ' One package back: only its quantity moves.
+        Assert.True(Inc.op_Logis_Move(U.Def, U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))), CInt(U.A.IDValue), CInt(U.A1.IDValue)))
+        Assert.Equal(10D, Stock(U, U.A.IDValue, U.A1.IDValue, Lot))
+        Assert.Equal(20D, Stock(U, U.B.IDValue, 0, Lot))
+    End Sub
+#End Region
+
+#Region "Issue to production (F1, F2)"
+
+    ''' <summary>A plan of the unit's line for 5 products whose bill of materials takes 2 of the unit's item.</summary>
+    Private Shared Function NewPlan(ByVal U As Unit) As t_MPI_WC
+        Dim WC As New t_P_WC With {.f_WC_Name = "线" & U.Bu, .f_Bu_ID = U.Bu}
+        WC.Insert()
+        Dim PIV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {U.Item + 1, "P"}, "IV_ID"))
+        Dim Abv As Integer = Rnd.Next(1000000, 2000000000)
+        DC.Insert("Abomv", "Abv_ID,Active,IV_ID", New Object() {Abv, True, PIV}, "")
+        DC.Insert("Abom", "Abv_ID,Item_ID,IV_ID,Qty", New Object() {Abv, U.Item, U.IV, 2D}, "AB_ID")
+        Dim MW As New t_MPI_WC With {.f_Bu_ID = U.Bu, .f_WC_ID = CInt(WC.IDValue), .f_IV_ID = PIV, .f_MPI_Quantity = 5, .f_MPI_Date = Today}
+        MW.Insert()
+        Return MW
+    End Function
+
+    Private Shared Function IssueLine(ByVal U As Unit, ByVal MW As t_MPI_WC, ByVal P As t_Bu_Part_Box_Basic, ByVal Qty As Decimal) As t_MPIWC_ISS
+        Return New t_MPIWC_ISS With {.f_Bu_ID = U.Bu, .f_WC_ID = MW.f_WC_ID, .f_MPIWC_ID = MW.IDValue, .f_Item_ID = U.Item, .f_IV_ID = U.IV, .f_LotID = P.f_LotID,
+                                     .f_Ist_ID = P.f_Ist_ID, .f_Sub_Ist_ID = P.f_Sub_Ist_ID, .f_Qty = Qty, .f_Unit = "个", .f_SMT_ID = P.f_SMT_ID,
+                                     .f_SMLI_ID = P.f_SMLI_ID, .f_ISS_Moment = Now}
+    End Function
+
+    <Fact>
+    Public Sub F1_an_issue_from_a_package_to_a_plan_is_booked_out_of_package_pallet_and_place()
+        Dim U = NewUnit()
+        Dim D = Stocked(U, 10D, 20D)
+        Dim MW = NewPlan(U)
+        Dim P2 = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1)))
+        Dim SH As New t_MPIWC_ISS_Sheet With {.f_Bu_ID = U.Bu, .f_WC_ID = MW.f_WC_ID, .f_MPIWC_ID = MW.IDValue, .f_ISS_Moment = Now,
+                                              .f_Issuer = ERP_RALDATEC.theRole.HR_ID, .f_Issuer_name = ERP_RALDATEC.theRole.HR_Name}
+        Dim I = IssueLine(U, MW, P2, 5D)
+        Assert.NotNull(t_MPI_WC.op_Warehouse_Iss_To_MPI_Wc(MW, SH, I, Pkg(D.Pk(1))))
+        Assert.True(New t_MPIWC_ISS(I.IDValue).f_Accepted)
+        Assert.True(New t_MPIWC_ISS_Sheet(SH.IDValue).f_Accepted)
+        Assert.Equal(15D, U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1))).f_Left_Qty)
+        Assert.Equal(25D, U.Def.Get_Box_Inv_Info(D.Top).f_Left_Qty)
+        Assert.Equal(10D, U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_Left_Qty)
+        Assert.Equal(25D, Stock(U, U.A.IDValue, U.A1.IDValue, P2.f_LotID))
+        Assert.Equal(1, Count(U.Ledger & " Where MPIWC_Iss=" & I.IDValue & " And Ac_IO=-1 And Ac_Title_ID=54 And Ac_Quantity=5"))
+
+        ' The plan's BOM page: 2 a product for 5 products, 5 issued.
+        Dim Bom = MW.Get_BOM_Iss
+        Assert.Single(Bom.Rows)
+        Assert.Equal(10D, CDec(Bom.Rows(0)("需求数")))
+        Assert.Equal(5D, CDec(Bom.Rows(0)("已投数")))
+        Assert.True(MW.Check_Bom_Have_Item(New t_Item(CLng(U.Item))))
+    End Sub
+
+    <Fact>
+    Public Sub F1_a_refused_issue_stores_nothing_and_the_sheet_still_serves_the_next_line()
+        Dim U = NewUnit()
+        Dim D = Stocked(U, 10D)
+        Dim MW = NewPlan(U)
+        Dim P = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0)))
+        ' One sheet for the lines of a posting, as t_PartScanOut.Exe_WC_Out(MW, fg) keeps it.
+        Dim SH As New t_MPIWC_ISS_Sheet With {.f_Bu_ID = U.Bu, .f_WC_ID = MW.f_WC_ID, .f_MPIWC_ID = MW.IDValue, .f_ISS_Moment = Now}
+        Assert.Null(t_MPI_WC.op_Warehouse_Iss_To_MPI_Wc(MW, SH, IssueLine(U, MW, P, 50D), Pkg(D.Pk(0))))
+        Assert.Equal(10D, U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_Left_Qty)
+        Assert.Equal(0, Count("MPIWC_ISS Where MPIWC_ID=" & MW.IDValue))
+        Assert.Equal(0, Count(U.Ledger & " Where Ac_IO=-1"))
+
+        Dim I = IssueLine(U, MW, P, 4D)
+        Assert.NotNull(t_MPI_WC.op_Warehouse_Iss_To_MPI_Wc(MW, SH, I, Pkg(D.Pk(0))))
+        Assert.Equal(6D, U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_Left_Qty)
+        Assert.Equal(1, Count("MPIWC_ISS Where MPIWC_ID=" & MW.IDValue & " And Qty=4"))
+        ' The line belongs to a stored sheet of the plan.
+        Assert.Equal(1, Count("MPIWC_ISS_Sheet Where MPIWC_ID=" & MW.IDValue & " And MIS_ID=" & New t_MPIWC_ISS(I.IDValue).f_MIS_ID))
+    End Sub
+
+    <Fact>
+    Public Sub F2_picking_by_plan_issues_the_scanned_package_once_the_line_has_signed()
+        Dim U = NewUnit()
+        Dim D = Stocked(U, 10D, 20D)
+        Dim MW = NewPlan(U)
+        Dim Label As String = Pkg(D.Pk(1)).f_Code
+        Using F As New Logistics.frmTouchSheet_OutForWC_ByMPIWC
+            F.GetType().GetField("MW", Flags).SetValue(F, MW)
+            Scan(F, "frmMPI_Issuance_Scan_KeyPress", Label)
+            Dim G As DataTable = Ctl(F, "fgIss").DataSource
+            Assert.Single(G.Rows)
+            Assert.Equal(20D, CDec(G.Rows(0)("数量")))
+            Assert.Equal("A01 A区.1层", CStr(G.Rows(0)("库位")))
+            ' 发出走起, then at the line: the package, then the line's own label.
+            Raise(F, "Tile_Go_Click")
+            Scan(F, "frmMPI_Issuance_Scan_KeyPress", Label)
+            Scan(F, "frmMPI_Issuance_Scan_KeyPress", "PWC-" & MW.f_WC_ID)
+            Raise(F, "Tile_Exe_Click")
+            Assert.Equal(Windows.Forms.DialogResult.OK, F.DialogResult)
+            ' 确认出库 again books nothing more.
+            Raise(F, "Tile_Exe_Click")
+        End Using
+        Dim P2 = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1)))
+        Assert.True(P2.f_Empty)
+        Assert.Equal(10D, U.Def.Get_Box_Inv_Info(D.Top).f_Left_Qty)
+        Assert.Equal(10D, Stock(U, U.A.IDValue, U.A1.IDValue, P2.f_LotID))
+        Assert.Equal(1, Count("MPIWC_ISS Where MPIWC_ID=" & MW.IDValue & " And Qty=20 And Accepted=1 And Issuer=" & ERP_RALDATEC.theRole.HR_ID))
+        Assert.Equal(1, Count("PartScanOut Where Ac_Title_ID=54 And Entity_ID=" & MW.f_WC_ID & " And SMLI_ID=" & D.Pk(1)))
+        Assert.Equal(1, Count(U.Ledger & " Where Ac_IO=-1 And MPIWC_ID=" & MW.IDValue))
+    End Sub
+
+    <Fact>
+    Public Sub F3_stock_without_boxes_is_issued_to_a_department_by_its_stock_label()
+        Dim U = NewUnit()
+        Dim Lot As Long = DC.Insert("Lot", "LotNo,LotDate,LotStatus_ID,IV_ID", New Object() {"K" & U.Bu, Today, CInt(LotStatus.良品), U.IV}, "LotID")
+        Dim IO As New t_Account_Storage_Part2_IO(U.S2.f_Table_Storage_Account)
+        IO.Fill_All(U.Item, U.IV, 0, Lot, 12D, U.A.IDValue, 0, 1, 1, U.Bu, 1)
+        U.S2.Adjust_Inv(U.S2, IO)
+        ERP_RALDATEC.theBu = BuOf(U)
+        Dim Dep As Long = DC.Insert("Department", "Department_Name,Company_ID", New Object() {"部门" & U.Bu, 1}, "Department_ID")
+        ' frmTouchSheet_OutForDep: department chosen, the label printed by frmPrintLotLabel scanned, 确认出库.
+        Using F As New Logistics.frmTouchSheet_OutForDep
+            F.GetType().GetField("Dep", Flags).SetValue(F, New t_Department(Dep))
+            F.GetType().GetMethod("Load_Iss", Flags).Invoke(F, Nothing)
+            Scan(F, "frmMPI_Issuance_Scan_KeyPress", RaldatecBarcode.Code_Old_Inv_VC(CInt(U.A.IDValue), 0, U.IV, Lot, 12D))
+            Dim G As DataTable = Ctl(F, "fgIss").DataSource
+            Assert.Equal(12D, CDec(G.Rows(0)("数量")))
+            Assert.Equal("K" & U.Bu, CStr(G.Rows(0)("批次")))
+            Raise(F, "Tile_Exe_Click")
+            Assert.True(CBool(G.Rows(0)("签收")))
+            Assert.Equal(Windows.Forms.DialogResult.OK, F.DialogResult)
+        End Using
+        Assert.Equal(0D, Stock(U, U.A.IDValue, 0, Lot))
+        Assert.Equal(1, Count(U.Ledger & " Where Ac_IO=-1 And Ac_Title_ID=56 And Ac_Entity=" & Dep & " And LotID=" & Lot))
+        Assert.Equal(1, Count("PartScanOut Where Ac_Title_ID=56 And Entity_ID=" & Dep & " And LotID=" & Lot))
+    End Sub
+#End Region
+
+#Region "Any box level (H1, DI_Box)"
+
+    <Fact>
+    Public Sub H1_DI_Box_reads_and_writes_the_record_of_the_level_it_was_given()
+        Dim U = NewUnit()
+        Dim D = NewDelivery(U, 2, 10D, 20D)
+        Dim TB As New DI_Box(D.Top.IDValue, 0, 0)
+        Assert.Equal(Box_Level.Top, TB.myBoxLevel)
+        Assert.Equal(D.Top.IDValue, TB.Get_SMT_ID)
+        Assert.Equal(D.DII, TB.f_DII_ID)
+        TB.SetValue(New BF() {BF.e_IQty, BF.e_Box_Name}, New Object() {31D, "托盘A"})
+        TB.Update(New BF() {BF.e_IQty, BF.e_Box_Name})
+        Dim T As New t_Supplier_Manu_Top_Box(D.Top.IDValue)
+        Assert.Equal(31D, T.f_IQty)
+        Assert.Equal("托盘A", T.f_Box_Name)
+
+        ' Given a package as well, the package wins and only it is written.
+        Dim PB As New DI_Box(D.Top.IDValue, 0, D.Pk(0))
+        Assert.Equal(Box_Level.Basic, PB.myBoxLevel)
+        Assert.Equal(0L, PB.Get_SMT_ID)
+        PB.f_Freezed = True
+        PB.Update(BF.e_Freezed)
+        Assert.True(Pkg(D.Pk(0)).f_Freezed)
+        Assert.False(New t_Supplier_Manu_Top_Box(D.Top.IDValue).f_Freezed)
+        Assert.Equal(D.DII, PB.objDII_ID.IDValue)
+    End Sub
+#End Region
+
+End Class
