@@ -139,12 +139,6 @@ Public Module DC
         End Using
     End Function
 
-    Friend Function RunScalar(Sql As String, Cn As SqlConnection, T As SqlTransaction, Optional Params As List(Of SqlParameter) = Nothing) As Object
-        Dim dt = RunTable(Sql, Cn, T, Params)
-        If dt.Rows.Count = 0 OrElse dt.Columns.Count = 0 Then Return DBNull.Value
-        Return dt.Rows(0)(0)
-    End Function
-
     ''' <summary>
     ''' Runs Sql on a connection of its own (open and closed here) or, when T is given, inside T.
     ''' </summary>
@@ -649,10 +643,6 @@ Public Module DC
         Return MakeFilter(SplitList(TextCols), New List(Of String), New List(Of String), CleanWords(Words), False)
     End Function
 
-    Public Function SQL_MakeUp_Multi_Filter(Cols() As String, Words() As String) As String
-        Return MakeFilter(SplitList(String.Join(",", Cols)), New List(Of String), New List(Of String), CleanWords(Words), False)
-    End Function
-
     ''' <summary>As SQL_MakeUp_Multi_Filter, but each word must equal a text column exactly.</summary>
     Public Function SQL_MakeUp_Multi_Filter_Precise(TextCols As String, IDCols As String, Filter As String) As String
         Return MakeFilter(SplitList(TextCols), SplitList(IDCols), New List(Of String), Words(Filter), True)
@@ -977,7 +967,6 @@ Public Module DC
 
     Private Class TableIndexes
         Public ByCols As New Dictionary(Of String, RowIndex)(StringComparer.OrdinalIgnoreCase)
-        Public Valid As Boolean = True
     End Class
 
     Private ReadOnly mIndexes As New ConditionalWeakTable(Of DataTable, TableIndexes)

@@ -6,19 +6,19 @@ Imports Logistics
 Imports Xunit
 
 ''' <summary>
-''' Logistics (issue 15): the incoming-goods jobs of the program's main window and the dialogs it
-''' opens, through the program's own forms, on a company, business unit, user and deliveries each
+''' Logistics (issue 15): the incoming-goods jobs of the dialogs the program's main window opens,
+''' through the program's own forms, on a company, business unit, user and deliveries each
 ''' test makes in the stand-in database. The session (ERP_RALDATEC.SHB, theBu, theRole) is set the
 ''' way Module1.Main sets it.
 ''' </summary>
 Public Class LogisticsTests
 
-    Private Shared Function NewName() As String
+    Friend Shared Function NewName() As String
         Return "测试" & Guid.NewGuid.ToString("N").Substring(0, 10)
     End Function
 
     ''' <summary>A company with one business unit, and a signed-in user of it (theRole).</summary>
-    Private Shared Function NewSession() As Bu
+    Friend Shared Function NewSession() As Bu
         DC.Ini(True)
         Dim CID As Long = DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Company_Address,Company_Enabled",
                                     New Object() {NewName(), "Test", "本地", True}, "Company_ID")
@@ -36,7 +36,7 @@ Public Class LogisticsTests
     End Function
 
     ''' <summary>A delivery of the business unit B at status St (accepted by logistics when Accepted).</summary>
-    Private Shared Function NewDII(ByVal B As Bu, ByVal St As t_DS_Item_Income_Status.enDII_Status, ByVal Accepted As Boolean,
+    Friend Shared Function NewDII(ByVal B As Bu, ByVal St As t_DS_Item_Income_Status.enDII_Status, ByVal Accepted As Boolean,
                                    Optional ByVal DSIM_ID As Long = 0, Optional ByVal WSS As Integer = 1) As t_DS_Item_Income
         Dim D As New t_DS_Item_Income
         D.f_Bu_ID = B.ID
@@ -59,18 +59,18 @@ Public Class LogisticsTests
         Return D
     End Function
 
-    Private Shared Function Member(ByVal O As Object, ByVal Name As String) As Object
+    Friend Shared Function Member(ByVal O As Object, ByVal Name As String) As Object
         Dim P As PropertyInfo = O.GetType().GetProperty(Name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
         If P IsNot Nothing Then Return P.GetValue(O)
         Return O.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(O)
     End Function
 
     ''' <summary>Runs the form's event handler Name as its control would.</summary>
-    Private Shared Sub Raise(ByVal O As Object, ByVal Name As String, ByVal Sender As Object, ByVal E As EventArgs)
+    Friend Shared Sub Raise(ByVal O As Object, ByVal Name As String, ByVal Sender As Object, ByVal E As EventArgs)
         O.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(O, New Object() {Sender, E})
     End Sub
 
-    Private Shared Function IDs_In(ByVal Grid As Object) As List(Of Long)
+    Friend Shared Function IDs_In(ByVal Grid As Object) As List(Of Long)
         Dim L As New List(Of Long)
         Dim dt As DataTable = TryCast(CType(Grid, C1.Win.C1FlexGrid.C1FlexGrid).DataSource, DataTable)
         If dt Is Nothing Then Return L
@@ -104,35 +104,6 @@ Public Class LogisticsTests
             Assert.Equal(ERP_RALDATEC.theRole.HR_ID, D.f_DII_Logis_Accept_By_Who)
         Next
         Assert.False(New t_DS_Item_Income(Gone.IDValue).f_DII_Logis_Accept)
-    End Sub
-
-    <Fact>
-    Public Sub A_role_button_lists_the_deliveries_at_that_roles_step()
-        Dim B As Bu = NewSession()
-        Dim ToCheck As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.待检验, True)
-        Dim OnWay As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.waitIncomeN, False)
-
-        Using F As New frmLogisIncomeManage(B, t_DS_Item_Income.Logis_Role.Logistics)
-            Raise(F, "rcbRole_SelectedIndexChanged", Member(F, "rbRoleIQC"), EventArgs.Empty)
-            Dim Shown As List(Of Long) = IDs_In(Member(F, "fgII"))
-            Assert.Contains(ToCheck.IDValue, Shown)
-            Assert.DoesNotContain(OnWay.IDValue, Shown)
-            Assert.Equal(CType(Member(F, "rbRoleIQC"), C1.Win.C1Ribbon.RibbonButton).Text, CType(Member(F, "rcbRole"), C1.Win.C1Ribbon.RibbonComboBox).Text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub The_outsourcing_and_put_away_tabs_load_their_own_lists_after_the_rework_tab()
-        Dim B As Bu = NewSession()
-        Using F As New frmLogisIncomeManage(B, t_DS_Item_Income.Logis_Role.Logistics)
-            Dim Ribbon As C1.Win.C1Ribbon.C1Ribbon = Member(F, "cbbItemIncome")
-            Ribbon.SelectedTab = Member(F, "rtRework")
-            Assert.NotNull(CType(Member(F, "fgII_Rework"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource)
-            Ribbon.SelectedTab = Member(F, "rtOuterJob")
-            Assert.NotNull(CType(Member(F, "fgII_Outer"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource)
-            Ribbon.SelectedTab = Member(F, "rtTakeToWarehouse")
-            Assert.NotNull(CType(Member(F, "fgII_Warehosue"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource)
-        End Using
     End Sub
 
     <Fact>

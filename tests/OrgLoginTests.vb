@@ -81,7 +81,7 @@ Public Class OrgLoginTests
     End Sub
     <Fact>
     Public Sub Cost_centres_of_one_pay_union_settle_together()
-        Dim U As String = Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim U As Integer = New Random().Next(100000, 999999999)
         Dim A As Long = DC.Insert("CC", "CC_Name,Company_ID,Pay_Union", New Object() {"A", 1, U}, "CC_ID")
         Dim B As Long = DC.Insert("CC", "CC_Name,Company_ID,Pay_Union", New Object() {"B", 2, U}, "CC_ID")
         Dim Alone As Long = DC.Insert("CC", "CC_Name,Company_ID", New Object() {"C", 3}, "CC_ID")

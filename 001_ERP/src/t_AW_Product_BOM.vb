@@ -34,7 +34,7 @@ Public Class t_AW_Product_BOM
 
     Private Shared ReadOnly mIDCol As String = c_WPS_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_AW_Product_BOM; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"wps_id", "aw_id", "p_ps_id", "c_ps_id", "c_qty", "remark"})
 
@@ -132,9 +132,6 @@ Public Class t_AW_Product_BOM
         End Get
     End Property
 
-    Public Function GetColName(index As en_AW_Product_BOM)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -211,17 +208,4 @@ Public Class t_AW_Product_BOM
     End Function
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_AW_Product_BOM
-        e_WPS_ID = 0
-        e_AW_ID
-        e_P_PS_ID
-        e_C_PS_ID
-        e_C_Qty
-        e_Remark
-    End Enum
-#End Region
 End Class

@@ -36,7 +36,7 @@ Public Class t_AW_Product_Format
 
     Private Shared ReadOnly mIDCol As String = c_APF_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_AW_Product_Format; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"apf_id", "aw_id", "product_id", "backcolor", "forecolor", "fontbold", "fontitalic", "fontsize"})
 
@@ -134,9 +134,6 @@ Public Class t_AW_Product_Format
         End Get
     End Property
 
-    Public Function GetColName(index As en_AW_Product_Format)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -226,19 +223,4 @@ Public Class t_AW_Product_Format
     End Function
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_AW_Product_Format
-        e_APF_ID = 0
-        e_AW_ID
-        e_Product_ID
-        e_BackColor
-        e_ForeColor
-        e_FontBold
-        e_FontItalic
-        e_FontSize
-    End Enum
-#End Region
 End Class

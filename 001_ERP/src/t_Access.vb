@@ -10,26 +10,10 @@ Public Class t_Access
     Inherits BaseTable
 
     Public Const c_Access_ID As String = "Access_ID"
-    Public Const c_File_Lib_ID As String = "File_Lib_ID"
-    Public Const c_FI_ID As String = "FI_ID"
-    Public Const c_HR_ID As String = "HR_ID"
     Public Const c_Access As String = "Access"
     Public Const c_LocalPath As String = "LocalPath"
-    Public Const c_PC As String = "PC"
-    Public Const c_Access_Time As String = "Access_Time"
 
     Public Const cl_Field As String = "Access_ID,File_Lib_ID,FI_ID,HR_ID,Access,LocalPath,PC,Access_Time"
-
-    Public Enum en_Access
-        e_Access_ID = 0
-        e_File_Lib_ID = 1
-        e_FI_ID = 2
-        e_HR_ID = 3
-        e_Access = 4
-        e_LocalPath = 5
-        e_PC = 6
-        e_Access_Time = 7
-    End Enum
 
     Dim mDefault_ConnectionString As String
     Dim mDefault_DataBase As String
@@ -37,7 +21,7 @@ Public Class t_Access
 
     Private Shared ReadOnly mIDCol As String = c_Access_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_Access.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {
         "access_id", "file_lib_id", "fi_id", "hr_id", "access", "localpath", "pc", "access_time"

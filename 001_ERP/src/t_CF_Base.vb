@@ -5,14 +5,6 @@
 Public Class t_CF_Base
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_CF_Base
-        e_CFB_ID
-        e_CF_Base_Name
-        e_CF_ID
-    End Enum
     Public Const c_CFB_ID As String = "CFB_ID"
     Public Const c_CF_Base_Name As String = "CF_Base_Name"
     Public Const c_CF_ID As String = "CF_ID"

@@ -4,18 +4,6 @@
 Public Class t_CF_Base_Program
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_CF_Base_Program
-        e_CFBP_ID
-        e_CFB_ID
-        e_Program_ID
-    End Enum
-    Public Const c_CFBP_ID As String = "CFBP_ID"
-    Public Const c_CFB_ID As String = "CFB_ID"
-    Public Const c_Program_ID As String = "Program_ID"
-
     Private Shared ReadOnly mIDCol As String = "CFBP_ID"
     Private Shared ReadOnly mCols As New List(Of String)(New String() {
         "cfbp_id", "cfb_id", "program_id"

@@ -6,31 +6,6 @@
 Public Class t_CII
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_CII
-        e_CII_ID
-        e_CI_ID
-        e_PS_ID
-        e_Product_ID
-        e_Item_ID
-        e_IV_ID
-        e_Abstract
-        e_Invoice_Item_Name
-        e_Invoice_Item_No
-        e_Invoice_Item_Spec
-        e_Item_Unit
-        e_Qty
-        e_Price
-        e_Money
-        e_TaxRate
-        e_Tax
-        e_MoneyPlusTax
-        e_Currency
-        e_Remark
-    End Enum
-    Public Const c_CII_ID As String = "CII_ID"
     Public Const c_CI_ID As String = "CI_ID"
     Public Const c_PS_ID As String = "PS_ID"
     Public Const c_Product_ID As String = "Product_ID"
@@ -245,10 +220,6 @@ Public Class t_CII
 #Region "Constructors"
     Public Sub New()
         MyBase.New()
-    End Sub
-
-    Public Sub New(ByVal ID As Long)
-        MyBase.New(ID)
     End Sub
 
     Public Sub New(ByVal Dr As DataRow)

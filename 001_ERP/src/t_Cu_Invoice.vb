@@ -7,36 +7,6 @@
 Public Class t_Cu_Invoice
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Cu_Invoice
-        e_CI_ID
-        e_CI_No
-        e_CI_Date
-        e_CI_Type
-        e_Company_ID
-        e_Bu_ID
-        e_SubjectCompany_ID
-        e_SubjectCC_ID
-        e_Customer_ID
-        e_CF_ID
-        e_CF_Name
-        e_CFB_ID
-        e_Program_ID
-        e_CI_Money
-        e_CI_Tax
-        e_CI_MoneyPlusTax
-        e_CI_Remark
-        e_Invoice_Limit
-        e_Expect_Pay_Date
-        e_Payed_Money
-        e_Pay_Status
-        e_op_Date
-        e_Editor
-        e_Editor_Name
-        e_Insert_Time
-    End Enum
     Public Const c_CI_ID As String = "CI_ID"
     Public Const c_CI_No As String = "CI_No"
     Public Const c_CI_Date As String = "CI_Date"
@@ -316,10 +286,6 @@ Public Class t_Cu_Invoice
 
     Public Sub New(ByVal ID As Long)
         MyBase.New(ID)
-    End Sub
-
-    Public Sub New(ByVal Dr As DataRow)
-        MyBase.New(Dr)
     End Sub
 
     Public Sub New(ByVal mop As Op, ByVal ID As Long)

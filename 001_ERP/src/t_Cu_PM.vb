@@ -5,18 +5,6 @@
 Public Class t_Cu_PM
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Cu_PM
-        e_Cu_PM_ID
-        e_CF_ID
-        e_Program_ID
-        e_CF_PM_NO
-    End Enum
-    Public Const c_Cu_PM_ID As String = "Cu_PM_ID"
-    Public Const c_CF_ID As String = "CF_ID"
-    Public Const c_Program_ID As String = "Program_ID"
     Public Const c_CF_PM_NO As String = "CF_PM_NO"
 
     Private Shared ReadOnly mIDCol As String = "Cu_PM_ID"

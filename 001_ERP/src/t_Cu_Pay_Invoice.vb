@@ -5,17 +5,6 @@
 Public Class t_Cu_Pay_Invoice
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Cu_Pay_Invoice
-        e_CP_CI_ID
-        e_CP_ID
-        e_CI_ID
-        e_PI_Money
-        e_CC_Remark
-    End Enum
-    Public Const c_CP_CI_ID As String = "CP_CI_ID"
     Public Const c_CP_ID As String = "CP_ID"
     Public Const c_CI_ID As String = "CI_ID"
     Public Const c_PI_Money As String = "PI_Money"

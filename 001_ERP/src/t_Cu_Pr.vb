@@ -8,44 +8,13 @@
 Public Class t_Cu_Pr
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Cu_Pr
-        e_CPR_ID
-        e_Bu_ID
-        e_CF_ID
-        e_Program_ID
-        e_Product_ID
-        e_PS_ID
-        e_Currency
-        e_TaxRate
-        e_ContractPriceIncludeTax
-        e_Price
-        e_PricePlusTax
-        e_BackupPlusTax
-        e_SamplePrice
-        e_SamplePricePlusTax
-        e_EffectiveDate
-        e_ExpireDate
-        e_MaxPayDays_Invoiced
-    End Enum
-    Public Const c_CPR_ID As String = "CPR_ID"
-    Public Const c_Bu_ID As String = "Bu_ID"
-    Public Const c_CF_ID As String = "CF_ID"
     Public Const c_Program_ID As String = "Program_ID"
-    Public Const c_Product_ID As String = "Product_ID"
-    Public Const c_PS_ID As String = "PS_ID"
     Public Const c_Currency As String = "Currency"
     Public Const c_TaxRate As String = "TaxRate"
     Public Const c_ContractPriceIncludeTax As String = "ContractPriceIncludeTax"
     Public Const c_Price As String = "Price"
     Public Const c_PricePlusTax As String = "PricePlusTax"
     Public Const c_BackupPlusTax As String = "BackupPlusTax"
-    Public Const c_SamplePrice As String = "SamplePrice"
-    Public Const c_SamplePricePlusTax As String = "SamplePricePlusTax"
-    Public Const c_EffectiveDate As String = "EffectiveDate"
-    Public Const c_ExpireDate As String = "ExpireDate"
     Public Const c_MaxPayDays_Invoiced As String = "MaxPayDays_Invoiced"
 
     Private Shared ReadOnly mIDCol As String = "CPR_ID"

@@ -6,35 +6,13 @@
 Public Class t_Cu_pay
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Cu_pay
-        e_CP_ID
-        e_Company_ID
-        e_Bu_ID
-        e_Customer_ID
-        e_CF_ID
-        e_Pay_Date
-        e_Pay_Money
-        e_Currency
-        e_Is_Acceptance
-        e_Acceptance_No
-        e_Acceptance_Due_Date
-        e_Associated_Invoice_Sum
-        e_Remark
-    End Enum
     Public Const c_CP_ID As String = "CP_ID"
-    Public Const c_Company_ID As String = "Company_ID"
     Public Const c_Bu_ID As String = "Bu_ID"
     Public Const c_Customer_ID As String = "Customer_ID"
     Public Const c_CF_ID As String = "CF_ID"
     Public Const c_Pay_Date As String = "Pay_Date"
     Public Const c_Pay_Money As String = "Pay_Money"
     Public Const c_Currency As String = "Currency"
-    Public Const c_Is_Acceptance As String = "Is_Acceptance"
-    Public Const c_Acceptance_No As String = "Acceptance_No"
-    Public Const c_Acceptance_Due_Date As String = "Acceptance_Due_Date"
     Public Const c_Associated_Invoice_Sum As String = "Associated_Invoice_Sum"
     Public Const c_Remark As String = "Remark"
 
@@ -143,10 +121,6 @@ Public Class t_Cu_pay
 #Region "Constructors"
     Public Sub New(ByVal ID As Long)
         MyBase.New(ID)
-    End Sub
-
-    Public Sub New(ByVal mop As Op, ByVal ID As Long)
-        MyBase.New(mop, ID)
     End Sub
 
 #End Region

@@ -4,23 +4,7 @@
 Public Class t_Customer
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Customer
-        e_Customer_ID
-        e_Customer_Chinese_Name
-        e_Customer_English_Name
-        e_Company_ID
-        e_Customer_Remark
-        e_Customer_WebSite
-    End Enum
-    Public Const c_Customer_ID As String = "Customer_ID"
     Public Const c_Customer_Chinese_Name As String = "Customer_Chinese_Name"
-    Public Const c_Customer_English_Name As String = "Customer_English_Name"
-    Public Const c_Company_ID As String = "Company_ID"
-    Public Const c_Customer_Remark As String = "Customer_Remark"
-    Public Const c_Customer_WebSite As String = "Customer_WebSite"
 
     Private Shared ReadOnly mIDCol As String = "Customer_ID"
     Private Shared ReadOnly mCols As New List(Of String)(New String() {

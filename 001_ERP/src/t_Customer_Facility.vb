@@ -6,33 +6,15 @@
 Public Class t_Customer_Facility
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Customer_Facility
-        e_CF_ID
-        e_Customer_ID
-        e_CF_Chinese_Name
-        e_CF_English_Name
-        e_CF_Currency
-        e_CF_Country
-        e_CF_Address
-        e_Invoice_Pay_Days
-        e_OutInvDays
-        e_BelongToRaldatec
-        e_NameHelperPY
-    End Enum
     Public Const c_CF_ID As String = "CF_ID"
     Public Const c_Customer_ID As String = "Customer_ID"
     Public Const c_CF_Chinese_Name As String = "CF_Chinese_Name"
     Public Const c_CF_English_Name As String = "CF_English_Name"
     Public Const c_CF_Currency As String = "CF_Currency"
-    Public Const c_CF_Country As String = "CF_Country"
     Public Const c_CF_Address As String = "CF_Address"
     Public Const c_Invoice_Pay_Days As String = "Invoice_Pay_Days"
     Public Const c_OutInvDays As String = "OutInvDays"
     Public Const c_BelongToRaldatec As String = "BelongToRaldatec"
-    Public Const c_NameHelperPY As String = "NameHelperPY"
 
     Private Shared ReadOnly mIDCol As String = "CF_ID"
     Private Shared ReadOnly mCols As New List(Of String)(New String() {
@@ -155,10 +137,6 @@ Public Class t_Customer_Facility
 
     Public Sub New(ByVal ID As Long)
         MyBase.New(ID)
-    End Sub
-
-    Public Sub New(ByVal Dr As DataRow)
-        MyBase.New(Dr)
     End Sub
 
     Public Sub New(ByVal mop As Op, ByVal ID As Long)

@@ -10,18 +10,8 @@ Public Class t_FileHost
     Inherits BaseTable
 
     Public Const c_FileHost_ID As String = "FileHost_ID"
-    Public Const c_FileHostIP As String = "FileHostIP"
-    Public Const c_FileHostPort As String = "FileHostPort"
-    Public Const c_FileHostPW As String = "FileHostPW"
 
     Public Const cl_Field As String = "FileHost_ID,FileHostIP,FileHostPort,FileHostPW"
-
-    Public Enum en_FileHost
-        e_FileHost_ID = 0
-        e_FileHostIP = 1
-        e_FileHostPort = 2
-        e_FileHostPW = 3
-    End Enum
 
     Dim mDefault_ConnectionString As String
     Dim mDefault_DataBase As String
@@ -29,7 +19,7 @@ Public Class t_FileHost
 
     Private Shared ReadOnly mIDCol As String = c_FileHost_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_FileHost.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {
         "filehost_id", "filehostip", "filehostport", "filehostpw"

@@ -14,20 +14,8 @@ Partial Public Class t_File_Lib
     Public Const c_File_Lib_Type_ID As String = "File_Lib_Type_ID"
     Public Const c_Owner_ID As String = "Owner_ID"
     Public Const c_Lib_Name As String = "Lib_Name"
-    Public Const c_Root_FI_ID As String = "Root_FI_ID"
-    Public Const c_Deleted As String = "Deleted"
 
     Public Const cl_Field As String = "File_Lib_ID,Db_Name,File_Lib_Type_ID,Owner_ID,Lib_Name,Root_FI_ID,Deleted"
-
-    Public Enum en_File_Lib
-        e_File_Lib_ID = 0
-        e_Db_Name = 1
-        e_File_Lib_Type_ID = 2
-        e_Owner_ID = 3
-        e_Lib_Name = 4
-        e_Root_FI_ID = 5
-        e_Deleted = 6
-    End Enum
 
     Dim mDefault_ConnectionString As String
     Dim mDefault_DataBase As String
@@ -35,7 +23,7 @@ Partial Public Class t_File_Lib
 
     Private Shared ReadOnly mIDCol As String = c_File_Lib_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_File_Lib.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {
         "file_lib_id", "db_name", "file_lib_type_id", "owner_id", "lib_name", "root_fi_id", "deleted"

@@ -12,18 +12,8 @@ Public Class t_File_Limit_Folder
     Public Const c_FLF_ID As String = "FLF_ID"
     Public Const c_File_Lib_ID As String = "File_Lib_ID"
     Public Const c_FI_ID As String = "FI_ID"
-    Public Const c_HR_ID As String = "HR_ID"
-    Public Const c_Access As String = "Access"
 
     Public Const cl_Field As String = "FLF_ID,File_Lib_ID,FI_ID,HR_ID,Access"
-
-    Public Enum en_File_Limit_Folder
-        e_FLF_ID = 0
-        e_File_Lib_ID = 1
-        e_FI_ID = 2
-        e_HR_ID = 3
-        e_Access = 4
-    End Enum
 
     Dim mDefault_ConnectionString As String
     Dim mDefault_DataBase As String
@@ -31,7 +21,7 @@ Public Class t_File_Limit_Folder
 
     Private Shared ReadOnly mIDCol As String = c_FLF_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_File_Limit_Folder.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {
         "flf_id", "file_lib_id", "fi_id", "hr_id", "access"

@@ -10,18 +10,8 @@ Public Class t_File_lib_Storage
     Inherits BaseTable
 
     Public Const c_FLS_ID As String = "FLS_ID"
-    Public Const c_File_Lib_ID As String = "File_Lib_ID"
-    Public Const c_FileHost_ID As String = "FileHost_ID"
-    Public Const c_FileDB As String = "FileDB"
 
     Public Const cl_Field As String = "FLS_ID,File_Lib_ID,FileHost_ID,FileDB"
-
-    Public Enum en_File_lib_Storage
-        e_FLS_ID = 0
-        e_File_Lib_ID = 1
-        e_FileHost_ID = 2
-        e_FileDB = 3
-    End Enum
 
     Dim mDefault_ConnectionString As String
     Dim mDefault_DataBase As String
@@ -29,7 +19,7 @@ Public Class t_File_lib_Storage
 
     Private Shared ReadOnly mIDCol As String = c_FLS_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_File_lib_Storage.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {
         "fls_id", "file_lib_id", "filehost_id", "filedb"

@@ -10,38 +10,12 @@ Public Class t_Item
     Public Const c_Item_ID As String = "Item_ID"
     Public Const c_Item As String = "Item"
     Public Const c_Item_Name As String = "Item_Name"
-    Public Const c_Item_English_Name As String = "Item_English_Name"
     Public Const c_Item_DrawNo As String = "Item_DrawNo"
-    Public Const c_Item_Specification As String = "Item_Specification"
     Public Const c_Item_Spec2 As String = "Item_Spec2"
-    Public Const c_Item_Version As String = "Item_Version"
     Public Const c_IV_ID As String = "IV_ID"
     Public Const c_Item_Type_ID As String = "Item_Type_ID"
-    Public Const c_Item_Color As String = "Item_Color"
-    Public Const c_Item_Material As String = "Item_Material"
     Public Const c_Item_Unit As String = "Item_Unit"
-    Public Const c_Item_Unit2 As String = "Item_Unit2"
     Public Const c_Item_Unit_Exchange As String = "Item_Unit_Exchange"
-    Public Const c_Item_Unit_Integer As String = "Item_Unit_Integer"
-    Public Const c_Item_Make_Buy As String = "Item_Make_Buy"
-    Public Const c_Warehouse_ID As String = "Warehouse_ID"
-    Public Const c_Item_Remark As String = "Item_Remark"
-    Public Const c_Company_ID As String = "Company_ID"
-    Public Const c_Item_Product_ID As String = "Item_Product_ID"
-    Public Const c_KisCode As String = "KisCode"
-    Public Const c_Item_Net_Weight As String = "Item_Net_Weight"
-    Public Const c_Item_Package_Weight As String = "Item_Package_Weight"
-    Public Const c_Item_Package_Net_Weight As String = "Item_Package_Net_Weight"
-    Public Const c_Item_Package_Unit As String = "Item_Package_Unit"
-    Public Const c_Quality_Guarantee_Days As String = "Quality_Guarantee_Days"
-    Public Const c_Item_Alias As String = "Item_Alias"
-    Public Const c_Class1 As String = "Class1"
-    Public Const c_Class2 As String = "Class2"
-    Public Const c_Class3 As String = "Class3"
-    Public Const c_Paper As String = "Paper"
-    Public Const c_Drawer As String = "Drawer"
-    Public Const c_Standard As String = "Standard"
-    Public Const c_Grades As String = "Grades"
 
     ''' <summary>
     ''' Same names and order as mCols, but in their original case.
@@ -63,7 +37,7 @@ Public Class t_Item
 
     Private Shared ReadOnly mIDCol As String = c_Item_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_Item; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"item_id", "item", "item_name", "item_english_name", "item_drawno", "item_specification", "item_spec2", "item_version", "iv_id", "item_type_id", "item_color", "item_material", "item_unit", "item_unit2", "item_unit_exchange", "item_unit_integer", "item_make_buy", "warehouse_id", "item_remark", "company_id", "item_product_id", "kiscode", "item_net_weight", "item_package_weight", "item_package_net_weight", "item_package_unit", "quality_guarantee_days", "item_alias", "class1", "class2", "class3", "paper", "drawer", "standard", "grades"})
 
@@ -161,9 +135,6 @@ Public Class t_Item
         End Get
     End Property
 
-    Public Function GetColName(index As en_Item)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -296,46 +267,4 @@ Public Class t_Item
     End Function
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_Item
-        e_Item_ID = 0
-        e_Item
-        e_Item_Name
-        e_Item_English_Name
-        e_Item_DrawNo
-        e_Item_Specification
-        e_Item_Spec2
-        e_Item_Version
-        e_IV_ID
-        e_Item_Type_ID
-        e_Item_Color
-        e_Item_Material
-        e_Item_Unit
-        e_Item_Unit2
-        e_Item_Unit_Exchange
-        e_Item_Unit_Integer
-        e_Item_Make_Buy
-        e_Warehouse_ID
-        e_Item_Remark
-        e_Company_ID
-        e_Item_Product_ID
-        e_KisCode
-        e_Item_Net_Weight
-        e_Item_Package_Weight
-        e_Item_Package_Net_Weight
-        e_Item_Package_Unit
-        e_Quality_Guarantee_Days
-        e_Item_Alias
-        e_Class1
-        e_Class2
-        e_Class3
-        e_Paper
-        e_Drawer
-        e_Standard
-        e_Grades
-    End Enum
-#End Region
 End Class

@@ -8,11 +8,7 @@ Public Class t_Item_Info_Audit
     Inherits BaseTable
 
     Public Const c_IA_ID As String = "IA_ID"
-    Public Const c_Item_ID As String = "Item_ID"
     Public Const c_Initor As String = "Initor"
-    Public Const c_Init_Time As String = "Init_Time"
-    Public Const c_Audit_Done As String = "Audit_Done"
-    Public Const c_Done_Time As String = "Done_Time"
 
     ''' <summary>
     ''' Same names and order as mCols, but in their original case.
@@ -34,7 +30,7 @@ Public Class t_Item_Info_Audit
 
     Private Shared ReadOnly mIDCol As String = c_IA_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_Item_Info_Audit; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"ia_id", "item_id", "initor", "init_time", "audit_done", "done_time"})
 
@@ -132,9 +128,6 @@ Public Class t_Item_Info_Audit
         End Get
     End Property
 
-    Public Function GetColName(index As en_Item_Info_Audit)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -155,17 +148,4 @@ Public Class t_Item_Info_Audit
     End Sub
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_Item_Info_Audit
-        e_IA_ID = 0
-        e_Item_ID
-        e_Initor
-        e_Init_Time
-        e_Audit_Done
-        e_Done_Time
-    End Enum
-#End Region
 End Class

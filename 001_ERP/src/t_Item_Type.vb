@@ -8,9 +8,7 @@ Public Class t_Item_Type
     Inherits BaseTable
 
     Public Const c_Item_Type_ID As String = "Item_Type_ID"
-    Public Const c_Item_Type_Name As String = "Item_Type_Name"
     Public Const c_Item_Type_Description As String = "Item_Type_Description"
-    Public Const c_Is_Equip_Type As String = "Is_Equip_Type"
     Public Const c_Is_WuJin_Type As String = "Is_WuJin_Type"
 
     ''' <summary>
@@ -33,7 +31,7 @@ Public Class t_Item_Type
 
     Private Shared ReadOnly mIDCol As String = c_Item_Type_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_Item_Type; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"item_type_id", "item_type_name", "item_type_description", "is_equip_type", "is_wujin_type"})
 
@@ -131,9 +129,6 @@ Public Class t_Item_Type
         End Get
     End Property
 
-    Public Function GetColName(index As en_Item_Type)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -163,16 +158,4 @@ Public Class t_Item_Type
     End Sub
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_Item_Type
-        e_Item_Type_ID = 0
-        e_Item_Type_Name
-        e_Item_Type_Description
-        e_Is_Equip_Type
-        e_Is_WuJin_Type
-    End Enum
-#End Region
 End Class

@@ -9,7 +9,6 @@ Public Class t_Item_Version
     Public Const c_IV_ID As String = "IV_ID"
     Public Const c_Item_ID As String = "Item_ID"
     Public Const c_Item_Version As String = "Item_Version"
-    Public Const c_IV_EffectiveDate As String = "IV_EffectiveDate"
 
     ''' <summary>
     ''' Same names and order as mCols, but in their original case.
@@ -31,7 +30,7 @@ Public Class t_Item_Version
 
     Private Shared ReadOnly mIDCol As String = c_IV_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_Item_Version; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"iv_id", "item_id", "item_version", "iv_effectivedate"})
 
@@ -129,9 +128,6 @@ Public Class t_Item_Version
         End Get
     End Property
 
-    Public Function GetColName(index As en_Item_Version)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -195,15 +191,4 @@ Public Class t_Item_Version
     End Property
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_Item_Version
-        e_IV_ID = 0
-        e_Item_ID
-        e_Item_Version
-        e_IV_EffectiveDate
-    End Enum
-#End Region
 End Class

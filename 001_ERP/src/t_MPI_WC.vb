@@ -425,7 +425,7 @@ Public Partial Class t_MPI_WC
     ''' stored).
     ''' </summary>
     Friend Shared Function Issue(MW As t_MPI_WC, SH As t_MPIWC_ISS_Sheet, ISS As t_MPIWC_ISS, SMT_ID As Long, SMM_ID As Long, SMLI_ID As Long) As Op
-        If MW Is Nothing OrElse ISS Is Nothing OrElse ISS.f_Qty <= 0 Then Return Nothing
+        If MW Is Nothing OrElse SH Is Nothing OrElse ISS Is Nothing OrElse ISS.f_Qty <= 0 Then Return Nothing
         Dim Book As DataRow = t_PartScanOut.Parts_Book(MW.f_Bu_ID)
         If Book Is Nothing Then Return Nothing
         Dim WC_Name As String = If(MW.objWC_ID Is Nothing, "", MW.objWC_ID.f_WC_Name)

@@ -9,18 +9,8 @@ Public Class t_NR
     Inherits BaseTable
 
     Public Const c_NR_ID As String = "NR_ID"
-    Public Const c_File_Lib_ID As String = "File_Lib_ID"
-    Public Const c_FI_ID As String = "FI_ID"
-    Public Const c_HR_ID As String = "HR_ID"
 
     Public Const cl_Field As String = "NR_ID,File_Lib_ID,FI_ID,HR_ID"
-
-    Public Enum en_NR
-        e_NR_ID = 0
-        e_File_Lib_ID = 1
-        e_FI_ID = 2
-        e_HR_ID = 3
-    End Enum
 
     Dim mDefault_ConnectionString As String
     Dim mDefault_DataBase As String
@@ -28,7 +18,7 @@ Public Class t_NR
 
     Private Shared ReadOnly mIDCol As String = c_NR_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_NR.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {
         "nr_id", "file_lib_id", "fi_id", "hr_id"

@@ -8,8 +8,6 @@ Public Class t_PM_PD
     Inherits BaseTable
 
     Public Const c_PM_PD_ID As String = "PM_PD_ID"
-    Public Const c_Program_ID As String = "Program_ID"
-    Public Const c_Product_ID As String = "Product_ID"
     Public Const c_No As String = "No"
     Public Const c_Plan_Include As String = "Plan_Include"
 
@@ -33,7 +31,7 @@ Public Class t_PM_PD
 
     Private Shared ReadOnly mIDCol As String = c_PM_PD_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_PM_PD; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"pm_pd_id", "program_id", "product_id", "no", "plan_include"})
 
@@ -131,9 +129,6 @@ Public Class t_PM_PD
         End Get
     End Property
 
-    Public Function GetColName(index As en_PM_PD)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -180,16 +175,4 @@ Public Class t_PM_PD
     End Function
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_PM_PD
-        e_PM_PD_ID = 0
-        e_Program_ID
-        e_Product_ID
-        e_No
-        e_Plan_Include
-    End Enum
-#End Region
 End Class

@@ -516,8 +516,18 @@ Public Partial Class t_PartScanOut
     Public Sub Exe_WC_Out(MW As t_MPI_WC, fg As C1.Win.C1FlexGrid.C1FlexGrid)
         Exe_Out(fg, Title_To_Line, MW)
     End Sub
-    ''' <summary>Books every confirmed row to the department it is listed for (title 56).</summary>
+    ''' <summary>
+    ''' Books every row not booked yet to the department it is listed for (title 56). The department
+    ''' screen (frmTouchSheet_OutForDep) has no signing step: the department chosen there and its
+    ''' 确认出库 stand for it, so a row without 签收时间 is signed now.
+    ''' </summary>
     Public Sub Exe_Dep_Out(fg As C1.Win.C1FlexGrid.C1FlexGrid)
+        Dim dt As DataTable = fg.DataSource
+        If dt Is Nothing Then Exit Sub
+        Dim N As Date = DC.Get_Db_Now()
+        For Each R As DataRow In dt.Rows
+            If R.RowState <> DataRowState.Deleted AndAlso IsDBNull(R("签收时间")) Then R("签收时间") = N
+        Next
         Exe_Out(fg, Title_To_Department, Nothing)
     End Sub
 

@@ -8,37 +8,13 @@ Public Class t_Product
 
     Public Const c_Product_ID As String = "Product_ID"
     Public Const c_Program_ID As String = "Program_ID"
-    Public Const c_Bu_ID As String = "Bu_ID"
     Public Const c_Product_Chinese_Name As String = "Product_Chinese_Name"
-    Public Const c_Product_English_Name As String = "Product_English_Name"
     Public Const c_Product_PartNo As String = "Product_PartNo"
-    Public Const c_Product_Description As String = "Product_Description"
-    Public Const c_Product_DrawNo As String = "Product_DrawNo"
     Public Const c_Product_Customer_DrawNo As String = "Product_Customer_DrawNo"
     Public Const c_Product_Version As String = "Product_Version"
-    Public Const c_Product_status As String = "Product_status"
     Public Const c_Item_ID As String = "Item_ID"
-    Public Const c_Package_ID As String = "Package_ID"
-    Public Const c_MPT_ID As String = "MPT_ID"
-    Public Const c_Use_Exist_Product As String = "Use_Exist_Product"
-    Public Const c_PID As String = "PID"
-    Public Const c_Phrase_ID As String = "Phrase_ID"
-    Public Const c_Designer As String = "Designer"
-    Public Const c_Editor As String = "Editor"
     Public Const c_Abb As String = "Abb"
-    Public Const c_Product_Remark As String = "Product_Remark"
-    Public Const c_Share As String = "Share"
-    Public Const c_Audit As String = "Audit"
     Public Const c_Current_PS As String = "Current_PS"
-    Public Const c_Paper_Storage_Position As String = "Paper_Storage_Position"
-    Public Const c_RALDATEC_PartNo As String = "RALDATEC_PartNo"
-    Public Const c_Car_Code As String = "Car_Code"
-    Public Const c_CF_PName As String = "CF_PName"
-    Public Const c_Certificate_Product_Name As String = "Certificate_Product_Name"
-    Public Const c_Certificate_Product_Name_Remark As String = "Certificate_Product_Name_Remark"
-    Public Const c_STP_ID As String = "STP_ID"
-    Public Const c_P_KisCode As String = "P_KisCode"
-    Public Const c_Assembly_Line_Design_ID As String = "Assembly_Line_Design_ID"
 
     ''' <summary>
     ''' Same names and order as mCols, but in their original case.
@@ -60,7 +36,7 @@ Public Class t_Product
 
     Private Shared ReadOnly mIDCol As String = c_Product_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_Product; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"product_id", "program_id", "bu_id", "product_chinese_name", "product_english_name", "product_partno", "product_description", "product_drawno", "product_customer_drawno", "product_version", "product_status", "item_id", "package_id", "mpt_id", "use_exist_product", "pid", "phrase_id", "designer", "editor", "abb", "product_remark", "share", "audit", "current_ps", "paper_storage_position", "raldatec_partno", "car_code", "cf_pname", "certificate_product_name", "certificate_product_name_remark", "stp_id", "p_kiscode", "assembly_line_design_id"})
 
@@ -158,9 +134,6 @@ Public Class t_Product
         End Get
     End Property
 
-    Public Function GetColName(index As en_Product)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -297,44 +270,4 @@ Public Class t_Product
     End Property
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_Product
-        e_Product_ID = 0
-        e_Program_ID
-        e_Bu_ID
-        e_Product_Chinese_Name
-        e_Product_English_Name
-        e_Product_PartNo
-        e_Product_Description
-        e_Product_DrawNo
-        e_Product_Customer_DrawNo
-        e_Product_Version
-        e_Product_status
-        e_Item_ID
-        e_Package_ID
-        e_MPT_ID
-        e_Use_Exist_Product
-        e_PID
-        e_Phrase_ID
-        e_Designer
-        e_Editor
-        e_Abb
-        e_Product_Remark
-        e_Share
-        e_Audit
-        e_Current_PS
-        e_Paper_Storage_Position
-        e_RALDATEC_PartNo
-        e_Car_Code
-        e_CF_PName
-        e_Certificate_Product_Name
-        e_Certificate_Product_Name_Remark
-        e_STP_ID
-        e_P_KisCode
-        e_Assembly_Line_Design_ID
-    End Enum
-#End Region
 End Class

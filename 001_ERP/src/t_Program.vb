@@ -7,23 +7,7 @@ Public Class t_Program
     Inherits BaseTable
 
     Public Const c_Program_ID As String = "Program_ID"
-    Public Const c_Company_ID As String = "Company_ID"
     Public Const c_Program_Name As String = "Program_Name"
-    Public Const c_Customer_ID As String = "Customer_ID"
-    Public Const c_CD_ID As String = "CD_ID"
-    Public Const c_Program_Status As String = "Program_Status"
-    Public Const c_Start_Date As String = "Start_Date"
-    Public Const c_Manager As String = "Manager"
-    Public Const c_Program_Phrase As String = "Program_Phrase"
-    Public Const c_Bu_ID As String = "Bu_ID"
-    Public Const c_CF_ID As String = "CF_ID"
-    Public Const c_PM_Code As String = "PM_Code"
-    Public Const c_Program_Contact_Person As String = "Program_Contact_Person"
-    Public Const c_Program_Delivery_Plant As String = "Program_Delivery_Plant"
-    Public Const c_Program_BillTo As String = "Program_BillTo"
-    Public Const c_Root As String = "Root"
-    Public Const c_Remark As String = "Remark"
-    Public Const c_ZenleVo As String = "ZenleVo"
 
     ''' <summary>
     ''' Same names and order as mCols, but in their original case.
@@ -45,7 +29,7 @@ Public Class t_Program
 
     Private Shared ReadOnly mIDCol As String = c_Program_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_Program; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"program_id", "company_id", "program_name", "customer_id", "cd_id", "program_status", "start_date", "manager", "program_phrase", "bu_id", "cf_id", "pm_code", "program_contact_person", "program_delivery_plant", "program_billto", "root", "remark", "zenlevo"})
 
@@ -143,9 +127,6 @@ Public Class t_Program
         End Get
     End Property
 
-    Public Function GetColName(index As en_Program)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -181,29 +162,4 @@ Public Class t_Program
     End Sub
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_Program
-        e_Program_ID = 0
-        e_Company_ID
-        e_Program_Name
-        e_Customer_ID
-        e_CD_ID
-        e_Program_Status
-        e_Start_Date
-        e_Manager
-        e_Program_Phrase
-        e_Bu_ID
-        e_CF_ID
-        e_PM_Code
-        e_Program_Contact_Person
-        e_Program_Delivery_Plant
-        e_Program_BillTo
-        e_Root
-        e_Remark
-        e_ZenleVo
-    End Enum
-#End Region
 End Class

@@ -11,11 +11,6 @@ Public Class t_Ps_Version
     Public Const c_Product_ID As String = "Product_ID"
     Public Const c_PS_Version As String = "PS_Version"
     Public Const c_IV_ID As String = "IV_ID"
-    Public Const c_PS_Table As String = "PS_Table"
-    Public Const c_PS_EffectiveDate As String = "PS_EffectiveDate"
-    Public Const c_Version_Description As String = "Version_Description"
-    Public Const c_Active As String = "Active"
-    Public Const c_Dirty As String = "Dirty"
 
     ''' <summary>
     ''' Same names and order as mCols, but in their original case.
@@ -37,7 +32,7 @@ Public Class t_Ps_Version
 
     Private Shared ReadOnly mIDCol As String = c_PS_ID
     ''' <summary>
-    ''' Lower-case column names in the order of en_PS_Version; GetColName indexes this list by the enum.
+    ''' Lower-case column names.
     ''' </summary>
     Private Shared ReadOnly mCols As New List(Of String)(New String() {"ps_id", "product_id", "ps_version", "iv_id", "ps_table", "ps_effectivedate", "version_description", "active", "dirty"})
 
@@ -135,9 +130,6 @@ Public Class t_Ps_Version
         End Get
     End Property
 
-    Public Function GetColName(index As en_PS_Version)
-        Return Cols(index)
-    End Function
 #End Region
 
 #Region "字段映射"
@@ -234,20 +226,4 @@ Public Class t_Ps_Version
     End Function
 #End Region
 
-#Region "52.此类各field的枚举体(Enum定义)"
-    ''' <summary>
-    ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.
-    ''' </summary>
-    Public Enum en_PS_Version
-        e_PS_ID = 0
-        e_Product_ID
-        e_PS_Version
-        e_IV_ID
-        e_PS_Table
-        e_PS_EffectiveDate
-        e_Version_Description
-        e_Active
-        e_Dirty
-    End Enum
-#End Region
 End Class

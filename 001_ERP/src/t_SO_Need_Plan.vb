@@ -8,28 +8,6 @@
 Public Class t_SO_Need_Plan
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_SO_Need_Plan
-        e_SOP_ID
-        e_SOPM_ID
-        e_CF_ID
-        e_Program_ID
-        e_CF_PM_NO
-        e_Product_ID
-        e_PS_ID
-        e_No
-        e_InvQty
-        e_ThisMonthUse
-        e_FutureUse
-        e_NextMonthPredict
-        e_NextMonthSuggest
-        e_Remark
-        e_Deleted
-        e_LastUpdateTime
-    End Enum
-    Public Const c_SOP_ID As String = "SOP_ID"
     Public Const c_SOPM_ID As String = "SOPM_ID"
     Public Const c_CF_ID As String = "CF_ID"
     Public Const c_Program_ID As String = "Program_ID"

@@ -6,23 +6,6 @@
 Public Class t_SO_Need_Plan_Month
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_SO_Need_Plan_Month
-        e_SOPM_ID
-        e_Company_ID
-        e_AW_ID
-        e_Bu_ID
-        e_Plan_Year
-        e_Plan_Month
-        e_Released
-        e_Deleted
-        e_Editor
-        e_Editor_Name
-        e_Create_Time
-    End Enum
-    Public Const c_SOPM_ID As String = "SOPM_ID"
     Public Const c_Company_ID As String = "Company_ID"
     Public Const c_AW_ID As String = "AW_ID"
     Public Const c_Bu_ID As String = "Bu_ID"
@@ -91,10 +74,6 @@ Public Class t_SO_Need_Plan_Month
 #Region "Constructors"
     Public Sub New()
         MyBase.New()
-    End Sub
-
-    Public Sub New(ByVal ID As Long)
-        MyBase.New(ID)
     End Sub
 
     Public Sub New(ByVal Dr As DataRow)

@@ -6,19 +6,6 @@
 Public Class t_SV_CII
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_SV_CII
-        e_SV_CII_ID
-        e_SV_ID
-        e_CII_ID
-        e_Qty
-        e_Price
-        e_TaxRate
-        e_Money
-    End Enum
-    Public Const c_SV_CII_ID As String = "SV_CII_ID"
     Public Const c_SV_ID As String = "SV_ID"
     Public Const c_CII_ID As String = "CII_ID"
     Public Const c_Qty As String = "Qty"
@@ -110,10 +97,6 @@ Public Class t_SV_CII
 #Region "Constructors"
     Public Sub New()
         MyBase.New()
-    End Sub
-
-    Public Sub New(ByVal ID As Long)
-        MyBase.New(ID)
     End Sub
 
     Public Sub New(ByVal Dr As DataRow)

@@ -7,26 +7,6 @@
 Public Class t_Sale_Report
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Sale_Report
-        e_SR_ID
-        e_Company_ID
-        e_AW_ID
-        e_CC_ID
-        e_Bu_ID
-        e_Ac_Book_ID
-        e_SR_Year
-        e_SR_Month
-        e_SR_Type
-        e_Product_Data
-        e_Currency_List
-        e_Editor
-        e_Editor_Name
-        e_Insert_Time
-    End Enum
-    Public Const c_SR_ID As String = "SR_ID"
     Public Const c_Company_ID As String = "Company_ID"
     Public Const c_AW_ID As String = "AW_ID"
     Public Const c_CC_ID As String = "CC_ID"
@@ -173,14 +153,6 @@ Public Class t_Sale_Report
 #Region "Constructors"
     Public Sub New()
         MyBase.New()
-    End Sub
-
-    Public Sub New(ByVal ID As Long)
-        MyBase.New(ID)
-    End Sub
-
-    Public Sub New(ByVal Dr As DataRow)
-        MyBase.New(Dr)
     End Sub
 
 #End Region

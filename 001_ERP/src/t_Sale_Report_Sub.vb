@@ -5,17 +5,6 @@
 Public Class t_Sale_Report_Sub
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Sale_Report_Sub
-        e_SRS_ID
-        e_SR_ID
-        e_Bu_ID
-        e_CC_ID
-        e_Company_ID
-    End Enum
-    Public Const c_SRS_ID As String = "SRS_ID"
     Public Const c_SR_ID As String = "SR_ID"
     Public Const c_Bu_ID As String = "Bu_ID"
     Public Const c_CC_ID As String = "CC_ID"

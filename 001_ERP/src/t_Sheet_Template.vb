@@ -5,20 +5,6 @@
 Public Class t_Sheet_Template
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Sheet_Template
-        e_ST_ID
-        e_Company_ID
-        e_Bu_ID
-        e_CF_ID
-        e_Template_Name
-        e_Editor
-        e_Insert_Time
-        e_Deleted
-    End Enum
-    Public Const c_ST_ID As String = "ST_ID"
     Public Const c_Company_ID As String = "Company_ID"
     Public Const c_Bu_ID As String = "Bu_ID"
     Public Const c_CF_ID As String = "CF_ID"

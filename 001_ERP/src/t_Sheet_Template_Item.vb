@@ -4,16 +4,6 @@
 Public Class t_Sheet_Template_Item
     Inherits BaseTable
 
-    ''' <summary>
-    ''' Each value is an index into Cols, so the order must stay that of mCols.
-    ''' </summary>
-    Public Enum en_Sheet_Template_Item
-        e_STI_ID
-        e_ST_ID
-        e_No
-        e_PS_ID
-    End Enum
-    Public Const c_STI_ID As String = "STI_ID"
     Public Const c_ST_ID As String = "ST_ID"
     Public Const c_No As String = "No"
     Public Const c_PS_ID As String = "PS_ID"

@@ -1,20 +1,7 @@
 ''' <summary>
-''' The field behind each report's PanelDetailDes property (the panel that shows the description of
-''' the detail column): the properties of SaleReport2018_AW, SaleReport2018_Company,
-''' SaleReport2018_Company_Shanghai and SaleReport2018_Company_ZenleVo keep the panel here.
+''' The field behind SaleReport2018_AW's PanelDetailDes property (the panel that shows the description
+''' of the detail column). The company reports keep theirs in SaleReport2018_Company_PanelDetailDes.vb.
 ''' </summary>
 Partial Public Class SaleReport2018_AW
-    Private _PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel
-End Class
-
-Partial Public Class SaleReport2018_Company
-    Private _PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel
-End Class
-
-Partial Public Class SaleReport2018_Company_Shanghai
-    Private _PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel
-End Class
-
-Partial Public Class SaleReport2018_Company_ZenleVo
     Private _PanelDetailDes As C1.Win.C1SplitContainer.C1SplitterPanel
 End Class

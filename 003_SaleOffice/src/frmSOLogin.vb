@@ -214,7 +214,7 @@ Public Class frmSOLogin
             If Not TypeOf (cboName.SelectedValue) Is Int32 Then
                 Exit Sub
             End If
-            Dim mHR_Adm_ID As Long = cboName.SelectedValue, mHR_Adm As New t_HR_Adm(mHR_Adm_ID)
+            Dim mHR_Adm_ID As Long = cboName.SelectedValue, mHR_Adm As t_HR_Adm = t_HR_Adm.Get_Prime_HR_Adm(mHR_Adm_ID)
             Dim mDepID As Long = mHR_Adm.f_Department_ID, mRoleID As Long = mHR_Adm.f_Role_ID
             Dim hasPassword As Boolean = t_Login.Get_Account(mHR_Adm.f_HR_ID).f_RemLoginPassword
 

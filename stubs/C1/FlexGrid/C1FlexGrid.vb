@@ -582,10 +582,6 @@ Namespace C1.Win.C1FlexGrid
             SetCellStyle(row, ColIndex(colName), style)
         End Sub
 
-        Public Sub SetCellStyle(row As Integer, colName As String, styleName As String)
-            SetCellStyle(row, ColIndex(colName), styleName)
-        End Sub
-
         ''' <summary>The style set on the cell itself, or Nothing.</summary>
         Public Function GetCellStyle(row As Integer, col As Integer) As CellStyle
             Dim ci As CellInfo = _rows(row).Cell(_cols(col), False)

@@ -68,7 +68,6 @@ Namespace C1.Win.C1FlexGrid
     ''' <summary>Options of the grid's file output.</summary>
     <Flags>
     Public Enum FileFlags
-        None = 0
         IncludeFixedCells = 1
         VisibleOnly = 2
         SaveMergedRanges = 4
@@ -82,7 +81,6 @@ Namespace C1.Win.C1FlexGrid
     ''' <summary>Options of PrintGrid.</summary>
     <Flags>
     Public Enum PrintGridFlags
-        None = 0
         FitToPageWidth = 1
         FitToPage = 2
         ShowPreviewDialog = 4
@@ -105,7 +103,6 @@ Namespace C1.Win.C1FlexGrid
 
     ''' <summary>Themed drawing of the headers.</summary>
     Public Enum ShowThemedHeadersEnum
-        None = 0
         Rows = 1
         Columns = 2
         Both = 3

@@ -309,11 +309,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Friend ReadOnly Property IsBound As Boolean
-            Get
-                Return BoundProp IsNot Nothing
-            End Get
-        End Property
     End Class
 
     ''' <summary>The grid's rows: count, fixed rows, default height, add, insert, remove.</summary>
@@ -524,27 +519,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        ''' <summary>Adds an unbound column at the end and returns it.</summary>
-        Public Function Add() As Column
-            Return Insert(_list.Count)
-        End Function
-
-        ''' <summary>Inserts an unbound column at the index and returns it.</summary>
-        Public Function Insert(index As Integer) As Column
-            Dim c As New Column(_grid)
-            _list.Insert(index, c)
-            Reindex()
-            _grid.LayoutChanged()
-            Return c
-        End Function
-
-        Public Sub Remove(index As Integer)
-            RemoveCells(_list(index))
-            _list.RemoveAt(index)
-            Reindex()
-            _grid.LayoutChanged()
-        End Sub
-
         Private Sub RemoveCells(c As Column)
             For Each r As Row In _grid.Rows._list
                 r._cells.Remove(c)
@@ -645,19 +619,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        ''' <summary>User data of the first cell; setting it sets every cell of the range.</summary>
-        Public Property UserData As Object
-            Get
-                Return _grid.GetUserData(TopRow, LeftCol)
-            End Get
-            Set(value As Object)
-                For r As Integer = TopRow To BottomRow
-                    For c As Integer = LeftCol To RightCol
-                        _grid.SetUserData(r, c, value)
-                    Next
-                Next
-            End Set
-        End Property
     End Class
 
     ''' <summary>The custom merged ranges of a grid.</summary>
@@ -686,18 +647,6 @@ Namespace C1.Win.C1FlexGrid
             _list.Clear()
             _grid.LayoutChanged()
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As CellRange
-            Get
-                Return _list(index)
-            End Get
-        End Property
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _list.ToList().GetEnumerator()

@@ -135,18 +135,6 @@ Namespace C1.Win.C1Ribbon
             Return _list.Count - 1
         End Function
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As RibbonGroup
-            Get
-                Return _list(index)
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _list.ToList().GetEnumerator()
         End Function

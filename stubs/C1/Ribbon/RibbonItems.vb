@@ -88,11 +88,6 @@ Namespace C1.Win.C1Ribbon
             Return v
         End Function
 
-        Friend Sub DropView(v As ToolStripItem)
-            _views.Remove(v)
-            v.Dispose()
-        End Sub
-
         ''' <summary>Shows the item's state in one view.</summary>
         Friend Overridable Sub ApplyView(v As ToolStripItem)
             v.Enabled = _enabled

@@ -113,18 +113,6 @@ Namespace C1.Win.C1SplitContainer
             _owner.Controls.Add(panel)
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _owner.Controls.OfType(Of C1SplitterPanel)().Count()
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As C1SplitterPanel
-            Get
-                Return _owner.Controls.OfType(Of C1SplitterPanel)().ElementAt(index)
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _owner.Controls.OfType(Of C1SplitterPanel)().ToList().GetEnumerator()
         End Function

@@ -302,18 +302,6 @@ Namespace C1.Win.C1Tile
             _owner.Changed()
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As Tile
-            Get
-                Return _list(index)
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _list.ToList().GetEnumerator()
         End Function
@@ -376,18 +364,6 @@ Namespace C1.Win.C1Tile
             _list.Add(group)
             _owner.TilesChanged()
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As Group
-            Get
-                Return _list(index)
-            End Get
-        End Property
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _list.ToList().GetEnumerator()
