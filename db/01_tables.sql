@@ -1975,7 +1975,6 @@ CREATE TABLE [dbo].[Program](
 	[Root] [int] NULL,
 	[Remark] [ntext] NULL,
 	[ZenleVo] [int] NULL,
-	[Ac_ID] [int] NULL,
 	CONSTRAINT [PK_Program] PRIMARY KEY CLUSTERED ([Program_ID] ASC)
 ) ON [PRIMARY]
 GO

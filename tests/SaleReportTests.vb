@@ -7,7 +7,8 @@ Imports Xunit
 ''' The sale-office report jobs through the report classes, set up the way frmSO sets them up, on an
 ''' outside warehouse each test makes in the stand-in database: a company with one unit, its lot
 ''' table and an outside-warehouse (SO) book, a customer facility served by the warehouse, one
-''' product version with a price, and the month's receipt and set-out entries.
+''' product version of the facility's program with a price, and the month's receipt and set-out
+''' entries.
 ''' </summary>
 Public Class SaleReportTests
 
@@ -54,8 +55,8 @@ Public Class SaleReportTests
         DC.ExecuteNonQuery("CREATE TABLE [dbo].[" & Ledger & "] ([Ac_ID] [bigint] IDENTITY(1,1) NOT NULL, [Ac_Date] [datetime] NULL, [Ac_IO] [int] NULL, " &
                            "[Ac_Title_ID] [int] NULL, [Ac_Quantity] [decimal](24, 4) NULL, [LotID] [bigint] NULL, [Ac_Entity] [bigint] NULL, " &
                            "[Product_ID] [int] NULL, [PS_ID] [int] NULL, [Status_ID] [smallint] NULL, [SID] [bigint] NULL, [Delivery_ID] [bigint] NULL)")
-        Dim Book_ID As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Active,StartDate",
-                                        New Object() {Bu_ID, C, "外库帐", CInt(Ac_Book_Type.SO), Ledger, True, New Date(Y - 1, 1, 1)}, "Ac_Book_ID")
+        Dim Book_ID As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                        New Object() {Bu_ID, C, "外库帐", CInt(Ac_Book_Type.SO), Ledger, "", True, New Date(Y - 1, 1, 1)}, "Ac_Book_ID")
         S.Book = New Ac_Book(Book_ID)
 
         Dim W_ID As Long = DC.Insert("Warehouse", "Warehouse_Name,Company_ID", New Object() {"仓库" & T, C}, "Warehouse_ID")
@@ -72,6 +73,9 @@ Public Class SaleReportTests
                                       New Object() {Program_ID, "雨刮" & T, "PN" & T, "A", "YG" & T}, "Product_ID"))
         S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active", New Object() {S.Product_ID, "A", New Date(Y - 1, 1, 1), True}, "PS_ID"))
         DC.Update("Product", "Current_PS", New Object() {S.PS_ID}, "Product_ID", S.Product_ID)
+        ' The product is item 1 of the program, and the program is the facility's.
+        DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {Program_ID, S.Product_ID, 1, True}, "PM_PD_ID")
+        DC.Insert("Cu_Pm", "CF_PM_NO,CF_ID,Program_ID", New Object() {1, S.CF_ID, Program_ID}, "Cu_PM_ID")
         DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate",
                   New Object() {S.CF_ID, S.Product_ID, S.PS_ID, Price, BackPrice, New Date(Y - 1, 1, 1), New Date(Y + 1, 1, 1)}, "CPR_ID")
 
@@ -155,8 +159,8 @@ Public Class SaleReportTests
     Public Sub Union_report_values_stock_over_the_allowed_days_per_version()
         Dim S As Site = NewSite(10, 5D, 4D)
         ' The month's movements are read from the unit's repair books: here the same ledger.
-        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Active,StartDate",
-                  New Object() {S.B.ID, S.B.Company.ID, "维修帐", CInt(Ac_Book_Type.Repair), S.Book.Ac_Table, True, New Date(Y - 1, 1, 1)}, "Ac_Book_ID")
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                  New Object() {S.B.ID, S.B.Company.ID, "维修帐", CInt(Ac_Book_Type.Repair), S.Book.Ac_Table, "", True, New Date(Y - 1, 1, 1)}, "Ac_Book_ID")
         Entry(S, New Date(Y, M, 2), 801, 1, 100D)
         Entry(S, New Date(Y, M, 20), 802, -1, 52D)
         ' An entry of the next month is not stock of this one.
@@ -175,5 +179,45 @@ Public Class SaleReportTests
         Assert.Equal(28, CInt(Row("库存超出数量")))
         Assert.Equal(5D, CDec(Row("单价含税")))
         Assert.Equal(140D, CDec(Row("库存超出金额")))
+    End Sub
+
+    ''' <summary>
+    ''' J64 统计报表客户公司 as frmSO.Cal_And_Show_Report_CF runs it: 30 left from February, 100
+    ''' received, 52 set out and 5 sent out as spare parts in March leave 73, all good stock.
+    ''' </summary>
+    <Fact(Skip:="The SQL Server stand-in does not read '> =' (SaleReport_ByCF.SQL_Invoiced: CI_Date> = '...'), which SQL Server takes as '>='.")>
+    Public Sub J64_monthly_report_carries_last_month_stock_through_the_months_movements()
+        Dim S As Site = NewSite(10, 5D, 4D)
+        Entry(S, New Date(Y, M - 1, 10), 801, 1, 30D)
+        Entry(S, New Date(Y, M, 2), 801, 1, 100D)
+        Entry(S, New Date(Y, M, 20), 802, -1, 52D)
+        Entry(S, New Date(Y, M, 21), 811, -1, 5D)
+
+        ' As frmSO.Cal_And_Show_Report_CF.
+        Dim R As New SaleReport_ByCF
+        R.Warehouse = S.Wa
+        R.AWarehouse = S.AW
+        R.Bu = S.B
+        R.Ac_Book = S.Book
+        Dim fg As New C1.Win.C1FlexGrid.C1FlexGrid
+        R.fgReport = fg
+        R.DgvDetail = New System.Windows.Forms.DataGridView
+        R.ShowCellInfoLabel = New C1.Win.C1Ribbon.RibbonLabel
+        Dim Data As DataTable = R.Real_Time_Stat_Sale(Y, M, True)
+        fg.DataSource = Data
+        R.SetupColumnHeader()
+        R.Merge_Data()
+        R.MarkObsoletePrice()
+        R.MarkNotMatchInvoiceNot()
+
+        Dim Rows() As DataRow = Data.Select("CF_ID=" & S.CF_ID & " And PS_ID=" & S.PS_ID)
+        Assert.Single(Rows)
+        Dim Row As DataRow = Rows(0)
+        Assert.Equal(30D, CDec(Row("上月结余")))
+        Assert.Equal(100D, CDec(Row("配套入库")))
+        Assert.Equal(52D, CDec(Row("配套出库")))
+        Assert.Equal(5D, CDec(Row("备品出库")))
+        Assert.Equal(73D, CDec(Row("合格结余")))
+        Assert.Equal(73D, CDec(Row("本月结余")))
     End Sub
 End Class

@@ -15,6 +15,7 @@ Public Class Bu
     Private mID_CF As Integer
     Private mOld_Bu_ID As Integer
     Private mIO As Integer
+    Private mIs_Wujin As Boolean
     Private mCC As t_CC
     Private mAc_Books As Ac_Books
     Private mPart_Box_Definition As t_Bu_Part_Box_Definition
@@ -38,6 +39,7 @@ Public Class Bu
         mID_CF = DC.Isnull(Col(dr, "ID_CF"), 0)
         mOld_Bu_ID = DC.Isnull(Col(dr, "Old_Bu_ID"), 0)
         mIO = DC.Isnull(Col(dr, "IO"), 0)
+        mIs_Wujin = CBool(DC.Isnull(Col(dr, "Is_Wujin"), False))
         If dtAsPart IsNot Nothing AndAlso dtAsPart.ContainsKey(mID) Then mStorage_Part_Definition = dtAsPart(mID)
         If dtApPart2 IsNot Nothing AndAlso dtApPart2.ContainsKey(mID) Then mStorage_Part2_Definition = dtApPart2(mID)
         If dtBuPartBox IsNot Nothing AndAlso dtBuPartBox.ContainsKey(mID) Then mPart_Box_Definition = dtBuPartBox(mID)
@@ -64,6 +66,14 @@ Public Class Bu
     Public ReadOnly Property Company() As Company
         Get
             Return mCompany
+        End Get
+    End Property
+    ''' <summary>
+    ''' True for a hardware (五金) unit (Bu.Is_Wujin): its parts are kept by item label, not in packages.
+    ''' </summary>
+    Public ReadOnly Property Is_Wujin() As Boolean
+        Get
+            Return mIs_Wujin
         End Get
     End Property
     ''' <summary>

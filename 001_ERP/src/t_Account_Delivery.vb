@@ -882,6 +882,73 @@ Public Class t_Account_Delivery
     End Function
 #End Region
 
+#Region "Delivery lists"
+    ''' <summary>
+    ''' The delivery list of the logistics window: the deliveries of company Company_ID dated (Delivery_Date) within Dop,
+    ''' of which every word of F is found in the tracking, DC, contract or check number, the driver, plate, address,
+    ''' remarks, facility or carrier name, or the delivery's ID; newest first. One row a delivery: unit (业务车间),
+    ''' dates, days on the road (路程), way of transport, carrier, facility and address, truck left, arrival, 内外销
+    ''' (国外 when Abroad), 样品 (neither batch nor spare), 备品 and 退货补货. Run it with To_DataTable (values as parameters).
+    ''' </summary>
+    Public Function Query(ByVal Company_ID As Integer, ByVal Dop As DateOption, ByVal F As String) As DataControl.Query
+        Dim Q As New DataControl.Query(Me)
+        Q.AppendSelectField(c_Delivery_ID, "")
+        Q.AppendSelectField(c_Bu_ID, "")
+        Q.AppendSelectField("(Select Bu.Bu_Name From Bu Where Bu.Bu_ID=Account_Delivery.Bu_ID)", "业务车间")
+        Q.AppendSelectField(c_TrackNo, "跟踪号")
+        Q.AppendSelectField(c_Delivery_Date, "出厂日期")
+        Q.AppendSelectField(c_ETA, "路程")
+        Q.AppendSelectField(c_Shiping_Date, "船期")
+        Q.AppendSelectField("(Select DT.Delivery From DT Where DT.DT_ID=Account_Delivery.DT_ID)", "运输方式")
+        Q.AppendSelectField("(Select LC.LC_Name From LC Where LC.LC_ID=Account_Delivery.LC_ID)", "物流公司")
+        Q.AppendSelectField(c_Dc_No, "DC号")
+        Q.AppendSelectField(c_Contract_No, "合同号")
+        Q.AppendSelectField(Sql_CF_Name, "客户工厂")
+        Q.AppendSelectField(c_CF_Address, "目的地址")
+        Q.AppendSelectField(c_Driver, "司机")
+        Q.AppendSelectField(c_LicencePlateNo, "车牌")
+        Q.AppendSelectField(c_TruckLeft, "货车离开")
+        Q.AppendSelectField(c_Arrive_Date, "到达")
+        Q.AppendSelectField("Case When Isnull(Account_Delivery.Abroad,0)=1 Then N'国外' Else N'国内' End", "内外销")
+        Q.AppendSelectField("Convert(bit,Case When Isnull(Account_Delivery.Mass,0)=0 And Isnull(Account_Delivery.IsBackUp,0)=0 Then 1 Else 0 End)", "样品")
+        Q.AppendSelectField("Convert(bit,Isnull(Account_Delivery.IsBackUp,0))", "备品")
+        Q.AppendSelectField("Convert(bit,Isnull(Account_Delivery.IsReplenishment,0))", "退货补货")
+        Q.AppendSelectField(c_Done, "完全交付")
+        Q.AppendSelectField(c_Fee, "运费")
+        Q.AppendSelectField(c_Sender_Remark, "发货备注")
+        Q.AppendSelectField(c_Receiver_Remark, "收货备注")
+        Q.AppendWhere(c_Company_ID, Company_ID, "=")
+        Dim S As Date = Bu.Query_Date_Start(Dop, Today)
+        Dim E As Date = Bu.Query_Date_End(Dop, Today)
+        If S > #1/1/1900# Then Q.AppendWhere(c_Delivery_Date, S, ">=")
+        If E < #12/31/9999# Then Q.AppendWhere(c_Delivery_Date, E, "<")
+        For Each W In DC.NotNull(F).Split(New Char() {" "c, "　"c}, StringSplitOptions.RemoveEmptyEntries)
+            Q.AppendWhere(Sql_Filter_Text, "%" & W & "%", "Like")
+        Next
+        Q.s_OrderBy = c_Delivery_Date & " Desc," & c_Delivery_ID & " Desc"
+        Return Q
+    End Function
+
+    ''' <summary>
+    ''' As Query, limited to the deliveries whose Delivery_ID is among those the select IDSelect returns (the logistics
+    ''' window's date checks: a delivery dated in another year, month or day than its stock sheets).
+    ''' </summary>
+    Public Function Query_Date_Exception(ByVal Company_ID As Integer, ByVal Dop As DateOption, ByVal F As String, ByVal IDSelect As String) As DataControl.Query
+        Dim Q As DataControl.Query = Query(Company_ID, Dop, F)
+        If DC.NotNull(IDSelect).Trim <> "" Then Q.s_WhereOther = " And Account_Delivery.Delivery_ID In (" & IDSelect & ")"
+        Return Q
+    End Function
+
+    Private Const Sql_CF_Name As String = "(Select Isnull(Customer_Facility.CF_Chinese_Name,Customer_Facility.CF_English_Name) From Customer_Facility Where Customer_Facility.CF_ID=Account_Delivery.CF_ID)"
+    ''' <summary>The texts a word of the list's filter is looked for in, as one expression.</summary>
+    Private Const Sql_Filter_Text As String =
+        "(Isnull(Account_Delivery.TrackNo,'')+' '+Isnull(Account_Delivery.Dc_No,'')+' '+Isnull(Account_Delivery.Contract_No,'')+' '+" &
+        "Isnull(Account_Delivery.CheckNo,'')+' '+Isnull(Account_Delivery.Driver,'')+' '+Isnull(Account_Delivery.LicencePlateNo,'')+' '+" &
+        "Isnull(Account_Delivery.CF_Address,'')+' '+Isnull(Account_Delivery.Sender_Remark,'')+' '+Isnull(Account_Delivery.Receiver_Remark,'')+' '+" &
+        "Isnull(Account_Delivery.Delivery_Remark,'')+' '+Isnull(" & Sql_CF_Name & ",'')+' '+" &
+        "Isnull((Select LC.LC_Name From LC Where LC.LC_ID=Account_Delivery.LC_ID),'')+' '+Convert(nvarchar(20),Account_Delivery.Delivery_ID))"
+#End Region
+
 #Region "Operations"
     ''' <summary>
     ''' Marks the deliveries fully arrived (Done=1, Part_Done=0).

@@ -328,6 +328,29 @@ Public Class t_Bu_Part_Box_Definition
     End Sub
 
     ''' <summary>
+    ''' Takes a whole lot package out of stock: it gets an outgoing movement of its left quantity and is left empty;
+    ''' the middle and top boxes it is in lose as much.
+    ''' </summary>
+    Public Sub Box_AdjustOut(SMLI As t_Supplier_Manu_Lot_Item)
+        Box_AdjustOut(SMLI, Get_Box_Inv_Info(SMLI).f_Left_Qty)
+    End Sub
+    ''' <summary>
+    ''' Takes Qty (at most what is left in it) out of a lot package, in one transaction (see Take_Out).
+    ''' </summary>
+    Public Sub Box_AdjustOut(SMLI As t_Supplier_Manu_Lot_Item, Qty As Decimal)
+        Qty = Math.Min(Qty, Get_Box_Inv_Info(SMLI).f_Left_Qty)
+        If Qty <= 0 Then Exit Sub
+        Dim mop As New Op(0, "Box_AdjustOut", False, False, "")
+        Try
+            Take_Out(mop, 0, 0, SMLI.f_SMLI_ID, Qty, 0)
+            mop.Commit()
+        Catch ex As Exception
+            Op.AfterFail(mop)
+            Throw
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Takes Qty out of the box named by its top, middle and lot package IDs (the levels below
     ''' it 0), inside the caller's transaction. The quantity comes out of the lot packages in it
     ''' in label order (each up to what is left in it), or out of the package itself; every middle

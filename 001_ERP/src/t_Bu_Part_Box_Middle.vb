@@ -297,6 +297,19 @@ Public Class t_Bu_Part_Box_Middle
     End Sub
 #End Region
 
+#Region "Functions"
+    ''' <summary>Storage area and unit of the middle box, as "area.unit" (empty when not stored).</summary>
+    Public Function Get_Storage_Area() As String
+        If f_Ist_ID <= 0 Then Return ""
+        Dim S As New t_Item_Storage(f_Ist_ID)
+        If f_Sub_Ist_ID > 0 Then
+            Dim SS As New t_Item_Storage_Sub(f_Sub_Ist_ID)
+            Return S.Get_Full_Name & "." & SS.f_Ist_Name
+        End If
+        Return S.Get_Full_Name
+    End Function
+#End Region
+
 #Region "52.此类各field的枚举体(Enum定义)"
     ''' <summary>
     ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.

@@ -143,6 +143,10 @@ Public Class t_Customer_Facility
         MyBase.New(mop, ID)
     End Sub
 
+    Public Sub New(ByVal Dr As DataRow)
+        MyBase.New(Dr)
+    End Sub
+
 #End Region
 
     Private mCustomer As Customer
@@ -166,5 +170,18 @@ Public Class t_Customer_Facility
     Public Function GetShowName() As String
         If DC.NotNull(f_CF_Chinese_Name).Trim <> "" Then Return f_CF_Chinese_Name
         Return DC.NotNull(f_CF_English_Name)
+    End Function
+
+    ''' <summary>
+    ''' The facilities of the IDs in IDList, by CF_ID (IDs without a facility are not in it).
+    ''' </summary>
+    Public Function DictionaryMe(ByVal IDList As List(Of Long)) As Dictionary(Of Long, t_Customer_Facility)
+        Dim Dic As New Dictionary(Of Long, t_Customer_Facility)
+        Dim dt = SmartQuery("*", IDList)
+        For i = 0 To dt.Rows.Count - 1
+            Dim n As New t_Customer_Facility(dt.Rows(i))
+            Dic.Add(n.IDValue, n)
+        Next
+        Return Dic
     End Function
 End Class

@@ -105,4 +105,14 @@ Partial Public Class t_DS_Item_Income
         Return In_Period(For_Role(Role), "D.DII_Logis_Accept_Date", Dop).Filter(Filter).List
     End Function
 #End Region
+
+    ''' <summary>The deliveries of the IDs in IDList, in DII_ID order (IDs without a record are left out).</summary>
+    Public Function ListMe(IDList As List(Of Long)) As List(Of t_DS_Item_Income)
+        Dim LI As New List(Of t_DS_Item_Income)
+        Dim dt = SmartQuery("*", IDList)
+        For i = 0 To dt.Rows.Count - 1
+            LI.Add(New t_DS_Item_Income(dt.Rows(i)))
+        Next
+        Return LI.OrderBy(Function(x) x.IDValue).ToList
+    End Function
 End Class

@@ -1122,6 +1122,20 @@ Public Partial Class t_DS_Item_Income
         If D Is Nothing Then Return False
         Return Movements(D.f_Bu_Part_Box_Basic_IO, "SMLI_ID", B.f_SMLI_ID) = B.f_Left_Qty
     End Function
+    ''' <summary>The same for a middle box (its rows in the unit's middle box IO table).</summary>
+    Public Shared Function Check_Box_Storage_Info_Oneness(B As t_Bu_Part_Box_Middle) As Boolean
+        If B Is Nothing OrElse B.IDValue <= 0 Then Return False
+        Dim D As t_Bu_Part_Box_Definition = Definition_By(t_Bu_Part_Box_Definition.c_Bu_Part_Box_Middle, B.Table)
+        If D Is Nothing Then Return False
+        Return Movements(D.f_Bu_Part_Box_Middle_IO, "SMM_ID", B.f_SMM_ID) = B.f_Left_Qty
+    End Function
+    ''' <summary>The same for a top box (its rows in the unit's top box IO table).</summary>
+    Public Shared Function Check_Box_Storage_Info_Oneness(B As t_Bu_Part_Box_Top) As Boolean
+        If B Is Nothing OrElse B.IDValue <= 0 Then Return False
+        Dim D As t_Bu_Part_Box_Definition = Definition_By(t_Bu_Part_Box_Definition.c_Bu_Part_Box_Top, B.Table)
+        If D Is Nothing Then Return False
+        Return Movements(D.f_Bu_Part_Box_Top_IO, "SMT_ID", B.f_SMT_ID) = B.f_Left_Qty
+    End Function
     Private Shared Function Movements(IO_Table As String, Col As String, ID As Long) As Decimal
         Dim dr As DataRow = ERP_Sql.PRow("Select Sum(Ac_IO*Qty) As Q From [" & IO_Table & "] Where " & Col & "=@p0", ID)
         If dr Is Nothing Then Return 0
@@ -1772,13 +1786,13 @@ Public Partial Class t_DS_Item_Income
     Public Shared Function dtGetProcessingDII_IQC(DII_ID As Long) As DataTable
         Return Q.Status(t_DS_Item_Income_Status.enDII_Status.待检验).Add("D.DII_ID={0}", DII_ID).List
     End Function
-    ''' <summary>Supplier deliveries waiting for inspection longer than Days days since they were accepted.</summary>
-    Public Shared Function dtGetProcessingDII_IQC_Supplier_OverDue(Days As Integer) As DataTable
-        Return Q.Status(t_DS_Item_Income_Status.enDII_Status.待检验).Cases(Cases_Supplier).Add("D.DII_Logis_Accept_Time<DateAdd(day,-{0},GetDate())", Days).List
+    ''' <summary>How many supplier deliveries wait for inspection longer than Days days since they were accepted.</summary>
+    Public Shared Function dtGetProcessingDII_IQC_Supplier_OverDue(Days As Integer) As Integer
+        Return Q.Status(t_DS_Item_Income_Status.enDII_Status.待检验).Cases(Cases_Supplier).Add("D.DII_Logis_Accept_Time<DateAdd(day,-{0},GetDate())", Days).List.Rows.Count
     End Function
-    ''' <summary>Deliveries from units of the group waiting for inspection longer than Days days.</summary>
-    Public Shared Function dtGetProcessingDII_IQC_Inner_OverDue(Days As Integer) As DataTable
-        Return Q.Status(t_DS_Item_Income_Status.enDII_Status.待检验).Cases(Cases_Inner).Add("D.DII_Logis_Accept_Time<DateAdd(day,-{0},GetDate())", Days).List
+    ''' <summary>How many deliveries from units of the group wait for inspection longer than Days days.</summary>
+    Public Shared Function dtGetProcessingDII_IQC_Inner_OverDue(Days As Integer) As Integer
+        Return Q.Status(t_DS_Item_Income_Status.enDII_Status.待检验).Cases(Cases_Inner).Add("D.DII_Logis_Accept_Time<DateAdd(day,-{0},GetDate())", Days).List.Rows.Count
     End Function
     ''' <summary>Deliveries inspected in the last three months.</summary>
     Public Shared Function dtGetProcessingDII_IQC_Done() As DataTable

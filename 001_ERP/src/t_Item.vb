@@ -228,6 +228,9 @@ Public Class t_Item
     Public Sub New(ID As Long)
         MyBase.New(ID)
     End Sub
+    Public Sub New(Dr As DataRow)
+        MyBase.New(Dr)
+    End Sub
     Public Sub New(mop As Op, ID As Long)
         MyBase.New(mop, ID)
     End Sub

@@ -5,11 +5,11 @@ Partial Public Class t_Item_Storage
     ''' <summary>
     ''' The storage places of an item version in a unit's books of one kind, as one line
     ''' ("area.unit qty; ..."): the storage-area stock (Account_Storage_Part2_Definition) rows of
-    ''' the unit whose quantity is not zero.
+    ''' the unit (Bu_ID, the key of its definition) whose quantity is not zero.
     ''' </summary>
-    Public Shared Function Get_Item_Storage_Info(B As Bu, Ac As Ac_Book_Type, IV_ID As Integer) As String
-        Dim Def As t_Account_Storage_Part2_Definition = B.Storage_Part2_Definition
-        If Def Is Nothing OrElse DC.NotNull(Def.f_Table_Storage_Inv) = "" Then Return ""
+    Public Shared Function Get_Item_Storage_Info(Bu_ID As Integer, Ac As Ac_Book_Type, IV_ID As Integer) As String
+        Dim Def As New t_Account_Storage_Part2_Definition(CLng(Bu_ID))
+        If DC.NotNull(Def.f_Table_Storage_Inv) = "" Then Return ""
         Dim dt As DataTable = ERP_Sql.PTable("Select S.Ist_No, S.Ist_Name, SS.Ist_Name As Sub_Name, Sum(V.Qty) As Qty " &
             "From [" & Def.f_Table_Storage_Inv & "] As V " &
             "Inner Join Item_Storage As S On S.Ist_ID=V.Ist_ID " &

@@ -180,4 +180,47 @@ Public Class t_LC
         cbo.DisplayMember = "LC_Name"
         cbo.ValueMember = "LC_ID"
     End Sub
+    Public Const c_EasyTracking As String = "EasyTracking"
+    Public Const c_EasyTracking_Url As String = "EasyTracking_Url"
+
+    ''' <summary>
+    ''' True when the carrier's shipments can be looked up on its tracking page from the waybill number (column
+    ''' EasyTracking; a carrier row without it has no quick lookup).
+    ''' </summary>
+    Public Property f_EasyTracking() As Boolean
+        Get
+            Return CBool(DC.Isnull(GetValue(c_EasyTracking), False))
+        End Get
+        Set(ByVal Value As Boolean)
+            SetValue(c_EasyTracking, Value)
+            NewDirtyCol(c_EasyTracking)
+        End Set
+    End Property
+    ''' <summary>
+    ''' The carrier's tracking page (column EasyTracking_Url); {0} in it stands for the waybill number, which is
+    ''' added at the end when there is no {0}.
+    ''' </summary>
+    Public Property f_EasyTracking_Url() As String
+        Get
+            Return DC.NotNull(GetValue(c_EasyTracking_Url))
+        End Get
+        Set(ByVal Value As String)
+            SetValue(c_EasyTracking_Url, Value)
+            NewDirtyCol(c_EasyTracking_Url)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Opens the carrier's tracking page for waybill No in the default browser. Nothing happens for a carrier
+    ''' without quick lookup or tracking page, or an empty number.
+    ''' </summary>
+    Public Sub EasyTracking(ByVal No As String)
+        If Not f_EasyTracking Then Exit Sub
+        Dim U As String = f_EasyTracking_Url.Trim
+        Dim N As String = DC.NotNull(No).Trim
+        If U = "" OrElse N = "" Then Exit Sub
+        Dim E As String = Uri.EscapeDataString(N)
+        If U.Contains("{0}") Then U = U.Replace("{0}", E) Else U &= E
+        Process.Start(U)
+    End Sub
 End Class

@@ -237,6 +237,53 @@ Public Class t_MPIWC_ISS_Sheet
     End Sub
 #End Region
 
+#Region "Notice"
+    ''' <summary>
+    ''' Tells the people of the unit (HR_Adm.Prime_Bu_ID is the sheet's unit; the issuer left out) that this sheet's
+    ''' parts went to plan line MW: a message (RALDATEC_Communication.Msg, stored with its readers) naming the work
+    ''' centre, plan date and shift, the item made, the issuer and time, and one line a part issued on the sheet (item,
+    ''' lot, quantity and unit, box). Returns the stored message's Op, or Nothing when there is no one to tell or storing
+    ''' failed.
+    ''' </summary>
+    Public Function BroadCastIssuance(ByVal MW As t_MPI_WC) As Op
+        Dim dtR As DataTable = ERP_Sql.PTable("Select Distinct A.HR_ID, HR.HR_Name From HR_Adm As A Inner Join HR On HR.HR_ID=A.HR_ID " &
+                                              "Where A.Prime_Bu_ID=@p0 And A.HR_ID<>@p1 Order By A.HR_ID", f_Bu_ID, f_Issuer)
+        If dtR.Rows.Count = 0 Then Return Nothing
+        Dim Readers As New List(Of RALDATEC_Communication.t_MsgReader)
+        For Each r As DataRow In dtR.Rows
+            Readers.Add(New RALDATEC_Communication.t_MsgReader With {.f_Receiver = CLng(r("HR_ID")), .f_ReceiverName = DC.NotNull(r("HR_Name"))})
+        Next
+
+        Dim drW As DataRow = ERP_Sql.PRow("Select WC_Name From P_WC Where WC_ID=@p0", f_WC_ID)
+        Dim drI As DataRow = ERP_Sql.PRow("Select Item, Item_Name From Item Where Item_ID=@p0", MW.f_Item_ID)
+        Dim T As New System.Text.StringBuilder
+        T.AppendLine("发料通知  发料单 " & f_MIS_ID)
+        T.AppendLine("车间: " & If(drW Is Nothing, CStr(f_WC_ID), DC.NotNull(drW("WC_Name"))) &
+                     "  计划日期: " & Format(MW.f_MPI_Date, "yyyy-MM-dd") & "  班次: " & DC.NotNull(MW.f_Shift_No))
+        If drI IsNot Nothing Then T.AppendLine("生产: " & DC.NotNull(drI("Item")) & " " & DC.NotNull(drI("Item_Name")) & "  计划数量: " & DC.FormatDot4(MW.f_MPI_Quantity))
+        T.AppendLine("发料: " & DC.NotNull(f_Issuer_name) & "  " & Format(f_ISS_Moment, "yyyy-MM-dd HH:mm"))
+        Dim dtL As DataTable = ERP_Sql.PTable("Select Item.Item, Item.Item_Name, I.LotNo, I.Qty, I.Unit, I.Box_Name, I.No From MPIWC_ISS As I " &
+                                              "Left Join Item On Item.Item_ID=I.Item_ID Where I.MIS_ID=@p0 Order By I.MI_ID", f_MIS_ID)
+        For Each r As DataRow In dtL.Rows
+            T.AppendLine(DC.NotNull(r("Item")) & " " & DC.NotNull(r("Item_Name")) & "  批次 " & DC.NotNull(r("LotNo")) & "  " &
+                         DC.FormatDot4(r("Qty")) & " " & DC.NotNull(r("Unit")) &
+                         If(DC.NotNull(r("Box_Name")) = "", "", "  " & DC.NotNull(r("Box_Name")) & " " & DC.NotNull(r("No"))))
+        Next
+
+        Dim Who As Role = ERP_RALDATEC.theRole
+        Dim M As New RALDATEC_Communication.Msg(0, If(Who Is Nothing, CLng(f_Issuer), Who.HR_ID), If(Who Is Nothing, "", Who.IP),
+                                                If(Who Is Nothing, DC.NotNull(f_Issuer_name), Who.HR_Name), Readers, "发料通知", False, False, Nothing)
+        M.Msg_Text = T.ToString
+        Using RTB As New RichTextBox
+            RTB.Text = M.Msg_Text
+            M.Msg = RTB.Rtf
+        End Using
+        Dim mop As Op = M.OP_Save()
+        If mop IsNot Nothing Then M.Send()
+        Return mop
+    End Function
+#End Region
+
 #Region "52.此类各field的枚举体(Enum定义)"
     ''' <summary>
     ''' Numbered from 0 in the order of mCols, which GetColName indexes by these values.

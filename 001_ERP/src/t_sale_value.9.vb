@@ -88,4 +88,80 @@ Partial Public Class t_sale_value
                               " Order By Sale_Value.S_Date, Sale_Value.SV_ID", Bu_ID, CF_ID, PS_ID)
     End Function
 
+    ''' <summary>
+    ''' Select list and joins of the sale list of one customer (frmSO): every sale with its facility, program, waybill,
+    ''' title, product, version, invoice code/name/spec, signed quantity, price, tax rate, amounts, currency, invoiced
+    ''' text (开票), reconciled flag (对账), remark and source book (来源账本). WithBu puts the unit (Bu_ID, 业务) and
+    ''' the delivery (Delivery_ID) in front, for the list over several units.
+    ''' </summary>
+    Private Shared Function SQL_Sale_Customer_Rows(ByVal WithBu As Boolean) As String
+        Dim S As String = "Select "
+        If WithBu Then S &= " Sale_Value.Delivery_ID, Sale_Value.Bu_ID, Bu.Bu_Name As 业务,"
+        S &= " Sale_Value.SV_ID,Sale_Value.Ac_IO,Sale_Value.Product_ID,Sale_Value.PS_ID,Sale_Value.Item_ID,Sale_Value.IV_ID," &
+             " Sale_Value.Ac_Book_ID,Sale_Value.Ac_ID," &
+             " Isnull(Customer_Facility.CF_Chinese_Name,CF_English_name) As 客户工厂,Sale_Value.CF_ID,Sale_Value.Sub_Entity_Name As 生产基地," &
+             " Sale_Value.Program_ID, Program.Program_Name As 项目," &
+             " Account_Delivery.Contract_No As 客户运单号," &
+             " Sale_Value.Ac_Title_ID, Ac_Title.Ac_Title As 科目,S_Date As 发生日期," &
+             " Product.Product_PartNo As 客户零件号,Product.Abb As 产品通称,PS_Version.PS_Version As 版本," &
+             " Invoice_Item_No As 开票编码, Invoice_Item_name As 开票品名, Invoice_Item_Spec As 开票规格," &
+             " Sale_Value.Ac_IO*S_Qty As 数量,S_Price As 单价,S_TaxRate As 税率,S_Value As 金额,S_ValuePlusTax As 含税金额, Currency.Currency As 币种," &
+             " dbo.SV_Get_Invoiced(Sale_Value.SV_ID) as 开票," &
+             " Isnull(Sale_Value.Checked,0) As 对账," &
+             " SV_Remark As 备注, Bu_Ac.Name As 来源账本" &
+             " From Sale_Value " &
+             DC.LeftJoin("Sale_Value", "Bu_Ac", c_Ac_Book_ID) &
+             DC.LeftJoin("Sale_Value", "Product", c_Product_ID) &
+             DC.LeftJoin("Sale_Value", "PS_Version", c_PS_ID) &
+             DC.Join("Sale_Value", "Customer_Facility", c_CF_ID) &
+             DC.LeftJoin("Sale_Value", c_Currency, c_Currency, "CID") &
+             DC.LeftJoin("Sale_Value", "Program", c_Program_ID) &
+             " Left Join Account_Delivery_Sheet On Account_Delivery_Sheet.Ac_Book_ID=Sale_Value.Ac_Book_ID And Account_Delivery_Sheet.SID=Sale_Value.SID " &
+             DC.LeftJoin("Account_Delivery_Sheet", "Account_Delivery", c_Delivery_ID) &
+             DC.LeftJoin("Sale_Value", "Ac_Title", c_Ac_Title_ID)
+        If WithBu Then S &= " Left Join Bu On Bu.Bu_ID=Sale_Value.Bu_ID"
+        Return S
+    End Function
+
+    ''' <summary>
+    ''' The conditions after the unit: dated within D, passing filter F, of the customer Customer_ID, and of facility
+    ''' @CF (0 or less: every facility of the customer); the order is by date.
+    ''' </summary>
+    Private Shared Function SQL_Sale_Customer_Where(ByVal D As DateOption, ByVal F As String, ByVal pCustomer As String, ByVal pCF As String) As String
+        Return Bu.MakeUp_Query_Date("Sale_Value.S_Date", D, #1/1/1900#, #1/1/1900#) &
+               " And " & SQL_Sale_Value_Filter(F) &
+               " And Customer_Facility.Customer_ID=" & pCustomer &
+               " And (" & pCF & "<=0 Or Sale_Value.CF_ID=" & pCF & ")" &
+               " Order By Sale_Value.S_Date, Sale_Value.SV_ID"
+    End Function
+
+    ''' <summary>
+    ''' Every sale (reconciled or not) of unit Bu_ID to customer Customer_ID dated within D and passing filter F; a
+    ''' CF_ID above 0 keeps that facility alone. 对账 tells the reconciled rows, which the list does not let edit.
+    ''' </summary>
+    Public Shared Function _Sale_Get_Authorized(ByVal Bu_ID As Integer, ByVal D As DateOption, ByVal F As String,
+                                                ByVal Customer_ID As Integer, ByVal CF_ID As Integer) As DataTable
+        Return ERP_Sql.PTable(SQL_Sale_Customer_Rows(False) &
+                              " Where Sale_Value.Bu_ID=@p0" & SQL_Sale_Customer_Where(D, F, "@p1", "@p2"),
+                              Bu_ID, Customer_ID, CF_ID)
+    End Function
+
+    ''' <summary>
+    ''' The same over the units Bus (the warehouse's units), with each row's unit (Bu_ID, 业务) and delivery.
+    ''' No unit gives an empty list.
+    ''' </summary>
+    Public Shared Function _Sale_Get_Authorized(ByVal Bus As List(Of Bu), ByVal D As DateOption, ByVal F As String,
+                                                ByVal Customer_ID As Integer, ByVal CF_ID As Integer) As DataTable
+        Dim V As New List(Of Object) From {Customer_ID, CF_ID}
+        Dim P As New List(Of String)
+        For Each B As Bu In Bus
+            P.Add("@p" & V.Count)
+            V.Add(B.ID)
+        Next
+        If P.Count = 0 Then P.Add("Null")
+        Return ERP_Sql.PTable(SQL_Sale_Customer_Rows(True) &
+                              " Where Sale_Value.Bu_ID In (" & String.Join(",", P) & ")" & SQL_Sale_Customer_Where(D, F, "@p0", "@p1"),
+                              V.ToArray)
+    End Function
+
 End Class

@@ -1,6 +1,7 @@
 -- Incoming goods of a Logistics run (loaded once by 002_Logistics/start after account.sql): a
 -- supplier, an item with its version, and deliveries (DS_Item_Income) of company 1 / Bu 1 at the
--- steps the main windows list: one on its way (not accepted), one accepted today and waiting for
+-- steps the main windows list (supplier goods come in as way 3, 外部物品进货到库, the way the
+-- receiving window lists them): one on its way (not accepted), one accepted today and waiting for
 -- inspection, one waiting to be put in stock, and a returned-rework record.
 IF NOT EXISTS (SELECT 1 FROM Supplier WHERE Name = N'示例供应商')
     INSERT INTO Supplier (Name, BriefName, DeputyService, Hide, Si_Type) VALUES (N'示例供应商', N'示例', 0, 0, 1)
@@ -20,18 +21,18 @@ BEGIN
     -- On its way: sent by the supplier, not accepted yet (status 1).
     INSERT INTO DS_Item_Income (Bu_ID, Company_ID, Supplier_ID, Supplier_Name, Item_ID, IV_ID, WSS_Case, DII_Status, DII_Date,
         DII_LotNo, DII_Unit, DII_Qty, DII_SingleQty, DII_Package_Qty, DII_Commited_BySupplier, DII_Logis_Accept, Deleted)
-    VALUES (1, 1, @S, N'示例供应商', @I, @V, 1, 1, GETDATE(), N'DEMO-LOT-1', N'个', 500, 100, 5, 1, 0, 0)
+    VALUES (1, 1, @S, N'示例供应商', @I, @V, 3, 1, GETDATE(), N'DEMO-LOT-1', N'个', 500, 100, 5, 1, 0, 0)
     -- Accepted today, waiting for inspection (status 2).
     INSERT INTO DS_Item_Income (Bu_ID, Company_ID, Supplier_ID, Supplier_Name, Item_ID, IV_ID, WSS_Case, DII_Status, DII_Date,
         DII_LotNo, DII_Unit, DII_Qty, DII_SingleQty, DII_Package_Qty, DII_Commited_BySupplier, DII_Logis_Accept,
         DII_Logis_Accept_By_Who, DII_Logis_Accept_By_Who_Name, DII_Logis_Accept_Date, DII_Logis_Accept_Time, Deleted)
-    VALUES (1, 1, @S, N'示例供应商', @I, @V, 1, 2, GETDATE(), N'DEMO-LOT-2', N'个', 300, 100, 3, 1, 1, 249, N'物流员', GETDATE(), GETDATE(), 0)
+    VALUES (1, 1, @S, N'示例供应商', @I, @V, 3, 2, GETDATE(), N'DEMO-LOT-2', N'个', 300, 100, 3, 1, 1, 249, N'物流员', GETDATE(), GETDATE(), 0)
     -- Inspected and good, waiting to be put in stock (status 6).
     INSERT INTO DS_Item_Income (Bu_ID, Company_ID, Supplier_ID, Supplier_Name, Item_ID, IV_ID, WSS_Case, DII_Status, DII_Date,
         DII_LotNo, DII_Unit, DII_Qty, DII_SingleQty, DII_Package_Qty, DII_Commited_BySupplier, DII_Logis_Accept,
         DII_Logis_Accept_By_Who, DII_Logis_Accept_By_Who_Name, DII_Logis_Accept_Date, DII_Logis_Accept_Time,
         Income_Check_Report_Commited, Income_Check_Result_Good, Income_Check_Result_Good_Description, Deleted)
-    VALUES (1, 1, @S, N'示例供应商', @I, @V, 1, 6, GETDATE(), N'DEMO-LOT-3', N'个', 200, 100, 2, 1, 1, 249, N'物流员', GETDATE(), GETDATE(),
+    VALUES (1, 1, @S, N'示例供应商', @I, @V, 3, 6, GETDATE(), N'DEMO-LOT-3', N'个', 200, 100, 2, 1, 1, 249, N'物流员', GETDATE(), GETDATE(),
         1, 1, N'合格', 0)
     -- A returned-rework record entered by the run's user (way of coming in 7).
     INSERT INTO DS_Item_Income (Bu_ID, Company_ID, Supplier_ID, Supplier_Name, Item_ID, IV_ID, WSS_Case, DII_Status, DII_Date,

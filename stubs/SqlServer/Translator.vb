@@ -223,7 +223,7 @@ Public Class Translator
                TypeOf F Is BinaryLiteral OrElse TypeOf F Is SchemaObjectName OrElse
                TypeOf F Is LeftFunctionCall OrElse TypeOf F Is RightFunctionCall OrElse
                TypeOf F Is ColumnReferenceExpression OrElse TypeOf F Is QueryDerivedTable OrElse
-               TypeOf F Is LikePredicate
+               TypeOf F Is LikePredicate OrElse TypeOf F Is BooleanComparisonExpression
     End Function
 
     ''' <summary>The rendering rule of a fragment, or Nothing to render it token by token.</summary>
@@ -274,6 +274,21 @@ Public Class Translator
         End If
         If TypeOf F Is ScalarSubquery Then Return Subquery(CType(F, ScalarSubquery))
         If TypeOf F Is LikePredicate Then Return LikeText(CType(F, LikePredicate))
+        If TypeOf F Is BooleanComparisonExpression Then
+            ' T-SQL takes "> =" (a space inside the operator) and !< / !>; PostgreSQL needs >=, <=.
+            Dim B As BooleanComparisonExpression = F
+            Dim Op As String = Nothing
+            Select Case B.ComparisonType
+                Case BooleanComparisonType.Equals : Op = "="
+                Case BooleanComparisonType.GreaterThan : Op = ">"
+                Case BooleanComparisonType.LessThan : Op = "<"
+                Case BooleanComparisonType.GreaterThanOrEqualTo, BooleanComparisonType.NotLessThan : Op = ">="
+                Case BooleanComparisonType.LessThanOrEqualTo, BooleanComparisonType.NotGreaterThan : Op = "<="
+                Case BooleanComparisonType.NotEqualToBrackets, BooleanComparisonType.NotEqualToExclamation : Op = "<>"
+            End Select
+            If Op Is Nothing Then Return Nothing
+            Return Render(B.FirstExpression) & " " & Op & " " & Render(B.SecondExpression)
+        End If
         If TypeOf F Is DataTypeReference Then Return CastType(CType(F, DataTypeReference))
         If TypeOf F Is GlobalVariableExpression Then
             Select Case CType(F, GlobalVariableExpression).Name.ToUpperInvariant()

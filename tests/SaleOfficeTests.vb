@@ -1,0 +1,114 @@
+Imports System.Windows.Forms
+Imports DataControl
+Imports ERP
+Imports Xunit
+
+''' <summary>
+''' SaleOffice (issue 16): the sign-in jobs of the program's own forms (frmSOLogin, frmHR_Password), on
+''' people each test makes in the stand-in database.
+''' </summary>
+Public Class SaleOfficeTests
+
+    Private Shared Function NewHR(ByVal Name As String) As Integer
+        Return CInt(DC.Insert("HR", "HR_Name", New Object() {Name}, "HR_ID"))
+    End Function
+    Private Shared Function Find(Of T As Control)(ByVal F As Control, ByVal Name As String) As T
+        Return CType(F.Controls.Find(Name, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' J02: at the first sign-in frmHR_Password takes the old password and the new one twice; OK stores
+    ''' the new one and the account is no longer on its initial password.
+    ''' </summary>
+    <Fact>
+    Public Sub First_sign_in_changes_the_initial_password()
+        Dim HR_ID As Integer = NewHR("驻外" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        DC.Insert("Login", "HR_ID,Password,Initial_PW", New Object() {HR_ID, New Simple3Des().EncryptData("init1"), True}, "Login_ID")
+        Dim L As t_Login = t_Login.Check_PassWord(HR_ID, "init1")
+        Assert.True(L.f_Initial_PW)
+
+        Using F As New SaleOffice.frmHR_Password
+            F.FirstLoginChangePassword(L)
+            F.Show()
+            Application.DoEvents()
+            Find(Of TextBox)(F, "PasswordTextBox").Text = "init1"
+            Find(Of TextBox)(F, "txtNewP").Text = "new2026"
+            Find(Of TextBox)(F, "txtNewPAgain").Text = "new2026"
+            Find(Of Button)(F, "btnUpdate").PerformClick()
+            Assert.Equal(DialogResult.OK, F.DialogResult)
+        End Using
+
+        Dim Again As t_Login = t_Login.Get_Account(HR_ID)
+        Assert.False(Again.f_Initial_PW)
+        Assert.True(Again.Check_PassWord("new2026"))
+        Assert.False(Again.Check_PassWord("init1"))
+    End Sub
+
+    ''' <summary>
+    ''' J01: the sign-in form lists the people who signed in on this PC, the latest first, and picks
+    ''' that one.
+    ''' </summary>
+    <Fact>
+    Public Sub Sign_in_form_offers_the_latest_sign_in_on_this_PC()
+        Dim Name As String = "驻外" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim HR_ID As Integer = NewHR(Name)
+        DC.Insert("Login", "HR_ID,Password,Initial_PW,RemLoginPassword", New Object() {HR_ID, New Simple3Des().EncryptData("pw1"), False, False}, "Login_ID")
+        DC.Insert("HR_Adm", "HR_ID,Department_ID,Role_ID,Prime", New Object() {HR_ID, 1, 1, True}, "HR_Adm_ID")
+        DC.Insert("LoginActive", "Active,IP,HR_ID,LoginTime", New Object() {True, Op.MyIP.ToString, HR_ID, Now.AddYears(1)}, "ActiveID")
+
+        Using F As New SaleOffice.frmSOLogin
+            F.Show()
+            Application.DoEvents()
+            Dim Names As ComboBox = Find(Of ComboBox)(F, "cboName")
+            Assert.Equal(Name, Names.Text)
+            Assert.Equal(HR_ID, CInt(Names.SelectedValue))
+            F.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J05 (配套出库, 802): the stock-movement dialog opened for a new sheet (frmSO.12 opens it with
+    ''' OP_Mode.Add, frmSO.vb with OP_Mode.Insert) offers 自动批次 and the lot drop-down; unchecking
+    ''' 自动批次 shows 批次 and lets 数量 follow the picked lots; 生成单号 takes the date.
+    ''' </summary>
+    <Fact>
+    Public Sub A_new_take_out_sheet_offers_lots_in_every_new_sheet_mode()
+        Dim T As String = Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim C As Integer = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
+                                          New Object() {"驻外" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
+        Dim W As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {C, "外库" & T, 0}, "Warehouse_ID"))
+        Dim Ac As String = "Ac_SO_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
+        Dim Book_ID As Integer = CInt(DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                                New Object() {Bu_ID, C, "外库帐" & T, CInt(Ac_Book_Type.在外仓库帐), Ac, "Inv_SO_" & T, True, #1/1/2026#}, "Ac_Book_ID"))
+        ERP_RALDATEC.RALDATECGroup = New Group(True)
+        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(C))
+        Dim Wa As WareHouse = ERP_RALDATEC.RALDATEC.GetWarehouse(W)
+        Dim Bo As New Ac_Book(CLng(Book_ID))
+
+        For Each Mode As OP_Mode In New OP_Mode() {OP_Mode.Insert, OP_Mode.Add, OP_Mode.New_Mode}
+            Using F As New SaleOffice.frmSOSheet(Mode, Wa, Bo, New Ac_Title(Ac_Title.Title_No.Title_802_Customer_Take))
+                F.Show()
+                Application.DoEvents()
+                Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
+                Dim AutoLot As CheckBox = Find(Of CheckBox)(F, "cbAutoLot")
+                Assert.True(AutoLot.Visible)
+                Assert.Same(Find(Of Control)(F, "LotEditor"), fg.Cols("批次").Editor)
+
+                AutoLot.Checked = True
+                Assert.False(fg.Cols("批次").Visible)
+                Assert.True(fg.Cols("数量").AllowEditing)
+                AutoLot.Checked = False
+                Assert.True(fg.Cols("批次").Visible)
+                Assert.False(fg.Cols("数量").AllowEditing)
+
+                Find(Of DateTimePicker)(F, "dtpDate").Value = #3/5/2026#
+                Find(Of Button)(F, "btnFillNo").PerformClick()
+                Assert.Equal("20260305", Find(Of TextBox)(F, "txtRecord").Text)
+                F.Close()
+            End Using
+        Next
+    End Sub
+
+End Class
