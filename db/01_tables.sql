@@ -1474,6 +1474,8 @@ GO
 CREATE TABLE [dbo].[LC](
 	[LC_ID] [int] IDENTITY(1,1) NOT NULL,
 	[LC_Name] [nvarchar](200) NULL,
+	[EasyTracking] [bit] NULL,
+	[EasyTracking_Url] [nvarchar](500) NULL,
 	CONSTRAINT [PK_LC] PRIMARY KEY CLUSTERED ([LC_ID] ASC)
 ) ON [PRIMARY]
 GO

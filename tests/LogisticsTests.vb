@@ -26,8 +26,8 @@ Public Class LogisticsTests
         Dim HR As Long = DC.Insert("HR", "HR_Name", New Object() {NewName()}, "HR_ID")
         Dim DID As Long = DC.Insert("Department", "Department_Name,Company_ID", New Object() {NewName(), CID}, "Department_ID")
         Dim RID As Long = DC.Insert("Role", "Role,Description,Department_ID,IsMaster", New Object() {"物流", "物流", DID, False}, "Role_ID")
-        DC.Insert("Login", "HR_ID,Role_ID,Department_ID,Date_Limit,RecordInsert,RecordUpdate,RecordDelete,FileReadScope,FileModifyScope,FileDeleteScope,Role,Description",
-                  New Object() {HR, RID, DID, 0, True, True, True, 0, 0, 0, "物流", "物流"}, "Login_ID")
+        DC.Insert("Login", "HR_ID,Role_ID,Department_ID,Date_Limit,RecordInsert,RecordUpdate,RecordDelete,FileReadScope,FileModifyScope,FileDeleteScope",
+                  New Object() {HR, RID, DID, 0, True, True, True, 0, 0, 0}, "Login_ID")
         Dim C As New Company(New t_Company().SmartQuery("*", "Company_ID", CID).Rows(0))
         ERP_RALDATEC.SHB = C
         ERP_RALDATEC.theBu = C.GetBu(CInt(BID))

@@ -2,8 +2,7 @@
 -- Module1.Main signs in with fixed ids: department 45, role 29, HR 249 and the password the tree
 -- writes as "<password>"; the sign-in check (Company.Login) stays as it is, so the account is here:
 -- the group, company 1 (SHBGroup.Companys(1)) with its Bu 1 (SHB.GetBu(1)), department 45 of
--- company 1, HR 249, role 29 and its Login row (Role and Description filled: Role(29, 249) reads
--- them from the joined Login row). Passwords are stored as Simple3Des.EncryptData
+-- company 1, HR 249, role 29 and its Login row. Passwords are stored as Simple3Des.EncryptData
 -- writes them (Login.Password and the latest SPW row, which Company.Login also reads).
 IF NOT EXISTS (SELECT 1 FROM Group_Company)
     INSERT INTO Group_Company (Group_Company_Name) VALUES (N'示例集团')
@@ -28,8 +27,8 @@ IF NOT EXISTS (SELECT 1 FROM Role WHERE Role_ID = 29)
 GO
 IF NOT EXISTS (SELECT 1 FROM Login WHERE HR_ID = 249 AND Role_ID = 29)
     INSERT INTO Login (HR_ID, Role_ID, Department_ID, Password, Initial_PW, Date_Limit, DL_Unit, RecordInsert, RecordUpdate,
-        RecordDelete, FileReadScope, FileModifyScope, FileDeleteScope, FolderReadScope, Role, Description)
-    VALUES (249, 29, 45, N'4y4XlyqG8mx5umbUfda7TRMqS8sEbzGn', 0, 0, N'', 1, 1, 1, 0, 0, 0, 0, N'物流', N'物流')
+        RecordDelete, FileReadScope, FileModifyScope, FileDeleteScope, FolderReadScope)
+    VALUES (249, 29, 45, N'4y4XlyqG8mx5umbUfda7TRMqS8sEbzGn', 0, 0, N'', 1, 1, 1, 0, 0, 0, 0)
 GO
 IF NOT EXISTS (SELECT 1 FROM SPW)
     INSERT INTO SPW (ID, SPW) VALUES (1, N'4y4XlyqG8mx5umbUfda7TRMqS8sEbzGn')

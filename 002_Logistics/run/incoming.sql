@@ -40,3 +40,8 @@ BEGIN
     VALUES (1, 1, @S, N'示例供应商', @I, @V, 7, 4, GETDATE(), N'DEMO-LOT-4', N'个', 50, 50, 1, 249, 0, 1, 0)
 END
 GO
+-- A delivery of company 1 / Bu 1 sent today, on its way (frmLogis_Main lists it under the company).
+IF NOT EXISTS (SELECT 1 FROM Account_Delivery WHERE TrackNo = N'DEMO-TRACK-1')
+    INSERT INTO Account_Delivery (TrackNo, Delivery_Date, Company_ID, Bu_ID, Dc_No, CF_Address, Driver, Mass, Abroad, Done, Part_Done, Sender_Remark)
+    VALUES (N'DEMO-TRACK-1', GETDATE(), 1, 1, N'DC-001', N'客户工厂地址', N'司机', 1, 0, 0, 0, N'示例发货')
+GO

@@ -11,7 +11,7 @@ GO
 
 SET IDENTITY_INSERT Bu ON;
 GO
-INSERT INTO Bu (Bu_ID, Bu_Name, Company_ID, Enabled) VALUES (9001, N'驻外办车间', 9001, 1);
+INSERT INTO Bu (Bu_ID, Bu_Name, Company_ID, Enabled, IO) VALUES (9001, N'驻外办车间', 9001, 1, -1);
 GO
 SET IDENTITY_INSERT Bu OFF;
 GO
@@ -275,4 +275,16 @@ GO
 Alter Table Account_Sheet_9001 Add [DSP_ID] [int] NULL
 GO
 Alter Table Account_Sheet_9001 Add [MPIWC_ID] [bigint] NULL
+GO
+
+-- The sale-office titles frmSO offers (Ac_IO 1 in, -1 out; Entity: 1 a customer facility, 2 a delivery).
+SET IDENTITY_INSERT Ac_Title ON;
+GO
+INSERT INTO Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) VALUES
+ (800, N'初始化库存', 1, 0, 1), (801, N'接收工厂到货', 1, 2, 1), (802, N'配套出库', -1, 1, 1), (804, N'接收工厂到货(手工填)', 1, 0, 1),
+ (805, N'补货', -1, 1, 1), (809, N'其它入库', 1, 0, 1), (810, N'卖售后市场', -1, 1, 1), (811, N'备品出库', -1, 1, 1),
+ (812, N'不合格挑拣', -1, 0, 1), (817, N'三包退货', 1, 1, 1), (820, N'客户零公里退件', 1, 1, 1), (821, N'客户退回(合格)', 1, 1, 1),
+ (825, N'其它出库', -1, 0, 1), (830, N'发回工厂', -1, 0, 1);
+GO
+SET IDENTITY_INSERT Ac_Title OFF;
 GO
