@@ -185,7 +185,7 @@ Public Class SaleReportTests
     ''' J64 统计报表客户公司 as frmSO.Cal_And_Show_Report_CF runs it: 30 left from February, 100
     ''' received, 52 set out and 5 sent out as spare parts in March leave 73, all good stock.
     ''' </summary>
-    <Fact(Skip:="The SQL Server stand-in does not read '> =' (SaleReport_ByCF.SQL_Invoiced: CI_Date> = '...'), which SQL Server takes as '>='.")>
+    <Fact>
     Public Sub J64_monthly_report_carries_last_month_stock_through_the_months_movements()
         Dim S As Site = NewSite(10, 5D, 4D)
         Entry(S, New Date(Y, M - 1, 10), 801, 1, 30D)
@@ -200,6 +200,7 @@ Public Class SaleReportTests
         R.Bu = S.B
         R.Ac_Book = S.Book
         Dim fg As New C1.Win.C1FlexGrid.C1FlexGrid
+        fg.Rows.Fixed = 3 ' as frmSO.5.Designer lays out fgMR
         R.fgReport = fg
         R.DgvDetail = New System.Windows.Forms.DataGridView
         R.ShowCellInfoLabel = New C1.Win.C1Ribbon.RibbonLabel
