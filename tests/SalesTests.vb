@@ -92,11 +92,11 @@ Public Class SalesTests
     Public Sub E6_unreconciled_sales_are_listed_by_filter_and_move_to_the_checked_list()
         DC.Ini(True)
         Dim T As String = Tag()
-        Dim B As Bu = NewBu("对账" & T)
-        Dim Cu As Integer
-        Dim CF As Integer = NewFacility("对账" & T, Cu)
-        ' Remarks without digits, so that a number in the filter can only match an ID.
+        ' Names and remarks without digits, so that a number in the filter can only match an ID.
         Dim W As String = New String(T.Select(Function(ch) If(Char.IsDigit(ch), ChrW(AscW("g"c) + AscW(ch) - AscW("0"c)), ch)).ToArray())
+        Dim B As Bu = NewBu("对账" & W)
+        Dim Cu As Integer
+        Dim CF As Integer = NewFacility("对账" & W, Cu)
         Dim A As t_sale_value = NewSale(B, Cu, CF, 10, 5D, "甲" & W)
         Dim Other As t_sale_value = NewSale(B, Cu, CF, 3, 5D, "乙" & W)
 
