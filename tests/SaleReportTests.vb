@@ -71,7 +71,7 @@ Public Class SaleReportTests
         Dim Program_ID As Long = DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & T, Today, C, Bu_ID}, "Program_ID")
         S.Product_ID = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb",
                                       New Object() {Program_ID, "雨刮" & T, "PN" & T, "A", "YG" & T}, "Product_ID"))
-        S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active", New Object() {S.Product_ID, "A", New Date(Y - 1, 1, 1), True}, "PS_ID"))
+        S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active", New Object() {S.Product_ID, "A", "PS_" & S.Product_ID & "_A", New Date(Y - 1, 1, 1), True}, "PS_ID"))
         DC.Update("Product", "Current_PS", New Object() {S.PS_ID}, "Product_ID", S.Product_ID)
         ' The product is item 1 of the program, and the program is the facility's.
         DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {Program_ID, S.Product_ID, 1, True}, "PM_PD_ID")

@@ -1139,7 +1139,6 @@ Public Class Company
         SQL += "BEGIN " & vbCrLf
         Dim dt As DataTable = DC.GetTable(T, "Select * From PS_Version")
         For i As Integer = 0 To dt.Rows.Count - 1
-            If DC.NotNull(dt.Rows(i)("PS_Table")) = "" Then Continue For
             SQL += "If @Table='" & dt.Rows(i)("PS_Table") & "' Insert Into @PS Select [ID],ParentRowID,PIV_ID,CIV_ID,Quantity,OrderID,Remark From [" & dt.Rows(i)("PS_Table") & "]" & vbCrLf
         Next
         SQL += "Return" & vbCrLf
