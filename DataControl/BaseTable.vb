@@ -724,8 +724,8 @@ Public MustInherit Class BaseTable
     Public Function Translate_Field_With_Table(Sql As String) As String
         Dim r As String = Sql
         For Each c In SafeCols()
-            ' A bare name: not after a dot, @, "As " or another name character, not followed by a dot or "(".
-            r = Text.RegularExpressions.Regex.Replace(r, "(?<![\w\.\[@#])(?<!\bas\s+)(\[?)" & Text.RegularExpressions.Regex.Escape(c) & "(\]?)(?![\w\.\(])",
+            ' A bare name: not after a dot, @, "As ", a table keyword or another name character, not followed by a dot or "(".
+            r = Text.RegularExpressions.Regex.Replace(r, "(?<![\w\.\[@#])(?<!\b(?:as|from|join|update|into)\s+)(\[?)" & Text.RegularExpressions.Regex.Escape(c) & "(\]?)(?![\w\.\(])",
                                                        Function(mm) Table & "." & mm.Value, Text.RegularExpressions.RegexOptions.IgnoreCase)
         Next
         Return r

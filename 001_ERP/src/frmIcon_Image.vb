@@ -20,7 +20,7 @@ Public Class frmIcon_Image
             icon = New Icon(files(i).FullName)
             img = icon.ToBitmap
             ' Cutting the last four characters drops ".ico", so "a.ico" is saved as "jpg\a.jpg".
-            savePath = files(i).DirectoryName & "\jpg\" & files(i).Name.Substring(0, Len(files(i).Name) - 4) & ".jpg"
+            savePath = IO.Path.Combine(files(i).DirectoryName, "jpg", files(i).Name.Substring(0, Len(files(i).Name) - 4) & ".jpg")
             img.Save(savePath)
         Next
     End Sub

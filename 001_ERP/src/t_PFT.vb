@@ -337,6 +337,7 @@ Partial Public Class t_PFT
         f_Active_FV = Another_FV_ID
         Update("Active_Fv")
         FV = New t_FV(File_Lib, f_Active_FV)
+        Return True
     End Function
     ''' <summary>
     ''' The write joins the caller's Op, so commit and rollback belong to mop. Fields are set first,
@@ -538,8 +539,8 @@ Partial Public Class t_PFT
         Return Result
     End Function
     ''' <summary>
-    ''' Admin and creator pass first. For Read, co-sign and audit readers pass next; those two
-    ''' checks use the current user, not HR_ID.
+    ''' Admin and creator pass first. For Read, co-sign and audit readers of the file pass
+    ''' next.
     ''' </summary>
     Private Function Is_Accessible_For_HR_File(HR_ID As Integer, Access As File_Access) As Boolean
         '管理者
@@ -550,10 +551,10 @@ Partial Public Class t_PFT
         Select Case Access
             Case File_Access.Read
 #Region "是會簽文件讀者"
-                If t_NR.Check_Reader(Me, theRole.HR_ID) Then Return True
+                If t_NR.Check_Reader(Me, HR_ID) Then Return True
 #End Region
 #Region "是審計文件讀者"
-                If t_Audit.Check_Reader(Me, theRole.HR_ID) Then Return True
+                If t_Audit.Check_Reader(Me, HR_ID) Then Return True
 #End Region
         End Select
 

@@ -543,6 +543,8 @@ Partial Public Class t_PFT
             If v Is Nothing Then
                 Return Nothing
             End If
+            ' A node read as bytes (hierarchyid in its binary form) is turned back into the node.
+            If TypeOf v Is Byte() Then Dim h As New Microsoft.SqlServer.Types.SqlHierarchyId : h.Read(New IO.BinaryReader(New IO.MemoryStream(CType(v, Byte())))) : Return h
             Return v
         End Get
         Set(ByVal value As Microsoft.SqlServer.Types.SqlHierarchyId)

@@ -223,7 +223,8 @@ Public Class Translator
                TypeOf F Is BinaryLiteral OrElse TypeOf F Is SchemaObjectName OrElse
                TypeOf F Is LeftFunctionCall OrElse TypeOf F Is RightFunctionCall OrElse
                TypeOf F Is ColumnReferenceExpression OrElse TypeOf F Is QueryDerivedTable OrElse
-               TypeOf F Is LikePredicate OrElse TypeOf F Is BooleanComparisonExpression
+               TypeOf F Is LikePredicate OrElse TypeOf F Is BooleanComparisonExpression OrElse
+               TypeOf F Is FullTextPredicate
     End Function
 
     ''' <summary>The rendering rule of a fragment, or Nothing to render it token by token.</summary>
@@ -274,6 +275,12 @@ Public Class Translator
         End If
         If TypeOf F Is ScalarSubquery Then Return Subquery(CType(F, ScalarSubquery))
         If TypeOf F Is LikePredicate Then Return LikeText(CType(F, LikePredicate))
+        If TypeOf F Is FullTextPredicate Then
+            ' No full-text index here: CONTAINS(column, 'term') finds the term as text within the column.
+            Dim P As FullTextPredicate = F
+            If P.FullTextFunctionType <> FullTextFunctionType.Contains OrElse P.Columns.Count <> 1 Then Return Nothing
+            Return "(strpos(lower(" & Render(P.Columns(0)) & "::text), lower(" & Render(P.Value) & ")) > 0)"
+        End If
         If TypeOf F Is BooleanComparisonExpression Then
             ' T-SQL takes "> =" (a space inside the operator) and !< / !>; PostgreSQL needs >=, <=.
             Dim B As BooleanComparisonExpression = F
