@@ -309,7 +309,8 @@ Public Class FileLibraryTests
 
     ''' <summary>
     ''' G6: a search below a folder finds the entries whose names hold the text, at every level, with
-    ''' their path; not the folder's neighbours nor entries removed for good.
+    ''' their path; not the folder's neighbours nor entries removed for good. A content search finds
+    ''' the file whose active version's abstract holds the text.
     ''' </summary>
     <Fact>
     Public Sub G6_search_finds_names_below_a_folder_with_their_paths()
@@ -317,7 +318,7 @@ Public Class FileLibraryTests
         Dim Me_ As Integer = NewHR("甲" & Tag())
         Dim FL As t_File_Lib = NewLib(Db, t_File_Lib_Type.File_Lib_Type.FHR, Me_)
         Dim X As Long = Entry(Db, FL.IDValue, Root_Of(FL), "/1/", "文档", True, Me_)
-        Version(Db, FL.IDValue, Entry(Db, FL.IDValue, X, "/1/1/", "月报告.doc", False, Me_), 1, 10)
+        Version(Db, FL.IDValue, Entry(Db, FL.IDValue, X, "/1/1/", "月报告.doc", False, Me_), 1, 10, "本月产量与质量")
         Dim S As Long = Entry(Db, FL.IDValue, X, "/1/2/", "子", True, Me_)
         Version(Db, FL.IDValue, Entry(Db, FL.IDValue, S, "/1/2/1/", "周报告.xls", False, Me_), 1, 20)
         Entry(Db, FL.IDValue, S, "/1/2/2/", "其他.txt", False, Me_)
@@ -336,6 +337,8 @@ Public Class FileLibraryTests
         Dim L As List(Of t_PFT) = t_PFT.Get_ListOf_SP_File_Search(Found)
         Assert.True(t_PFT.ListIsAllRealFile(L))
         Assert.False(t_PFT.ListIsOneFolder(L))
+        Dim ByText As DataTable = New t_PFT(ERP_RALDATEC.Get_File_Lib(FL.IDValue), X).dtSearch_SP("", "质量")
+        Assert.Equal("月报告.doc", CStr(ByText.Rows.Cast(Of DataRow).Single()("Name")))
     End Sub
 
     Private Shared Function Png(Size As Integer) As Byte()
