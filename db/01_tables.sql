@@ -737,6 +737,13 @@ CREATE TABLE [dbo].[Cu_Pay](
 ) ON [PRIMARY]
 GO
 
+CREATE TABLE [dbo].[Cu_Pay_Status](
+	[cps_ID] [int] NOT NULL,
+	[cp_status] [nvarchar](50) NULL,
+	CONSTRAINT [PK_Cu_Pay_Status] PRIMARY KEY CLUSTERED ([cps_ID] ASC)
+) ON [PRIMARY]
+GO
+
 CREATE TABLE [dbo].[Cu_Pay_Invoice](
 	[CP_CI_ID] [int] IDENTITY(1,1) NOT NULL,
 	[PI_Money] [decimal](19, 4) NULL,
@@ -810,7 +817,7 @@ CREATE TABLE [dbo].[Customer](
 	[Customer_Chinese_Name] [nvarchar](200) NULL,
 	[Customer_English_Name] [nvarchar](200) NULL,
 	[Company_ID] [int] NULL,
-	[Customer_Logo] [nvarchar](200) NULL,
+	[Customer_Logo] [image] NULL,
 	[Customer_Remark] [nvarchar](max) NULL,
 	[Customer_WebSite] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Customer] PRIMARY KEY CLUSTERED ([Customer_ID] ASC)
@@ -2515,7 +2522,8 @@ CREATE TABLE [dbo].[SV_Pay](
 	[SV_ID] [bigint] NULL,
 	[CP_ID] [int] NULL,
 	[Money] [decimal](19, 4) NULL,
-	[SVP_ID] [int] NULL
+	[SVP_ID] [int] IDENTITY(1,1) NOT NULL,
+	CONSTRAINT [PK_SV_Pay] PRIMARY KEY CLUSTERED ([SVP_ID] ASC)
 ) ON [PRIMARY]
 GO
 

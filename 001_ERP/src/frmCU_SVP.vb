@@ -105,10 +105,10 @@ Public Class frmCU_SVP
             Dim SV_ID As Long = R("SV_ID")
             Dim Left As Decimal = R("未付金额")
             Dim ATID As Ac_Title_SV = R("Ac_Title_ID")
-            Dim PSID As Integer = R("Ps_ID")
-            Dim PID As Integer = R("Product_ID")
-            Dim IV_ID As Integer = R("IV_ID")
-            Dim Item_ID As Integer = R("Item_ID")
+            Dim PSID As Integer = DC.Isnull(R("Ps_ID"), 0)
+            Dim PID As Integer = DC.Isnull(R("Product_ID"), 0)
+            Dim IV_ID As Integer = DC.Isnull(R("IV_ID"), 0)
+            Dim Item_ID As Integer = DC.Isnull(R("Item_ID"), 0)
             Dim SVP As DataTable = dgvSVP.DataSource
             Dim Have As Integer = 0
             Dim FR As DataRow = Nothing
@@ -158,9 +158,9 @@ Public Class frmCU_SVP
         tssSum.Text = "合计: " & SVP.Compute("Sum(金额)", "1=1")
     End Sub
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        ' The prompt appears only when the sum differs from the payment. Nothing is written here;
-        ' the form just returns OK.
-        If CDec(DC.Isnull(CType(dgvSVP.DataSource, DataTable).Compute("Sum(金额)", "1=1"), 0)) = tcp.f_Pay_Money OrElse MsgBox("客户支付金额与关联的销售款不相同，忽略此问题吗？", MsgBoxStyle.YesNo) <> MsgBoxResult.No Then Me.DialogResult = Windows.Forms.DialogResult.OK
+        ' The prompt appears only when the sum differs from the payment. The links are then saved
+        ' (t_Cu_pay.op_Associate_Pay_And_SV) and the form returns OK.
+        If (CDec(DC.Isnull(CType(dgvSVP.DataSource, DataTable).Compute("Sum(金额)", "1=1"), 0)) = tcp.f_Pay_Money OrElse MsgBox("客户支付金额与关联的销售款不相同，忽略此问题吗？", MsgBoxStyle.YesNo) <> MsgBoxResult.No) AndAlso t_Cu_pay.op_Associate_Pay_And_SV(tcp, dgvSVP.DataSource, Deleted) IsNot Nothing Then Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub dgvSVP_CellValueChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSVP.CellValueChanged

@@ -215,4 +215,57 @@ Public Class t_Cu_pay
         End Try
         Return mop
     End Function
+
+    ''' <summary>
+    ''' Saves the links of payment Pay to sale lines as frmCU_SVP leaves them: the SVP_IDs in Deleted are removed,
+    ''' rows of Links (SVP_ID, SV_ID, 金额, State) in State "Insert" are added and in State "Update" get their amount,
+    ''' in one transaction; then each sale whose links changed gets its Payed state from the sum of its links
+    ''' against its signed amount Ac_IO*S_Value (0 nothing paid, 1 partly, 2 in full). Returns the Op, or Nothing
+    ''' when it failed (shown).
+    ''' </summary>
+    Public Shared Function op_Associate_Pay_And_SV(ByVal Pay As t_Cu_pay, ByVal Links As DataTable, ByVal Deleted As ArrayList) As Op
+        Dim mop As Op = Nothing
+        Try
+            mop = New Op(706031, "客户付款关联销售", True, True, "")
+            ' SV_Pay read through a record over that table, so the reads run in this transaction with parameters.
+            Dim SVP As New t_sale_value("SV_Pay")
+            SVP.Op = mop
+            Dim SVs As New List(Of Long)
+            For Each SVP_ID As Object In Deleted
+                For Each r As DataRow In SVP.SmartQuery("SV_ID", "SVP_ID", SVP_ID).Rows
+                    If Not SVs.Contains(CLng(r(0))) Then SVs.Add(CLng(r(0)))
+                Next
+                mop.Delete("SV_Pay", "SVP_ID", SVP_ID)
+            Next
+            For Each R As DataRow In Links.Rows
+                Select Case DC.NotNull(R("State"))
+                    Case "Insert"
+                        mop.Insert("SV_Pay", "SV_ID,CP_ID,Money", New Object() {R("SV_ID"), Pay.IDValue, R("金额")}, "SVP_ID")
+                    Case "Update"
+                        mop.Update("SV_Pay", "Money", New Object() {R("金额")}, "SVP_ID", R("SVP_ID"))
+                    Case Else
+                        Continue For
+                End Select
+                If Not SVs.Contains(CLng(R("SV_ID"))) Then SVs.Add(CLng(R("SV_ID")))
+            Next
+            For Each SV_ID As Long In SVs
+                Dim Payed As Decimal = 0
+                For Each r As DataRow In SVP.SmartQuery("Money", "SV_ID", SV_ID).Rows
+                    Payed += CDec(DC.Isnull(r(0), 0))
+                Next
+                Dim SV As New t_sale_value(mop, SV_ID)
+                If SV.IDValue <= 0 Then Continue For
+                Dim Due As Decimal = Math.Abs(SV.f_Ac_IO * SV.f_S_Value)
+                SV.f_Payed = If(Payed = 0, 0, If(Math.Abs(Payed) < Due, 1, 2))
+                SV.Update_DirtyCols(mop)
+            Next
+            mop.Commit()
+            mop.OP_Result = Pay.IDValue
+        Catch ex As Exception
+            If mop IsNot Nothing Then Op.AfterFail(mop)
+            MsgBox("付款关联保存失败：" & ex.Message)
+            Return Nothing
+        End Try
+        Return mop
+    End Function
 End Class

@@ -418,9 +418,9 @@ Partial Public Class t_sale_value
         SQL1 += " Group by Sale_Value.SV_ID) as Ved on sale_value.SV_ID=Ved.SV_ID " & vbCrLf
         SQL1 += " where Bu_ID=" & f_Bu_ID & " and ps_ID=" & f_PS_ID & " and CF_ID=" & f_CF_ID & " And S_Invoice <2 " & vbCrLf
         SQL1 += " And Abs(Sale_Value.S_Price - " & f_S_Price & ")<0.0001 "
-        ' Only sales with open quantity left are candidates, so every row of t starts with
+        ' Only other sales with open quantity left are candidates, so every row of t starts with
         ' AvailQty above zero.
-        SQL1 += " And S_Qty - Isnull(ed,0) > 0 "
+        SQL1 += " And S_Qty - Isnull(ed,0) > 0 And Sale_Value.SV_ID<>" & f_SV_ID & " "
         SQL1 += " Order by S_Date" & vbCrLf
         SQL1 += "" & vbCrLf
         Dim t As DataTable = DataControl.DC.GetTable(SQL1, True)

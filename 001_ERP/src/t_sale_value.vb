@@ -203,7 +203,7 @@ Partial Public Class t_sale_value
         tb = DC.GetTable("Select " & Ac_Pro_SO_Field_To_Settle(B) & _
             Ac_Pro_SO_From_Table_To_Settle(B) & _
             " Where " & DC.SQL_MakeUp_Multi_Filter("Program.Program_Name,Customer_Facility.CF_CHinese_Name,Product.Abb,Product.Product_Name,Product.Product_PartNo,Item.Item", "", "", Filter) & _
-            Bu.MakeUp_Query_Date("Ac_Date", D, #1/1/1900#, #1/1/1900#) & _
+            Bu.MakeUp_Query_Date("Sale_Value.S_Date", D, #1/1/1900#, #1/1/1900#) & _
             " Order By " & B.Account_Sheet_Table & ".SID Asc ", True)
         Return tb
     End Function
