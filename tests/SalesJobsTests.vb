@@ -600,7 +600,7 @@ Public Class SalesJobsTests
         Dim B2 As t_sale_value = NewSale(S, 6, 5D)
         ' An opening balance line has no product.
         Dim Ini As t_sale_value = NewSale(S, 1, 40D)
-        DC.ExecuteNonQuery("Update Sale_Value Set Ac_Title_ID=2399, Product_ID=Null, PS_ID=Null, Item_ID=Null, IV_ID=Null Where SV_ID=" & Ini.IDValue)
+        DC.ExecuteNonQuery("Update Sale_Value Set Ac_Title_ID=2300, Product_ID=Null, PS_ID=Null, Item_ID=Null, IV_ID=Null Where SV_ID=" & Ini.IDValue)
         Dim CP_ID As Long = DC.Insert("Cu_Pay", "Bu_ID,Customer_ID,CF_ID,Pay_Date,Pay_Money,Currency", New Object() {S.B.ID, S.Cu, S.CF, Today, 30D, 1}, "CP_ID")
         Dim SVP_ID As Long = DC.Insert("SV_Pay", "SV_ID,CP_ID,Money", New Object() {A.IDValue, CP_ID, 20D}, "SVP_ID")
         Dim C As t_sale_value = NewSale(S, 2, 5D)
