@@ -56,9 +56,11 @@ Public Module AA
         Next
     End Sub
 
-    ''' <summary>Every column read-only except the listed ones.</summary>
+    ''' <summary>Every column read-only except the listed ones (the grid itself made editable, since a
+    ''' read-only grid keeps every cell read-only whatever its column says).</summary>
     Public Sub DV_WriteOnly_Columns(dgv As DataGridView, Cols As Object)
         Dim W = ListedColumns(dgv, Cols)
+        If W.Count > 0 Then dgv.ReadOnly = False
         For Each c As DataGridViewColumn In dgv.Columns
             c.ReadOnly = Not W.Contains(c)
         Next

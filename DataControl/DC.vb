@@ -1016,9 +1016,10 @@ Public Module DC
         Return ix
     End Function
 
-    ''' <summary>Key values as an array: an Object() as given, a scalar as one value.</summary>
+    ''' <summary>Key values as an array: an array (an Object() or one typed as {CF_ID, PS_ID} of Integers) as its items, a scalar as one value.</summary>
     Private Function KeyArray(KeyValues As Object) As Object()
         If TypeOf KeyValues Is Object() Then Return DirectCast(KeyValues, Object())
+        If TypeOf KeyValues Is Array Then Return DirectCast(KeyValues, Array).Cast(Of Object)().ToArray()
         Return New Object() {KeyValues}
     End Function
 

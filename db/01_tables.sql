@@ -552,7 +552,8 @@ GO
 
 CREATE TABLE [dbo].[CF_AW](
 	[CF_ID] [int] NOT NULL,
-	[AW_ID] [int] NULL
+	[AW_ID] [int] NULL,
+	[StartMonth] [datetime] NULL
 ) ON [PRIMARY]
 GO
 

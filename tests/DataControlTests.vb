@@ -30,6 +30,8 @@ Public Class DataControlTests
         Assert.Equal(5D, DC.Find_In_Table(dt, "CF_ID,PS_ID", New Object() {1L, 10D}, "Qty"))
         Assert.Equal(7D, DC.Find_In_Table(dt, "CF_ID,PS_ID", 2, 10, "Qty"))
         Assert.Equal(DBNull.Value, DC.Find_In_Table(dt, "CF_ID,PS_ID", New Object() {3, 10}, "Qty"))
+        ' The reports pass {CF_ID, PS_ID} of two Integers, which VB types Integer().
+        Assert.Equal(7D, DC.Find_In_Table(dt, "CF_ID,PS_ID", New Integer() {2, 10}, "Qty"))
         Assert.Null(DC.Find_In_Table_First_Row(dt, "CF_ID", 9))
         Assert.Equal(0D, DC.Find_In_Table_Qty(dt, "CF_ID,PS_ID", New Object() {1, 11}, "Qty"))
     End Sub

@@ -4,11 +4,11 @@ Imports SaleOffice
 Imports Xunit
 
 ''' <summary>
-''' The sale-office report jobs through the report classes, set up the way frmSO sets them up, on an
-''' outside warehouse each test makes in the stand-in database: a company with one unit, its lot
-''' table and an outside-warehouse (SO) book, a customer facility served by the warehouse, one
-''' product version of the facility's program with a price, and the month's receipt and set-out
-''' entries.
+''' SaleOffice (issue 16): the report jobs (J64-J74) and the project, product-format and requirement-plan jobs
+''' (J78-J83) as the user runs them: frmSO opened as frmSOLogin.Start_Specific_Program opens it, its tab opened,
+''' its button pressed (message boxes answered from a timer), then the grid and the database read back; and
+''' the rules under the over-stock report through the report classes. Each test makes its own company, unit,
+''' outside warehouse with its book, customer facility and product in the stand-in database.
 ''' </summary>
 Public Class SaleReportTests
 
@@ -90,40 +90,39 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J74 库存超标报表: 100 received and 52 set out in the month leave 48; 52/26 = 2 a day times 10
-    ''' allowed days is 20 required, so 28 are over, worth 28 × 5 = 140 with a 1% penalty of 1.4.
+    ''' J74 库存超标报表: the user with the month-report permit presses 统计库存超标报表 for March: 100 received
+    ''' and 52 set out leave 48; 52/26 = 2 a day times 10 allowed days is 20 required, so 28 are over, worth
+    ''' 28 × 5 = 140 with a 1% penalty of 1.4.
     ''' </summary>
     <Fact>
     Public Sub J74_stock_over_the_allowed_days_is_reported_with_its_value_and_penalty()
-        Dim S As Site = NewSite(10, 5D, 4D)
-        Entry(S, New Date(Y, M, 2), 801, 1, 100D)
-        Entry(S, New Date(Y, M, 20), 802, -1, 52D)
-
-        ' As frmSO.Cal_And_Show_Report_Inv_Too_Much_CF.
-        Dim R As New SaleReport_ByCF_Product
-        R.Warehouse = S.Wa
-        R.AWarehouse = S.AW
-        R.Bu = S.B
-        R.Ac_Book = S.Book
-        Dim fg As New C1.Win.C1FlexGrid.C1FlexGrid
-        R.fgInvTooMuch = fg
-        Dim DT As DataTable = R.Real_Time_Stat_Inv_Too_Much(Y, M)
-        fg.DataSource = DT
-        R.Merge_Data_InvTM()
-
-        Assert.Equal(1, DT.Rows.Count)
-        Dim Row As DataRow = DT.Rows(0)
-        Assert.Equal(S.CF_ID, CInt(Row("CF_ID")))
-        Assert.Equal(S.Product_ID, CInt(Row("Product_ID")))
-        Assert.Equal(48D, CDec(Row("本月结余")))
-        Assert.Equal(52D, CDec(Row("本月出库")))
-        Assert.Equal(2, CInt(Row("日装车量")))
-        Assert.Equal(10, CInt(Row("天数")))
-        Assert.Equal(20, CInt(Row("公司要求库存")))
-        Assert.Equal(28, CInt(Row("库存超出数量")))
-        Assert.Equal(5D, CDec(Row("单价含税")))
-        Assert.Equal(140D, CDec(Row("库存超出金额")))
-        Assert.Equal(1.4D, CDec(Row("库存超出罚款额")))
+        Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.月报表)
+        DC.Update("Customer_Facility", "OutInvDays", New Object() {10}, "CF_ID", S.CF_ID)
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Dim L As Long = Entry(S, New Date(Y, M, 2), 801, 1, 100D, 0)
+        Entry(S, New Date(Y, M, 20), 802, -1, 52D, L)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpInvTooMuch")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpInvTM").Value = New Date(Y, M, 15)
+            Press(Main, "rbInvTM")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgInvTM")
+            Dim DT As DataTable = CType(fg.DataSource, DataTable)
+            Assert.Equal(1, DT.Rows.Count)
+            Dim Row As DataRow = DT.Rows(0)
+            Assert.Equal(S.CF_ID, CInt(Row("CF_ID")))
+            Assert.Equal(S.Product_ID, CInt(Row("Product_ID")))
+            Assert.Equal(48D, CDec(Row("本月结余")))
+            Assert.Equal(52D, CDec(Row("本月出库")))
+            Assert.Equal(2, CInt(Row("日装车量")))
+            Assert.Equal(10, CInt(Row("天数")))
+            Assert.Equal(20, CInt(Row("公司要求库存")))
+            Assert.Equal(28, CInt(Row("库存超出数量")))
+            Assert.Equal(5D, CDec(Row("单价含税")))
+            Assert.Equal(140D, CDec(Row("库存超出金额")))
+            Assert.Equal(1.4D, CDec(Row("库存超出罚款额")))
+            Main.Close()
+        End Using
     End Sub
 
     ''' <summary>
@@ -182,43 +181,627 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J64 统计报表客户公司 as frmSO.Cal_And_Show_Report_CF runs it: 30 left from February, 100
-    ''' received, 52 set out and 5 sent out as spare parts in March leave 73, all good stock.
+    ''' J64 统计报表客户公司: the user with the settlement permit presses 统计报表客户公司 for March: 30 left from
+    ''' February, 100 received, 52 set out and 5 sent out as spare parts leave 73, all good stock.
     ''' </summary>
     <Fact>
     Public Sub J64_monthly_report_carries_last_month_stock_through_the_months_movements()
-        Dim S As Site = NewSite(10, 5D, 4D)
-        Entry(S, New Date(Y, M - 1, 10), 801, 1, 30D)
-        Entry(S, New Date(Y, M, 2), 801, 1, 100D)
-        Entry(S, New Date(Y, M, 20), 802, -1, 52D)
-        Entry(S, New Date(Y, M, 21), 811, -1, 5D)
+        Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.SO_Invoice_Mark_AsKT)
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Dim L As Long = Entry(S, New Date(Y, M - 1, 10), 801, 1, 30D, 0)
+        Entry(S, New Date(Y, M, 2), 801, 1, 100D, L)
+        Entry(S, New Date(Y, M, 20), 802, -1, 52D, L)
+        Entry(S, New Date(Y, M, 21), 811, -1, 5D, L)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpReport")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = New Date(Y, M, 15)
+            Press(Main, "rbStat")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
+            Dim Rows() As DataRow = CType(fg.DataSource, DataTable).Select("CF_ID=" & S.CF_ID & " And PS_ID=" & S.PS_ID)
+            Assert.Single(Rows)
+            Dim Row As DataRow = Rows(0)
+            Assert.Equal(30D, CDec(Row("上月结余")))
+            Assert.Equal(100D, CDec(Row("配套入库")))
+            Assert.Equal(52D, CDec(Row("配套出库")))
+            Assert.Equal(5D, CDec(Row("备品出库")))
+            Assert.Equal(73D, CDec(Row("合格结余")))
+            Assert.Equal(73D, CDec(Row("本月结余")))
+            Main.Close()
+        End Using
+    End Sub
 
-        ' As frmSO.Cal_And_Show_Report_CF.
-        Dim R As New SaleReport_ByCF
-        R.Warehouse = S.Wa
-        R.AWarehouse = S.AW
-        R.Bu = S.B
-        R.Ac_Book = S.Book
-        Dim fg As New C1.Win.C1FlexGrid.C1FlexGrid
-        fg.Rows.Fixed = 3 ' as frmSO.5.Designer lays out fgMR
-        R.fgReport = fg
-        R.DgvDetail = New System.Windows.Forms.DataGridView
-        R.ShowCellInfoLabel = New C1.Win.C1Ribbon.RibbonLabel
-        Dim Data As DataTable = R.Real_Time_Stat_Sale(Y, M, True)
-        fg.DataSource = Data
-        R.SetupColumnHeader()
-        R.Merge_Data()
-        R.MarkObsoletePrice()
-        R.MarkNotMatchInvoiceNot()
+#Region " The main window "
 
-        Dim Rows() As DataRow = Data.Select("CF_ID=" & S.CF_ID & " And PS_ID=" & S.PS_ID)
-        Assert.Single(Rows)
-        Dim Row As DataRow = Rows(0)
-        Assert.Equal(30D, CDec(Row("上月结余")))
-        Assert.Equal(100D, CDec(Row("配套入库")))
-        Assert.Equal(52D, CDec(Row("配套出库")))
-        Assert.Equal(5D, CDec(Row("备品出库")))
-        Assert.Equal(73D, CDec(Row("合格结余")))
-        Assert.Equal(73D, CDec(Row("本月结余")))
+    ''' <summary>What a main-window test made: an outside warehouse of a unit with its book, a facility it serves, a product of the facility's program.</summary>
+    Private Class MainSite
+        Public T As String
+        Public C As Integer
+        Public B As Bu
+        Public Book As Ac_Book
+        Public AW As t_Awarehouse
+        Public CF_ID As Integer
+        Public Program_ID As Integer
+        Public Product_ID As Integer
+        Public PS_ID As Integer
+    End Class
+
+    ''' <summary>
+    ''' A company with one sale-office unit (the current company; the current user a new person holding Permits), the unit's sheet and lot
+    ''' tables, an outside warehouse with its book (Ac_Type 在外仓库帐, stock table by version), a customer
+    ''' facility it serves whose program (Cu_PM, CF_Base_Program) holds one product as item 1 (PM_PD).
+    ''' </summary>
+    Private Shared Function NewMainSite(ByVal ParamArray Permits() As t_FM_Fun.en_Fun) As MainSite
+        DC.Ini(True)
+        Dim S As New MainSite With {.T = Tag()}
+        Dim T As String = S.T
+        S.C = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
+                             New Object() {"外库" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"外库" & T, S.C, True, -1}, "Bu_ID"))
+        Dim W_ID As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {S.C, "仓库" & T, 0}, "Warehouse_ID"))
+        Dim AW_ID As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W_ID, S.C, "外库" & T}, "AW_ID"))
+        DC.Update("Warehouse", "AW_ID", New Object() {AW_ID}, "Warehouse_ID", W_ID)
+        DC.ExecuteNonQuery("CREATE TABLE [dbo].[Account_Sheet_" & Bu_ID & "] ([SID] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY, [IO] [int] NULL, [Date] [datetime] NULL, " &
+                           "[Entity] [int] NULL, [Entity_Name] [nvarchar](200) NULL, [Title] [int] NULL, [RNo] [nvarchar](50) NULL, [Warehouse] [int] NULL, [Doer] [int] NULL, " &
+                           "[Recorder] [int] NULL, [Remark] [ntext] NULL, [Ac_Book_ID] [int] NULL, [Bu_ID] [int] NULL, [RID] [bigint] NULL, [Audit] [bit] NOT NULL DEFAULT 0, " &
+                           "[Y] [int] NULL, [M] [int] NULL, [D] [int] NULL, [Delivery_ID] bigint NULL, [Sub_Entity_ID] [int] NULL, [Sub_Entity_Name] [nvarchar](200) NULL, " &
+                           "[IsRed] [bit] NULL, [Deleted] [bit] NULL)")
+        DC.ExecuteNonQuery("CREATE TABLE [dbo].[Lot_" & Bu_ID & "] ([LotDate] [datetime] NULL, [IV_ID] [int] NULL, [LotNo] [nvarchar](50) NULL, [LotStatus_ID] [smallint] NULL DEFAULT 101, " &
+                           "[LotID] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotQty] [decimal](18, 4) NULL, [LotSID] [bigint] NULL, [Des_ID] [bigint] NULL, [LotDescription] nvarchar(1000) NULL)")
+        Dim Ac As String = "Ac_SO_" & T, Inv As String = "Inv_SO_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
+        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotID] bigint NULL, [Product_ID] int NULL, [PS_ID] int NULL, " &
+                           "[Item_ID] int NULL, [IV_ID] int NULL, [Status_ID] int NULL, [AcLotNo] nvarchar(30) NULL, [Inv_Qty] decimal(24,4) NULL)")
+        Dim Book_ID As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                        New Object() {Bu_ID, S.C, "外库帐" & T, CInt(Ac_Book_Type.在外仓库帐), Ac, Inv, True, #1/1/2026#}, "Ac_Book_ID")
+        DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book_ID, W_ID}, "")
+
+        Dim Cu As Integer = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name,Company_ID", New Object() {"客户" & T, "Cu " & T, S.C}, "Customer_ID"))
+        S.CF_ID = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name,OutInvDays", New Object() {Cu, "工厂" & T, 30}, "CF_ID"))
+        DC.Insert("CF_AW", "CF_ID,AW_ID", New Object() {S.CF_ID, AW_ID}, "")
+        S.Program_ID = CInt(DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & T, Today, S.C, Bu_ID}, "Program_ID"))
+        Dim CFB As Integer = CInt(DC.Insert("CF_Base", "CF_Base_Name,CF_ID", New Object() {"车间" & T, S.CF_ID}, "CFB_ID"))
+        DC.Insert("CF_Base_Program", "CFB_ID,Program_ID", New Object() {CFB, S.Program_ID}, "CFBP_ID")
+        DC.Insert("Cu_Pm", "CF_PM_NO,CF_ID,Program_ID", New Object() {1, S.CF_ID, S.Program_ID}, "Cu_PM_ID")
+        Dim Item As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_Unit", New Object() {"I" & T, "雨刮" & T, "PCS"}, "Item_ID"))
+        S.Product_ID = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb,Item_ID",
+                                      New Object() {S.Program_ID, "雨刮" & T, "PN" & T, "A", "YG" & T, Item}, "Product_ID"))
+        S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active", New Object() {S.Product_ID, "A", #1/1/2026#, True}, "PS_ID"))
+        DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {S.Program_ID, S.Product_ID, 1, True}, "PM_PD_ID")
+
+        Dim Dep As Integer = CInt(DC.Insert("Department", "Department_Name,Company_ID,Hide,IsVirtual", New Object() {"驻外办" & T, S.C, False, False}, "Department_ID"))
+
+        Dim HR As Integer = CInt(DC.Insert("HR", "HR_Name", New Object() {"报表员" & T}, "HR_ID"))
+        For Each F As t_FM_Fun.en_Fun In Permits
+            If DC.GetRow("Select Fun_ID From FM_Fun Where Fun_ID=" & CInt(F)) Is Nothing Then
+                Try
+                    DC.ExecuteNonQuery("SET IDENTITY_INSERT FM_Fun ON; Insert Into FM_Fun (Fun_ID, Fun_Name) Values (" & CInt(F) & ", N'功能" & CInt(F) & "'); SET IDENTITY_INSERT FM_Fun OFF;")
+                Catch ex As Exception
+                    ' Another test made it meanwhile.
+                End Try
+            End If
+            DC.Insert("FM_Permit", "HR_ID,Fun_ID,FA_Scope_ID,Enabled,Permit", New Object() {HR, CInt(F), 1, True, True}, "FP_ID")
+        Next
+
+        ERP_RALDATEC.RALDATECGroup = New Group(True)
+        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(S.C))
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = HR, .HR_Name = "报表员" & T, .Department_ID = Dep}
+        S.B = ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
+        S.AW = New t_Awarehouse(AW_ID)
+        S.Book = New Ac_Book(Book_ID)
+        Return S
+    End Function
+
+    ''' <summary>Good stock of the site's product held for its facility: a lot and its stock row.</summary>
+    Private Shared Sub Stock(ByVal S As MainSite, ByVal Qty As Decimal)
+        Dim LotID As Long = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {"L" & S.T, #1/5/2026#, 101, Qty, S.CF_ID}, "LotID")
+        DC.Insert(S.Book.Inv_Table, "LotID,Product_ID,PS_ID,Status_ID,Inv_Qty", New Object() {LotID, S.Product_ID, S.PS_ID, 101, Qty}, "Inv_ID")
+    End Sub
+
+    ''' <summary>A sale of the site's product to its facility (Ac_IO 1) on day D.</summary>
+    Private Shared Sub Sale(ByVal S As MainSite, ByVal D As Date, ByVal Qty As Integer)
+        DC.Insert("Sale_Value", "S_Date,CF_ID,PS_ID,Product_ID,Program_ID,Ac_Title_ID,Ac_IO,S_Qty,Bu_ID,Ac_Book_ID,Company_ID",
+                  New Object() {D, S.CF_ID, S.PS_ID, S.Product_ID, S.Program_ID, 802, 1, Qty, S.B.ID, S.Book.ID, S.C}, "SV_ID")
+    End Sub
+
+    ''' <summary>The main window as frmSOLogin.Start_Specific_Program opens it, shown.</summary>
+    Private Shared Function Open_Main(ByVal S As MainSite) As SaleOffice.frmSO
+        Dim F As New SaleOffice.frmSO(S.AW, ERP_RALDATEC.RALDATEC.GetWarehouse(S.AW.f_Warehouse_ID))
+        F.Show()
+        System.Windows.Forms.Application.DoEvents()
+        Return F
+    End Function
+
+    ''' <summary>A member of a form the designer declares (WithEvents), by name.</summary>
+    Private Shared Function Member(Of T)(ByVal F As Object, ByVal Name As String) As T
+        Dim Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim P = F.GetType.GetProperty(Name, Flags)
+        If P IsNot Nothing Then Return CType(P.GetValue(F, Nothing), T)
+        Return CType(F.GetType.GetField(Name, Flags).GetValue(F), T)
+    End Function
+
+    ''' <summary>Opens a page of the main window's tab control, as the user clicks its tab.</summary>
+    Private Shared Sub Open_Tab(ByVal F As Object, ByVal Page As String)
+        Member(Of System.Windows.Forms.TabControl)(F, "cdtSO").SelectedTab = Member(Of System.Windows.Forms.TabPage)(F, Page)
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+
+    ''' <summary>Presses a ribbon button of the main window.</summary>
+    Private Shared Sub Press(ByVal F As Object, ByVal Button As String)
+        Member(Of C1.Win.C1Ribbon.RibbonButton)(F, Button).PerformClick()
+    End Sub
+
+    ''' <summary>Puts V into a cell of a grid as the user's edit does, then runs the form's AfterEdit handler of the grid.</summary>
+    Private Shared Sub Edit(ByVal F As Object, ByVal Grid As String, ByVal Row As Integer, ByVal Col As String, ByVal V As Object)
+        Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, Grid)
+        fg(Row, Col) = V
+        F.GetType.GetMethod(Grid & "_AfterEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(F, New Object() {fg, New C1.Win.C1FlexGrid.RowColEventArgs(Row, fg.Cols(Col).Index)})
+    End Sub
+
+    ''' <summary>
+    ''' Answers the message boxes the program shows while a handler runs (Yes to a question), keeping their texts.
+    ''' </summary>
+    Private Class Answerer
+        Implements IDisposable
+        Private WithEvents Tm As New System.Windows.Forms.Timer With {.Interval = 50}
+        Public ReadOnly Messages As New List(Of String)
+        Public Sub New()
+            Tm.Start()
+        End Sub
+        Private Sub Tm_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tm.Tick
+            For Each Fo As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList
+                If Fo.Visible AndAlso Fo.GetType.Name = "MessageBoxForm" Then
+                    Dim Fi = Fo.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    Messages.Add(If(Fi Is Nothing, Fo.Text, CStr(Fi.GetValue(Fo))))
+                    Dim Yes As Boolean = Fo.Controls.OfType(Of System.Windows.Forms.Button).Any(Function(b) b.DialogResult = System.Windows.Forms.DialogResult.Yes)
+                    Fo.DialogResult = If(Yes, System.Windows.Forms.DialogResult.Yes, System.Windows.Forms.DialogResult.OK)
+                    Fo.Close()
+                End If
+            Next
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Tm.Stop()
+            Tm.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>A good-stock entry of the site's book on a lot of its facility (the lot is made for a receipt, LotID 0).</summary>
+    Private Shared Function Entry(ByVal S As MainSite, ByVal D As Date, ByVal Title As Integer, ByVal IO As Integer, ByVal Qty As Decimal, ByVal LotID As Long) As Long
+        If LotID = 0 Then LotID = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {"L" & S.T, D, 101, Qty, S.CF_ID}, "LotID")
+        DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Product_ID,PS_ID,Status_ID,Y,M,D",
+                  New Object() {D, IO, Title, Qty, LotID, S.CF_ID, S.Product_ID, S.PS_ID, 101, D.Year, D.Month, D.Day}, "Ac_ID")
+        Return LotID
+    End Function
+
+    Private Shared Function PlanRows(ByVal SOPM_ID As Integer) As DataTable
+        Return DC.GetTable("Select * From SO_Need_Plan Where SOPM_ID=" & SOPM_ID & " Order By SOP_ID", True)
+    End Function
+
+    Private Shared Function Plans(ByVal S As MainSite) As DataTable
+        Return DC.GetTable("Select * From SO_Need_Plan_Month Where AW_ID=" & S.AW.IDValue & " Order By SOPM_ID", True)
+    End Function
+
+#End Region
+
+    ''' <summary>
+    ''' J66 合并生产主体: the month report over every book of the warehouse, for a user without the settlement
+    ''' permit (the reduced columns): March carries February's 30, receives 100 and takes out 52, leaving 78.
+    ''' </summary>
+    <Fact>
+    Public Sub J66_report_over_all_books_of_the_warehouse_counts_the_month()
+        Dim S As MainSite = NewMainSite()
+        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
+        Entry(S, #3/2/2026#, 801, 1, 100D, L)
+        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpReport")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            Using A As New Answerer
+                Press(Main, "rbMergeManySHB")
+            End Using
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
+            Dim Rows() As DataRow = CType(fg.DataSource, DataTable).Select("CF_ID=" & S.CF_ID & " And PS_ID=" & S.PS_ID)
+            Assert.Single(Rows)
+            Assert.Equal(30D, CDec(Rows(0)("上月结余")))
+            Assert.Equal(100D, CDec(Rows(0)("配套入库")))
+            Assert.Equal(52D, CDec(Rows(0)("配套出库")))
+            Assert.Equal(78D, CDec(Rows(0)("本月结余")))
+            Assert.Equal(78D, CDec(Rows(0)("合格结余")))
+            Assert.Equal(130D, CDec(Rows(0)("累计入库")))
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J68 报表与明细核对: after the merged report, the check compares each figure with the sum of its
+    ''' detail rows and marks only the one that differs (配套出库 made 60 against the ledger's 52).
+    ''' </summary>
+    <Fact>
+    Public Sub J68_check_marks_only_the_figure_that_differs_from_its_detail()
+        Dim S As MainSite = NewMainSite()
+        Dim L As Long = Entry(S, #3/2/2026#, 801, 1, 100D, 0)
+        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpReport")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            Using A As New Answerer
+                Press(Main, "rbMergeManySHB")
+                Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
+                Dim R As Integer = fg.FindRow(S.PS_ID, fg.Rows.Fixed, fg.Cols("PS_ID").Index, False)
+                fg(R, "配套出库") = 60D
+                Press(Main, "rbCheckReportWithDetailSum")
+                Dim Style = Function(Col As String) fg.GetCellStyle(R, fg.Cols(Col).Index)
+                Assert.NotNull(Style("配套出库"))
+                Assert.Equal("DetailNotMatch", Style("配套出库").Name)
+                Assert.True(Style("配套入库") Is Nothing OrElse Style("配套入库").Name <> "DetailNotMatch")
+                Assert.True(Style("本月结余") Is Nothing OrElse Style("本月结余").Name <> "DetailNotMatch")
+                Assert.False(Member(Of C1.Win.C1Ribbon.RibbonButton)(Main, "rbCheckReportWithDetailSumStop").Visible)
+            End Using
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J67 导出Excel: the report on screen goes into a workbook from the 销售月报 template: the title in A1
+    ''' and the rows from row 5, here the facility's row with its 100 received, 52 taken out and 48 left.
+    ''' </summary>
+    <Fact>
+    Public Sub J67_report_is_exported_into_the_monthly_report_workbook()
+        Dim S As MainSite = NewMainSite()
+        Dim L As Long = Entry(S, #3/2/2026#, 801, 1, 100D, 0)
+        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Dim Since As Date = Now.AddSeconds(-1)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpReport")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            Using A As New Answerer
+                Press(Main, "rbMergeManySHB")
+            End Using
+            Press(Main, "rbExportExcel")
+            Main.Close()
+        End Using
+        Dim Title As String = "仓库" & S.T & " 统计报表 2026年3月"
+        Dim Sh As NPOI.SS.UserModel.ISheet = Nothing
+        For Each F As String In IO.Directory.GetFiles(IO.Path.GetTempPath(), "销售月报*.xls")
+            If IO.File.GetLastWriteTime(F) < Since Then Continue For
+            Using St As New IO.FileStream(F, IO.FileMode.Open, IO.FileAccess.Read)
+                Dim X As NPOI.SS.UserModel.ISheet = New NPOI.HSSF.UserModel.HSSFWorkbook(St).GetSheet("Sheet1")
+                If X.GetRow(0)?.GetCell(0)?.ToString = Title Then Sh = X
+            End Using
+        Next
+        Assert.NotNull(Sh)
+        Dim Cells As List(Of String) = Sh.GetRow(4).Cells.Select(Function(c) c.ToString).ToList
+        Assert.Contains("工厂" & S.T, Cells)
+        Assert.Contains("100", Cells)
+        Assert.Contains("52", Cells)
+        Assert.Contains("48", Cells)
+    End Sub
+
+    ''' <summary>
+    ''' J78 项目清单: 检索 lists the product of the facility's program with its number in the program; typing
+    ''' 3 into No stores it (PM_PD.No) and unticking 计划 takes the product out of the plan (Plan_Include).
+    ''' </summary>
+    <Fact>
+    Public Sub J78_project_list_shows_the_programs_products_and_stores_their_order_and_plan_flag()
+        Dim S As MainSite = NewMainSite()
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpPro")
+            Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
+            Assert.Equal(1, fg.Rows.Count - fg.Rows.Fixed)
+            Dim R As Integer = fg.Rows.Fixed
+            Assert.Equal(S.PS_ID, CInt(fg(R, "PS_ID")))
+            Assert.Equal("YG" & S.T, CStr(fg(R, "产品通称")))
+            Assert.Equal(1, CInt(fg(R, "No")))
+
+            Edit(Main, "fgPros", R, "No", 3)
+            Assert.Equal(3, CInt(fg(fg.Rows.Fixed, "No")))
+            Edit(Main, "fgPros", fg.Rows.Fixed, "计划", False)
+            Main.Close()
+        End Using
+        Dim P As DataRow = DC.GetRow("Select * From PM_PD Where Program_ID=" & S.Program_ID & " And Product_ID=" & S.Product_ID, Nothing)
+        Assert.Equal(3, CInt(P("No")))
+        Assert.False(CBool(P("Plan_Include")))
+    End Sub
+
+    ''' <summary>
+    ''' J79: on the project list the user ticks 字体加粗 and saves (保存更改): the warehouse keeps a bold format
+    ''' for the product; 删除格式 removes it.
+    ''' </summary>
+    <Fact>
+    Public Sub J79_product_format_is_saved_for_the_warehouse_and_removed()
+        Dim S As MainSite = NewMainSite()
+        Dim Q As String = "Select * From AW_Product_Format Where AW_ID=" & S.AW.IDValue & " And Product_ID=" & S.Product_ID
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpPro")
+            Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
+            fg.Row = fg.Rows.Fixed
+            Member(Of System.Windows.Forms.CheckBox)(Main, "cbFormat_Bold").Checked = True
+            Member(Of System.Windows.Forms.Button)(Main, "btnFormat_Apply").PerformClick()
+            Dim F As DataTable = DC.GetTable(Q, True)
+            Assert.Equal(1, F.Rows.Count)
+            Assert.True(CBool(F.Rows(0)("FontBold")))
+            Assert.False(CBool(F.Rows(0)("FontItalic")))
+
+            Member(Of System.Windows.Forms.Button)(Main, "btnFormat_Delete").PerformClick()
+            Main.Close()
+        End Using
+        Assert.Equal(0, DC.GetTable(Q, True).Rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' J80 生成/加载计划: for a plan month the plan lists what the facility bought in the three months before,
+    ''' with the good stock held for it (30) and what it took from the 1st to the 20th of the month before
+    ''' (40; the 25th's 7 is not counted); pressing again loads the same plan.
+    ''' </summary>
+    <Fact>
+    Public Sub J80_month_plan_is_made_from_the_sales_and_stock_and_loaded_again()
+        Dim S As MainSite = NewMainSite()
+        Stock(S, 30D)
+        Sale(S, #5/10/2026#, 40)
+        Sale(S, #5/25/2026#, 7)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpSOPlan")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
+            Press(Main, "rbSOPlan_NewMonth")
+            Press(Main, "rbSOPlan_NewMonth")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
+            Assert.Equal(1, fg.Rows.Count - fg.Rows.Fixed)
+            Assert.Equal(S.PS_ID, CInt(fg(fg.Rows.Fixed, "PS_ID")))
+            Assert.Equal(30D, CDec(fg(fg.Rows.Fixed, "客户库存")))
+            Assert.Equal(40D, CDec(fg(fg.Rows.Fixed, "当月客户用量")))
+            Assert.True(Member(Of C1.Win.C1Ribbon.RibbonButton)(Main, "rbSOPlan_Release").Enabled)
+            Main.Close()
+        End Using
+        Dim M As DataTable = Plans(S)
+        Assert.Equal(1, M.Rows.Count)
+        Assert.Equal(2026, CInt(M.Rows(0)("Plan_Year")))
+        Assert.Equal(6, CInt(M.Rows(0)("Plan_Month")))
+        Dim P As DataTable = PlanRows(CInt(M.Rows(0)("SOPM_ID")))
+        Assert.Equal(1, P.Rows.Count)
+        Assert.Equal(30D, CDec(P.Rows(0)("InvQty")))
+        Assert.Equal(40D, CDec(P.Rows(0)("ThisMonthUse")))
+    End Sub
+
+    ''' <summary>
+    ''' J81: the user types 25 into 21-30日预估提去 and 500 into 下月客户订单: they are stored and 当月客户用量
+    ''' becomes 40 + 25; 移除产品 takes the selected row off the plan.
+    ''' </summary>
+    <Fact>
+    Public Sub J81_plan_edits_are_stored_and_a_removed_product_leaves_the_plan()
+        Dim S As MainSite = NewMainSite()
+        Sale(S, #5/10/2026#, 40)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpSOPlan")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
+            Press(Main, "rbSOPlan_NewMonth")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
+            Dim R As Integer = fg.Rows.Fixed
+            Edit(Main, "fgSOPlan", R, "21-30日预估提去", 25D)
+            Edit(Main, "fgSOPlan", R, "下月客户订单", 500D)
+            Assert.Equal(65D, CDec(fg(R, "当月客户用量")))
+            Dim P As DataRow = PlanRows(CInt(Plans(S).Rows(0)("SOPM_ID"))).Rows(0)
+            Assert.Equal(25D, CDec(P("FutureUse")))
+            Assert.Equal(500D, CDec(P("NextMonthPredict")))
+
+            fg.Select(R, 1)
+            Press(Main, "rbSOPlan_RemoveProduct")
+            Assert.Equal(0, fg.Rows.Count - fg.Rows.Fixed)
+            Main.Close()
+        End Using
+        Assert.True(CBool(PlanRows(CInt(Plans(S).Rows(0)("SOPM_ID"))).Rows(0)("Deleted")))
+    End Sub
+
+    ''' <summary>
+    ''' 重算统计列 (J81): stock received and sales made after the plan was made are taken in when the plan is
+    ''' recalculated: 30 + 20 in stock, 40 + 15 used from the 1st to the 20th.
+    ''' </summary>
+    <Fact>
+    Public Sub Plan_recalculation_takes_in_later_stock_and_sales()
+        Dim S As MainSite = NewMainSite()
+        Stock(S, 30D)
+        Sale(S, #5/10/2026#, 40)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpSOPlan")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
+            Press(Main, "rbSOPlan_NewMonth")
+            Stock(S, 20D)
+            Sale(S, #5/20/2026#, 15)
+            Press(Main, "rbSOPlan_Recal")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
+            Assert.Equal(50D, CDec(fg(fg.Rows.Fixed, "客户库存")))
+            Assert.Equal(55D, CDec(fg(fg.Rows.Fixed, "当月客户用量")))
+            Main.Close()
+        End Using
+        Dim P As DataRow = PlanRows(CInt(Plans(S).Rows(0)("SOPM_ID"))).Rows(0)
+        Assert.Equal(50D, CDec(P("InvQty")))
+        Assert.Equal(55D, CDec(P("ThisMonthUse")))
+    End Sub
+
+    ''' <summary>
+    ''' J82 删除计划: a released plan can't be deleted (the button is off); once revoked and confirmed it is marked deleted
+    ''' and the page is emptied, so the next 生成/加载计划 makes a new plan.
+    ''' </summary>
+    <Fact>
+    Public Sub J82_only_an_unreleased_plan_is_deleted()
+        Dim S As MainSite = NewMainSite()
+        Sale(S, #5/10/2026#, 40)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpSOPlan")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
+            Press(Main, "rbSOPlan_NewMonth")
+            Using A As New Answerer
+                Press(Main, "rbSOPlan_Release")
+                Assert.False(Member(Of C1.Win.C1Ribbon.RibbonButton)(Main, "rbSOPlan_ToDelete").Enabled)
+                Press(Main, "rbSOPlan_RevokeRelease")
+                Press(Main, "rbSOPlan_ToDelete")
+                Assert.Equal(1, A.Messages.Count)
+            End Using
+            Assert.True(CBool(Plans(S).Rows(0)("Deleted")))
+            Assert.Equal(1, Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan").Rows.Count)
+            Press(Main, "rbSOPlan_NewMonth")
+            Main.Close()
+        End Using
+        Assert.Equal(2, Plans(S).Rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' J83 发布计划 / 撤销发布: releasing stores the flag and leaves only 备注 editable and 撤销发布 enabled;
+    ''' revoking clears it again.
+    ''' </summary>
+    <Fact>
+    Public Sub J83_release_locks_the_plan_and_revoke_opens_it()
+        Dim S As MainSite = NewMainSite()
+        Sale(S, #5/10/2026#, 40)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Open_Tab(Main, "tpSOPlan")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
+            Press(Main, "rbSOPlan_NewMonth")
+            Press(Main, "rbSOPlan_Release")
+            Assert.True(CBool(Plans(S).Rows(0)("Released")))
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
+            Assert.True(fg.Cols("备注").AllowEditing)
+            Assert.False(fg.Cols("下月客户订单").AllowEditing)
+            Assert.False(Member(Of C1.Win.C1Ribbon.RibbonButton)(Main, "rbSOPlan_Release").Enabled)
+            Assert.True(Member(Of C1.Win.C1Ribbon.RibbonButton)(Main, "rbSOPlan_RevokeRelease").Enabled)
+
+            Press(Main, "rbSOPlan_RevokeRelease")
+            Assert.False(CBool(Plans(S).Rows(0)("Released")))
+            Assert.True(fg.Cols("下月客户订单").AllowEditing)
+            Main.Close()
+        End Using
+    End Sub
+    ''' <summary>The open window of type F last opened.</summary>
+    Private Shared Function Opened_Last(Of F As System.Windows.Forms.Form)() As F
+        Return System.Windows.Forms.Application.OpenForms.OfType(Of F).Last
+    End Function
+
+    ''' <summary>The data row of a report grid whose column Col holds V.</summary>
+    Private Shared Function Report_Row(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal Col As String, ByVal V As Integer) As Integer
+        Dim R As Integer = fg.FindRow(V, fg.Rows.Fixed, fg.Cols(Col).Index, False)
+        Assert.True(R >= fg.Rows.Fixed, Col & " " & V & " not in the report")
+        Return R
+    End Function
+
+    ''' <summary>
+    ''' J70 本外库单业务报表: the ribbon button opens frmSR on the warehouse's book; 统计报表 for March shows the
+    ''' facility (fgMR) and its version (fgMrP) with February's 30 carried in, 100 received, 52 taken out,
+    ''' 78 left worth 78 × 5 = 390, and the 52 taken out entering settlement.
+    ''' </summary>
+    <Fact>
+    Public Sub J70_single_book_sales_report_counts_the_month()
+        Dim S As MainSite = NewMainSite()
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
+        Entry(S, #3/2/2026#, 801, 1, 100D, L)
+        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Press(Main, "rbNewSaleReport")
+            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
+                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
+                Press(R, "rbQueryAgain")
+                For Each G As String In {"fgMR", "fgMrP"}
+                    Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, G)
+                    Dim Ro As Integer = Report_Row(fg, "CF_ID", S.CF_ID)
+                    Assert.Equal(30D, CDec(fg(Ro, "上月结余")))
+                    Assert.Equal(100D, CDec(fg(Ro, "配套入库")))
+                    Assert.Equal(52D, CDec(fg(Ro, "配套出库")))
+                    Assert.Equal(78D, CDec(fg(Ro, "本月结余")))
+                    Assert.Equal(78D, CDec(fg(Ro, "合格结余")))
+                    Assert.Equal(390D, CDec(fg(Ro, "库存金额")))
+                    Assert.Equal(52D, CDec(fg(Ro, "结算本月入库")))
+                Next
+                Dim fp As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMrP")
+                Assert.Equal(S.PS_ID, CInt(fp(Report_Row(fp, "CF_ID", S.CF_ID), "PS_ID")))
+                R.Close()
+            End Using
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J71 本外库多个业务账本合并: the warehouse keeps a second book of the unit; the ribbon button opens frmSR over
+    ''' both books, and 统计报表 for March adds the second book's 20 received to the first book's 100.
+    ''' </summary>
+    <Fact>
+    Public Sub J71_report_over_the_warehouses_books_adds_their_movements()
+        Dim S As MainSite = NewMainSite()
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
+        Entry(S, #3/2/2026#, 801, 1, 100D, L)
+        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Dim Ac2 As String = "Ac_SO2_" & S.T, Inv2 As String = "Inv_SO2_" & S.T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac2))
+        DC.ExecuteNonQuery("Create Table [" & Inv2 & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotID] bigint NULL, [Product_ID] int NULL, [PS_ID] int NULL, " &
+                           "[Item_ID] int NULL, [IV_ID] int NULL, [Status_ID] int NULL, [AcLotNo] nvarchar(30) NULL, [Inv_Qty] decimal(24,4) NULL)")
+        Dim Book2 As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                      New Object() {S.B.ID, S.C, "外库帐2" & S.T, CInt(Ac_Book_Type.在外仓库帐), Ac2, Inv2, True, #1/1/2026#}, "Ac_Book_ID")
+        DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book2, S.AW.f_Warehouse_ID}, "")
+        DC.Insert(Ac2, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Product_ID,PS_ID,Status_ID,Y,M,D",
+                  New Object() {#3/5/2026#, 1, 801, 20D, L, S.CF_ID, S.Product_ID, S.PS_ID, 101, 2026, 3, 5}, "Ac_ID")
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Press(Main, "rbSR_WA_Bus")
+            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
+                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
+                Press(R, "rbQueryAgain")
+                Dim fp As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMrP")
+                Dim Ro As Integer = Report_Row(fp, "PS_ID", S.PS_ID)
+                Assert.Equal(30D, CDec(fp(Ro, "上月结余")))
+                Assert.Equal(120D, CDec(fp(Ro, "配套入库")))
+                Assert.Equal(52D, CDec(fp(Ro, "配套出库")))
+                Assert.Equal(98D, CDec(fp(Ro, "本月结余")))
+                R.Close()
+            End Using
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J73 按产品统计: on the version's row of J70's report the button opens the product history; 统计报表 over
+    ''' February to March lists one row a month: February receives 30, March carries 30, receives 100,
+    ''' takes out 52 and leaves 78 (130 received and 52 taken out in all).
+    ''' </summary>
+    <Fact>
+    Public Sub J73_product_history_lists_the_months_of_the_version()
+        Dim S As MainSite = NewMainSite()
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
+        Entry(S, #3/2/2026#, 801, 1, 100D, L)
+        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Press(Main, "rbNewSaleReport")
+            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
+                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
+                Press(R, "rbQueryAgain")
+                Dim fp As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMrP")
+                fp.Row = Report_Row(fp, "PS_ID", S.PS_ID)
+                Press(R, "rbMR_ByProduct")
+                Using P As SaleOffice.frmSR_Product = Opened_Last(Of SaleOffice.frmSR_Product)()
+                    Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(P, "dtpFromMonth").Value = #2/1/2026#
+                    Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(P, "dtpToMonth").Value = #3/31/2026#
+                    Press(P, "rbQueryAgain")
+                    Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(P, "fgMR")
+                    Dim Feb As Integer = Report_Row(fg, "月", 2), Mar As Integer = Report_Row(fg, "月", 3)
+                    Assert.Equal(Feb + 1, Mar)
+                    Assert.Equal(fg.Rows.Count - 1, Mar)
+                    Assert.Equal(30D, CDec(fg(Feb, "配套入库")))
+                    Assert.Equal(30D, CDec(fg(Feb, "本月结余")))
+                    Assert.Equal(30D, CDec(fg(Mar, "上月结余")))
+                    Assert.Equal(100D, CDec(fg(Mar, "配套入库")))
+                    Assert.Equal(52D, CDec(fg(Mar, "配套出库")))
+                    Assert.Equal(78D, CDec(fg(Mar, "本月结余")))
+                    Assert.Equal(130D, CDec(fg(Mar, "累计入库")))
+                    Assert.Equal(52D, CDec(fg(Mar, "累计出库")))
+                    P.Close()
+                End Using
+                R.Close()
+            End Using
+            Main.Close()
+        End Using
     End Sub
 End Class

@@ -4,7 +4,8 @@
 ''' 1 = parts book (WMRO.Ac_Book_Type_ID=1 beside 零部件帐), 2 = finished goods book, 4 = books of
 ''' the external (sale office) warehouses (bu_Ac.Ac_Type=4 joined to AWarehouse), 5 = the sale book
 ''' of a Bu (GetiBookSale asks for Get_Active_Book(5)). Several names are kept for one kind where
-''' the code of one part calls a kind by another name (SO, OS and 在外仓库帐 are the same book).
+''' the code of one part calls a kind by another name (SO, OS and 在外仓库帐 are the same book; the
+''' sale-office program's WExe_SO names it 进销存管理 and 销售管理).
 ''' Kinds no literal shows get numbers of their own from 6 up.
 ''' </summary>
 Public Enum Ac_Book_Type
@@ -17,6 +18,8 @@ Public Enum Ac_Book_Type
     在外仓库帐 = 4
     SO = 4
     OS = 4
+    进销存管理 = 4
+    销售管理 = 4
     成品寄存客户帐 = 5
     Sale = 5
     内部成品帐 = 6
@@ -29,8 +32,6 @@ Public Enum Ac_Book_Type
     业务出库帐 = 13
     销售部业务帐 = 14
     出货确认单 = 15
-    进销存管理 = 16
-    销售管理 = 17
     原材料与成品 = 18
     主帐 = 19
     General_Book_Of_Account = 20

@@ -29,24 +29,24 @@ Public Module op_Ac
     End Function
 
     ''' <summary>
-    ''' Books the selected rows that were dispatched (对外出货) as returned (退库) instead.
+    ''' Books the selected rows that were customer take-outs (配套出库, 802) as spare-part issues (备品出库, 811) instead.
     ''' </summary>
     Public Function op_Ac_Book_SO_Change_Title_SetOut_2_BackOut(ByVal Book As Ac_Book, ByVal Ac_IDs As List(Of Long)) As Op
-        Return Change_Title(Book, Ac_IDs, Ac_Title.Title_No_SaleOffice.对外出货, Ac_Title.Title_No_SaleOffice.退库, "外部仓库出货转退库")
+        Return Change_Title(Book, Ac_IDs, 802, 811, "配套出库转备品出库")
     End Function
 
     ''' <summary>
-    ''' Books the selected rows that were returned (退库) as dispatched (对外出货) instead.
+    ''' Books the selected rows that were spare-part issues (备品出库, 811) as customer take-outs (配套出库, 802) instead.
     ''' </summary>
     Public Function op_Ac_Book_SO_Change_Title_BackOut_2_SetOut(ByVal Book As Ac_Book, ByVal Ac_IDs As List(Of Long)) As Op
-        Return Change_Title(Book, Ac_IDs, Ac_Title.Title_No_SaleOffice.退库, Ac_Title.Title_No_SaleOffice.对外出货, "外部仓库退库转出货")
+        Return Change_Title(Book, Ac_IDs, 811, 802, "备品出库转配套出库")
     End Function
 
     ''' <summary>
     ''' Sets NewTitle on those of the rows that are booked under OldTitle; rows under any other title
     ''' stay as they are.
     ''' </summary>
-    Private Function Change_Title(ByVal Book As Ac_Book, ByVal Ac_IDs As List(Of Long), ByVal OldTitle As Ac_Title.Title_No_SaleOffice, ByVal NewTitle As Ac_Title.Title_No_SaleOffice, ByVal OpName As String) As Op
+    Private Function Change_Title(ByVal Book As Ac_Book, ByVal Ac_IDs As List(Of Long), ByVal OldTitle As Integer, ByVal NewTitle As Integer, ByVal OpName As String) As Op
         If Ac_IDs Is Nothing OrElse Ac_IDs.Count = 0 Then Return Nothing
         Dim mop As Op = Nothing
         Try

@@ -28,7 +28,7 @@ Public Class op_CPP
     ''' </summary>
     Public Shared Function op_Sale_Value_Other_Input(ByVal B As Bu, ByVal CF_ID As Integer, ByVal Title As Integer, Optional ByVal Book As Ac_Book = Nothing) As Op
         Dim CF As New t_Customer_Facility(CLng(CF_ID))
-        Dim SV As New t_sale_value(B)
+        Dim SV As New t_sale_value With {.Bu = B}
         SV.f_Bu_ID = B.ID
         SV.f_Company_ID = B.Company.ID
         SV.f_CF_ID = CF_ID
@@ -48,7 +48,7 @@ Public Class op_CPP
     ''' today, not reconciled, not invoiced).
     ''' </summary>
     Public Shared Function op_Sale_Value_Other_Input_Copy(ByVal SV As t_sale_value) As Op
-        Dim N As New t_sale_value(SV.Bu)
+        Dim N As New t_sale_value With {.Bu = SV.Bu}
         For Each C As String In New String() {t_sale_value.c_Bu_ID, t_sale_value.c_Company_ID, t_sale_value.c_CF_ID, t_sale_value.c_Customer_ID,
                                               t_sale_value.c_CF_Name, t_sale_value.c_Currency, t_sale_value.c_Ac_Title_ID, t_sale_value.c_Ac_IO,
                                               t_sale_value.c_Ac_Book_ID, t_sale_value.c_Program_ID, t_sale_value.c_Product_ID, t_sale_value.c_PS_ID,

@@ -1,6 +1,9 @@
 -- Data of a SaleOffice run (003_SaleOffice/start loads it once per stand-in data folder): one company with
 -- one business unit, a sale-office department whose person signs in as 驻外测试员 / 1234, the outside
--- warehouse of that department with its book, and one customer factory served from it.
+-- warehouse of that department with its book, and one customer factory served from it; the factory's wiper
+-- program with two products, two factory deliveries (one received, one on its way), the received lots, the
+-- plant's take-outs and a zero-kilometre return in the book's ledger, and the stock they leave (dates are
+-- counted back from the day the data is loaded, so the default date filters of the main window show them).
 SET IDENTITY_INSERT Company ON;
 GO
 INSERT INTO Company (Company_ID, Company_Chinese_Name, Company_English_Name, Brief, Company_Enabled, Company_Address, Share_Company)
@@ -94,6 +97,11 @@ GO
 -- The book ledger Ac_SO_9001 (Ac_Book.Ac_Pro_Create_Ac_Table), its stock table Inv_SO_9001
 -- (Ac_Book.Ac_Part_Wujin_Create_Inv_Table), Account_Sheet_9001 and Lot_9001 (modSaleOffice.Create_Account_Table,
 -- Create_Lot_Table, Update_Lot_Table and the later columns of the Account_Sheet table).
+-- The project's code holds stock triggers only for parts books (Ac_Book.Ac_Part_Wujin_Create_Trigger_*, laid by
+-- Update_WuJin_Trigger on Ac_Type 1 books of Is_Wujin units); they read Ac_Price, Ac_Value and TaxRate, which this
+-- product ledger does not have, and fill no Product_ID/PS_ID. It has none for a product or outside-warehouse book,
+-- so none is laid here: Inv_SO_9001 holds what the ledger rows below leave, and a sheet saved in the program
+-- books its ledger rows without moving it.
 CREATE TABLE [dbo].[Ac_SO_9001] (
 	[Ac_ID] [bigint] IDENTITY (1, 1) NOT NULL ,
 	[Ac_Date] [datetime] NULL ,
@@ -252,6 +260,9 @@ ALTER TABLE [dbo].[Lot_9001] ADD  CONSTRAINT [DF_Lot_LotStatus_ID_9001]  DEFAULT
 GO
 Alter Table Lot_9001 Add LotDescription nvarchar(1000) null
 GO
+-- The source lot in the plant's finished-goods book, which 批次溯源 (Ac_Book.SO_Lot_Update_Source_LotID) fills.
+Alter Table Lot_9001 Add Source_LotID bigint null
+GO
 Alter Table Account_Sheet_9001 Add Delivery_ID bigint null
 GO
 Alter Table Account_Sheet_9001 Add [Sub_Entity_ID] [int] NULL
@@ -277,14 +288,166 @@ GO
 Alter Table Account_Sheet_9001 Add [MPIWC_ID] [bigint] NULL
 GO
 
--- The sale-office titles frmSO offers (Ac_IO 1 in, -1 out; Entity: 1 a customer facility, 2 a delivery).
+-- The sale-office titles frmSO offers (Ac_IO 1 in, -1 out; Entity: 1 a customer facility, 2 a delivery). Every goods
+-- title but 801 names the facility: frmSOSheet shows 选择 only for Entity 1/2 (IniEntity), 新增多行 of 800/804/809
+-- refuses a sheet without one, and 825/830 list the programs of Sheet.Entity (frmSelectProgram).
 SET IDENTITY_INSERT Ac_Title ON;
 GO
 INSERT INTO Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) VALUES
- (800, N'初始化库存', 1, 0, 1), (801, N'接收工厂到货', 1, 2, 1), (802, N'配套出库', -1, 1, 1), (804, N'接收工厂到货(手工填)', 1, 0, 1),
- (805, N'补货', -1, 1, 1), (809, N'其它入库', 1, 0, 1), (810, N'卖售后市场', -1, 1, 1), (811, N'备品出库', -1, 1, 1),
- (812, N'不合格挑拣', -1, 0, 1), (817, N'三包退货', 1, 1, 1), (820, N'客户零公里退件', 1, 1, 1), (821, N'客户退回(合格)', 1, 1, 1),
- (825, N'其它出库', -1, 0, 1), (830, N'发回工厂', -1, 0, 1);
+ (800, N'初始化库存', 1, 1, 1), (801, N'接收工厂到货', 1, 2, 1), (802, N'配套出库', -1, 1, 1), (804, N'接收工厂到货(手工填)', 1, 1, 1),
+ (805, N'补货', -1, 1, 1), (809, N'其它入库', 1, 1, 1), (810, N'卖售后市场', -1, 1, 1), (811, N'备品出库', -1, 1, 1),
+ (812, N'不合格挑拣', -1, 1, 1), (817, N'三包退货', 1, 1, 1), (820, N'客户零公里退件', 1, 1, 1), (821, N'客户退回(合格)', 1, 1, 1),
+ (825, N'其它出库', -1, 1, 1), (830, N'发回工厂', -1, 1, 1);
 GO
 SET IDENTITY_INSERT Ac_Title OFF;
+GO
+
+-- The SO book's stock table holds the product and version of each lot (Ac_Book.DB_Get_Inv_Good reads them).
+Alter Table Inv_SO_9001 Add [Product_ID] [int] NULL
+GO
+Alter Table Inv_SO_9001 Add [PS_ID] [int] NULL
+GO
+
+-- Lot statuses the journals and the stock list name (good, held, customer stock, zero-kilometre and
+-- warranty returns); kept when another run's data already holds them. Outside=1 marks those an outside
+-- warehouse keeps: the 状态 list of 初始化库存/其它入库/零公里退件 (frmSOSheet.Setup_Sheet_For_Insert) offers only
+-- these, with 正常使用 as the default, and the stock lists of 810/830 read 101 and 102 lots.
+SET IDENTITY_INSERT LotStatus ON;
+GO
+IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 101) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (101, N'正常使用', 1);
+GO
+IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 102) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (102, N'暂停待处理', 1);
+GO
+IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 106) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (106, N'零公里或退货合格品', 1);
+GO
+IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 107) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (107, N'零公里退货', 1);
+GO
+IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 108) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (108, N'三包退货', 1);
+GO
+SET IDENTITY_INSERT LotStatus OFF;
+GO
+
+-- The customer's wiper program and its two products (left and right wiper assemblies), one version each,
+-- with their items; the program is the plant's (CF_Base_Program) and priced for it (Cu_Pr).
+SET IDENTITY_INSERT Program ON;
+GO
+INSERT INTO Program (Program_ID, Company_ID, Program_Name, Customer_ID, Start_Date, Bu_ID, CF_ID, Pm_Code, Program_Status)
+VALUES (9001, 9001, N'测试车型雨刮', 9001, '2025-06-01', 9001, 9001, N'P9001', 1);
+GO
+SET IDENTITY_INSERT Program OFF;
+GO
+SET IDENTITY_INSERT Item ON;
+GO
+INSERT INTO Item (Item_ID, Item, Item_Name, Item_Spec2, Item_Unit, Company_ID, KisCode, Quality_Guarantee_Days) VALUES
+ (9001, N'YG-9001-L', N'雨刮总成(左)', N'650mm', N'PCS', 9001, N'K9001L', 720),
+ (9002, N'YG-9001-R', N'雨刮总成(右)', N'450mm', N'PCS', 9001, N'K9001R', 720);
+GO
+SET IDENTITY_INSERT Item OFF;
+GO
+SET IDENTITY_INSERT Item_Version ON;
+GO
+INSERT INTO Item_Version (IV_ID, Item_ID, Item_Version, IV_EffectiveDate) VALUES (9001, 9001, N'A', '2025-06-01'), (9002, 9002, N'A', '2025-06-01');
+GO
+SET IDENTITY_INSERT Item_Version OFF;
+GO
+SET IDENTITY_INSERT Product ON;
+GO
+INSERT INTO Product (Product_ID, Program_ID, Bu_ID, Product_Chinese_Name, Product_English_Name, Product_PartNo, Product_Version, Item_ID, Abb, Share, Audit) VALUES
+ (9001, 9001, 9001, N'雨刮总成(左)', N'Wiper assy LH', N'5205001-L', N'A', 9001, N'左雨刮', 0, 1),
+ (9002, 9001, 9001, N'雨刮总成(右)', N'Wiper assy RH', N'5205001-R', N'A', 9002, N'右雨刮', 0, 1);
+GO
+SET IDENTITY_INSERT Product OFF;
+GO
+SET IDENTITY_INSERT PS_Version ON;
+GO
+INSERT INTO PS_Version (PS_ID, Product_ID, PS_Version, IV_ID, PS_Table, PS_EffectiveDate, Active) VALUES
+ (9001, 9001, N'A', 9001, N'PS_9001_A', '2025-06-01', 1),
+ (9002, 9002, N'A', 9002, N'PS_9002_A', '2025-06-01', 1);
+GO
+SET IDENTITY_INSERT PS_Version OFF;
+GO
+INSERT INTO PM_PD (Program_ID, Product_ID, No, Plan_Include, CF_PM_No) VALUES (9001, 9001, 1, 1, N'1'), (9001, 9002, 2, 1, N'1');
+GO
+INSERT INTO Cu_Pm (CF_PM_NO, CF_ID, Program_ID) VALUES (1, 9001, 9001);
+GO
+SET IDENTITY_INSERT CF_Base ON;
+GO
+INSERT INTO CF_Base (CFB_ID, CF_Base_Name, CF_ID) VALUES (9001, N'一厂总装车间', 9001);
+GO
+SET IDENTITY_INSERT CF_Base OFF;
+GO
+INSERT INTO CF_Base_Program (CFB_ID, Program_ID) VALUES (9001, 9001);
+GO
+INSERT INTO Cu_Pr (CF_ID, Product_ID, PS_ID, Program_ID, Bu_ID, Price, PricePlusTax, BackupPlusTax, TaxRate, EffectiveDate, ExpireDate, Currency) VALUES
+ (9001, 9001, 9001, 9001, 9001, 48.6726, 55, 60, 0.13, '2025-06-01', '2099-12-31', 1),
+ (9001, 9002, 9002, 9001, 9001, 40.7080, 46, 50, 0.13, '2025-06-01', '2099-12-31', 1);
+GO
+
+-- Two factory deliveries to the plant by road: one that arrived about two months ago and was received into
+-- the warehouse, and one sent last month that is still on its way.
+SET IDENTITY_INSERT LC ON;
+GO
+INSERT INTO LC (LC_ID, LC_Name, EasyTracking) VALUES (9001, N'测试物流公司', 0);
+GO
+SET IDENTITY_INSERT LC OFF;
+GO
+SET IDENTITY_INSERT DT ON;
+GO
+INSERT INTO DT (DT_ID, Delivery) VALUES (9001, N'汽运');
+GO
+SET IDENTITY_INSERT DT OFF;
+GO
+SET IDENTITY_INSERT Account_Delivery ON;
+GO
+INSERT INTO Account_Delivery (Delivery_ID, TrackNo, Delivery_Date, Shiping_Date, Company_ID, Bu_ID, Abroad, Mass, DT_ID, LC_ID, Dc_No, ETA,
+    CF_Address, AWarehouse, AW_ID, Editor, Arrive_Date, CF_ID, Done, Part_Done, Ac_Book_ID, Ac_Title_ID, EditorName, Insert_Time)
+VALUES (9001, N'WL9001', DATEADD(day, -60, GETDATE()), DATEADD(day, -60, GETDATE()), 9001, 9001, 1, 1, 9001, 9001, N'DC9001', 3,
+    N'测试路2号', 1, 9001, 9001, DATEADD(day, -57, GETDATE()), 9001, 1, 0, 9001, 801, N'驻外测试员', DATEADD(day, -60, GETDATE()));
+GO
+INSERT INTO Account_Delivery (Delivery_ID, TrackNo, Delivery_Date, Shiping_Date, Company_ID, Bu_ID, Abroad, Mass, DT_ID, LC_ID, Dc_No, ETA,
+    CF_Address, AWarehouse, AW_ID, Editor, CF_ID, Done, Part_Done, Ac_Book_ID, Ac_Title_ID, EditorName, Insert_Time)
+VALUES (9002, N'WL9002', DATEADD(month, -1, GETDATE()), DATEADD(month, -1, GETDATE()), 9001, 9001, 1, 1, 9001, 9001, N'DC9002', 3,
+    N'测试路2号', 1, 9001, 9001, 9001, 0, 0, 9001, 801, N'驻外测试员', DATEADD(month, -1, GETDATE()));
+GO
+SET IDENTITY_INSERT Account_Delivery OFF;
+GO
+
+-- The warehouse's sheets: the first delivery received (801), three take-outs by the plant (802) and a spare-part
+-- issue (811), and a zero-kilometre return (820, held as not good).
+SET IDENTITY_INSERT Account_Sheet_9001 ON;
+GO
+INSERT INTO Account_Sheet_9001 (SID, IO, Date, Entity, Entity_Name, Title, RNo, Warehouse, Doer, Recorder, Remark, Ac_Book_ID, Bu_ID, Audit, Delivery_ID, Deleted, IsRed, Y, M, D) VALUES
+ (1, 1, DATEADD(day, -57, GETDATE()), 9001, N'WL9001', 801, N'RK9001', 9001, 9001, 9001, N'', 9001, 9001, 0, 9001, 0, 0, YEAR(DATEADD(day, -57, GETDATE())), MONTH(DATEADD(day, -57, GETDATE())), DAY(DATEADD(day, -57, GETDATE()))),
+ (2, -1, DATEADD(day, -40, GETDATE()), 9001, N'测试主机厂一厂', 802, N'CK9001', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -40, GETDATE())), MONTH(DATEADD(day, -40, GETDATE())), DAY(DATEADD(day, -40, GETDATE()))),
+ (3, -1, DATEADD(day, -30, GETDATE()), 9001, N'测试主机厂一厂', 802, N'CK9002', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -30, GETDATE())), MONTH(DATEADD(day, -30, GETDATE())), DAY(DATEADD(day, -30, GETDATE()))),
+ (4, -1, DATEADD(day, -20, GETDATE()), 9001, N'测试主机厂一厂', 802, N'CK9003', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -20, GETDATE())), MONTH(DATEADD(day, -20, GETDATE())), DAY(DATEADD(day, -20, GETDATE()))),
+ (5, -1, DATEADD(day, -10, GETDATE()), 9001, N'测试主机厂一厂', 811, N'BP9001', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -10, GETDATE())), MONTH(DATEADD(day, -10, GETDATE())), DAY(DATEADD(day, -10, GETDATE()))),
+ (6, 1, DATEADD(day, -5, GETDATE()), 9001, N'测试主机厂一厂', 820, N'TH9001', 9001, 9001, 9001, N'装车前发现刮片变形', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -5, GETDATE())), MONTH(DATEADD(day, -5, GETDATE())), DAY(DATEADD(day, -5, GETDATE())));
+GO
+SET IDENTITY_INSERT Account_Sheet_9001 OFF;
+GO
+SET IDENTITY_INSERT Lot_9001 ON;
+GO
+INSERT INTO Lot_9001 (LotID, LotDate, IV_ID, LotNo, LotStatus_ID, LotQty, LotBu_ID, LotAc_Book_ID, LotSID, Des_ID, LotDescription) VALUES
+ (1, DATEADD(day, -57, GETDATE()), 9001, N'YG9001-L01', 101, 200, 9001, 9001, 1, 9001, NULL),
+ (2, DATEADD(day, -57, GETDATE()), 9002, N'YG9001-R01', 101, 100, 9001, 9001, 1, 9001, NULL),
+ (3, DATEADD(day, -5, GETDATE()), 9001, N'YG9001-L01-TH', 107, 2, 9001, 9001, 6, 9001, N'刮片变形');
+GO
+SET IDENTITY_INSERT Lot_9001 OFF;
+GO
+INSERT INTO Ac_SO_9001 (Ac_Date, Ac_IO, Ac_PO, Ac_Title_ID, Ac_Entity, Ac_Entity_Name, LotID, AcLotNo, Ac_RecordNo, Ac_Unit, Ac_Quantity, Ac_Remark,
+    Item_ID, IV_ID, Delivery_ID, Operator, Recorder, SID, Ac_Left, Product_ID, PS_ID, Bu_ID, Status_ID, Sub_Entity_ID, Sub_Entity_Name, Y, M, D) VALUES
+ (DATEADD(day, -57, GETDATE()), 1, N'', 801, 9001, N'WL9001', 1, N'YG9001-L01', N'RK9001', N'PCS', 200, N'', 9001, 9001, 9001, 9001, 9001, 1, 200, 9001, 9001, 9001, 101, NULL, NULL, YEAR(DATEADD(day, -57, GETDATE())), MONTH(DATEADD(day, -57, GETDATE())), DAY(DATEADD(day, -57, GETDATE()))),
+ (DATEADD(day, -57, GETDATE()), 1, N'', 801, 9001, N'WL9001', 2, N'YG9001-R01', N'RK9001', N'PCS', 100, N'', 9002, 9002, 9001, 9001, 9001, 1, 100, 9002, 9002, 9001, 101, NULL, NULL, YEAR(DATEADD(day, -57, GETDATE())), MONTH(DATEADD(day, -57, GETDATE())), DAY(DATEADD(day, -57, GETDATE()))),
+ (DATEADD(day, -40, GETDATE()), -1, N'', 802, 9001, N'测试主机厂一厂', 1, N'YG9001-L01', N'CK9001', N'PCS', 60, N'', 9001, 9001, NULL, 9001, 9001, 2, 140, 9001, 9001, 9001, 101, 9001, N'一厂总装车间', YEAR(DATEADD(day, -40, GETDATE())), MONTH(DATEADD(day, -40, GETDATE())), DAY(DATEADD(day, -40, GETDATE()))),
+ (DATEADD(day, -30, GETDATE()), -1, N'', 802, 9001, N'测试主机厂一厂', 2, N'YG9001-R01', N'CK9002', N'PCS', 30, N'', 9002, 9002, NULL, 9001, 9001, 3, 70, 9002, 9002, 9001, 101, 9001, N'一厂总装车间', YEAR(DATEADD(day, -30, GETDATE())), MONTH(DATEADD(day, -30, GETDATE())), DAY(DATEADD(day, -30, GETDATE()))),
+ (DATEADD(day, -20, GETDATE()), -1, N'', 802, 9001, N'测试主机厂一厂', 1, N'YG9001-L01', N'CK9003', N'PCS', 40, N'', 9001, 9001, NULL, 9001, 9001, 4, 100, 9001, 9001, 9001, 101, 9001, N'一厂总装车间', YEAR(DATEADD(day, -20, GETDATE())), MONTH(DATEADD(day, -20, GETDATE())), DAY(DATEADD(day, -20, GETDATE()))),
+ (DATEADD(day, -10, GETDATE()), -1, N'', 811, 9001, N'测试主机厂一厂', 1, N'YG9001-L01', N'BP9001', N'PCS', 10, N'', 9001, 9001, NULL, 9001, 9001, 5, 90, 9001, 9001, 9001, 101, NULL, NULL, YEAR(DATEADD(day, -10, GETDATE())), MONTH(DATEADD(day, -10, GETDATE())), DAY(DATEADD(day, -10, GETDATE()))),
+ (DATEADD(day, -5, GETDATE()), 1, N'', 820, 9001, N'测试主机厂一厂', 3, N'YG9001-L01-TH', N'TH9001', N'PCS', 2, N'装车前发现刮片变形', 9001, 9001, NULL, 9001, 9001, 6, 2, 9001, 9001, 9001, 107, NULL, NULL, YEAR(DATEADD(day, -5, GETDATE())), MONTH(DATEADD(day, -5, GETDATE())), DAY(DATEADD(day, -5, GETDATE())));
+GO
+-- Stock on hand: what the ledger leaves on each lot.
+INSERT INTO Inv_SO_9001 (Item_ID, IV_ID, LotID, Status_ID, AcLotNo, Inv_Qty, Product_ID, PS_ID) VALUES
+ (9001, 9001, 1, 101, N'YG9001-L01', 90, 9001, 9001),
+ (9002, 9002, 2, 101, N'YG9001-R01', 70, 9002, 9002),
+ (9001, 9001, 3, 107, N'YG9001-L01-TH', 2, 9001, 9001);
 GO

@@ -99,7 +99,7 @@ Partial Public Class frmSOSheet
         End If
 
         '4.销售领用单
-        If DC.Equals_Any(Ti.ID_SO, ERP.Ac_Title.Title_No_SaleOffice.销售领用单) Then
+        If DC.Equals_Any(Ti.ID_SO, ERP.Ac_Title.Title_No_SaleOffice.销售领用单, ERP.Ac_Title.Title_No_SaleOffice._811_客户退货入) Then
             If CInt(Sheet.Ac_Title.Entity) <> 0 And Sheet.Entity = 0 Then MsgBox("请选择客户。", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, MsgTitle) : Exit Sub
             Dim intCustomerID As Integer = Sheet.Entity
             Dim f As New ERP.frmSelectProduct(Bo.Bu, ERP.en_Bu_Select_Product_Option.SOInvPSByCustomer, New Long() {Wa.AW_ID, intCustomerID, Sheet.Ac_Book.ID})
@@ -330,8 +330,8 @@ Partial Public Class frmSOSheet
         dicOutTable.Add(dr, r)
     End Sub
     Private Sub Ini_DicDrDataTable_810(ByVal dr As DataRow)
-        ' There is no customer argument, matching the all-owner stock shown in 库存 for 对外出货.
-        Dim r As DataTable = Sheet.Ac_Book.dtGet_SO_Inv_ByStatus(dr("PS_ID"), New List(Of LotStatus) From {ERP.LotStatus.整车正品, ERP.LotStatus.整车残次, ERP.LotStatus.NG沙拉, ERP.LotStatus.客户库存})
+        ' The lots of the stock Add_PS_810 shows in 库存 (all owners): good, newly received and on hold.
+        Dim r As DataTable = Sheet.Ac_Book.dtGet_SO_Inv_ByStatus(dr("PS_ID"), New List(Of LotStatus) From {LotStatus.库存良品, LotStatus.新进暂收, CType(102, LotStatus)})
         dicOutTable.Add(dr, r)
     End Sub
     Private Sub Ini_DicDrDataTable_811(ByVal dr As DataRow)
@@ -351,7 +351,7 @@ Partial Public Class frmSOSheet
     Private Sub Ini_DicDrDataTable_830(ByVal dr As DataRow)
         ' Sheet.Entity is used here while the caller used CF_ID. They are equal because of the
         ' customer check in the 内部调拨换产品 branch.
-        Dim r As DataTable = Sheet.Ac_Book.dtGet_SO_Inv_ByStatus(Sheet.Entity, dr("PS_ID"), New List(Of LotStatus) From {ERP.LotStatus.良品入库放行, ERP.LotStatus.NG沙拉, ERP.LotStatus.客户库存})
+        Dim r As DataTable = Sheet.Ac_Book.dtGet_SO_Inv_ByStatus(Sheet.Entity, dr("PS_ID"), New List(Of LotStatus) From {CType(108, LotStatus), LotStatus.新进暂收, CType(102, LotStatus)})
         dicOutTable.Add(dr, r)
     End Sub
     Private Sub Ini_DicDrDataTable_830Plus(ByVal dr As DataRow)

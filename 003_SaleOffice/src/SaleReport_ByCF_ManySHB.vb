@@ -955,9 +955,8 @@ Public Class SaleReport_ByCF_ManySHB
         If Ac_Books.Count = 0 Then
             Return Nothing
         ElseIf Ac_Books.Count = 1 Then
-            ' With one book, the query uses the Bu and Ac_Book properties rather than the single
-            ' entry in Ac_Books.
-            ReportProc.Ini_Data(Wa, AW, Bu, Ac_Book, Ye, Mo)
+            ' With one book, the query takes this object's Bu and that book, as Real_Time_Stat_Sale does.
+            ReportProc.Ini_Data(Wa, AW, Bu, Ac_Books(0), Ye, Mo)
             Exe_Query_By_Func_Name = ReportProc.Exe_Query_By_Func_Name(FuncName, CF_ID, PS_ID)
         Else
 
@@ -999,7 +998,7 @@ Public Class SaleReport_ByCF_ManySHB
             Return Nothing
         ElseIf Ac_Books.Count = 1 Then
 
-            ReportProc.Ini_Data(Wa, AW, Bu, Ac_Book, Ye, Mo)
+            ReportProc.Ini_Data(Wa, AW, Bu, Ac_Books(0), Ye, Mo)
             Exe_Query_By_Func_Name = ReportProc.Exe_Query_By_Func_Name(FuncName, CF_ID)
 
         Else

@@ -278,10 +278,10 @@ Partial Public Class SaleReport_ByCF
                                     & " Isnull(VNow.OnWayQty,0)+ Isnull(AI.In_Qty,0) - Isnull(SO.Delivery_Qty,0) As 在途数量" _
                                     & "  From (Select Distinct Delivery_ID, Delivery_Date, TrackNo From #CF_PS_Delivery) As AD" _
                                     & "  Left Join (" & SqlSoDetail & ") As VNow On VNow.Delivery_ID=AD.Delivery_ID" _
-                                    & "  Left Join (" & SqlTTL_IN_LastMTH & ") As AI On AD.Delivery_ID=AI.Delivery_ID" _
+                                    & "  Left Join (" & SqlDeliveryInDetail_LastMTH & ") As AI On AD.Delivery_ID=AI.Delivery_ID" _
                                     & "  Left Join (" & SqlDeliveryOutDetail_LastMTH & ") As SO On AD.Delivery_ID=SO.Delivery_ID " _
                                     & "  Left Join (" & SqlDeliveryOutDetail_All & ") As Ori_Delivery On Ori_Delivery.Delivery_ID=AD.Delivery_ID" _
-                                    & "  Left Join (" & SqlDeliveryInDetail_LastMTH & ") As Ori_In On Ori_In.Delivery_ID=AD.Delivery_ID" _
+                                    & "  Left Join (" & SqlTTL_IN_LastMTH & ") As Ori_In On Ori_In.Delivery_ID=AD.Delivery_ID" _
                                    & "  Where Isnull(VNow.OnWayQty,0)+ Isnull(AI.In_Qty,0) - Isnull(SO.Delivery_Qty,0) > 0 " _
                                             & " Order By Delivery_Date"
 

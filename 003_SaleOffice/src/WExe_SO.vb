@@ -66,7 +66,8 @@ Public Class WExe_SO
     End Sub
 
     ''' <summary>
-    ''' Routes to the in or out delete by title. Titles not listed delete nothing.
+    ''' Routes to the in or out delete by title; the other titles (the outside warehouse's goods
+    ''' titles) by the title's direction.
     ''' </summary>
     Private Sub Delete_Act_Row_Other(ByVal mOp As Op, ByVal ns As Ac_Sheet, ByVal Ac_ID As Long)
         Select Case ns.Ac_Title.ID_SO
@@ -86,7 +87,8 @@ Public Class WExe_SO
                 ns.Ac_Title.Inv_Out_Delete_Row(mOp, ns, Ac_ID)
             Case Ac_Title.Title_No_SaleOffice.其他往来出库, Ac_Title.Title_No_SaleOffice.供应商借贷归还
                 ns.Ac_Title.Inv_Out_Delete_Row(mOp, ns, Ac_ID)
-
+            Case Else
+                If ns.Ac_Title.Is_Real_In Then ns.Ac_Title.Inv_In_Delete_Row(mOp, ns, Ac_ID) Else ns.Ac_Title.Inv_Out_Delete_Row(mOp, ns, Ac_ID)
         End Select
     End Sub
 
@@ -140,8 +142,7 @@ Public Class WExe_SO
 
     '修改账单，简单的更新。
     Private Sub Update_Act_Data_Row_Simple_Other(ByVal mOP As Op, ByVal Acs As Ac_Sheet, ByVal Dr As DataRow)
-        ' Handles rows the form did not mark as inserted or updated. Titles not listed are
-        ' skipped.
+        ' Handles rows the form did not mark as inserted or updated.
         Select Case Acs.Ac_Title.ID_SO
             Case Ac_Title.Title_No_SaleOffice.出口退回, Ac_Title.Title_No_SaleOffice.出口自提
                 Acs.Ac_Title.Simple_Update_Row(mOP, Acs, Dr)
@@ -159,6 +160,8 @@ Public Class WExe_SO
                 Acs.Ac_Title.Simple_Update_Row(mOP, Acs, Dr)
             Case Ac_Title.Title_No_SaleOffice.其他往来出库, Ac_Title.Title_No_SaleOffice.其他往来入库
                 Acs.Ac_Title.Simple_Update_Row(mOP, Acs, Dr)
+            Case Else
+                Acs.Ac_Title.Simple_Update_Row(mOP, Acs, Dr)
         End Select
     End Sub
 
@@ -167,7 +170,7 @@ Public Class WExe_SO
         Select Case Acs.Ac_Book.Ac_Type
             Case Ac_Book_Type.销售管理
                 Select Case Acs.Ac_Title.ID_SO
-                    Case Ac_Title.Title_No_SaleOffice.出口自提
+                    Case Ac_Title.Title_No_SaleOffice.出口自提, CType(Ac_Title.Title_No._OnPass, Ac_Title.Title_No_SaleOffice)
                         ' Rows of this title already read Selected_ADS(0), so this guard only
                         ' takes effect when dt has no rows.
                         If Acs.Account_Delivery Is Nothing Then Return
@@ -198,7 +201,7 @@ Public Class WExe_SO
                             t_sale_value.op_Sale_AW_sub(mOP, Acs.Ac_Book, acid, 0)
                         Next
                     Case Ac_Title.Title_No_SaleOffice.其他往来入库
-                    Case Ac_Title.Title_No_SaleOffice.采购退回出库
+                    Case Ac_Title.Title_No_SaleOffice.采购退回出库, Ac_Title.Title_No_SaleOffice._830_领用入
                         ' Each purchase return out voucher gets its own return delivery.
                         Generate_ReturnToFactory_Account_Deliery(mOP, Acs)
                 End Select

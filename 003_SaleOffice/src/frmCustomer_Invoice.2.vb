@@ -57,14 +57,14 @@ Partial Public Class frmCustomer_Invoice
     End Sub
     Sub New(B As ERP.Bu)
         Me.New()
-        FM = DataControl.OP_Mode.Add
+        FM = DataControl.OP_Mode.Insert
         Bu = B
         B.Bind_Combo_Customer(cboC, "")
         cboC_SelectedIndexChanged(Nothing, Nothing)
     End Sub
     Sub New(B As ERP.Bu, Customer_ID As Integer, Optional Cur_CF_ID As Integer = 0)
         Me.New()
-        FM = DataControl.OP_Mode.Add
+        FM = DataControl.OP_Mode.Insert
         ' The date picker is confined using a 1000-day span.
         DataControl.DC.Confine_Date_Control(dtpDate, New TimeSpan(1000, 0, 0, 0))
         Bu = B
@@ -82,7 +82,7 @@ Partial Public Class frmCustomer_Invoice
     End Sub
     Sub New(B As ERP.Bu, xSV As ArrayList)
         Me.New()
-        FM = DataControl.OP_Mode.Add
+        FM = DataControl.OP_Mode.Insert
         Bu = B
         B.Bind_Combo_Customer(cboC, "")
         cboC_SelectedIndexChanged(Nothing, Nothing)

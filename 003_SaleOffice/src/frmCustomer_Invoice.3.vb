@@ -64,7 +64,7 @@ Partial Public Class frmCustomer_Invoice
                 MaxPayDays_Invoiced = 0
             End If
             '---------------------
-            If FM = OP_Mode.ADDNEW Then
+            If FM = OP_Mode.Insert Then
                 ' Only a new invoice resets its items and reloads the open sales when the facility
                 ' changes; in edit mode the items stay.
                 Ini_CII()
@@ -75,7 +75,7 @@ Partial Public Class frmCustomer_Invoice
         End If
     End Sub
     Public Sub Reload_SV()
-        If FM = OP_Mode.ADDNEW Then
+        If FM = OP_Mode.Insert Then
             Dim dt As DataTable = ERP.t_sale_value._Sale_Get_Not_Complete_Invoiced(Bu.ID, CF_ID)
             Bind_SV(dt)
         Else
@@ -356,7 +356,7 @@ Partial Public Class frmCustomer_Invoice
         End If
         ' Only rows loaded as they were (State "") become "Update"; "Insert" rows keep their state
         ' so they are still inserted.
-        If FM = OP_Mode.EDIT And drCii.Item("State") = "" Then
+        If FM = OP_Mode.Update And drCii.Item("State") = "" Then
             drCii.Item("State") = "Update"
         End If
         dgvSII_Tss_Sum()
@@ -407,7 +407,7 @@ Partial Public Class frmCustomer_Invoice
                         ' Only sale lines already stored are queued in Deleted2 by sv_cii_id;
                         ' lines added in this session are just removed. Removing inside the loop
                         ' is fine because the loop exits right after.
-                        If FM = OP_Mode.EDIT AndAlso Not dtCii_SV.Rows(i).Item("State") = "Insert" Then
+                        If FM = OP_Mode.Update AndAlso Not dtCii_SV.Rows(i).Item("State") = "Insert" Then
                             Deleted2.Add(dtCii_SV.Rows(i).Item("sv_cii_id"))
                         End If
                         dtCii_SV.Rows.Remove(dtCii_SV.Rows(i))
@@ -419,7 +419,7 @@ Partial Public Class frmCustomer_Invoice
                 ' The item goes once both quantity and tax-inclusive value are zero. Stored items
                 ' are queued in Deleted by CII_ID first.
                 If drCII.Item("数量") = 0 And drCII.Item("含税金额") = 0 Then
-                    If FM = OP_Mode.EDIT AndAlso Not drCII.Item("State") = "Insert" Then
+                    If FM = OP_Mode.Update AndAlso Not drCII.Item("State") = "Insert" Then
                         Deleted.Add(drCII.Item("CII_ID"))
                     End If
                     drCII.Table.Rows.Remove(drCII)
@@ -467,7 +467,7 @@ Partial Public Class frmCustomer_Invoice
             CellChanging = False
         End If
         ' Same rule as after sale-line changes: untouched stored rows are marked "Update".
-        If FM = OP_Mode.EDIT And dgvSII.Rows(e.RowIndex).Cells("State").Value = "" Then
+        If FM = OP_Mode.Update And dgvSII.Rows(e.RowIndex).Cells("State").Value = "" Then
             dgvSII.Rows(e.RowIndex).Cells("State").Value = "Update"
         End If
         dgvSII_Tss_Sum()
@@ -483,6 +483,7 @@ Partial Public Class frmCustomer_Invoice
         End If
         ' Shows the sale lines behind the item just entered.
         Dim dt As DataTable = hts(dgvSII.Rows(e.RowIndex).DataBoundItem.Row)
+        If dt Is Nothing Then Exit Sub
         Load_SV_CII(dt)
     End Sub
 

@@ -292,7 +292,7 @@ Partial Public Class frmCustomer_Invoice
         Dim dr As DataRow = cfgSV_CII.Rows(e.Row).DataSource.Row
         ' In Edit mode an untouched row is flagged Update so OK_Update saves it. A row already
         ' flagged Insert keeps that flag.
-        If FM = DataControl.OP_Mode.Edit AndAlso dr("State") = "" Then dr("State") = "Update"
+        If FM = DataControl.OP_Mode.Update AndAlso dr("State") = "" Then dr("State") = "Update"
         If ColName = "数量" Then
             Try
                 ' Amount is quantity times unit price, and tax is that amount times the rate, e.g.

@@ -142,18 +142,18 @@ Partial Public Class frmCustomer_Invoice
         dgvSII_Tss_Sum()
     End Sub
     Private Sub tsmiTax17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiTax17.Click
-        If FM = OP_Mode.Create Then
+        If FM = OP_Mode.Insert Then
             ResetTaxRate(0.17)
         End If
     End Sub
 
     Private Sub tsmiTax16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiTax16.Click
-        If FM = OP_Mode.Create Then
+        If FM = OP_Mode.Insert Then
             ResetTaxRate(0.16)
         End If
     End Sub
     Private Sub tsmiTax13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiTax13.Click
-        If FM = OP_Mode.Create Then
+        If FM = OP_Mode.Insert Then
             ResetTaxRate(0.13)
         End If
     End Sub

@@ -70,9 +70,9 @@ Partial Public Class frmCustomer_Invoice
     ''' contents. Hashtable and ArrayList hold items as Object, so every read needs a cast and a
     ''' wrong type only fails at run time.
     ''' </summary>
-    Public hts As Hashtable
-    Public Deleted As ArrayList
-    Public Deleted2 As ArrayList
+    Public hts As New Hashtable
+    Public Deleted As New ArrayList
+    Public Deleted2 As New ArrayList
 
     Public PreSelectedSV As ArrayList
 
@@ -94,7 +94,7 @@ Partial Public Class frmCustomer_Invoice
     ''' Tuple keys compare by value, so two keys built from the same three integers find the same
     ''' entry. Calling Add with a key that is already there throws ArgumentException.
     ''' </summary>
-    Dim dic_SV_Pr As Generic.Dictionary(Of Tuple(Of Integer, Integer, Integer), ERP.t_Cu_Pr)
+    Dim dic_SV_Pr As New Generic.Dictionary(Of Tuple(Of Integer, Integer, Integer), ERP.t_Cu_Pr)
 
     Dim CellChanging As Boolean
 

@@ -30,7 +30,7 @@ Public Class frmProductBomEdit
         Me.New()
         AW_ID = xAW_ID
 
-        dgvBOM.DataSource = ""
+        dgvBOM.DataSource = Nothing
         ' Top 0 returns only the schema, so the grid starts empty with the same columns as in EDIT
         ' mode but without WPS_ID. The ADD save path never reads WPS_ID.
         Dim tbS As DataTable = DataControl.DC.GetTable("Select Top 0  Product.Product_ID,PS_Version.PS_ID,Product.Product_PartNo As 客户零件号, Product.Product_Chinese_Name As 产品名称, Product.ABB As 通称, Ps_Version.PS_Version As 版本, C_Qty As 每套个数, WPS.Remark As 备注  From Product " + DataControl.DC.Join("Product", "PS_Version", "Product_ID") + " Inner Join AW_Product_Bom As WPS On WPS.C_PS_ID=PS_Version.PS_ID ", True)

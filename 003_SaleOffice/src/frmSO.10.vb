@@ -440,7 +440,7 @@ Partial Public Class frmSO
         Next
 
         ' Get Delivery
-        Dim dtD As DataTable = GetTable("Select Delivery_ID,PS_ID,Sum(Qty) As Qty From (" & tSQL & ") As D " & _
+        Dim dtD As DataTable = GetTable("Select Delivery_ID,PS_ID,Max(Ac_Title_ID) As Ac_Title_ID,Sum(Qty) As Qty From (" & tSQL & ") As D " & _
                                         "Group By Delivery_ID, PS_ID", True)
 
         Return dtD

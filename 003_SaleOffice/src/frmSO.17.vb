@@ -23,7 +23,7 @@ Partial Public Class frmSO
                         iBP.f_LastUpdateTime = Get_Db_Now_ByLocal()
                         iBP.Update_DirtyCols()
                         ''更新客户本月
-                        fgSOPlan.Item(e.Row, "当月客户用量") = iBP.f_FutureUse + Isnull(fgSOPlan.Item(e.Row, "ThisMonthUse"), 0)
+                        ' 当月客户用量 follows by its column expression (Load_SO_Month_Plan), which makes the column read-only.
                     Case "下月客户订单"
                         iBP.f_NextMonthPredict = Isnull(fgSOPlan.Item(e.Row, e.Col), 0)
                         iBP.f_LastUpdateTime = Get_Db_Now_ByLocal()
@@ -291,7 +291,7 @@ Partial Public Class frmSO
         Dim DT2 As Date = Me.dtpReEnd.Value.Date
         Dim BOKS As List(Of Ac_Book) = Wa.Get_Warehouse_Ac_Books
 
-        Dim Filter As String = Me.cboCheckFilter.Text
+        Dim Filter As String = Me.cboReFilter.Text
 
         Dim SQRES As String = ""
         For I As Integer = 0 To BOKS.Count - 1

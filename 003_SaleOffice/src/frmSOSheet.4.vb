@@ -16,6 +16,7 @@ Partial Public Class frmSOSheet
     Private Sub btnAddRow_ByProgram_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddRow_ByProgram.Click
         '如果是出库单 型号来自上期库存表
         If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.入库_发出商品,
+                         CType(800, Title_No_SaleOffice),
                          CType(809, Title_No_SaleOffice),
                          CType(804, Title_No_SaleOffice),
                          CType(817, Title_No_SaleOffice),
@@ -36,7 +37,7 @@ Partial Public Class frmSOSheet
         End If
 
         '出库单 暂估入库  寄售入库 寄售出库  
-        If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.出库_暂估入库,
+        If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.出库_暂估入库, CType(802, Title_No_SaleOffice), CType(805, Title_No_SaleOffice),
                          Title_No_SaleOffice.入库_寄售回存,
                          Title_No_SaleOffice.入库_暂估报废,
                          Title_No_SaleOffice.出库_暂估出库,
@@ -53,7 +54,7 @@ Partial Public Class frmSOSheet
             End If
         End If
         '寄售入库拒收入库
-        If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.入库_寄售发出) Then
+        If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.入库_寄售发出, CType(810, Title_No_SaleOffice)) Then
             If Sheet.Entity = 0 Then
                 MsgBox("尚未选择发生方", MsgBoxStyle.Information, MsgTitle)
                 Exit Sub
@@ -66,7 +67,7 @@ Partial Public Class frmSOSheet
             End If
         End If
         '寄售拒收
-        If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.出库_寄售拒收) Then
+        If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.出库_寄售拒收, CType(830, Title_No_SaleOffice)) Then
             ' For this title and 暂估消耗, a party is required only when the title itself has a
             ' nonzero Entity.
             If Sheet.Ac_Title.Entity <> 0 And Sheet.Entity = 0 Then
@@ -83,7 +84,7 @@ Partial Public Class frmSOSheet
 
 
         '入库单 暂估出库 返回入库
-        If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.入库_暂估消耗) Then
+        If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.入库_暂估消耗, CType(825, Title_No_SaleOffice)) Then
             If Sheet.Ac_Title.Entity <> 0 And Sheet.Entity = 0 Then
                 MsgBox("尚未选择发生方", MsgBoxStyle.Information, MsgTitle)
                 Exit Sub

@@ -1,0 +1,759 @@
+Imports System.Windows.Forms
+Imports DataControl
+Imports ERP
+Imports Xunit
+
+''' <summary>
+''' SaleOffice (issue 16): the customer take-out, return, template and assembly jobs as the user runs
+''' them: frmSO opened as frmSOLogin.Start_Specific_Program opens it, its ribbon button pressed, the
+''' dialog the button opens (frmSOSheet, frmSOSheet_ProductCombine ...) filled and confirmed by a
+''' "user" that works the open windows from a timer while ShowDialog waits, then the sheet header in
+''' Account_Sheet_&lt;Bu&gt;, the book's ledger rows and the lots read back. Each test makes its own
+''' company, unit, outside warehouse, book, customer facility and products.
+''' </summary>
+Public Class SaleOfficeOutTests
+
+#Region " Site "
+
+    ''' <summary>What one test made.</summary>
+    Private Class Site
+        Public T As String
+        Public C As Integer
+        Public B As Bu
+        Public Book As Ac_Book
+        Public Wa As WareHouse
+        Public AW As t_Awarehouse
+        Public CF_ID As Integer
+        Public CF_Name As String
+        Public Program_ID As Long
+        Public PS_ID As Integer
+        Public Product_ID As Integer
+    End Class
+
+    Private Shared Function Tag() As String
+        Return Guid.NewGuid.ToString("N").Substring(0, 8)
+    End Function
+
+    ''' <summary>
+    ''' The titles and lot statuses the sale office works with, where the database has none yet
+    ''' (the same rows as 003_SaleOffice/run/data.sql).
+    ''' </summary>
+    Private Shared Sub EnsureTitlesAndStatuses()
+        For Each R As Object() In New Object()() {
+                New Object() {800, "初始化库存", 1, 0}, New Object() {802, "配套出库", -1, 1}, New Object() {805, "补货", -1, 1},
+                New Object() {810, "卖售后市场", -1, 1}, New Object() {811, "备品出库", -1, 1}, New Object() {817, "三包退货", 1, 1},
+                New Object() {820, "客户零公里退件", 1, 1}, New Object() {821, "客户退回(合格)", 1, 1}}
+            DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) Select " &
+                               R(0) & ", N'" & R(1) & "', " & R(2) & ", " & R(3) & ", 1 Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & R(0) & "); SET IDENTITY_INSERT Ac_Title OFF")
+        Next
+        For Each R As Object() In New Object()() {New Object() {101, "正常使用"}, New Object() {107, "零公里退货"}, New Object() {108, "三包退货"}, New Object() {120, "成品备货"}}
+            DC.ExecuteNonQuery("SET IDENTITY_INSERT LotStatus ON; Insert Into LotStatus (LotStatus_ID, LotStatus, Outside) Select " & R(0) & ", N'" & R(1) &
+                               "', 1 Where Not Exists (Select 1 From LotStatus Where LotStatus_ID=" & R(0) & "); SET IDENTITY_INSERT LotStatus OFF")
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A company with one unit (the current company, the current user HR 1), the unit's sheet and lot
+    ''' tables, an outside-warehouse book (Ac_Type 在外仓库帐) kept in a warehouse that is an outside
+    ''' warehouse (Awarehouse), a customer facility of the unit served by it, and one product version of
+    ''' the facility's program.
+    ''' </summary>
+    Private Shared Function NewSite() As Site
+        DC.Ini(True)
+        EnsureTitlesAndStatuses()
+        Dim S As New Site With {.T = Tag()}
+        Dim T As String = S.T
+        S.C = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
+                             New Object() {"外库出" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"外库" & T, S.C, True, -1}, "Bu_ID"))
+        Dim W_ID As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {S.C, "仓库" & T, 0}, "Warehouse_ID"))
+        Dim AW_ID As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W_ID, S.C, "外库" & T}, "AW_ID"))
+        DC.Update("Warehouse", "AW_ID", New Object() {AW_ID}, "Warehouse_ID", W_ID)
+
+        ' The unit's tables, as 003_SaleOffice/run/data.sql makes them for its unit.
+        DC.ExecuteNonQuery("CREATE TABLE [dbo].[Account_Sheet_" & Bu_ID & "] ([SID] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY, [IO] [int] NULL, [Date] [datetime] NULL, " &
+                           "[Entity] [int] NULL, [Entity_Name] [nvarchar](200) NULL, [Title] [int] NULL, [RNo] [nvarchar](50) NULL, [Warehouse] [int] NULL, [Doer] [int] NULL, " &
+                           "[Recorder] [int] NULL, [Quality] [int] NULL, [Remark] [ntext] NULL, [Account] [nvarchar](20) NULL, [WID] [int] NULL, [Ac_Book_ID] [int] NULL, " &
+                           "[Bu_ID] [int] NULL, [RID] [bigint] NULL, [Audit] [bit] NOT NULL DEFAULT 0, [OutItem_ID] [int] NULL, [OutIV_ID] [int] NULL, [OutBu_ID] [int] NULL, " &
+                           "[Out_Program_ID] [bigint] NULL, [OutFPT_ID] [bigint] NULL, [ASC_ID] [bigint] NULL, [Fi_Product_Type_ID] [int] NULL, [Fi_Product_Status_ID] [int] NULL, " &
+                           "[Y] [int] NULL, [M] [int] NULL, [D] [int] NULL, [Delivery_ID] bigint NULL, [Sub_Entity_ID] [int] NULL, [Sub_Entity_Name] [nvarchar](200) NULL, " &
+                           "[IsRed] [bit] NULL, [NeedToSpecifyProgram] [bit] NULL, [Deleted] [bit] NULL, [DeletedBy] [int] NULL, [DeletedByName] [nvarchar](200) NULL, " &
+                           "[Delete_Time] [datetime] NULL, [WM_ApplicationID] [int] NULL, [DSP_ID] [int] NULL, [MPIWC_ID] [bigint] NULL)")
+        DC.ExecuteNonQuery("CREATE TABLE [dbo].[Lot_" & Bu_ID & "] ([LotDate] [datetime] NULL, [IV_ID] [int] NULL, [LotNo] [nvarchar](50) NULL, [LotStatus_ID] [smallint] NULL DEFAULT 101, " &
+                           "[LotID] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotEndDate] [datetime] NULL, [LotQty] [decimal](18, 4) NULL, [LotBu_ID] [int] NULL, " &
+                           "[LotAc_Book_ID] [int] NULL, [LotSID] [bigint] NULL, [Source_ID] [bigint] NULL, [Des_ID] [bigint] NULL, [LotDescription] nvarchar(1000) NULL)")
+        Dim Ac As String = "Ac_SO_" & T, Inv As String = "Inv_SO_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
+        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotID] bigint NULL, [Product_ID] int NULL, [PS_ID] int NULL, " &
+                           "[Item_ID] int NULL, [IV_ID] int NULL, [Status_ID] int NULL, [AcLotNo] nvarchar(30) NULL, [Inv_Qty] decimal(24,4) NULL)")
+        Dim Book_ID As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                        New Object() {Bu_ID, S.C, "外库帐" & T, CInt(Ac_Book_Type.在外仓库帐), Ac, Inv, True, #1/1/2026#}, "Ac_Book_ID")
+        DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book_ID, W_ID}, "")
+
+        Dim Cu As Integer = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name,Company_ID", New Object() {"客户" & T, "Cu " & T, S.C}, "Customer_ID"))
+        S.CF_Name = "工厂" & T
+        S.CF_ID = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name,OutInvDays", New Object() {Cu, S.CF_Name, 30}, "CF_ID"))
+        DC.Insert("CF_AW", "CF_ID,AW_ID", New Object() {S.CF_ID, AW_ID}, "")
+        DC.Insert("Bu_Customer", "Customer_ID,Bu_ID,BigCustomer", New Object() {Cu, Bu_ID, 0}, "")
+
+        S.Program_ID = DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & T, Today, S.C, Bu_ID}, "Program_ID")
+        S.Product_ID = NewProduct(S, "雨刮", S.PS_ID)
+        DC.Insert("Cu_Pm", "CF_PM_NO,CF_ID,Program_ID", New Object() {1, S.CF_ID, S.Program_ID}, "Cu_PM_ID")
+
+        ERP_RALDATEC.RALDATECGroup = New Group(True)
+        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(S.C))
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "外库测试"}
+        S.B = ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
+        ERP_RALDATEC.theBu = S.B
+        S.AW = New t_Awarehouse(AW_ID)
+        S.Wa = ERP_RALDATEC.RALDATEC.GetWarehouse(S.AW.f_Warehouse_ID)
+        S.Book = New Ac_Book(Book_ID)
+        Return S
+    End Function
+
+    ''' <summary>A product of the site's program with its one version (A); returns Product_ID.</summary>
+    Private Shared Function NewProduct(ByVal S As Site, ByVal Name As String, ByRef PS_ID As Integer) As Integer
+        Dim Unit As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_Unit", New Object() {"I" & S.T & Name, Name & S.T, "PCS"}, "Item_ID"))
+        Dim P As Integer = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb,Item_ID",
+                                          New Object() {S.Program_ID, Name & S.T, "PN" & Name & S.T, "A", Name & S.T, Unit}, "Product_ID"))
+        Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version,IV_EffectiveDate", New Object() {Unit, "A", #1/1/2026#}, "IV_ID"))
+        PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active,IV_ID", New Object() {P, "A", #1/1/2026#, True, IV}, "PS_ID"))
+        DC.Update("Product", "Current_PS", New Object() {PS_ID}, "Product_ID", P)
+        DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {S.Program_ID, P, 1, True}, "PM_PD_ID")
+        Return P
+    End Function
+
+    ''' <summary>
+    ''' A lot of the site's unit held for the facility, with its stock in the book's stock table.
+    ''' </summary>
+    Private Shared Function NewLot(ByVal S As Site, ByVal PS_ID As Integer, ByVal No As String, ByVal D As Date, ByVal Status As Integer, ByVal Qty As Decimal) As Long
+        Dim LotID As Long = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {No & S.T, D, Status, Qty, S.CF_ID}, "LotID")
+        Dim Pr As DataRow = DC.GetRow("Select PS_Version.Product_ID, Product.Item_ID, PS_Version.IV_ID From PS_Version Inner Join Product On Product.Product_ID=PS_Version.Product_ID Where PS_ID=" & PS_ID, Nothing)
+        DC.Insert(S.Book.Inv_Table, "LotID,Product_ID,PS_ID,Item_ID,IV_ID,Status_ID,Inv_Qty", New Object() {LotID, Pr("Product_ID"), PS_ID, Pr("Item_ID"), Pr("IV_ID"), Status, Qty}, "Inv_ID")
+        Return LotID
+    End Function
+
+#End Region
+
+#Region " The user "
+
+    ''' <summary>
+    ''' Works the windows the program opens while a ShowDialog waits: each step waits for an open form
+    ''' it fits, then acts on it. Message boxes are read and closed; their texts are kept.
+    ''' </summary>
+    Private Class User
+        Implements IDisposable
+        Private ReadOnly Steps As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
+        Private WithEvents Tm As New Timer With {.Interval = 50}
+        Private ReadOnly Done As New HashSet(Of Form)
+        Private ReadOnly Seen As New HashSet(Of Form)
+        Public ReadOnly Messages As New List(Of String)
+        Public ReadOnly Errors As New List(Of Exception)
+
+        Public Sub New()
+            Tm.Start()
+        End Sub
+
+        ''' <summary>Next step: on the first open form of type F, run A.</summary>
+        Public Function Then_On(Of F As Form)(ByVal A As Action(Of F)) As User
+            Steps.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Function(x) TypeOf x Is F, Sub(x) A(CType(x, F))))
+            Return Me
+        End Function
+
+        Private ReadOnly Deadline As Date = Now.AddSeconds(60)
+
+        Private Sub Tm_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tm.Tick
+            If Now > Deadline Then
+                ' Nothing the test expects came: the open dialogs are cancelled so the test ends.
+                If Errors.Count = 0 Then Errors.Add(New TimeoutException("Still open: " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.GetType.Name))))
+                For Each Fo As Form In Application.OpenForms.Cast(Of Form).ToList
+                    If Fo.Modal Then Fo.DialogResult = DialogResult.Cancel
+                Next
+                Return
+            End If
+            For Each Fo As Form In Application.OpenForms.Cast(Of Form).ToList
+                If Not Fo.Visible OrElse Done.Contains(Fo) Then Continue For
+                If Fo.GetType.Name = "MessageBoxForm" Then
+                    Done.Add(Fo)
+                    Dim Fi = Fo.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    Messages.Add(If(Fi Is Nothing, Fo.Text, CStr(Fi.GetValue(Fo))))
+                    Fo.DialogResult = DialogResult.OK
+                    Fo.Close()
+                    Return
+                End If
+                If Steps.Count > 0 AndAlso Steps(0).Key(Fo) Then
+                    ' A form is worked from the tick after the one that first saw it, once its Shown
+                    ' handlers have run.
+                    If Seen.Add(Fo) Then Return
+                    Done.Add(Fo)
+                    Dim A As Action(Of Form) = Steps(0).Value
+                    Steps.RemoveAt(0)
+                    ' Run from the form's message queue, not inside the tick, so that the timer keeps
+                    ' ticking in the dialogs the step opens.
+                    Dim Target As Form = Fo
+                    Fo.BeginInvoke(New MethodInvoker(
+                        Sub()
+                            Try
+                                A(Target)
+                            Catch ex As Exception
+                                Errors.Add(ex)
+                                Target.DialogResult = DialogResult.Cancel
+                            End Try
+                        End Sub))
+                    Return
+                End If
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Tm.Stop()
+            Tm.Dispose()
+        End Sub
+    End Class
+
+    Private Shared Function Find(Of T As Control)(ByVal F As Control, ByVal Name As String) As T
+        Return CType(F.Controls.Find(Name, True)(0), T)
+    End Function
+
+    ''' <summary>A member of a form the designer declares (Friend WithEvents), by name.</summary>
+    Private Shared Function Member(Of T)(ByVal F As Object, ByVal Name As String) As T
+        Dim P = F.GetType.GetProperty(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+        If P IsNot Nothing Then Return CType(P.GetValue(F, Nothing), T)
+        Return CType(F.GetType.GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(F), T)
+    End Function
+
+    ''' <summary>Picks in a pick list the row whose column Col holds V and confirms it.</summary>
+    Private Shared Sub Pick(ByVal F As frmSelectAnything, ByVal Col As String, ByVal V As Object)
+        For Each R As DataGridViewRow In F.Dgv.Rows
+            If CStr(R.Cells(Col).Value) = CStr(V) Then
+                F.Dgv.CurrentCell = R.Cells(Col)
+                F.AcceptButton.PerformClick()
+                Exit Sub
+            End If
+        Next
+        Throw New Exception("No row with " & Col & "=" & CStr(V))
+    End Sub
+
+    ''' <summary>Ticks the version in the product list of the facility's program and confirms.</summary>
+    Private Shared Sub Tick(ByVal F As SaleOffice.frmSelectProgram, ByVal PS_ID As Integer)
+        Dim P As DataGridView = Find(Of DataGridView)(F, "dgvProducts")
+        ' The user clicks the facility's program, which lists its products.
+        Dim Pm As DataGridView = Find(Of DataGridView)(F, "dgv")
+        If P.RowCount = 0 AndAlso Pm.RowCount > 0 Then
+            Pm.CurrentCell = Nothing
+            Pm.CurrentCell = Pm.Rows(0).Cells("项目名称")
+        End If
+        Dim Found As Boolean = False
+        If P.DataSource IsNot Nothing Then
+            For Each R As DataRow In CType(P.DataSource, DataTable).Rows
+                If CInt(R("PS_ID")) = PS_ID Then R("选择") = True : Found = True
+            Next
+        End If
+        If Not Found Then Throw New Exception("Version " & PS_ID & " not listed; programs " & Find(Of DataGridView)(F, "dgv").RowCount & ", products " & P.RowCount)
+        Find(Of Button)(F, "btnOK").PerformClick()
+    End Sub
+
+    ''' <summary>Picks the version in the product list and confirms.</summary>
+    Private Shared Sub Choose(ByVal F As frmSelectProduct, ByVal PS_ID As Integer)
+        For Each R As DataGridViewRow In F.dgv.Rows
+            If CInt(R.Cells("PS_ID").Value) = PS_ID Then
+                F.dgv.CurrentCell = R.Cells("PS_ID")
+                Find(Of Button)(F, "btnOK").PerformClick()
+                Exit Sub
+            End If
+        Next
+        Throw New Exception("No product version " & PS_ID)
+    End Sub
+
+    ''' <summary>Types the quantity (and the remark) into the first row of the sheet.</summary>
+    Private Shared Sub Type_Row(ByVal F As Form, ByVal Qty As Decimal, Optional ByVal Remark As String = Nothing)
+        Dim fg = Grid(F)
+        If fg.Rows.Count <= fg.Rows.Fixed Then Throw New Exception("The sheet has no row.")
+        fg(fg.Rows.Fixed, "数量") = Qty
+        If Remark IsNot Nothing Then fg(fg.Rows.Fixed, "备注") = Remark
+    End Sub
+
+    ''' <summary>The main window as frmSOLogin.Start_Specific_Program opens it, shown.</summary>
+    Private Shared Function Open_Main(ByVal S As Site) As SaleOffice.frmSO
+        Dim F As New SaleOffice.frmSO(S.AW, ERP_RALDATEC.RALDATEC.GetWarehouse(S.AW.f_Warehouse_ID))
+        F.Show()
+        Application.DoEvents()
+        Return F
+    End Function
+
+    ''' <summary>Presses a ribbon button of the main window.</summary>
+    Private Shared Sub Press(ByVal F As SaleOffice.frmSO, ByVal Button As String)
+        Member(Of C1.Win.C1Ribbon.RibbonButton)(F, Button).PerformClick()
+    End Sub
+
+    ''' <summary>Runs a handler of the form by name, as the event it handles does.</summary>
+    Private Shared Sub Handler(ByVal F As Form, ByVal Name As String, ByVal ParamArray Args As Object())
+        F.GetType.GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(F, Args)
+    End Sub
+
+    ''' <summary>
+    ''' The combination 简单装配 (Title_Combine.简单装配, 17) with its two sheets: the parts out under 807
+    ''' and the assembled product in under 808, the manufacturing titles the stock reports count as out
+    ''' (802,807,811) and in (800,801,804,808,809); rows the database already holds are kept. Returns
+    ''' the titles of the combination's two sheets.
+    ''' </summary>
+    Private Shared Function EnsureAssembly() As Integer()
+        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) Select 807, N'组装出库', -1, 1, 1 Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=807); " &
+                           "Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) Select 808, N'组装入库', 1, 1, 1 Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=808); SET IDENTITY_INSERT Ac_Title OFF")
+        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title_Combine ON; Insert Into Ac_Title_Combine (ATC_ID, ATC_Name, Title_ID_0, Title_ID_1) Select 17, N'简单装配', 807, 808 Where Not Exists (Select 1 From Ac_Title_Combine Where ATC_ID=17); SET IDENTITY_INSERT Ac_Title_Combine OFF")
+        Dim R As DataRow = DC.GetRow("Select Title_ID_0, Title_ID_1 From Ac_Title_Combine Where ATC_ID=17", Nothing)
+        Return New Integer() {CInt(R(0)), CInt(R(1))}
+    End Function
+
+    Private Shared Function Grid(ByVal F As Form) As C1.Win.C1FlexGrid.C1FlexGrid
+        Return Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
+    End Function
+
+    ''' <summary>The sheet headers of the site's unit for a title.</summary>
+    Private Shared Function Sheets(ByVal S As Site, ByVal Title As Integer) As DataTable
+        Return DC.GetTable("Select * From " & S.B.Account_Sheet_Table & " Where Title=" & Title & " Order By SID", True)
+    End Function
+
+    ''' <summary>The ledger rows of the site's book for a title, in order of entry.</summary>
+    Private Shared Function Ledger(ByVal S As Site, ByVal Title As Integer) As DataTable
+        Return DC.GetTable("Select * From " & S.Book.Ac_Table & " Where Ac_Title_ID=" & Title & " Order By Ac_ID", True)
+    End Function
+
+#End Region
+
+    ''' <summary>
+    ''' J05 配套出库 (802): on the main window the user presses 配套出库, chooses the customer
+    ''' facility, fills the rows from the facility's pick-up template, types 25 and confirms with
+    ''' 自动批次: one sheet, and 25 taken from the two good lots oldest first (10 + 15).
+    ''' </summary>
+    <Fact>
+    Public Sub J05_customer_take_out_takes_the_oldest_lots_first()
+        Dim S As Site = NewSite()
+        Dim L1 As Long = NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
+        Dim L2 As Long = NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
+        Dim ST_ID As Long = DC.Insert("Sheet_Template", "CF_ID,Template_Name,Bu_ID,Company_ID,Deleted", New Object() {S.CF_ID, "模板" & S.T, S.B.ID, S.C, False}, "ST_ID")
+        DC.Insert("Sheet_Template_Item", "ST_ID,No,PS_ID", New Object() {ST_ID, 1, S.PS_ID}, "STI_ID")
+
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Using U As New User
+                U.Then_On(Of SaleOffice.frmSOSheet)(
+                    Sub(F)
+                        Find(Of DateTimePicker)(F, "dtpDate").Value = #3/10/2026#
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnSelectTemplate").PerformClick()
+                        Dim fg = Grid(F)
+                        fg(fg.Rows.Fixed, "数量") = 25D
+                        Find(Of Button)(F, "btnFillNo").PerformClick()
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "ST_ID", ST_ID))
+                Press(Main, "rb_Customer_Take_802")
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Dim H As DataTable = Sheets(S, 802)
+        Assert.Equal(1, H.Rows.Count)
+        Assert.Equal(S.CF_ID, CInt(H.Rows(0)("Entity")))
+        Assert.Equal("20260310", CStr(H.Rows(0)("RNo")))
+        Dim R As DataTable = Ledger(S, 802)
+        Assert.Equal(2, R.Rows.Count)
+        Assert.Equal(New Long() {L1, L2}, R.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("LotID"))).ToArray)
+        Assert.Equal(New Decimal() {10D, 15D}, R.Rows.Cast(Of DataRow).Select(Function(x) CDec(x("Ac_Quantity"))).ToArray)
+        Assert.All(R.Rows.Cast(Of DataRow), Sub(x) Assert.Equal(-1, CInt(x("Ac_IO"))))
+        Assert.All(R.Rows.Cast(Of DataRow), Sub(x) Assert.Equal(CLng(H.Rows(0)("SID")), CLng(x("SID"))))
+    End Sub
+    ''' <summary>
+    ''' J06 备品出库 (811): the user picks the facility, 新增行 lists the facility's stock to choose the
+    ''' version from, and the row takes from the spare-part lots (成品备货) only, not from the good lot.
+    ''' </summary>
+    <Fact>
+    Public Sub J06_spare_part_issue_takes_from_the_spare_part_lots()
+        Dim S As Site = NewSite()
+        NewLot(S, S.PS_ID, "G", #3/1/2026#, 101, 50D)
+        Dim Bak As Long = NewLot(S, S.PS_ID, "K", #3/2/2026#, 120, 8D)
+
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Using U As New User
+                U.Then_On(Of SaleOffice.frmSOSheet)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnAddRow").PerformClick()
+                        Assert.Equal(8D, CDec(Grid(F)(Grid(F).Rows.Fixed, "库存")))
+                        Type_Row(F, 5D)
+                        Find(Of TextBox)(F, "txtRecord").Text = "BP" & S.T
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .Then_On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+                Press(Main, "rb_Backup_811")
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Assert.Equal(1, Sheets(S, 811).Rows.Count)
+        Dim R As DataTable = Ledger(S, 811)
+        Assert.Equal(1, R.Rows.Count)
+        Assert.Equal(Bak, CLng(R.Rows(0)("LotID")))
+        Assert.Equal(5D, CDec(R.Rows(0)("Ac_Quantity")))
+        Assert.Equal(120, CInt(R.Rows(0)("Status_ID")))
+    End Sub
+
+    ''' <summary>
+    ''' J07 卖售后市场 (810) and J08 补货 (805): 新增多行 lists the facility's program, the version is
+    ''' ticked, 自动批次 is checked and the quantity typed; the sheet takes it from the good lot.
+    ''' </summary>
+    <Theory>
+    <InlineData(810, "rb_AfterMarket_810")>
+    <InlineData(805, "rb_Replinish")>
+    Public Sub J07_J08_aftermarket_sale_and_replenishment_take_from_the_good_lot(ByVal Title As Integer, ByVal Button As String)
+        Dim S As Site = NewSite()
+        Dim L As Long = NewLot(S, S.PS_ID, "G", #3/1/2026#, 101, 50D)
+
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Using U As New User
+                U.Then_On(Of SaleOffice.frmSOSheet)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
+                        Find(Of CheckBox)(F, "cbAutoLot").Checked = True
+                        Type_Row(F, 12D)
+                        Find(Of TextBox)(F, "txtRecord").Text = "AM" & S.T
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .Then_On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
+                Press(Main, Button)
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Dim H As DataTable = Sheets(S, Title)
+        Assert.Equal(1, H.Rows.Count)
+        Assert.Equal(S.CF_ID, CInt(H.Rows(0)("Entity")))
+        Dim R As DataTable = Ledger(S, Title)
+        Assert.Equal(1, R.Rows.Count)
+        Assert.Equal(L, CLng(R.Rows(0)("LotID")))
+        Assert.Equal(12D, CDec(R.Rows(0)("Ac_Quantity")))
+        Assert.Equal(-1, CInt(R.Rows(0)("Ac_IO")))
+    End Sub
+
+    ''' <summary>
+    ''' J13 客户零公里退件 (820), J14 三包退货 (817), J15 客户退回(合格) (821): the returned goods come in
+    ''' on a new lot of the facility under the title's status; a lot that is not good carries its
+    ''' remark.
+    ''' </summary>
+    <Theory>
+    <InlineData(820, "rb_ZeroIn_820", 107)>
+    <InlineData(817, "rb_Warrant_817", 108)>
+    <InlineData(821, "rbCustomerReturnGoodStatus", 101)>
+    Public Sub J13_J14_J15_customer_returns_come_in_on_a_new_lot_of_the_facility(ByVal Title As Integer, ByVal Button As String, ByVal Status As Integer)
+        Dim S As Site = NewSite()
+
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Using U As New User
+                U.Then_On(Of SaleOffice.frmSOSheet)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
+                        Type_Row(F, 3D, "外壳开裂")
+                        Find(Of TextBox)(F, "txtRecord").Text = "TH" & S.T
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .Then_On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
+                Press(Main, Button)
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Assert.Equal(1, Sheets(S, Title).Rows.Count)
+        Dim R As DataTable = Ledger(S, Title)
+        Assert.Equal(1, R.Rows.Count)
+        Assert.Equal(1, CInt(R.Rows(0)("Ac_IO")))
+        Assert.Equal(3D, CDec(R.Rows(0)("Ac_Quantity")))
+        Assert.Equal(Status, CInt(R.Rows(0)("Status_ID")))
+        Assert.Equal("外壳开裂", CStr(R.Rows(0)("Ac_Remark")))
+        Dim Lot As DataRow = DC.GetRow("Select * From " & S.B.Lot_Table & " Where LotID=" & CLng(R.Rows(0)("LotID")), Nothing)
+        Assert.Equal(Status, CInt(Lot("LotStatus_ID")))
+        Assert.Equal(S.CF_ID, CInt(Lot("Des_ID")))
+    End Sub
+
+    ''' <summary>
+    ''' An out sheet is refused, and nothing written, when a row asks for more than the facility's good
+    ''' stock, when its quantity has the wrong sign, or (自动批次 unchecked) when the lots picked do not
+    ''' add up to the quantity.
+    ''' </summary>
+    <Theory>
+    <InlineData(40, True, "第1行库存不够出库。")>
+    <InlineData(-5, True, "当前出入库科目要求填写正数。")>
+    <InlineData(12, False, "的批次出库数与数量不符。")>
+    Public Sub Take_out_refused_beyond_stock_with_a_negative_quantity_or_without_lots(ByVal Qty As Integer, ByVal AutoLot As Boolean, ByVal Message As String)
+        Dim S As Site = NewSite()
+        NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
+        NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
+
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Using U As New User
+                U.Then_On(Of SaleOffice.frmSOSheet)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
+                        Find(Of CheckBox)(F, "cbAutoLot").Checked = AutoLot
+                        Type_Row(F, CDec(Qty))
+                        Find(Of TextBox)(F, "txtRecord").Text = "X" & S.T
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                        Find(Of Button)(F, "btnCancel").PerformClick()
+                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .Then_On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
+                Press(Main, "rb_Customer_Take_802")
+                Assert.Empty(U.Errors)
+                Assert.Single(U.Messages)
+                Assert.EndsWith(Message, U.Messages(0))
+            End Using
+            Main.Close()
+        End Using
+
+        Assert.Equal(0, Sheets(S, 802).Rows.Count)
+        Assert.Equal(0, Ledger(S, 802).Rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' J10 新建出库模板: the user names a pick-up template of the facility and adds the version; the
+    ''' template and its line are stored for the unit, and the main window lists it.
+    ''' </summary>
+    <Fact>
+    Public Sub J10_a_new_pick_up_template_is_stored_with_its_products()
+        Dim S As Site = NewSite()
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Using U As New User
+                U.Then_On(Of SaleOffice.frmSheetTemplate)(
+                    Sub(F)
+                        Find(Of ComboBox)(F, "cboCF").SelectedValue = S.CF_ID
+                        Find(Of TextBox)(F, "txtTemplateName").Text = "模板" & S.T
+                        Find(Of Button)(F, "btnAddPS").PerformClick()
+                        Find(Of Button)(F, "btnOk").PerformClick()
+                    End Sub).Then_On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+                Press(Main, "rbNewSheetTemplate")
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Dim H As DataTable = DC.GetTable("Select * From Sheet_Template Where Template_Name=" & DC.Str_Y("模板" & S.T), True)
+            Assert.Equal(1, H.Rows.Count)
+            Assert.Equal(S.CF_ID, CInt(H.Rows(0)("CF_ID")))
+            Assert.Equal(S.B.ID, CLng(H.Rows(0)("Bu_ID")))
+            Dim I As DataTable = DC.GetTable("Select * From Sheet_Template_Item Where ST_ID=" & CLng(H.Rows(0)("ST_ID")), True)
+            Assert.Equal(1, I.Rows.Count)
+            Assert.Equal(S.PS_ID, CInt(I.Rows(0)("PS_ID")))
+            Assert.Equal(1, CInt(I.Rows(0)("No")))
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J75 简单组装设置: in the BOM window the user adds a composite product and a component, 2 a set;
+    ''' the warehouse's BOM row is stored.
+    ''' </summary>
+    <Fact>
+    Public Sub J75_a_simple_assembly_BOM_is_stored_for_the_warehouse()
+        Dim S As Site = NewSite()
+        Dim C_PS As Integer
+        NewProduct(S, "电机", C_PS)
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Press(Main, "rb_AssembleSetup")
+            Application.DoEvents()
+            Dim BOM As SaleOffice.frmProductBOM = Application.OpenForms.OfType(Of SaleOffice.frmProductBOM).Single
+            Using U As New User
+                U.Then_On(Of SaleOffice.frmProductBomEdit)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnSelectBigProduct").PerformClick()
+                        Find(Of Button)(F, "btnAddBom").PerformClick()
+                        Dim Tb As DataTable = Find(Of DataGridView)(F, "dgvBOM").DataSource
+                        Tb.Rows(0)("每套个数") = 2D
+                        Tb.Rows(0)("备注") = "一套两只"
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub).Then_On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID)) _
+                          .Then_On(Of frmSelectProduct)(Sub(F) Choose(F, C_PS))
+                Member(Of ToolStripButton)(BOM, "tsbNewBigProduct").PerformClick()
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            BOM.Close()
+            Main.Close()
+        End Using
+        Dim R As DataTable = DC.GetTable("Select * From AW_Product_Bom Where AW_ID=" & S.AW.IDValue, True)
+        Assert.Equal(1, R.Rows.Count)
+        Assert.Equal(S.PS_ID, CInt(R.Rows(0)("P_PS_ID")))
+        Assert.Equal(C_PS, CInt(R.Rows(0)("C_PS_ID")))
+        Assert.Equal(2D, CDec(R.Rows(0)("C_Qty")))
+        Assert.Equal("一套两只", CStr(R.Rows(0)("Remark")))
+    End Sub
+
+    ''' <summary>
+    ''' J11 配套出库->备品出库 and back: the user selects a set-out entry (802) in the good-stock journal
+    ''' and presses the button; the entry is booked as a spare-part issue (811). 备品出库->配套出库 on the
+    ''' same entry books it as 802 again; an entry of another title is left alone.
+    ''' </summary>
+    <Fact>
+    Public Sub J11_a_selected_set_out_entry_becomes_a_spare_part_issue_and_back()
+        Dim S As Site = NewSite()
+        Dim L As Long = NewLot(S, S.PS_ID, "L", #3/1/2026#, 101, 10D)
+        Dim PS As New t_Ps_Version(S.PS_ID)
+        Dim SID As Long = DC.Insert(S.B.Account_Sheet_Table, "IO,Date,Entity,Title,RNo,Ac_Book_ID,Bu_ID,Doer", New Object() {-1, #3/5/2026#, S.CF_ID, 802, "PT" & S.T, S.Book.ID, S.B.ID, 1}, "SID")
+        Dim Ac_ID As Long = DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,LotID,Ac_RecordNo,Ac_Quantity,Item_ID,IV_ID,Product_ID,PS_ID,SID,Status_ID",
+                  New Object() {#3/5/2026#, -1, 802, S.CF_ID, L, "PT" & S.T, 4D, PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, SID, 101}, "Ac_ID")
+        Dim Title As Func(Of Integer) = Function() CInt(DC.GetRow("Select Ac_Title_ID From " & S.Book.Ac_Table & " Where Ac_ID=" & Ac_ID, Nothing)(0))
+
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Dim fgAc As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgAc")
+            Assert.Equal(fgAc.Rows.Fixed + 1, fgAc.Rows.Count)
+            fgAc.Select(fgAc.Rows.Fixed, fgAc.Cols("单据号").Index)
+            Press(Main, "rbTitleChange_SetOut_2_BackOut")
+            Assert.Equal(811, Title())
+            ' Pressed again, the entry is no set-out entry any more and stays 811.
+            Press(Main, "rbTitleChange_SetOut_2_BackOut")
+            Assert.Equal(811, Title())
+            Press(Main, "rbTitleChange_BackOut_2_SetOut")
+            Assert.Equal(802, Title())
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J76 简单组装: the warehouse's BOM says a set takes 2 of a part; the user picks the facility and
+    ''' the assembled product, types 3 and 计算构成物料, fills the lot number and confirms. The parts
+    ''' sheet takes 6 from the part's lots oldest first (4 + 2), the product sheet brings 3 in on a new
+    ''' lot of the facility under the number filled in.
+    ''' </summary>
+    <Fact>
+    Public Sub J76_simple_assembly_takes_the_parts_out_and_brings_the_set_in()
+        Dim S As Site = NewSite()
+        Dim T() As Integer = EnsureAssembly()
+        Dim C_PS As Integer
+        NewProduct(S, "电机", C_PS)
+        DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")
+        Dim L1 As Long = NewLot(S, C_PS, "C1", #3/1/2026#, 101, 4D)
+        Dim L2 As Long = NewLot(S, C_PS, "C2", #3/2/2026#, 101, 10D)
+        Dim LotNo As String = Nothing
+
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Using U As New User
+                U.Then_On(Of SaleOffice.frmSOSheet_ProductCombine)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnSelectCombined").PerformClick()
+                        Find(Of TextBox)(F, "txtQty").Text = "3"
+                        Find(Of Button)(F, "btnCalItems").PerformClick()
+                        Find(Of Button)(F, "btnFillLotno").PerformClick()
+                        LotNo = Find(Of TextBox)(F, "txtLotNo").Text
+                        Find(Of TextBox)(F, "txtRecord").Text = "ZZ" & S.T
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .Then_On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+                Press(Main, "rb_Assemble")
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Assert.Equal("ZZ" & S.T, CStr(Sheets(S, T(0)).Rows.Cast(Of DataRow).Single()("RNo")))
+        Assert.Equal("ZZ" & S.T, CStr(Sheets(S, T(1)).Rows.Cast(Of DataRow).Single()("RNo")))
+        Dim Out As DataTable = Ledger(S, T(0))
+        Assert.Equal(New Long() {L1, L2}, Out.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("LotID"))).ToArray)
+        Assert.Equal(New Decimal() {4D, 2D}, Out.Rows.Cast(Of DataRow).Select(Function(x) CDec(x("Ac_Quantity"))).ToArray)
+        Assert.All(Out.Rows.Cast(Of DataRow), Sub(x) Assert.Equal(-1, CInt(x("Ac_IO"))))
+        Dim [In] As DataTable = Ledger(S, T(1))
+        Assert.Equal(1, [In].Rows.Count)
+        Assert.Equal(S.PS_ID, CInt([In].Rows(0)("PS_ID")))
+        Assert.Equal(3D, CDec([In].Rows(0)("Ac_Quantity")))
+        Assert.Equal(1, CInt([In].Rows(0)("Ac_IO")))
+        Dim Lot As DataRow = DC.GetRow("Select * From " & S.B.Lot_Table & " Where LotID=" & CLng([In].Rows(0)("LotID")), Nothing)
+        Assert.False(String.IsNullOrEmpty(LotNo))
+        Assert.Equal(LotNo, CStr(Lot("LotNo")))
+        Assert.Equal(S.CF_ID, CInt(Lot("Des_ID")))
+    End Sub
+
+    ''' <summary>
+    ''' J09 便捷出库: on the fast take-out tab the user picks the facility and 配套出库, queries, and types
+    ''' 25 into a day's 出库 cell of the product. The day's 802 sheet takes 25 from the facility's good
+    ''' lots oldest first (10 + 15); the spare-part lot is not touched.
+    ''' </summary>
+    <Fact>
+    Public Sub J09_fast_take_out_books_the_day_from_the_good_lots()
+        Dim S As Site = NewSite()
+        Dim L1 As Long = NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
+        Dim L2 As Long = NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
+        NewLot(S, S.PS_ID, "K", #2/1/2026#, 120, 50D)
+        Dim D As Date = #3/10/2026#
+
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Using U As New User
+                Find(Of ComboBox)(Main, "cboOutCF").SelectedValue = S.CF_ID
+                Find(Of ComboBox)(Main, "cboOutTitle").SelectedValue = 802
+                Find(Of DateTimePicker)(Main, "dtpOutSD").Value = D
+                Find(Of DateTimePicker)(Main, "dtpOutED").Value = D.AddDays(1)
+                Find(Of Button)(Main, "btnQueryOut").PerformClick()
+                Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgFastOut")
+                Dim R As Integer = Enumerable.Range(fg.Rows.Fixed, fg.Rows.Count - fg.Rows.Fixed).Single(Function(x) CInt(fg(x, "Product_ID")) = S.Product_ID)
+                Assert.Equal(30, CInt(fg(R, "结存" & D.AddDays(-1).ToShortDateString)))
+                Dim C As Integer = fg.Cols("出库" & D.ToShortDateString).Index
+                Handler(Main, "fgFastOut_StartEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
+                fg(R, C) = 25
+                Handler(Main, "fgFastOut_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+                Assert.Equal(25, CInt(fg(R, "出库合计")))
+            End Using
+            Main.Close()
+        End Using
+
+        Dim H As DataTable = Sheets(S, 802)
+        Assert.Equal(1, H.Rows.Count)
+        Assert.Equal(D, CDate(H.Rows(0)("Date")))
+        Assert.Equal(S.CF_ID, CInt(H.Rows(0)("Entity")))
+        Dim Rows As DataTable = Ledger(S, 802)
+        Assert.Equal(New Long() {L1, L2}, Rows.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("LotID"))).ToArray)
+        Assert.Equal(New Decimal() {10D, 15D}, Rows.Rows.Cast(Of DataRow).Select(Function(x) CDec(x("Ac_Quantity"))).ToArray)
+        Assert.All(Rows.Rows.Cast(Of DataRow), Sub(x) Assert.Equal(101, CInt(x("Status_ID"))))
+        Assert.All(Rows.Rows.Cast(Of DataRow), Sub(x) Assert.Equal(CLng(H.Rows(0)("SID")), CLng(x("SID"))))
+    End Sub
+
+    ''' <summary>
+    ''' J04 帐本: the warehouse keeps two books; the main window opens on the last one, and choosing the
+    ''' other in the 帐本 menu shows that book's name and its own entries in the good-stock journal.
+    ''' </summary>
+    <Fact>
+    Public Sub J04_choosing_another_book_shows_its_entries()
+        Dim S As Site = NewSite()
+        Dim Ac2 As String = "Ac_SO2_" & S.T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac2))
+        Dim Book2 As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                      New Object() {S.B.ID, S.C, "二号帐" & S.T, CInt(Ac_Book_Type.在外仓库帐), Ac2, S.Book.Inv_Table, True, #1/1/2026#}, "Ac_Book_ID")
+        DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book2, S.Wa.ID}, "")
+        Dim L As Long = NewLot(S, S.PS_ID, "L", #3/1/2026#, 101, 10D)
+        Dim PS As New t_Ps_Version(S.PS_ID)
+        Dim SID As Long = DC.Insert(S.B.Account_Sheet_Table, "IO,Date,Entity,Title,RNo,Ac_Book_ID,Bu_ID,Doer", New Object() {1, #3/1/2026#, S.CF_ID, 800, "INI" & S.T, S.Book.ID, S.B.ID, 1}, "SID")
+        DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,LotID,Ac_RecordNo,Ac_Quantity,Item_ID,IV_ID,Product_ID,PS_ID,SID,Status_ID",
+                  New Object() {#3/1/2026#, 1, 800, S.CF_ID, L, "INI" & S.T, 10D, PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, SID, 101}, "Ac_ID")
+
+        Using Main As SaleOffice.frmSO = Open_Main(S)
+            Dim fgAc As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgAc")
+            Assert.EndsWith("帐本 [二号帐" & S.T & "]", Main.Text)
+            Assert.Equal(fgAc.Rows.Fixed, fgAc.Rows.Count)
+            Dim Menu As C1.Win.C1Ribbon.RibbonComboBox = Member(Of C1.Win.C1Ribbon.RibbonComboBox)(Main, "cboAcBook")
+            Dim First As C1.Win.C1Ribbon.RibbonButton = Menu.MenuItems.OfType(Of C1.Win.C1Ribbon.RibbonButton).First(Function(x) x.Text = "外库帐" & S.T)
+            First.PerformClick()
+            Assert.EndsWith("帐本 [外库帐" & S.T & "]", Main.Text)
+            Assert.Equal(fgAc.Rows.Fixed + 1, fgAc.Rows.Count)
+            Assert.Equal("INI" & S.T, CStr(fgAc(fgAc.Rows.Fixed, "单据号")))
+            Main.Close()
+        End Using
+    End Sub
+
+End Class

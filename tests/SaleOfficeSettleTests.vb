@@ -1,0 +1,839 @@
+Imports System.Windows.Forms
+Imports C1.Win.C1FlexGrid
+Imports DataControl
+Imports ERP
+Imports Xunit
+
+''' <summary>
+''' SaleOffice customer settlement, invoices and payments (jobs J47–J63) through frmSO as the user runs
+''' them: the 客户结算 tab's buttons and ribbon buttons on the facility current in the factory list, on
+''' an outside warehouse each test makes in the stand-in database (a company with one unit and an SO
+''' book kept in the warehouse, a customer facility served from it, one product version, and a person
+''' allowed the settlement functions). A dialog the button opens is answered the way a user answers it,
+''' by a timer that runs inside the dialog's own message loop.
+''' </summary>
+Public Class SaleOfficeSettleTests
+
+    ''' <summary>What one test made.</summary>
+    Private Class Site
+        Public B As Bu
+        Public Book As Ac_Book
+        Public Wa As WareHouse
+        Public AW As t_Awarehouse
+        Public Cu As Integer
+        Public CF_ID As Integer
+        Public Product_ID As Integer
+        Public PS_ID As Integer
+        Public HR_ID As Integer
+        Public CC_ID As Integer
+        Public T As String
+    End Class
+
+    Private Shared Function Tag() As String
+        Return Guid.NewGuid.ToString("N").Substring(0, 8)
+    End Function
+
+    ''' <summary>The function Fun_ID exists (FM_Fun), so that a permit can name it.</summary>
+    Private Shared Sub Ensure_Fun(ByVal Fun_ID As Integer)
+        If DC.GetRow("Select Fun_ID From FM_Fun Where Fun_ID=" & Fun_ID) IsNot Nothing Then Return
+        Try
+            DC.ExecuteNonQuery("SET IDENTITY_INSERT FM_Fun ON; Insert Into FM_Fun (Fun_ID, Fun_Name) Values (" & Fun_ID & ", N'功能" & Fun_ID & "'); SET IDENTITY_INSERT FM_Fun OFF;")
+        Catch ex As Exception
+            ' Another test made it meanwhile.
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A company with one unit (the current company), a signed-in person allowed the settlement and
+    ''' invoice functions, an outside warehouse keeping the unit's SO book, a customer facility served
+    ''' from the warehouse and one product version.
+    ''' </summary>
+    Private Shared Function NewSite() As Site
+        DC.Ini(True)
+        Dim S As New Site
+        S.T = Tag()
+        Dim T As String = S.T
+        Dim C As Integer = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
+                                          New Object() {"结算" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"外库" & T, C, True, -1}, "Bu_ID"))
+        ' The group as Load_V2 loads it, of this company alone (the shared database holds every test's companies).
+        Dim G As New Group
+        Dim Co As New Company(DC.GetRow("Select * From Company Where Company_ID=" & C))
+        Co.Group = G
+        G.Companys.Add(Co)
+        ERP_RALDATEC.RALDATECGroup = G
+        ERP_RALDATEC.RALDATEC = Co
+        S.B = ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
+        ERP_RALDATEC.theBu = S.B
+
+        S.CC_ID = CInt(DC.Insert("CC", "CC_Name,Company_ID,CC_Enabled", New Object() {"事业部" & T, C, 1}, "CC_ID"))
+        S.HR_ID = CInt(DC.Insert("HR", "HR_Name", New Object() {"结算员" & T}, "HR_ID"))
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = S.HR_ID, .HR_Name = "结算员" & T}
+        For Each F As t_FM_Fun.en_Fun In New t_FM_Fun.en_Fun() {t_FM_Fun.en_Fun.查看销售价格, t_FM_Fun.en_Fun.FUN_Prod_Check, t_FM_Fun.en_Fun.SO_Invoice_View, t_FM_Fun.en_Fun.SO_Invoice_Query_Auto}
+            Ensure_Fun(CInt(F))
+            DC.Insert("FM_Permit", "HR_ID,Fun_ID,FA_Scope_ID,Enabled,Permit", New Object() {S.HR_ID, CInt(F), 1, True, True}, "FP_ID")
+        Next
+
+        Dim W As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {C, "外库" & T, 0}, "Warehouse_ID"))
+        Dim AW_ID As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W, C, "外库" & T}, "AW_ID"))
+        DC.Update("Warehouse", "AW_ID", New Object() {AW_ID}, "Warehouse_ID", W)
+        DC.ExecuteNonQuery("CREATE TABLE [dbo].[" & S.B.Lot_Table & "] ([LotDate] [datetime] NULL, [IV_ID] [int] NULL, [LotNo] [nvarchar](50) NULL, " &
+                           "[LotStatus_ID] [smallint] NULL, [LotID] [bigint] IDENTITY(1,1) NOT NULL, [LotEndDate] [datetime] NULL, [LotQty] [decimal](18, 4) NULL, " &
+                           "[LotBu_ID] [int] NULL, [LotAc_Book_ID] [int] NULL, [LotSID] [bigint] NULL, [Source_ID] [bigint] NULL, [Des_ID] [bigint] NULL, " &
+                           "[LotDescription] [nvarchar](1000) NULL)")
+        DC.ExecuteNonQuery("CREATE TABLE [dbo].[" & S.B.Account_Sheet_Table & "] ([SID] [bigint] IDENTITY(1,1) NOT NULL, [IO] [int] NULL, [Date] [datetime] NULL, " &
+                           "[Entity] [int] NULL, [Entity_Name] [nvarchar](200) NULL, [Title] [int] NULL, [RNo] [nvarchar](50) NULL, [Warehouse] [int] NULL, " &
+                           "[Doer] [int] NULL, [Recorder] [int] NULL, [Quality] [int] NULL, [Remark] [ntext] NULL, [Account] [nvarchar](20) NULL, [WID] [int] NULL, " &
+                           "[Ac_Book_ID] [int] NULL, [Bu_ID] [int] NULL, [RID] [bigint] NULL, [Audit] [bit] NOT NULL DEFAULT 0, [OutItem_ID] [int] NULL, " &
+                           "[OutIV_ID] [int] NULL, [OutBu_ID] [int] NULL, [Out_Program_ID] [bigint] NULL, [OutFPT_ID] [bigint] NULL, [ASC_ID] [bigint] NULL, " &
+                           "[Fi_Product_Type_ID] [int] NULL, [Fi_Product_Status_ID] [int] NULL, [Y] [int] NULL, [M] [int] NULL, [D] [int] NULL, " &
+                           "[Delivery_ID] [bigint] NULL, [Sub_Entity_ID] [int] NULL, [Sub_Entity_Name] [nvarchar](200) NULL, [IsRed] [bit] NULL, " &
+                           "[NeedToSpecifyProgram] [bit] NULL, [Deleted] [bit] NULL, [DeletedBy] [int] NULL, [DeletedByName] [nvarchar](200) NULL, " &
+                           "[Delete_Time] [datetime] NULL, [WM_ApplicationID] [int] NULL, [DSP_ID] [int] NULL, [MPIWC_ID] [bigint] NULL)")
+        Dim Ac As String = "Ac_SO_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
+        Dim Book_ID As Integer = CInt(DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                                New Object() {Bu_ID, C, "外库帐" & T, CInt(Ac_Book_Type.在外仓库帐), Ac, "Inv_SO_" & T, True, #1/1/2026#}, "Ac_Book_ID"))
+        DC.ExecuteNonQuery("Insert Into Bu_W_Ac (Ac_Book_ID, Warehouse_ID) Values (" & Book_ID & ", " & W & ")")
+        S.Book = New Ac_Book(CLng(Book_ID))
+        S.Wa = ERP_RALDATEC.RALDATEC.GetWarehouse(W)
+        S.AW = New t_Awarehouse(AW_ID)
+
+        S.Cu = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name,Company_ID", New Object() {"客户" & T, "Cu " & T, C}, "Customer_ID"))
+        S.CF_ID = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name,OutInvDays", New Object() {S.Cu, "工厂" & T, 10}, "CF_ID"))
+        DC.Insert("CF_AW", "CF_ID,AW_ID", New Object() {S.CF_ID, AW_ID}, "CF_ID")
+        DC.Insert("Bu_Customer", "Customer_ID,Bu_ID,BigCustomer", New Object() {S.Cu, Bu_ID, 0}, "Customer_ID")
+
+        Dim Program_ID As Long = DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & T, Today, C, Bu_ID}, "Program_ID")
+        S.Product_ID = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb",
+                                      New Object() {Program_ID, "雨刮" & T, "PN" & T, "A", "YG" & T}, "Product_ID"))
+        S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active", New Object() {S.Product_ID, "A", #1/1/2025#, True}, "PS_ID"))
+        Return S
+    End Function
+
+    ''' <summary>frmSO opened on the site's outside warehouse and shown, as Start_Specific_Program opens it.</summary>
+    Private Shared Function Open(ByVal S As Site) As SaleOffice.frmSO
+        Dim F As SaleOffice.frmSO = Nothing
+        Assert.Empty(Answering(Sub()
+                                   F = New SaleOffice.frmSO(S.AW, S.Wa)
+                                   F.Show()
+                                   Application.DoEvents()
+                               End Sub))
+        Return F
+    End Function
+
+    ''' <summary>A member (control, ribbon item, WithEvents field) of the form by name.</summary>
+    Private Shared Function Member(Of T)(ByVal F As Object, ByVal Name As String) As T
+        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+        Dim P As Reflection.PropertyInfo = F.GetType.GetProperty(Name, Flags)
+        If P IsNot Nothing Then Return CType(P.GetValue(F, Nothing), T)
+        Return CType(F.GetType.GetField(Name, Flags).GetValue(F), T)
+    End Function
+
+    ''' <summary>Brings up tab 客户结算 and its inner page Name (tpSalePrice, tpSale, tpCheck, tpInvoice).</summary>
+    Private Shared Sub Page(ByVal F As Form, ByVal Name As String)
+        Member(Of TabControl)(F, "cdtSO").SelectedTab = Member(Of TabPage)(F, "tpCheckCustomer")
+        Member(Of TabControl)(F, "tcCustomer").SelectedTab = Member(Of TabPage)(F, Name)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks a button or ribbon button of the form.</summary>
+    ''' <summary>
+    ''' Clicks a button or ribbon button of the form; a message box it shows is answered with Answer and its
+    ''' text returned, another dialog is handed to Fill (see Answering).
+    ''' </summary>
+    Private Shared Function Click(ByVal F As Object, ByVal Name As String, Optional ByVal Fill As Action(Of Form) = Nothing,
+                                  Optional ByVal Answer As DialogResult = DialogResult.Yes) As List(Of String)
+        Dim O As Object = Member(Of Object)(F, Name)
+        Return Answering(Sub()
+                             O.GetType.GetMethod("PerformClick", Type.EmptyTypes).Invoke(O, Nothing)
+                             Application.DoEvents()
+                         End Sub, Fill, Answer)
+    End Function
+
+    ''' <summary>
+    ''' Runs Act (a click that opens dialogs) while a timer, ticking inside each dialog's own message
+    ''' loop, answers them as the user would: a message box is closed with Answer and its text kept in the
+    ''' list returned; any other dialog is handed to Fill (closed with Cancel when there is no Fill).
+    ''' </summary>
+    Private Shared Function Answering(ByVal Act As Action, Optional ByVal Fill As Action(Of Form) = Nothing,
+                                      Optional ByVal Answer As DialogResult = DialogResult.Yes) As List(Of String)
+        Dim Said As New List(Of String)
+        Dim Done As New Dictionary(Of Form, Integer)
+        Dim Tm As New Timer With {.Interval = 100}
+        AddHandler Tm.Tick, Sub(sender, e)
+                                For Each Fm As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                    If Not Fm.Modal OrElse Not Fm.Visible Then Continue For
+                                    If Done.ContainsKey(Fm) Then
+                                        ' A dialog its answer left open (refused input) is closed after 3 s, and said.
+                                        Done(Fm) += 1
+                                        If Done(Fm) = 30 Then
+                                            Said.Add("left open: " & Fm.GetType.Name)
+                                            Fm.DialogResult = DialogResult.Cancel
+                                        End If
+                                        Continue For
+                                    End If
+                                    Done.Add(Fm, 0)
+                                    If Fm.GetType.Name = "MessageBoxForm" Then
+                                        Said.Add(Box_Text(Fm))
+                                        Fm.DialogResult = Answer
+                                    ElseIf Fill IsNot Nothing Then
+                                        ' Posted, so that the timer goes on answering the boxes the answer brings up.
+                                        Dim D As Form = Fm
+                                        D.BeginInvoke(New MethodInvoker(Sub() Fill(D)))
+                                    Else
+                                        Said.Add(Fm.GetType.Name)
+                                        Fm.DialogResult = DialogResult.Cancel
+                                    End If
+                                Next
+                            End Sub
+        Tm.Start()
+        Try
+            Act()
+        Finally
+            Tm.Stop()
+            Tm.Dispose()
+            ' The dialogs the program opened and left to the collector are let go here, so that none is
+            ' finalized (under Mono, with a failing font) while another test runs.
+            For Each Fm As Form In Done.Keys
+                If Not Fm.IsDisposed Then Fm.Dispose()
+            Next
+        End Try
+        Return Said
+    End Function
+
+    ''' <summary>The text a message box shows.</summary>
+    Private Shared Function Box_Text(ByVal Fm As Form) As String
+        Dim Fi As Reflection.FieldInfo = Fm.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        If Fi Is Nothing Then Return Fm.Text
+        Return CStr(Fi.GetValue(Fm))
+    End Function
+
+    ''' <summary>Types Text into cell (Row, Col) of the grid as the user does: opens the editor, types, and commits.</summary>
+    Private Shared Sub Type_In(ByVal fg As C1FlexGrid, ByVal Row As Integer, ByVal Col As String, ByVal Text As String)
+        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+        fg.Select(Row, fg.Cols(Col).Index)
+        Dim Opened As Boolean = CBool(GetType(C1FlexGrid).GetMethod("BeginEdit", Flags).Invoke(fg, New Object() {Row, fg.Cols(Col).Index, Nothing}))
+        If Not Opened Then Return
+        CType(GetType(C1FlexGrid).GetField("_textEditor", Flags).GetValue(fg), TextBox).Text = Text
+        GetType(C1FlexGrid).GetMethod("EndEditing", Flags).Invoke(fg, New Object() {True})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The grid row whose column Col holds ID (-1 when none).</summary>
+    Private Shared Function Row_Of(ByVal fg As C1FlexGrid, ByVal Col As String, ByVal ID As Long) As Integer
+        For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+            If Not IsDBNull(fg(r, Col)) AndAlso fg(r, Col) IsNot Nothing AndAlso CLng(fg(r, Col)) = ID Then Return r
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>Makes row r of the grid the current and selected row, as a click on it does.</summary>
+    Private Shared Sub Pick(ByVal fg As C1FlexGrid, ByVal r As Integer)
+        fg.Select(r, fg.Cols.Fixed)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Lists the facility's sales on page 销售款发生项 with no date limit (查询).</summary>
+    Private Shared Function Query_Sales(ByVal F As Form) As C1FlexGrid
+        Page(F, "tpSale")
+        Member(Of ComboBox)(F, "cboQuery_Sale_Date").SelectedItem = "不限"
+        Assert.Empty(Click(F, "btnQuery_Sale"))
+        Return Member(Of C1FlexGrid)(F, "cfgSale")
+    End Function
+
+    ''' <summary>Lists the facility's invoices on page 发票 with no date limit (查询).</summary>
+    Private Shared Function Query_Invoices(ByVal F As Form) As C1FlexGrid
+        Page(F, "tpInvoice")
+        Member(Of ComboBox)(F, "cboInvoiceDate").SelectedItem = "不限"
+        Assert.Empty(Click(F, "btnInvoice_Customer"))
+        Return Member(Of C1FlexGrid)(F, "cfgInvoice")
+    End Function
+
+    ''' <summary>A stored sale of Qty at Price (tax 0.13) of the site's version to its facility, dated D.</summary>
+    Private Shared Function NewSale(ByVal S As Site, ByVal Qty As Integer, ByVal Price As Decimal, ByVal D As Date, Optional ByVal Title As Integer = Ac_Title_SV.主营业务收入) As t_sale_value
+        Dim SV As New t_sale_value
+        SV.f_Bu_ID = S.B.ID
+        SV.f_Company_ID = S.B.Company.ID
+        SV.f_Customer_ID = S.Cu
+        SV.f_CF_ID = S.CF_ID
+        SV.f_Product_ID = S.Product_ID
+        SV.f_PS_ID = S.PS_ID
+        SV.f_Ac_Book_ID = S.Book.ID
+        SV.f_Ac_Title_ID = Title
+        SV.f_Ac_IO = 1
+        SV.f_S_Date = D
+        SV.f_S_Qty = Qty
+        SV.f_S_Price = Price
+        SV.f_S_TaxRate = 0.13D
+        SV.f_S_Value = Price * Qty
+        SV.f_S_ValuePlusTax = SV.f_S_Value * 1.13D
+        SV.f_S_Invoice = 0
+        SV.f_Currency = 1
+        SV.f_Checked = False
+        SV.Insert()
+        Return SV
+    End Function
+
+    ''' <summary>
+    ''' An invoice of the site's unit, entered by the signed-in person and dated D (expected to be paid by
+    ''' PayBy), with one line invoicing Qty of sale SV.
+    ''' </summary>
+    Private Shared Function NewInvoice(ByVal S As Site, ByVal SV As t_sale_value, ByVal Qty As Decimal, ByVal D As Date, ByVal PayBy As Date) As t_Cu_Invoice
+        Dim CI As New t_Cu_Invoice
+        CI.f_Bu_ID = S.B.ID
+        CI.f_Company_ID = S.B.Company.ID
+        CI.f_Customer_ID = S.Cu
+        CI.f_CF_ID = S.CF_ID
+        CI.f_CI_No = "INV" & Tag()
+        CI.f_CI_Date = D
+        CI.f_Expect_Pay_Date = PayBy
+        CI.f_Editor = S.HR_ID
+        CI.f_SubjectCompany_ID = S.B.Company.ID
+        CI.f_SubjectCC_ID = S.CC_ID
+        CI.f_CI_Money = Qty * SV.f_S_Price
+        CI.f_CI_Tax = CI.f_CI_Money * 0.13D
+        CI.f_CI_MoneyPlusTax = CI.f_CI_Money + CI.f_CI_Tax
+        CI.ListOf_CII = New List(Of t_CII)
+        Dim Line As New t_CII
+        Line.f_Qty = Qty
+        Line.f_Price = SV.f_S_Price
+        Line.f_Money = CI.f_CI_Money
+        Line.f_TaxRate = 0.13D
+        Line.f_Tax = CI.f_CI_Tax
+        Line.f_MoneyPlusTax = CI.f_CI_MoneyPlusTax
+        Line.f_Currency = 1
+        Line.ListOf_SV_CII = New List(Of t_SV_CII)
+        Dim L As New t_SV_CII
+        L.f_SV_ID = SV.IDValue
+        L.f_Qty = Qty
+        L.f_Price = SV.f_S_Price
+        L.f_TaxRate = 0.13D
+        L.f_Money = CI.f_CI_Money
+        Line.ListOf_SV_CII.Add(L)
+        CI.ListOf_CII.Add(Line)
+        Assert.NotNull(CI.op_Customer_Invoice_Insert())
+        Return CI
+    End Function
+
+    ''' <summary>
+    ''' J47 销售合同(定价) › 查询: the facility's contract prices of the unit's products are listed.
+    ''' </summary>
+    <Fact>
+    Public Sub J47_contract_prices_of_the_current_facility_are_listed()
+        Dim S As Site = NewSite()
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,Price,SamplePrice,BackupPlusTax,TaxRate,EffectiveDate,ExpireDate",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 12.5D, 20D, 15D, 0.13D, #1/1/2025#, #1/1/2030#}, "CPR_ID")
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpSalePrice")
+            Click(F, "btnQueryPrice")
+            Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(F, "cfgCP")
+            Assert.Equal(2, fg.Rows.Count)
+            Assert.Equal(12.5D, CDec(fg(1, "批量价格")))
+            Assert.Equal("PN" & S.T, CStr(fg(1, "客户零件号")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J48 销售款发生项 › 查询 and 合并查询: the facility's sales are listed with their signed quantity,
+    ''' price and reconciled flag; another facility's sale is not.
+    ''' </summary>
+    <Fact>
+    Public Sub J48_the_facility_sales_are_listed_alone_and_over_the_warehouse_units()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
+        Dim Other As Integer = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name", New Object() {S.Cu, "二厂" & S.T}, "CF_ID"))
+        Dim SV2 As t_sale_value = NewSale(S, 3, 8D, Today)
+        DC.Update("Sale_Value", "CF_ID", New Object() {Other}, "SV_ID", SV2.IDValue)
+        Using F As SaleOffice.frmSO = Open(S)
+            Dim fg As C1FlexGrid = Query_Sales(F)
+            Assert.Equal(2, fg.Rows.Count)
+            Assert.Equal(CLng(SV.IDValue), CLng(fg(1, "SV_ID")))
+            Assert.Equal(10D, CDec(fg(1, "数量")))
+            Assert.Equal(8D, CDec(fg(1, "单价")))
+            Assert.False(CBool(fg(1, "对账")))
+
+            Click(F, "btnQuery_Sale_Union")
+            Assert.Equal(2, fg.Rows.Count)
+            Assert.Equal(CLng(SV.IDValue), CLng(fg(1, "SV_ID")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J49 输入价格和金额: the selected sale line gets the price typed into the dialog, with its amounts
+    ''' recomputed, and the list shows it.
+    ''' </summary>
+    <Fact>
+    Public Sub J49_the_price_typed_for_a_sale_line_is_saved_with_its_amounts()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
+        Using F As SaleOffice.frmSO = Open(S)
+            Dim fg As C1FlexGrid = Query_Sales(F)
+            Pick(fg, 1)
+            Dim Said As List(Of String) = Click(F, "rbInputPrice",
+                                                    Sub(D)
+                                                        Member(Of TextBox)(D, "txtPrice").Text = "9.5"
+                                                        Member(Of Button)(D, "btnOK").PerformClick()
+                                                    End Sub)
+            Assert.Empty(Said)
+            Dim Back As New t_sale_value(SV.IDValue)
+            Assert.Equal(9.5D, Back.f_S_Price)
+            Assert.Equal(95D, Back.f_S_Value)
+            Assert.Equal(107.35D, Back.f_S_ValuePlusTax)
+            Assert.Equal(9.5D, CDec(fg(Row_Of(fg, "SV_ID", SV.IDValue), "单价")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J50 按合同结算: every listed sale takes the price of its facility's contract (tax included there,
+    ''' so 11.3 at 13% is 10 without tax).
+    ''' </summary>
+    <Fact>
+    Public Sub J50_listed_sales_are_priced_from_the_facility_contract()
+        Dim S As Site = NewSite()
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,Price,TaxRate,ContractPriceIncludeTax,EffectiveDate,ExpireDate",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 11.3D, 0.13D, 1, #1/1/2025#, #1/1/2030#}, "CPR_ID")
+        Dim SV As t_sale_value = NewSale(S, 4, 0D, Today)
+        Using F As SaleOffice.frmSO = Open(S)
+            Query_Sales(F)
+            Assert.Contains("更新 1 条", Assert.Single(Click(F, "rbInputPriceByContract", Answer:=DialogResult.OK)))
+            Dim Back As New t_sale_value(SV.IDValue)
+            Assert.Equal(10D, Math.Round(Back.f_S_Price, 4))
+            Assert.Equal(40D, Math.Round(Back.f_S_Value, 4))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J51 销售明细账目可编辑: with editing on, a typed invoice name and a typed price are saved at once,
+    ''' the price with its amounts.
+    ''' </summary>
+    <Fact>
+    Public Sub J51_inline_edits_of_invoice_name_and_price_are_saved()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
+        Using F As SaleOffice.frmSO = Open(S)
+            Dim fg As C1FlexGrid = Query_Sales(F)
+            Click(F, "rbcfgSaleValue_Editable")
+            Assert.True(fg.AllowEditing)
+            Type_In(fg, 1, "开票品名", "雨刮器总成")
+            Type_In(fg, 1, "单价", "7")
+            Dim Back As New t_sale_value(SV.IDValue)
+            Assert.Equal("雨刮器总成", Back.f_Invoice_Item_Name)
+            Assert.Equal(7D, Back.f_S_Price)
+            Assert.Equal(70D, Back.f_S_Value)
+            Assert.Equal(70D, CDec(fg(1, "金额")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J52 模具费: a tooling charge entered in the dialog is a new sale line of title 2305 for the
+    ''' facility, listed on the open sale page.
+    ''' </summary>
+    <Fact>
+    Public Sub J52_a_tooling_charge_is_a_new_sale_line_of_the_facility()
+        Dim S As Site = NewSite()
+        Using F As SaleOffice.frmSO = Open(S)
+            Dim fg As C1FlexGrid = Query_Sales(F)
+            Dim Said As List(Of String) = Click(F, "rbSaleTooling",
+                                                    Sub(D)
+                                                        Member(Of TextBox)(D, "txtQty").Text = "1"
+                                                        Member(Of TextBox)(D, "txtPrice").Text = "500"
+                                                        Member(Of Button)(D, "btnOK").PerformClick()
+                                                    End Sub)
+            Assert.Empty(Said)
+            Dim Rows As DataTable = DC.GetTable("Select * From Sale_Value Where CF_ID=" & S.CF_ID, True)
+            Assert.Equal(1, Rows.Rows.Count)
+            Assert.Equal(2305, CInt(Rows.Rows(0)("Ac_Title_ID")))
+            Assert.Equal(500D, CDec(Rows.Rows(0)("S_Value")))
+            Assert.Equal(S.B.ID, CInt(Rows.Rows(0)("Bu_ID")))
+            Assert.Equal(2, fg.Rows.Count)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J53 复制销售发生项 / 其它款项修改 / 其它款项删除 on a quality fee line: the copy is a second line,
+    ''' the modify saves the new amount, the delete (confirmed) removes the line.
+    ''' </summary>
+    <Fact>
+    Public Sub J53_an_other_charge_is_copied_modified_and_deleted()
+        Dim S As Site = NewSite()
+        Dim Fee As t_sale_value = NewSale(S, 1, 300D, Today, 2351)
+        Using F As SaleOffice.frmSO = Open(S)
+            Dim fg As C1FlexGrid = Query_Sales(F)
+            Pick(fg, 1)
+            Dim OK As Action(Of Form) = Sub(D) Member(Of Button)(D, "btnOK").PerformClick()
+            Assert.Empty(Click(F, "rbSaleOtherCopy", OK))
+            Assert.Equal(2, CInt(DC.GetRow("Select Count(*) As N From Sale_Value Where CF_ID=" & S.CF_ID & " And Ac_Title_ID=2351")("N")))
+
+            Pick(fg, Row_Of(fg, "SV_ID", Fee.IDValue))
+            Assert.Empty(Click(F, "rbSaleOtherModify",
+                                   Sub(D)
+                                       Member(Of TextBox)(D, "txtPrice").Text = "350"
+                                       Member(Of Button)(D, "btnOK").PerformClick()
+                                   End Sub))
+            Assert.Equal(350D, New t_sale_value(Fee.IDValue).f_S_Value)
+
+            Pick(fg, Row_Of(fg, "SV_ID", Fee.IDValue))
+            Assert.Single(Click(F, "rbSaleOtherDelete"))
+            Assert.Null(DC.GetRow("Select SV_ID From Sale_Value Where SV_ID=" & Fee.IDValue))
+            Assert.Equal(-1, Row_Of(fg, "SV_ID", Fee.IDValue))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J54 与客户对帐: the selected open line is reconciled (与客户对帐核实) and moves to the checked
+    ''' list; 恢复为未核对 puts it back.
+    ''' </summary>
+    <Fact>
+    Public Sub J54_a_sale_line_is_reconciled_and_restored_from_the_lists()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpCheck")
+            Member(Of ComboBox)(F, "cboCheckDate").SelectedItem = "不限"
+            Click(F, "btnQueryToSale")
+            Dim NotChecked As C1FlexGrid = Member(Of C1FlexGrid)(F, "cfgNotCheck")
+            Dim Checked As C1FlexGrid = Member(Of C1FlexGrid)(F, "cfgChecked")
+            Pick(NotChecked, Row_Of(NotChecked, "SV_ID", SV.IDValue))
+            Click(F, "btnRegisterSV")
+            Assert.True(New t_sale_value(SV.IDValue).f_Checked)
+            Assert.Equal(-1, Row_Of(NotChecked, "SV_ID", SV.IDValue))
+            Dim r As Integer = Row_Of(Checked, "SV_ID", SV.IDValue)
+            Assert.True(r > 0)
+
+            Pick(Checked, r)
+            Click(F, "btnRegisterNotSV")
+            Assert.False(New t_sale_value(SV.IDValue).f_Checked)
+            Assert.True(Row_Of(NotChecked, "SV_ID", SV.IDValue) > 0)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J55 发票 › 查询: the facility's invoice is listed; entering its row shows its line, the sale it
+    ''' invoices and no payment.
+    ''' </summary>
+    <Fact>
+    Public Sub J55_an_invoice_is_listed_with_its_lines_and_linked_sales()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
+        Dim CI As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
+        Using F As SaleOffice.frmSO = Open(S)
+            Dim fg As C1FlexGrid = Query_Invoices(F)
+            Dim r As Integer = Row_Of(fg, "CI_ID", CI.IDValue)
+            Assert.True(r > 0)
+            Assert.Equal(2, fg.Rows.Count)
+            Pick(fg, r)
+            Dim Lines As DataGridView = Member(Of DataGridView)(F, "dgvCII")
+            Assert.Equal(1, CType(Lines.DataSource, DataTable).Rows.Count)
+            Dim Links As C1FlexGrid = Member(Of C1FlexGrid)(F, "cfgSV_CII")
+            Assert.Equal(2, Links.Rows.Count)
+            Assert.Equal(0, CType(Member(Of C1FlexGrid)(F, "cfgInvoicePay").DataSource, DataTable).Rows.Count)
+        End Using
+    End Sub
+
+    ''' <summary>Picks the invoice's row on page 发票 (after 查询).</summary>
+    Private Shared Sub Pick_Invoice(ByVal F As Form, ByVal CI As t_Cu_Invoice)
+        Dim fg As C1FlexGrid = Query_Invoices(F)
+        Dim r As Integer = Row_Of(fg, "CI_ID", CI.IDValue)
+        Assert.True(r > 0)
+        Pick(fg, r)
+    End Sub
+
+    ''' <summary>
+    ''' J56 新的发票: in the invoice dialog the reconciled sale is registered (登记) and the invoice saved;
+    ''' the invoice, its line and link are stored, the sale is fully invoiced and the list shows it.
+    ''' </summary>
+    <Fact>
+    Public Sub J56_a_new_invoice_of_a_registered_sale_is_saved()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {SV.IDValue})
+        Dim No As String = "N" & S.T
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpInvoice")
+            Dim Said As List(Of String) = Click(F, "btnNewInvoice",
+                                                Sub(D)
+                                                    Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(D, "cfgSV")
+                                                    Pick(fg, Row_Of(fg, "SV_ID", SV.IDValue))
+                                                    Member(Of ToolStripMenuItem)(D, "登记ToolStripMenuItem").PerformClick()
+                                                    Member(Of TextBox)(D, "txtNo").Text = No
+                                                    Member(Of Button)(D, "btnSave").PerformClick()
+                                                End Sub)
+            Assert.Empty(Said)
+            Dim CI As DataRow = DC.GetRow("Select * From Cu_Invoice Where CF_ID=" & S.CF_ID)
+            Assert.Equal(No, CStr(CI("CI_No")))
+            Assert.Equal(80D, CDec(CI("CI_Money")))
+            Assert.Equal(S.B.ID, CInt(CI("Bu_ID")))
+            Dim Back As New t_sale_value(SV.IDValue)
+            Assert.Equal(10D, CDec(Back.f_S_Real_Invoiced_Qty))
+            Assert.Equal(CByte(2), Back.f_S_Invoice)
+            Assert.True(Row_Of(Member(Of C1FlexGrid)(F, "cfgInvoice"), "CI_ID", CLng(CI("CI_ID"))) > 0)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J57 修改发票: the number and remark changed in the dialog opened on the listed invoice are saved.
+    ''' </summary>
+    <Fact>
+    Public Sub J57_a_changed_invoice_number_is_saved()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        Dim CI As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
+        Using F As SaleOffice.frmSO = Open(S)
+            Pick_Invoice(F, CI)
+            Dim Said As List(Of String) = Click(F, "rbUpdateInvoice",
+                                                Sub(D)
+                                                    Member(Of TextBox)(D, "txtNo").Text = "改" & S.T
+                                                    Member(Of TextBox)(D, "txtRemark").Text = "重开"
+                                                    Member(Of Button)(D, "btnSave").PerformClick()
+                                                End Sub)
+            Assert.Empty(Said)
+            Dim Back As New t_Cu_Invoice(CI.IDValue)
+            Assert.Equal("改" & S.T, Back.f_CI_No)
+            Assert.Equal("重开", Back.f_CI_Remark)
+            Assert.Equal(4D, New t_sale_value(SV.IDValue).f_S_Real_Invoiced_Qty)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J58 删除发票, confirmed: the invoice with its lines and links is gone and its sale is no longer
+    ''' invoiced.
+    ''' </summary>
+    <Fact>
+    Public Sub J58_a_deleted_invoice_clears_the_invoiced_quantity_of_its_sale()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        Dim CI As t_Cu_Invoice = NewInvoice(S, SV, 10D, Today, Today.AddDays(30))
+        Assert.Equal(CByte(2), New t_sale_value(SV.IDValue).f_S_Invoice)
+        Using F As SaleOffice.frmSO = Open(S)
+            Pick_Invoice(F, CI)
+            Assert.Single(Click(F, "rbDeleteInvoice"))
+            Assert.Null(DC.GetRow("Select CI_ID From Cu_Invoice Where CI_ID=" & CI.IDValue))
+            Assert.Null(DC.GetRow("Select SV_CII_ID From SV_CII Where SV_ID=" & SV.IDValue))
+            Dim Back As New t_sale_value(SV.IDValue)
+            Assert.Equal(0D, CDec(Back.f_S_Real_Invoiced_Qty))
+            Assert.Equal(CByte(0), Back.f_S_Invoice)
+            Assert.Equal(-1, Row_Of(Member(Of C1FlexGrid)(F, "cfgInvoice"), "CI_ID", CI.IDValue))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J59 查询过期仍未支付的发票: the unpaid invoice whose payment date has passed is listed, the one
+    ''' not yet due is not.
+    ''' </summary>
+    <Fact>
+    Public Sub J59_overdue_unpaid_invoices_are_listed()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-60))
+        Dim Late As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today.AddDays(-50), Today.AddDays(-20))
+        Dim NotDue As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today.AddDays(-50), Today.AddDays(20))
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpInvoice")
+            Assert.Empty(Click(F, "rbInvoiceQueryDue"))
+            Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(F, "cfgInvoice")
+            Assert.Equal(2, fg.Rows.Count)
+            Assert.Equal(CLng(Late.IDValue), CLng(fg(1, "CI_ID")))
+            Assert.Equal(20, CInt(fg(1, "逾期天数")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J60 查询发票-发票日期早于销售: an invoice dated before the sale it invoices is listed, one dated
+    ''' after is not.
+    ''' </summary>
+    <Fact>
+    Public Sub J60_invoices_dated_before_their_sales_are_listed()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-5))
+        Dim Early As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today.AddDays(-9), Today.AddDays(20))
+        Dim Right As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today, Today.AddDays(20))
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpInvoice")
+            Assert.Empty(Click(F, "rbQueryInvoiceDateErr"))
+            Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(F, "cfgInvoice")
+            Assert.True(Row_Of(fg, "CI_ID", Early.IDValue) > 0)
+            Assert.Equal(-1, Row_Of(fg, "CI_ID", Right.IDValue))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J61 刷新销售的已开票数量: a selected sale whose stored invoiced quantity went wrong gets it back
+    ''' from its invoice links.
+    ''' </summary>
+    <Fact>
+    Public Sub J61_refresh_restores_the_invoiced_quantity_of_the_selected_sale()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
+        DC.Update("Sale_Value", "S_Real_Invoiced_Qty,S_Invoice", New Object() {0, 0}, "SV_ID", SV.IDValue)
+        Using F As SaleOffice.frmSO = Open(S)
+            Pick(Query_Sales(F), 1)
+            Assert.Empty(Click(F, "rbRefreshInvoicedQty"))
+            Dim Back As New t_sale_value(SV.IDValue)
+            Assert.Equal(4D, CDec(Back.f_S_Real_Invoiced_Qty))
+            Assert.Equal(CByte(1), Back.f_S_Invoice)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J62 查询单笔销售的开票明细: the invoices of the selected sale are shown, one row each with the
+    ''' quantity it invoices.
+    ''' </summary>
+    <Fact>
+    Public Sub J62_the_invoices_of_one_sale_are_shown()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        Dim A As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
+        Dim B As t_Cu_Invoice = NewInvoice(S, SV, 5D, Today, Today.AddDays(30))
+        Using F As SaleOffice.frmSO = Open(S)
+            Pick(Query_Sales(F), 1)
+            Assert.Empty(Click(F, "rbSV_Invoice"))
+            Dim Shown As ERP.frmShowFlex = Application.OpenForms.OfType(Of ERP.frmShowFlex).Last
+            Try
+                Assert.Equal(3, Shown.Flex.Rows.Count)
+                Assert.Equal(5D, CDec(Shown.Flex(Row_Of(Shown.Flex, "CI_ID", B.IDValue), "开票数量")))
+                Assert.Equal(A.f_CI_No, CStr(Shown.Flex(Row_Of(Shown.Flex, "CI_ID", A.IDValue), "发票号")))
+            Finally
+                Shown.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J63 调整过量开票销售 (frmSaleValue_Invoice_Adjust as the invoice dialog's button opens it for the
+    ''' facility and version): 12 invoiced on a sale of 10 move 2 onto the open sale of the same price.
+    ''' </summary>
+    <Fact>
+    Public Sub J63_over_invoiced_quantity_moves_to_an_open_sale_of_the_same_price()
+        Dim S As Site = NewSite()
+        Dim Over As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-3))
+        Dim Open_SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        NewInvoice(S, Over, 12D, Today, Today.AddDays(30))
+        Assert.Equal(CByte(3), New t_sale_value(Over.IDValue).f_S_Invoice)
+        Using F As New SaleOffice.frmSaleValue_Invoice_Adjust(S.B.ID, S.CF_ID, S.PS_ID)
+            F.Show()
+            Application.DoEvents()
+            Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(F, "cfgSale")
+            Pick(fg, Row_Of(fg, "SV_ID", Over.IDValue))
+            Assert.Empty(Click(F, "rbAdjustSV_CII"))
+            Assert.Equal(10D, CDec(DC.GetRow("Select Sum(Qty) As Q From SV_CII Where SV_ID=" & Over.IDValue)("Q")))
+            Assert.Equal(2D, CDec(DC.GetRow("Select Sum(Qty) As Q From SV_CII Where SV_ID=" & Open_SV.IDValue)("Q")))
+            Assert.Equal(CByte(2), New t_sale_value(Over.IDValue).f_S_Invoice)
+            Assert.Equal(2D, CDec(New t_sale_value(Open_SV.IDValue).f_S_Real_Invoiced_Qty))
+            F.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A reconciled sale line keeps its price: 输入价格和金额 and 其它款项修改/删除 are refused with a
+    ''' message, an inline price edit is cancelled; only its remark can still be typed in.
+    ''' </summary>
+    <Fact>
+    Public Sub Reconciled_lines_refuse_price_changes_and_deletion_but_take_a_remark()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
+        Dim Fee As t_sale_value = NewSale(S, 1, 300D, Today, 2305)
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {SV.IDValue, Fee.IDValue})
+        Using F As SaleOffice.frmSO = Open(S)
+            Dim fg As C1FlexGrid = Query_Sales(F)
+            Pick(fg, Row_Of(fg, "SV_ID", SV.IDValue))
+            Assert.Contains("已核对", Assert.Single(Click(F, "rbInputPrice")))
+            Pick(fg, Row_Of(fg, "SV_ID", Fee.IDValue))
+            Assert.Contains("不可修改", Assert.Single(Click(F, "rbSaleOtherModify")))
+            Assert.Contains("不可删除", Assert.Single(Click(F, "rbSaleOtherDelete")))
+
+            Click(F, "rbcfgSaleValue_Editable")
+            Dim r As Integer = Row_Of(fg, "SV_ID", SV.IDValue)
+            Type_In(fg, r, "单价", "1")
+            Type_In(fg, r, "备注", "已对账备注")
+        End Using
+        Dim Back As New t_sale_value(SV.IDValue)
+        Assert.Equal(8D, Back.f_S_Price)
+        Assert.Equal("已对账备注", Back.f_SV_Remark)
+        Assert.Equal(300D, New t_sale_value(Fee.IDValue).f_S_Value)
+    End Sub
+
+    ''' <summary>
+    ''' An invoiced line stays: its other-charge deletion is refused, and so is putting it back to
+    ''' not reconciled.
+    ''' </summary>
+    <Fact>
+    Public Sub Invoiced_lines_can_be_neither_deleted_nor_put_back_to_not_reconciled()
+        Dim S As Site = NewSite()
+        Dim Fee As t_sale_value = NewSale(S, 1, 300D, Today.AddDays(-1), 2349)
+        NewInvoice(S, Fee, 1D, Today, Today.AddDays(30))
+        Using F As SaleOffice.frmSO = Open(S)
+            Dim fg As C1FlexGrid = Query_Sales(F)
+            Pick(fg, 1)
+            Assert.Contains("已开票", Assert.Single(Click(F, "rbSaleOtherDelete")))
+            Assert.NotNull(DC.GetRow("Select SV_ID From Sale_Value Where SV_ID=" & Fee.IDValue))
+
+            t_sale_value.Check_Sale_Value(New List(Of Long) From {Fee.IDValue})
+            Page(F, "tpCheck")
+            Member(Of ComboBox)(F, "cboCheckDate").SelectedItem = "不限"
+            Click(F, "btnQueryToSale")
+            Dim Checked As C1FlexGrid = Member(Of C1FlexGrid)(F, "cfgChecked")
+            Pick(Checked, Row_Of(Checked, "SV_ID", Fee.IDValue))
+            Click(F, "btnRegisterNotSV")
+            Assert.True(New t_sale_value(Fee.IDValue).f_Checked)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The invoice dialog saves nothing when the invoice is dated before a sale it registers, or when it
+    ''' mixes a sale with a fee line (质量罚金).
+    ''' </summary>
+    <Fact>
+    Public Sub An_invoice_before_its_sale_or_mixing_sales_with_fees_is_not_saved()
+        Dim S As Site = NewSite()
+        Dim Later As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(3))
+        Dim Sale As t_sale_value = NewSale(S, 5, 8D, Today.AddDays(-3))
+        Dim Fee As t_sale_value = NewSale(S, 1, 300D, Today.AddDays(-3), 2351)
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {Later.IDValue, Sale.IDValue, Fee.IDValue})
+        Dim Register As Func(Of Long(), Action(Of Form)) =
+            Function(IDs) Sub(D)
+                              Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(D, "cfgSV")
+                              For Each ID As Long In IDs
+                                  Pick(fg, Row_Of(fg, "SV_ID", ID))
+                                  Member(Of ToolStripMenuItem)(D, "tsmiRegisterNewRow").PerformClick()
+                              Next
+                              Member(Of TextBox)(D, "txtNo").Text = "X" & S.T
+                              Member(Of Button)(D, "btnSave").PerformClick()
+                          End Sub
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpInvoice")
+            Dim Said As List(Of String) = Click(F, "btnNewInvoice", Register(New Long() {Later.IDValue}))
+            Assert.Contains(Said, Function(T) T.Contains("发票日期"))
+            Said = Click(F, "btnNewInvoice", Register(New Long() {Sale.IDValue, Fee.IDValue}))
+            Assert.Contains(Said, Function(T) T.Contains("不可混淆"))
+        End Using
+        Assert.Null(DC.GetRow("Select CI_ID From Cu_Invoice Where CF_ID=" & S.CF_ID))
+        Assert.Equal(0D, CDec(New t_sale_value(Sale.IDValue).f_S_Real_Invoiced_Qty))
+    End Sub
+
+    ''' <summary>
+    ''' 删除发票 is refused to a person who neither entered the invoice nor works on its program, and to
+    ''' anyone while a payment is linked to it; answering No keeps it too.
+    ''' </summary>
+    <Fact>
+    Public Sub Invoice_deletion_is_refused_to_others_while_paid_and_when_not_confirmed()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        Dim Other As t_Cu_Invoice = NewInvoice(S, SV, 2D, Today, Today.AddDays(30))
+        DC.Update("Cu_Invoice", "Editor", New Object() {S.HR_ID + 100000}, "CI_ID", Other.IDValue)
+        Dim Paid As t_Cu_Invoice = NewInvoice(S, SV, 3D, Today, Today.AddDays(30))
+        Dim CP_ID As Long = DC.Insert("Cu_Pay", "Bu_ID,Customer_ID,CF_ID,Pay_Date,Pay_Money,Currency", New Object() {S.B.ID, S.Cu, S.CF_ID, Today, 10D, 1}, "CP_ID")
+        DC.Insert("Cu_Pay_Invoice", "CP_ID,CI_ID,PI_Money", New Object() {CP_ID, Paid.IDValue, 10D}, "PI_ID")
+        Dim Kept As t_Cu_Invoice = NewInvoice(S, SV, 1D, Today, Today.AddDays(30))
+        Using F As SaleOffice.frmSO = Open(S)
+            Pick_Invoice(F, Other)
+            Assert.Contains("不能操作", Assert.Single(Click(F, "rbDeleteInvoice")))
+            Pick_Invoice(F, Paid)
+            Assert.Contains("付款", Assert.Single(Click(F, "rbDeleteInvoice")))
+            Pick_Invoice(F, Kept)
+            Assert.Single(Click(F, "rbDeleteInvoice", Answer:=DialogResult.No))
+        End Using
+        Assert.Equal(3, CInt(DC.GetRow("Select Count(*) As N From Cu_Invoice Where CF_ID=" & S.CF_ID)("N")))
+        Assert.Equal(6D, CDec(New t_sale_value(SV.IDValue).f_S_Real_Invoiced_Qty))
+    End Sub
+End Class
