@@ -99,9 +99,8 @@ GO
 -- Create_Lot_Table, Update_Lot_Table and the later columns of the Account_Sheet table).
 -- The project's code holds stock triggers only for parts books (Ac_Book.Ac_Part_Wujin_Create_Trigger_*, laid by
 -- Update_WuJin_Trigger on Ac_Type 1 books of Is_Wujin units); they read Ac_Price, Ac_Value and TaxRate, which this
--- product ledger does not have, and fill no Product_ID/PS_ID. It has none for a product or outside-warehouse book,
--- so none is laid here: Inv_SO_9001 holds what the ledger rows below leave, and a sheet saved in the program
--- books its ledger rows without moving it.
+-- product ledger does not have. The code reads an outside-warehouse book's stock table and writes it nowhere, so the
+-- database keeps it: the triggers at the end of this file add each ledger row's Ac_IO x Ac_Quantity to its lot's row.
 CREATE TABLE [dbo].[Ac_SO_9001] (
 	[Ac_ID] [bigint] IDENTITY (1, 1) NOT NULL ,
 	[Ac_Date] [datetime] NULL ,
@@ -450,4 +449,27 @@ INSERT INTO Inv_SO_9001 (Item_ID, IV_ID, LotID, Status_ID, AcLotNo, Inv_Qty, Pro
  (9001, 9001, 1, 101, N'YG9001-L01', 90, 9001, 9001),
  (9002, 9002, 2, 101, N'YG9001-R01', 70, 9002, 9002),
  (9001, 9001, 3, 107, N'YG9001-L01-TH', 2, 9001, 9001);
+GO
+-- From here on the stock follows the ledger: one row per lot and version, gone when it reaches 0.
+CREATE TRIGGER [dbo].[TR_Ac_SO_9001_I] ON [dbo].[Ac_SO_9001] FOR INSERT AS
+BEGIN
+	SET NOCOUNT ON
+	UPDATE I SET Inv_Qty = I.Inv_Qty + X.Q FROM [Inv_SO_9001] AS I
+	INNER JOIN (SELECT LotID, PS_ID, SUM(Ac_IO * Ac_Quantity) AS Q FROM inserted GROUP BY LotID, PS_ID) AS X ON X.LotID = I.LotID AND X.PS_ID = I.PS_ID;
+	INSERT INTO [Inv_SO_9001] (Item_ID, IV_ID, LotID, Status_ID, AcLotNo, Product_ID, PS_ID, Inv_Qty)
+	SELECT MAX(Item_ID), MAX(IV_ID), LotID, MAX(Status_ID), MAX(AcLotNo), MAX(Product_ID), PS_ID, SUM(Ac_IO * Ac_Quantity) FROM inserted
+	WHERE NOT EXISTS (SELECT 1 FROM [Inv_SO_9001] AS J WHERE J.LotID = inserted.LotID AND J.PS_ID = inserted.PS_ID) GROUP BY LotID, PS_ID;
+	DELETE FROM [Inv_SO_9001] WHERE Inv_Qty = 0
+END
+GO
+CREATE TRIGGER [dbo].[TR_Ac_SO_9001_D] ON [dbo].[Ac_SO_9001] FOR DELETE AS
+BEGIN
+	SET NOCOUNT ON
+	UPDATE I SET Inv_Qty = I.Inv_Qty - X.Q FROM [Inv_SO_9001] AS I
+	INNER JOIN (SELECT LotID, PS_ID, SUM(Ac_IO * Ac_Quantity) AS Q FROM deleted GROUP BY LotID, PS_ID) AS X ON X.LotID = I.LotID AND X.PS_ID = I.PS_ID;
+	INSERT INTO [Inv_SO_9001] (Item_ID, IV_ID, LotID, Status_ID, AcLotNo, Product_ID, PS_ID, Inv_Qty)
+	SELECT MAX(Item_ID), MAX(IV_ID), LotID, MAX(Status_ID), MAX(AcLotNo), MAX(Product_ID), PS_ID, -SUM(Ac_IO * Ac_Quantity) FROM deleted
+	WHERE NOT EXISTS (SELECT 1 FROM [Inv_SO_9001] AS J WHERE J.LotID = deleted.LotID AND J.PS_ID = deleted.PS_ID) GROUP BY LotID, PS_ID;
+	DELETE FROM [Inv_SO_9001] WHERE Inv_Qty = 0
+END
 GO
