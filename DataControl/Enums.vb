@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Mode of a form or of an operation. Several names stand for inserting a record (Insert, Add,
 ''' Add_New, ADDNEW, New_Mode, OP_ADD, Create); each form compares only against the names it uses
-''' itself, so every name has a value of its own.
+''' itself, so every name has a value of its own, but for Add_New: frmSO opens the disassembly form
+''' (which reads Add_New as a new sheet) with Insert, so the two are one value.
 ''' </summary>
 Public Enum OP_Mode
     None = 0
@@ -11,7 +12,7 @@ Public Enum OP_Mode
     Show = 4
     Add = 5
     Edit = 6
-    Add_New = 7
+    Add_New = 1
     ADDNEW = 8
     Create = 9
     Modify = 10

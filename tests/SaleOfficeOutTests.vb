@@ -689,11 +689,19 @@ Public Class SaleOfficeOutTests
         Dim S As Site = NewSite()
         Dim L1 As Long = NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
         Dim L2 As Long = NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
-        NewLot(S, S.PS_ID, "K", #2/1/2026#, 120, 50D)
+        Dim K As Long = NewLot(S, S.PS_ID, "K", #2/1/2026#, 120, 50D)
         Dim D As Date = #3/10/2026#
+        ' The lots came in as opening stock, which the tab's opening balance reads from the ledger.
+        Dim PS As New t_Ps_Version(S.PS_ID)
+        For Each Lot As Object() In New Object()() {New Object() {L1, 10D, 101}, New Object() {L2, 20D, 101}, New Object() {K, 50D, 120}}
+            DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,LotID,Ac_RecordNo,Ac_Quantity,Item_ID,IV_ID,Product_ID,PS_ID,Status_ID,Ac_Left",
+                      New Object() {#3/3/2026#, 1, 800, S.CF_ID, Lot(0), "INI" & S.T, Lot(1), PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, Lot(2), Lot(1)}, "Ac_ID")
+        Next
 
         Using Main As SaleOffice.frmSO = Open_Main(S)
             Using U As New User
+                Member(Of TabControl)(Main, "cdtSO").SelectedTab = Member(Of TabPage)(Main, "tpFastOut")
+                Application.DoEvents()
                 Find(Of ComboBox)(Main, "cboOutCF").SelectedValue = S.CF_ID
                 Find(Of ComboBox)(Main, "cboOutTitle").SelectedValue = 802
                 Find(Of DateTimePicker)(Main, "dtpOutSD").Value = D

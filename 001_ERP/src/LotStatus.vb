@@ -4,7 +4,9 @@
 ''' ("Isnull(Status_ID,101) = " &amp; LotStatus.正常), and the form that shows a status pairs the text
 ''' 正常使用 with _101正常使用. 102 and 106 are the statuses the sale office counts as stock beside it
 ''' (an external warehouse book shows Status_ID 101 or 106 as good), 107 and 108 are the two kinds of
-''' returns the member names carry. Statuses no literal shows get numbers of their own from 109 up.
+''' returns the member names carry. The fast take-out reads the stock of 802 and 811 under 101 and
+''' 106 (frmSO.Sub_FastOut_Ex), so the members its other two forms name for them (良品在库/不良在库,
+''' OutSource_In/Machining_In) are those. Statuses no literal shows get numbers of their own from 109 up.
 ''' </summary>
 Public Enum LotStatus
     正常使用 = 101
@@ -27,7 +29,7 @@ Public Enum LotStatus
     待返修 = 112
     待报废 = 113
     待退货 = 114
-    不良在库 = 115
+    不良在库 = 106
     整车正品 = 116
     整车残次 = 117
     NG沙拉 = 118
@@ -35,6 +37,6 @@ Public Enum LotStatus
     成品备货 = 120
     含税抄本 = 121
     在外仓库存 = 122
-    Machining_In = 123
-    OutSource_In = 124
+    Machining_In = 106
+    OutSource_In = 101
 End Enum

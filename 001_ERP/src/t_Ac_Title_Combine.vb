@@ -186,11 +186,13 @@ Public Class t_Ac_Title_Combine
     ''' N in Fill_ASC_N (出库_返回入库 16, 简单装配 17, 销售产品出库 18, 消耗_返回入库 19, 出库_寄售发出 22,
     ''' 出库_寄售回存 23) and names 812, 819, 827 and 828. A stored combination is edited by the form of
     ''' its kind, so each *_Update member is the number of the combination that form edits.
-    ''' Combinations no literal shows get numbers of their own.
+    ''' frmSO opens the assembly and disassembly forms with Assemble and Disassemble, and the forms
+    ''' handle 简单装配 and 销售产品出库: the same combinations. Combinations no literal shows get
+    ''' numbers of their own.
     ''' </summary>
     Public Enum Title_Combine
-        Assemble = 1
-        Disassemble = 2
+        Assemble = 17
+        Disassemble = 18
         Inventory_Out_WH_Deompose_Update = 2
         出库_出库 = 3
         出库_一般销售 = 4
