@@ -1318,9 +1318,11 @@ CREATE TABLE [dbo].[HR_Adm](
 ) ON [PRIMARY]
 GO
 
+-- The invoicing states of a sale by quantity (Sale_Value.S_Invoice / S_Qty_Invoice 0 none, 1 part, 2 all, 3 over),
+-- named as the open-sales lists show them (开票: 未开票, 部分开票, 已开票, 过量开票).
 CREATE TABLE [dbo].[Invoice_Status](
-	[IS_ID] [int] IDENTITY(1,1) NOT NULL,
-	[Is_status] [bit] NULL,
+	[IS_ID] [int] NOT NULL,
+	[Is_status] [nvarchar](50) NULL,
 	CONSTRAINT [PK_Invoice_Status] PRIMARY KEY CLUSTERED ([IS_ID] ASC)
 ) ON [PRIMARY]
 GO

@@ -22,3 +22,15 @@ BEGIN
 	INNER JOIN PS_Version ON PS_Version.Product_ID = Product.Product_ID AND PS_Version.PS_Version = Product.Product_Version
 END
 GO
+
+-- Sale_Value.S_Qty_Invoice is the invoicing state the open-sales lists join with Invoice_Status (the code reads it
+-- and never writes it): the state by quantity the code keeps in S_Invoice (Update_Real_Invoiced_Status), kept
+-- when a sale is added or changed.
+CREATE TRIGGER [dbo].[TR_Sale_Value_S_Qty_Invoice] ON [dbo].[Sale_Value] FOR INSERT, UPDATE
+AS
+BEGIN
+	SET NOCOUNT ON
+	UPDATE Sale_Value SET S_Qty_Invoice = inserted.S_Invoice
+	FROM Sale_Value INNER JOIN inserted ON inserted.SV_ID = Sale_Value.SV_ID
+END
+GO

@@ -117,7 +117,7 @@ Public Class SaleOfficeOutTests
         Dim P As Integer = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb,Item_ID",
                                           New Object() {S.Program_ID, Name & S.T, "PN" & Name & S.T, "A", Name & S.T, Unit}, "Product_ID"))
         Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version,IV_EffectiveDate", New Object() {Unit, "A", #1/1/2026#}, "IV_ID"))
-        PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active,IV_ID", New Object() {P, "A", #1/1/2026#, True, IV}, "PS_ID"))
+        PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active,IV_ID", New Object() {P, "A", "PS_" & P & "_A", #1/1/2026#, True, IV}, "PS_ID"))
         DC.Update("Product", "Current_PS", New Object() {PS_ID}, "Product_ID", P)
         DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {S.Program_ID, P, 1, True}, "PM_PD_ID")
         Return P

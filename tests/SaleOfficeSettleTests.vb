@@ -73,6 +73,15 @@ Public Class SaleOfficeSettleTests
             Ensure_Fun(CInt(F))
             DC.Insert("FM_Permit", "HR_ID,Fun_ID,FA_Scope_ID,Enabled,Permit", New Object() {S.HR_ID, CInt(F), 1, True, True}, "FP_ID")
         Next
+        ' The base currency (CID 1) the sales and invoice lines name: an invoice's lines are listed joined
+        ' with Currency (frmCustomer_Invoice Load_CII), so without it a stored invoice opens empty.
+        DC.ExecuteNonQuery("SET IDENTITY_INSERT Currency ON; Insert Into Currency (CID, Currency) Select 1, N'人民币'" &
+                           " Where Not Exists (Select 1 From Currency Where CID=1); SET IDENTITY_INSERT Currency OFF")
+        ' The two titles frmSO offers for a fast out (Load_FastOut_Title): without them it does not open.
+        For Each R As Object() In New Object()() {New Object() {802, "配套出库"}, New Object() {811, "备品出库"}}
+            DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) Select " & R(0) & ", N'" & R(1) &
+                               "', -1, 1, 1 Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & R(0) & "); SET IDENTITY_INSERT Ac_Title OFF")
+        Next
 
         Dim W As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {C, "外库" & T, 0}, "Warehouse_ID"))
         Dim AW_ID As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W, C, "外库" & T}, "AW_ID"))
@@ -107,7 +116,7 @@ Public Class SaleOfficeSettleTests
         Dim Program_ID As Long = DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & T, Today, C, Bu_ID}, "Program_ID")
         S.Product_ID = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb",
                                       New Object() {Program_ID, "雨刮" & T, "PN" & T, "A", "YG" & T}, "Product_ID"))
-        S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active", New Object() {S.Product_ID, "A", #1/1/2025#, True}, "PS_ID"))
+        S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active", New Object() {S.Product_ID, "A", "PS_" & S.Product_ID & "_A", #1/1/2025#, True}, "PS_ID"))
         Return S
     End Function
 
@@ -700,28 +709,50 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J63 调整过量开票销售 (frmSaleValue_Invoice_Adjust as the invoice dialog's button opens it for the
-    ''' facility and version): 12 invoiced on a sale of 10 move 2 onto the open sale of the same price.
+    ''' J63 调整过量开票销售: 12 invoiced on a sale of 10 while a sale of the same price is open; the new
+    ''' invoice dialog warns of the over-invoiced sale and offers only the adjust button, which on the
+    ''' over-invoiced row opens the adjustment; 调整 there moves the 2 over onto the open sale.
     ''' </summary>
     <Fact>
     Public Sub J63_over_invoiced_quantity_moves_to_an_open_sale_of_the_same_price()
         Dim S As Site = NewSite()
+        ' The sales' title, by whose name (科目) the rule tells a sale from a customer return.
+        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO) Select " & CInt(Ac_Title_SV.主营业务收入) & ", N'主营业务收入', 1" &
+                           " Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & CInt(Ac_Title_SV.主营业务收入) & "); SET IDENTITY_INSERT Ac_Title OFF")
+        ' The invoicing states the open-sales list shows as 开票 (Sale_Value.S_Qty_Invoice).
+        For Each R As Object() In New Object()() {New Object() {0, "未开票"}, New Object() {1, "部分开票"}, New Object() {2, "已开票"}, New Object() {3, "过量开票"}}
+            DC.ExecuteNonQuery("Insert Into Invoice_Status (IS_ID, Is_status) Select " & R(0) & ", N'" & R(1) & "' Where Not Exists (Select 1 From Invoice_Status Where IS_ID=" & R(0) & ")")
+        Next
         Dim Over As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-3))
         Dim Open_SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {Over.IDValue, Open_SV.IDValue})
         NewInvoice(S, Over, 12D, Today, Today.AddDays(30))
-        Assert.Equal(CByte(3), New t_sale_value(Over.IDValue).f_S_Invoice)
-        Using F As New SaleOffice.frmSaleValue_Invoice_Adjust(S.B.ID, S.CF_ID, S.PS_ID)
-            F.Show()
-            Application.DoEvents()
-            Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(F, "cfgSale")
-            Pick(fg, Row_Of(fg, "SV_ID", Over.IDValue))
-            Assert.Empty(Click(F, "rbAdjustSV_CII"))
-            Assert.Equal(10D, CDec(DC.GetRow("Select Sum(Qty) As Q From SV_CII Where SV_ID=" & Over.IDValue)("Q")))
-            Assert.Equal(2D, CDec(DC.GetRow("Select Sum(Qty) As Q From SV_CII Where SV_ID=" & Open_SV.IDValue)("Q")))
-            Assert.Equal(CByte(2), New t_sale_value(Over.IDValue).f_S_Invoice)
-            Assert.Equal(2D, CDec(New t_sale_value(Open_SV.IDValue).f_S_Real_Invoiced_Qty))
-            F.Close()
+        Dim Offered As Boolean, Editable As Boolean = True
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpInvoice")
+            Dim Said As List(Of String) = Click(F, "btnNewInvoice",
+                                                Sub(D)
+                                                    If TypeOf D Is SaleOffice.frmSaleValue_Invoice_Adjust Then
+                                                        Dim fa As C1FlexGrid = Member(Of C1FlexGrid)(D, "cfgSale")
+                                                        Pick(fa, Row_Of(fa, "SV_ID", Over.IDValue))
+                                                        Member(Of C1.Win.C1Ribbon.RibbonButton)(D, "rbAdjustSV_CII").PerformClick()
+                                                        D.DialogResult = DialogResult.OK
+                                                        Return
+                                                    End If
+                                                    Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(D, "cfgSV")
+                                                    Offered = Member(Of Button)(D, "btnAdjustOverInvoice").Visible
+                                                    Editable = fg.AllowEditing
+                                                    Pick(fg, Row_Of(fg, "SV_ID", Over.IDValue))
+                                                    Member(Of Button)(D, "btnAdjustOverInvoice").PerformClick()
+                                                    D.DialogResult = DialogResult.Cancel
+                                                End Sub)
+            Assert.Equal({"存在过量开票未调整的销售项，请先处理。"}, Said.ToArray)
         End Using
+        Assert.True(Offered)
+        Assert.False(Editable)
+        Assert.Equal(10D, CDec(DC.GetRow("Select Sum(Qty) As Q From SV_CII Where SV_ID=" & Over.IDValue)("Q")))
+        Assert.Equal(2D, CDec(DC.GetRow("Select Sum(Qty) As Q From SV_CII Where SV_ID=" & Open_SV.IDValue)("Q")))
+        Assert.Equal(CByte(2), New t_sale_value(Over.IDValue).f_S_Invoice)
     End Sub
 
     ''' <summary>

@@ -125,7 +125,7 @@ Public Class SaleOfficeStockTests
         Dim Program_ID As Long = DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & T, Today, S.C, Bu_ID}, "Program_ID")
         S.Product_ID = CInt(DC.Insert("Product", "Program_ID,Bu_ID,Item_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb",
                                       New Object() {Program_ID, Bu_ID, S.Item_ID, "雨刮" & T, "PN" & T, "A", "YG" & T}, "Product_ID"))
-        S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active,IV_ID", New Object() {S.Product_ID, "A", #1/1/2026#, True, S.IV_ID}, "PS_ID"))
+        S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active,IV_ID", New Object() {S.Product_ID, "A", "PS_" & S.Product_ID & "_A", #1/1/2026#, True, S.IV_ID}, "PS_ID"))
         DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {Program_ID, S.Product_ID, 1, True}, "PM_PD_ID")
         DC.Insert("Cu_Pm", "CF_PM_NO,CF_ID,Program_ID", New Object() {1, S.CF_ID, Program_ID}, "Cu_PM_ID")
 
@@ -1041,7 +1041,7 @@ Public Class SaleOfficeStockTests
         Dim A1 As DataRow = Entry(S, #3/2/2026#, 800, 1, 50D, 101)
         Entry(S, #3/9/2026#, 802, -1, 5D, 101, CLng(A1("LotID")))
         Dim IV_B As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {S.Item_ID, "B"}, "IV_ID"))
-        Dim PS_B As Integer = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active,IV_ID", New Object() {S.Product_ID, "B", #3/5/2026#, True, IV_B}, "PS_ID"))
+        Dim PS_B As Integer = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active,IV_ID", New Object() {S.Product_ID, "B", "PS_" & S.Product_ID & "_B", #3/5/2026#, True, IV_B}, "PS_ID"))
         DC.Update("Product", "Product_Version", New Object() {"B"}, "Product_ID", S.Product_ID)
         Using SO As SaleOffice.frmSO = OpenSO(S)
             Press(SO, "rbUpdate_AcSOVerERR")
@@ -1079,7 +1079,7 @@ Public Class SaleOfficeStockTests
         Dim Program_ID As Long = CLng(DC.GetRow("Select Program_ID From Product Where Product_ID=" & S.Product_ID)("Program_ID"))
         Dim P2 As Integer = CInt(DC.Insert("Product", "Program_ID,Bu_ID,Item_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb",
                                            New Object() {Program_ID, S.B.ID, Item2, "刮片" & S.T, "PN2" & S.T, "A", "GP" & S.T}, "Product_ID"))
-        Dim PS2 As Integer = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_EffectiveDate,Active,IV_ID", New Object() {P2, "A", #1/1/2026#, True, IV2}, "PS_ID"))
+        Dim PS2 As Integer = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active,IV_ID", New Object() {P2, "A", "PS_" & P2 & "_A", #1/1/2026#, True, IV2}, "PS_ID"))
         DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {Program_ID, P2, 2, True}, "PM_PD_ID")
         Using SO As SaleOffice.frmSO = OpenSO(S)
             Press(SO, "rbUpdate_AcSO_PS_Err")

@@ -473,3 +473,9 @@ BEGIN
 	DELETE FROM [Inv_SO_9001] WHERE Inv_Qty = 0
 END
 GO
+
+-- The invoice states a sale's S_Invoice takes (t_sale_value.Update_Real_Invoiced_Status), which the invoice lists name.
+INSERT INTO Invoice_Status (IS_ID, Is_status)
+SELECT V.IS_ID, V.Is_status FROM (VALUES (0, N'未开票'), (1, N'部分开票'), (2, N'已开票'), (3, N'过量开票')) AS V (IS_ID, Is_status)
+WHERE NOT EXISTS (SELECT 1 FROM Invoice_Status AS S WHERE S.IS_ID = V.IS_ID);
+GO

@@ -310,6 +310,8 @@ Public Class Session
         Dim failed = False
         Try
             If savepoint Then Exec("SAVEPOINT standin_batch")
+            ' SCOPE_IDENTITY() is the batch's own: none until the batch inserts a row.
+            If tsql.IndexOf("scope_identity", StringComparison.OrdinalIgnoreCase) >= 0 Then Exec("SELECT set_config('tsql.scope_identity', '', false)")
             Using cmd As New NpgsqlCommand(pgsql, mBackend)
                 cmd.CommandTimeout = 0
                 If params IsNot Nothing Then cmd.Parameters.AddRange(params.ToArray())

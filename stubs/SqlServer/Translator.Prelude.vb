@@ -169,12 +169,14 @@ EXCEPTION WHEN others THEN RETURN 0;
 END
 $f$;
 
--- SCOPE_IDENTITY(): the last identity value made in the session, NULL before the first.
-CREATE OR REPLACE FUNCTION tsql_scope_identity() RETURNS bigint LANGUAGE plpgsql VOLATILE AS $f$
-BEGIN
- RETURN lastval();
-EXCEPTION WHEN others THEN RETURN NULL;
-END
+-- SCOPE_IDENTITY(): the last identity value the batch's own statements inserted (not those of the
+-- triggers they fired), NULL before the first; @@IDENTITY: the last one of the session, triggers'
+-- too. tsql_identity_sync records them; the session clears the first at each batch that reads it.
+CREATE OR REPLACE FUNCTION tsql_scope_identity() RETURNS bigint LANGUAGE sql VOLATILE AS $f$
+ SELECT CAST(NULLIF(current_setting('tsql.scope_identity', true), '') AS bigint)
+$f$;
+CREATE OR REPLACE FUNCTION tsql_identity() RETURNS bigint LANGUAGE sql VOLATILE AS $f$
+ SELECT CAST(NULLIF(current_setting('tsql.identity', true), '') AS bigint)
 $f$;
 
 -- OBJECT_ID('name'), with [brackets], dbo., tempdb.. or Db.dbo. as T-SQL writes them.
@@ -208,7 +210,8 @@ END
 $f$;
 
 -- An identity column accepts an explicitly inserted key and then goes on above it, as SQL Server
--- reseeds after IDENTITY_INSERT.
+-- reseeds after IDENTITY_INSERT. The row's key becomes @@IDENTITY, and SCOPE_IDENTITY() when the
+-- insert is a statement of the batch itself (trigger depth 1: this trigger only), not of a trigger.
 CREATE OR REPLACE FUNCTION tsql_identity_sync() RETURNS trigger LANGUAGE plpgsql AS $f$
 DECLARE v bigint; s text; lv bigint; called boolean;
 BEGIN
@@ -217,6 +220,10 @@ BEGIN
  IF v IS NOT NULL AND s IS NOT NULL THEN
   EXECUTE format('SELECT last_value, is_called FROM %s', s) INTO lv, called;
   IF v > lv OR (NOT called AND v >= lv) THEN PERFORM setval(s, v); END IF;
+ END IF;
+ IF v IS NOT NULL THEN
+  PERFORM set_config('tsql.identity', v::text, false);
+  IF pg_trigger_depth() = 1 THEN PERFORM set_config('tsql.scope_identity', v::text, false); END IF;
  END IF;
  RETURN NEW;
 END

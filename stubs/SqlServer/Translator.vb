@@ -299,7 +299,7 @@ Public Class Translator
         If TypeOf F Is DataTypeReference Then Return CastType(CType(F, DataTypeReference))
         If TypeOf F Is GlobalVariableExpression Then
             Select Case CType(F, GlobalVariableExpression).Name.ToUpperInvariant()
-                Case "@@IDENTITY" : Return "CAST(tsql_scope_identity() AS numeric(38,0))"
+                Case "@@IDENTITY" : Return "CAST(tsql_identity() AS numeric(38,0))"
                 Case "@@ROWCOUNT" : Return If(Procedural, "tsql_rowcount", Nothing)
                 Case "@@FETCH_STATUS" : Return If(Procedural, "tsql_fetch", Nothing)
                 Case Else : Return Nothing

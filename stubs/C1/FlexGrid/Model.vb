@@ -319,6 +319,8 @@ Namespace C1.Win.C1FlexGrid
         Private _fixed As Integer = 1
         Private _defaultSize As Integer = 20
         Private _minSize As Integer
+        ''' <summary>The row that was first when the rows were last counted (its cells are the captions).</summary>
+        Private _captionRow As Row
 
         Friend Sub New(grid As C1FlexGrid)
             _grid = grid
@@ -348,13 +350,28 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        ''' <summary>Number of header rows at the top.</summary>
+        ''' <summary>
+        ''' Number of header rows at the top. On a bound grid the data rows stay below them: header rows
+        ''' are added or taken away above the first data row; unbound, the first rows become the headers.
+        ''' </summary>
         Public Property Fixed As Integer
             Get
                 Return _fixed
             End Get
             Set(value As Integer)
-                _fixed = Math.Max(0, value)
+                value = Math.Max(0, value)
+                If _grid.DataSource IsNot Nothing Then
+                    While _fixed < value
+                        _list.Insert(Math.Min(_fixed, _list.Count), New Row(_grid))
+                        _fixed += 1
+                    End While
+                    While _fixed > value
+                        If _fixed <= _list.Count Then _list.RemoveAt(_fixed - 1)
+                        _fixed -= 1
+                    End While
+                    Reindex()
+                End If
+                _fixed = value
                 If Count < _fixed Then Count = _fixed
                 _grid.RowsChanged()
             End Set
@@ -420,6 +437,26 @@ Namespace C1.Win.C1FlexGrid
             For i As Integer = 0 To _list.Count - 1
                 _list(i)._index = i
             Next
+            CaptionRowMoved()
+        End Sub
+
+        ''' <summary>
+        ''' The captions are the cells of the first fixed row: when another unbound row comes first (the
+        ''' caption row moved down, or a row put above it), the former first row keeps the captions as its
+        ''' own cell values and the new first row's values become the captions.
+        ''' </summary>
+        Private Sub CaptionRowMoved()
+            Dim first As Row = If(_fixed > 0 AndAlso _list.Count > 0, _list(0), Nothing)
+            If first Is _captionRow Then Return
+            If first IsNot Nothing AndAlso first._dataSource Is Nothing AndAlso _captionRow IsNot Nothing AndAlso _grid.Cols IsNot Nothing AndAlso _list.Contains(_captionRow) Then
+                For Each c As Column In _grid.Cols
+                    _captionRow.Cell(c, True).Data = c.Caption
+                    Dim ci As CellInfo = first.Cell(c, False)
+                    c.Caption = If(ci Is Nothing OrElse ci.Data Is Nothing OrElse IsDBNull(ci.Data), "", ci.Data.ToString())
+                    If ci IsNot Nothing Then ci.Data = Nothing
+                Next
+            End If
+            _captionRow = first
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
