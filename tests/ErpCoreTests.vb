@@ -120,15 +120,6 @@ Public Class ErpCoreTests
         Log = DC.GetTable("Select IO From LoginLog Where HR_ID=" & HR_ID & " Order By LID", True)
         Assert.Equal(New Integer() {1, 0, 1}, Log.Rows.Cast(Of DataRow).Select(Function(x) CInt(x("IO"))).ToArray)
     End Sub
-    ''' <summary>
-    ''' Lot status 101 (正常使用) and 102, with the numbers the code compares with.
-    ''' </summary>
-    Private Shared Sub EnsureLotStatus()
-        For Each S As Integer In New Integer() {CInt(LotStatus.正常使用), 102}
-            DC.ExecuteNonQuery("SET IDENTITY_INSERT LotStatus ON; Insert Into LotStatus (LotStatus_ID, LotStatus) Select " & S & ", " & DC.Str_Y("状态" & S) &
-                               " Where Not Exists (Select 1 From LotStatus Where LotStatus_ID=" & S & "); SET IDENTITY_INSERT LotStatus OFF")
-        Next
-    End Sub
 
     ''' <summary>
     ''' An outside-warehouse book (Bu_Ac, Ac_Type 4) of unit Bu_ID with its ledger (made by the book's own
@@ -152,7 +143,6 @@ Public Class ErpCoreTests
         Dim T As String = Tag()
         Dim Bu_ID As Integer
         Dim C As Integer = NewCompany("外库测试" & T, Bu_ID)
-        EnsureLotStatus()
         Dim Book_ID As Integer = NewOutsideBook(C, Bu_ID, T)
         Dim Co As Company = LoadGroup(C)
 
@@ -209,8 +199,6 @@ Public Class ErpCoreTests
         Dim T As String = Tag()
         Dim Bu_ID As Integer
         Dim C As Integer = NewCompany("零件帐测试" & T, Bu_ID)
-        EnsureLotStatus()
-        EnsureTitle(CInt(Ac_Title.Title_No.Title_801_Material_Arrive), "来料入库", 1)
         EnsureTitle(CInt(Ac_Title.Title_No.出库), "出库", -1)
         Dim Ac As String = "Ac_Part_" & T
         DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ac))

@@ -34,22 +34,10 @@ Public Class SaleOfficeOutTests
         Return Guid.NewGuid.ToString("N").Substring(0, 8)
     End Function
 
-    ''' <summary>
-    ''' The titles and lot statuses the sale office works with, where the database has none yet
-    ''' (the same rows as 003_SaleOffice/run/data.sql).
-    ''' </summary>
-    Private Shared Sub EnsureTitlesAndStatuses()
-        For Each R As Object() In New Object()() {
-                New Object() {800, "初始化库存", 1, 0}, New Object() {802, "配套出库", -1, 1}, New Object() {805, "补货", -1, 1},
-                New Object() {810, "卖售后市场", -1, 1}, New Object() {811, "备品出库", -1, 1}, New Object() {817, "三包退货", 1, 1},
-                New Object() {820, "客户零公里退件", 1, 1}, New Object() {821, "客户退回(合格)", 1, 1}}
-            DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) Select " &
-                               R(0) & ", N'" & R(1) & "', " & R(2) & ", " & R(3) & ", 1 Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & R(0) & "); SET IDENTITY_INSERT Ac_Title OFF")
-        Next
-        For Each R As Object() In New Object()() {New Object() {101, "正常使用"}, New Object() {107, "零公里退货"}, New Object() {108, "三包退货"}, New Object() {120, "成品备货"}}
-            DC.ExecuteNonQuery("SET IDENTITY_INSERT LotStatus ON; Insert Into LotStatus (LotStatus_ID, LotStatus, Outside) Select " & R(0) & ", N'" & R(1) &
-                               "', 1 Where Not Exists (Select 1 From LotStatus Where LotStatus_ID=" & R(0) & "); SET IDENTITY_INSERT LotStatus OFF")
-        Next
+    ''' <summary>The lot status of spare-part stock (成品备货), beside those of db/06_reference.sql.</summary>
+    Private Shared Sub EnsureSparePartStatus()
+        DC.ExecuteNonQuery("SET IDENTITY_INSERT LotStatus ON; Insert Into LotStatus (LotStatus_ID, LotStatus, Outside) Select 120, N'成品备货'" &
+                           ", 1 Where Not Exists (Select 1 From LotStatus Where LotStatus_ID=120); SET IDENTITY_INSERT LotStatus OFF")
     End Sub
 
     ''' <summary>
@@ -60,7 +48,7 @@ Public Class SaleOfficeOutTests
     ''' </summary>
     Private Shared Function NewSite() As Site
         DC.Ini(True)
-        EnsureTitlesAndStatuses()
+        EnsureSparePartStatus()
         Dim S As New Site With {.T = Tag()}
         Dim T As String = S.T
         S.C = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",

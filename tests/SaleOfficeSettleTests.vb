@@ -73,15 +73,6 @@ Public Class SaleOfficeSettleTests
             Ensure_Fun(CInt(F))
             DC.Insert("FM_Permit", "HR_ID,Fun_ID,FA_Scope_ID,Enabled,Permit", New Object() {S.HR_ID, CInt(F), 1, True, True}, "FP_ID")
         Next
-        ' The base currency (CID 1) the sales and invoice lines name: an invoice's lines are listed joined
-        ' with Currency (frmCustomer_Invoice Load_CII), so without it a stored invoice opens empty.
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT Currency ON; Insert Into Currency (CID, Currency) Select 1, N'人民币'" &
-                           " Where Not Exists (Select 1 From Currency Where CID=1); SET IDENTITY_INSERT Currency OFF")
-        ' The two titles frmSO offers for a fast out (Load_FastOut_Title): without them it does not open.
-        For Each R As Object() In New Object()() {New Object() {802, "配套出库"}, New Object() {811, "备品出库"}}
-            DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) Select " & R(0) & ", N'" & R(1) &
-                               "', -1, 1, 1 Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & R(0) & "); SET IDENTITY_INSERT Ac_Title OFF")
-        Next
 
         Dim W As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {C, "外库" & T, 0}, "Warehouse_ID"))
         Dim AW_ID As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W, C, "外库" & T}, "AW_ID"))

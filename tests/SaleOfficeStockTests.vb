@@ -37,18 +37,6 @@ Public Class SaleOfficeStockTests
         Public Book_ID As Integer
     End Class
 
-    ''' <summary>A title of fixed number ID with its direction and counterparty (the sale-office titles).</summary>
-    Private Shared Sub EnsureTitle(ByVal ID As Integer, ByVal Name As String, ByVal IO As Integer, ByVal Entity As Integer)
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Entity_Name, Positive, Real_IO) Select " & ID & ", " & DC.Str_Y(Name) & ", " & IO & ", " & Entity & ", " & DC.Str_Y(If(Entity = 2, "发货单", "客户工厂")) & ", 1, 1" &
-                           " Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & ID & "); SET IDENTITY_INSERT Ac_Title OFF")
-        DC.ExecuteNonQuery("Update Ac_Title Set Ac_IO=" & IO & ", Entity=" & Entity & ", Real_IO=1 Where Ac_Title_ID=" & ID)
-    End Sub
-
-    Private Shared Sub EnsureLotStatus(ByVal ID As Integer, ByVal Name As String, ByVal Outside As Boolean)
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT LotStatus ON; Insert Into LotStatus (LotStatus_ID, LotStatus, Outside) Select " & ID & ", " & DC.Str_Y(Name) & ", " & If(Outside, 1, 0) &
-                           " Where Not Exists (Select 1 From LotStatus Where LotStatus_ID=" & ID & "); SET IDENTITY_INSERT LotStatus OFF")
-    End Sub
-
     ''' <summary>Runs a private routine of the program's module (its own table scripts).</summary>
     Private Shared Sub ModSub(ByVal Name As String, ByVal Arg As Object)
         Dim M As Type = GetType(SaleOffice.frmSO).Assembly.GetType("SaleOffice.modSaleOffice")
@@ -59,25 +47,13 @@ Public Class SaleOfficeStockTests
     ''' A company with one unit (the unit's sheet and lot tables made by the program's own scripts),
     ''' an outside warehouse with an outside-warehouse book (ledger by Ac_Book's script, its stock
     ''' table kept by triggers on the ledger), a customer facility the warehouse serves and one
-    ''' product version; the titles and lot statuses the jobs use; a signed-in role.
+    ''' product version; a signed-in role.
     ''' </summary>
     Private Shared Function NewSite() As Site
         DC.Ini(True)
         Dim S As New Site
         Dim T As String = Tag()
         S.T = T
-        For Each Ti As Object() In New Object()() {
-                New Object() {800, "初始化库存", 1, 1}, New Object() {801, "接收工厂到货", 1, 2}, New Object() {802, "配套出库", -1, 1},
-                New Object() {804, "接收工厂到货(手工填)", 1, 1}, New Object() {809, "其它入库", 1, 1}, New Object() {811, "备品出库", -1, 1},
-                New Object() {812, "不合格挑拣", -1, 1}, New Object() {817, "三包退货", 1, 1}, New Object() {820, "客户零公里退件", 1, 1}, New Object() {825, "其它出库", -1, 1}, New Object() {830, "发回工厂", -1, 1}}
-            EnsureTitle(CInt(Ti(0)), CStr(Ti(1)), CInt(Ti(2)), CInt(Ti(3)))
-        Next
-        EnsureLotStatus(101, "正常使用", True)
-        EnsureLotStatus(102, "暂停待处理", True)
-        EnsureLotStatus(106, "客户库存", True)
-        EnsureLotStatus(107, "零公里退货", True)
-        EnsureLotStatus(108, "三包退货", True)
-
         S.C = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
                                           New Object() {"驻外" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"外库车间" & T, S.C, True, -1}, "Bu_ID"))

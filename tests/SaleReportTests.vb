@@ -283,18 +283,6 @@ Public Class SaleReportTests
             DC.Insert("FM_Permit", "HR_ID,Fun_ID,FA_Scope_ID,Enabled,Permit", New Object() {HR, CInt(F), 1, True, True}, "FP_ID")
         Next
 
-        ' The base currency (CID 1) the prices name: the reports show amounts in it.
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT Currency ON; Insert Into Currency (CID, Currency) Select 1, N'人民币'" &
-                           " Where Not Exists (Select 1 From Currency Where CID=1); SET IDENTITY_INSERT Currency OFF")
-        ' The titles of the tests' entries, which the reports' detail lists join, among them the two frmSO offers for a
-        ' fast out (Load_FastOut_Title): without those it does not open.
-        For Each R As Object() In New Object()() {New Object() {801, "接收工厂到货", 1, 2}, New Object() {802, "配套出库", -1, 1}, New Object() {811, "备品出库", -1, 1}}
-            DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) Select " & R(0) & ", N'" & R(1) &
-                               "', " & R(2) & ", " & R(3) & ", 1 Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & R(0) & "); SET IDENTITY_INSERT Ac_Title OFF")
-        Next
-        ' The entries' lot status 101, counted as the outside warehouse's good stock (Outside).
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT LotStatus ON; Insert Into LotStatus (LotStatus_ID, LotStatus, Outside) Select 101, N'正常使用', 1" &
-                           " Where Not Exists (Select 1 From LotStatus Where LotStatus_ID=101); SET IDENTITY_INSERT LotStatus OFF")
 
         ERP_RALDATEC.RALDATECGroup = New Group(True)
         ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(S.C))

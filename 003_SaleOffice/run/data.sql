@@ -287,43 +287,12 @@ GO
 Alter Table Account_Sheet_9001 Add [MPIWC_ID] [bigint] NULL
 GO
 
--- The sale-office titles frmSO offers (Ac_IO 1 in, -1 out; Entity: 1 a customer facility, 2 a delivery). Every goods
--- title but 801 names the facility: frmSOSheet shows 选择 only for Entity 1/2 (IniEntity), 新增多行 of 800/804/809
--- refuses a sheet without one, and 825/830 list the programs of Sheet.Entity (frmSelectProgram).
-SET IDENTITY_INSERT Ac_Title ON;
-GO
-INSERT INTO Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) VALUES
- (800, N'初始化库存', 1, 1, 1), (801, N'接收工厂到货', 1, 2, 1), (802, N'配套出库', -1, 1, 1), (804, N'接收工厂到货(手工填)', 1, 1, 1),
- (805, N'补货', -1, 1, 1), (809, N'其它入库', 1, 1, 1), (810, N'卖售后市场', -1, 1, 1), (811, N'备品出库', -1, 1, 1),
- (812, N'不合格挑拣', -1, 1, 1), (817, N'三包退货', 1, 1, 1), (820, N'客户零公里退件', 1, 1, 1), (821, N'客户退回(合格)', 1, 1, 1),
- (825, N'其它出库', -1, 1, 1), (830, N'发回工厂', -1, 1, 1);
-GO
-SET IDENTITY_INSERT Ac_Title OFF;
-GO
+-- The sale-office titles, lot statuses and base currency are in db/06_reference.sql.
 
 -- The SO book's stock table holds the product and version of each lot (Ac_Book.DB_Get_Inv_Good reads them).
 Alter Table Inv_SO_9001 Add [Product_ID] [int] NULL
 GO
 Alter Table Inv_SO_9001 Add [PS_ID] [int] NULL
-GO
-
--- Lot statuses the journals and the stock list name (good, held, customer stock, zero-kilometre and
--- warranty returns); kept when another run's data already holds them. Outside=1 marks those an outside
--- warehouse keeps: the 状态 list of 初始化库存/其它入库/零公里退件 (frmSOSheet.Setup_Sheet_For_Insert) offers only
--- these, with 正常使用 as the default, and the stock lists of 810/830 read 101 and 102 lots.
-SET IDENTITY_INSERT LotStatus ON;
-GO
-IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 101) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (101, N'正常使用', 1);
-GO
-IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 102) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (102, N'暂停待处理', 1);
-GO
-IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 106) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (106, N'零公里或退货合格品', 1);
-GO
-IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 107) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (107, N'零公里退货', 1);
-GO
-IF NOT EXISTS (SELECT 1 FROM LotStatus WHERE LotStatus_ID = 108) INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES (108, N'三包退货', 1);
-GO
-SET IDENTITY_INSERT LotStatus OFF;
 GO
 
 -- The customer's wiper program and its two products (left and right wiper assemblies), one version each,
@@ -399,16 +368,46 @@ GO
 SET IDENTITY_INSERT Account_Delivery ON;
 GO
 INSERT INTO Account_Delivery (Delivery_ID, TrackNo, Delivery_Date, Shiping_Date, Company_ID, Bu_ID, Abroad, Mass, DT_ID, LC_ID, Dc_No, ETA,
-    CF_Address, AWarehouse, AW_ID, Editor, Arrive_Date, CF_ID, Done, Part_Done, Ac_Book_ID, Ac_Title_ID, EditorName, Insert_Time)
+    CF_Address, AWarehouse, AW_ID, Editor, Arrive_Date, CF_ID, Done, Part_Done, Ac_Book_ID, Ac_Title_ID, SID, EditorName, Insert_Time)
 VALUES (9001, N'WL9001', DATEADD(day, -60, GETDATE()), DATEADD(day, -60, GETDATE()), 9001, 9001, 1, 1, 9001, 9001, N'DC9001', 3,
-    N'测试路2号', 1, 9001, 9001, DATEADD(day, -57, GETDATE()), 9001, 1, 0, 9001, 801, N'驻外测试员', DATEADD(day, -60, GETDATE()));
+    N'测试路2号', 1, 9001, 9001, DATEADD(day, -57, GETDATE()), 9001, 1, 0, 9002, 657, 9001, N'驻外测试员', DATEADD(day, -60, GETDATE()));
 GO
 INSERT INTO Account_Delivery (Delivery_ID, TrackNo, Delivery_Date, Shiping_Date, Company_ID, Bu_ID, Abroad, Mass, DT_ID, LC_ID, Dc_No, ETA,
-    CF_Address, AWarehouse, AW_ID, Editor, CF_ID, Done, Part_Done, Ac_Book_ID, Ac_Title_ID, EditorName, Insert_Time)
+    CF_Address, AWarehouse, AW_ID, Editor, CF_ID, Done, Part_Done, Ac_Book_ID, Ac_Title_ID, SID, EditorName, Insert_Time)
 VALUES (9002, N'WL9002', DATEADD(month, -1, GETDATE()), DATEADD(month, -1, GETDATE()), 9001, 9001, 1, 1, 9001, 9001, N'DC9002', 3,
-    N'测试路2号', 1, 9001, 9001, 9001, 0, 0, 9001, 801, N'驻外测试员', DATEADD(month, -1, GETDATE()));
+    N'测试路2号', 1, 9001, 9001, 9001, 0, 0, 9002, 657, 9002, N'驻外测试员', DATEADD(month, -1, GETDATE()));
 GO
 SET IDENTITY_INSERT Account_Delivery OFF;
+GO
+-- What the deliveries carry: the plant's finished-goods book (成品帐, a ledger like the warehouse's) sent each one on
+-- an out sheet (title 657) that Account_Delivery_Sheet hands to the facility; 接收工厂到货 lists the open ones and
+-- receives what was sent less what arrived. The first was received on sheet 1; the second (100 left, 50 right) not yet.
+SET IDENTITY_INSERT Bu_Ac ON;
+GO
+INSERT INTO Bu_Ac (Ac_Book_ID, Bu_ID, Company_ID, Name, Ac_Type, Ac_Table, Inv_Table, Active, StartDate)
+VALUES (9002, 9001, 9001, N'测试成品帐', 2, N'Ac_Pro_9001', N'Inv_Pro_9001', 1, '2026-01-01');
+GO
+SET IDENTITY_INSERT Bu_Ac OFF;
+GO
+Select * Into Ac_Pro_9001 From Ac_SO_9001 Where 1=0
+GO
+SET IDENTITY_INSERT Account_Sheet ON;
+GO
+INSERT INTO Account_Sheet (SID, IO, Date, Entity, Entity_Name, Title, RNo, Ac_Book_ID, Bu_ID, Audit, Delivery_ID) VALUES
+ (9001, -1, DATEADD(day, -60, GETDATE()), 9001, N'测试主机厂一厂', 657, N'FH9001', 9002, 9001, 0, 9001),
+ (9002, -1, DATEADD(month, -1, GETDATE()), 9001, N'测试主机厂一厂', 657, N'FH9002', 9002, 9001, 0, 9002);
+GO
+SET IDENTITY_INSERT Account_Sheet OFF;
+GO
+INSERT INTO Ac_Pro_9001 (Ac_ID, Ac_Date, Ac_IO, Ac_Title_ID, Ac_Entity, Ac_Entity_Name, Ac_RecordNo, Ac_Unit, Ac_Quantity, Item_ID, IV_ID, Delivery_ID, SID, Product_ID, PS_ID, Bu_ID, Status_ID) VALUES
+ (1, DATEADD(day, -60, GETDATE()), -1, 657, 9001, N'测试主机厂一厂', N'FH9001', N'PCS', 200, 9001, 9001, 9001, 9001, 9001, 9001, 9001, 101),
+ (2, DATEADD(day, -60, GETDATE()), -1, 657, 9001, N'测试主机厂一厂', N'FH9001', N'PCS', 100, 9002, 9002, 9001, 9001, 9002, 9002, 9001, 101),
+ (3, DATEADD(month, -1, GETDATE()), -1, 657, 9001, N'测试主机厂一厂', N'FH9002', N'PCS', 100, 9001, 9001, 9002, 9002, 9001, 9001, 9001, 101),
+ (4, DATEADD(month, -1, GETDATE()), -1, 657, 9001, N'测试主机厂一厂', N'FH9002', N'PCS', 50, 9002, 9002, 9002, 9002, 9002, 9002, 9001, 101);
+GO
+INSERT INTO Account_Delivery_Sheet (Delivery_ID, CF_ID, Ac_Book_ID, Ac_Title_ID, SID, Done, Arrive_Date, Arrive_Inventory_Type, Arrive_AW_ID, Arrive_Ac_Book_ID, Arrive_SID) VALUES
+ (9001, 9001, 9002, 657, 9001, 1, DATEADD(day, -57, GETDATE()), 1, 9001, 9001, 1),
+ (9002, 9001, 9002, 657, 9002, 0, NULL, NULL, NULL, NULL, NULL);
 GO
 
 -- The warehouse's sheets: the first delivery received (801), three take-outs by the plant (802) and a spare-part
