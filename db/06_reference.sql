@@ -1,4 +1,4 @@
--- Rows the code names by number: the sale-office titles, the lot statuses and the base currency.
+-- Rows the code names by number: the sale-office titles, the lot statuses, the base currency and the invoice states.
 
 -- The sale-office titles frmSO offers (Ac_IO 1 in, -1 out; Entity: 1 a customer facility, 2 a delivery). Every goods
 -- title but 801 names the facility: frmSOSheet shows 选择 only for Entity 1/2 (IniEntity), 新增多行 of 800/804/809
@@ -33,4 +33,8 @@ GO
 INSERT INTO Currency (CID, Currency) VALUES (1, N'人民币');
 GO
 SET IDENTITY_INSERT Currency OFF;
+GO
+
+-- The invoice states a sale's S_Invoice takes (t_sale_value.Update_Real_Invoiced_Status), which the invoice lists name.
+INSERT INTO Invoice_Status (IS_ID, Is_status) VALUES (0, N'未开票'), (1, N'部分开票'), (2, N'已开票'), (3, N'过量开票');
 GO

@@ -710,10 +710,6 @@ Public Class SaleOfficeSettleTests
         ' The sales' title, by whose name (科目) the rule tells a sale from a customer return.
         DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO) Select " & CInt(Ac_Title_SV.主营业务收入) & ", N'主营业务收入', 1" &
                            " Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & CInt(Ac_Title_SV.主营业务收入) & "); SET IDENTITY_INSERT Ac_Title OFF")
-        ' The invoicing states the open-sales list shows as 开票 (Sale_Value.S_Qty_Invoice).
-        For Each R As Object() In New Object()() {New Object() {0, "未开票"}, New Object() {1, "部分开票"}, New Object() {2, "已开票"}, New Object() {3, "过量开票"}}
-            DC.ExecuteNonQuery("Insert Into Invoice_Status (IS_ID, Is_status) Select " & R(0) & ", N'" & R(1) & "' Where Not Exists (Select 1 From Invoice_Status Where IS_ID=" & R(0) & ")")
-        Next
         Dim Over As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-3))
         Dim Open_SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
         t_sale_value.Check_Sale_Value(New List(Of Long) From {Over.IDValue, Open_SV.IDValue})

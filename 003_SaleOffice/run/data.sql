@@ -287,7 +287,7 @@ GO
 Alter Table Account_Sheet_9001 Add [MPIWC_ID] [bigint] NULL
 GO
 
--- The sale-office titles, lot statuses and base currency are in db/06_reference.sql.
+-- The sale-office titles, lot statuses, base currency and invoice states are in db/06_reference.sql.
 
 -- The SO book's stock table holds the product and version of each lot (Ac_Book.DB_Get_Inv_Good reads them).
 Alter Table Inv_SO_9001 Add [Product_ID] [int] NULL
@@ -471,10 +471,4 @@ BEGIN
 	WHERE NOT EXISTS (SELECT 1 FROM [Inv_SO_9001] AS J WHERE J.LotID = deleted.LotID AND J.PS_ID = deleted.PS_ID) GROUP BY LotID, PS_ID;
 	DELETE FROM [Inv_SO_9001] WHERE Inv_Qty = 0
 END
-GO
-
--- The invoice states a sale's S_Invoice takes (t_sale_value.Update_Real_Invoiced_Status), which the invoice lists name.
-INSERT INTO Invoice_Status (IS_ID, Is_status)
-SELECT V.IS_ID, V.Is_status FROM (VALUES (0, N'未开票'), (1, N'部分开票'), (2, N'已开票'), (3, N'过量开票')) AS V (IS_ID, Is_status)
-WHERE NOT EXISTS (SELECT 1 FROM Invoice_Status AS S WHERE S.IS_ID = V.IS_ID);
 GO
