@@ -47,7 +47,7 @@ Partial Public Class SaleReport2018_AW
         For I = 5 To f.Cols.Count - 1
             Dim ColName As String = f(2, I)
             If ColName.Contains("金额") Or ColName.Contains("款") Or ColName.Contains("票") Then
-                iRMB_Row(I) = ActRow(I) * ShowCurrency.f_RMB_Rate
+                If IsNumeric(ActRow(I)) Then iRMB_Row(I) = ActRow(I) * ShowCurrency.f_RMB_Rate
             End If
         Next
 

@@ -479,7 +479,7 @@ Partial Public Class SaleReport2018_AW
         Merge_Data(fgCF)
         Format_Data(fgCF)
         Format_Data_Main(fgCF)
-        fgCF.Visible = False
+        fgCF.Visible = True
     End Sub
     Public Sub Show_Sale_Report_UpdateMoneyExchange()
         Add_Or_Update_MoneyExchange_Row(fgCF)
