@@ -12,11 +12,20 @@ GO
 SET IDENTITY_INSERT Company OFF;
 GO
 
+-- The unit belongs to the company's division (CC), which a customer invoice names as its 开票方事业部.
+SET IDENTITY_INSERT CC ON;
+GO
+INSERT INTO CC (CC_ID, CC_Name, Company_ID, CC_Enabled) VALUES (9001, N'驻外办事业部', 9001, 1);
+GO
+SET IDENTITY_INSERT CC OFF;
+GO
 SET IDENTITY_INSERT Bu ON;
 GO
-INSERT INTO Bu (Bu_ID, Bu_Name, Company_ID, Enabled, IO) VALUES (9001, N'驻外办车间', 9001, 1, -1);
+INSERT INTO Bu (Bu_ID, Bu_Name, Company_ID, CC_ID, Enabled, IO) VALUES (9001, N'驻外办车间', 9001, 9001, 1, -1);
 GO
 SET IDENTITY_INSERT Bu OFF;
+GO
+INSERT INTO CB (BU_ID, CC_ID) VALUES (9001, 9001);
 GO
 
 SET IDENTITY_INSERT Department ON;
@@ -410,17 +419,18 @@ INSERT INTO Account_Delivery_Sheet (Delivery_ID, CF_ID, Ac_Book_ID, Ac_Title_ID,
  (9002, 9001, 9002, 657, 9002, 0, NULL, NULL, NULL, NULL, NULL);
 GO
 
--- The warehouse's sheets: the first delivery received (801), three take-outs by the plant (802) and a spare-part
+-- The warehouse's sheets (WID: the warehouse, as the sheet form writes it and Ac_Sheet reads it back when a sheet is
+-- modified): the first delivery received (801), three take-outs by the plant (802) and a spare-part
 -- issue (811), and a zero-kilometre return (820, held as not good).
 SET IDENTITY_INSERT Account_Sheet_9001 ON;
 GO
-INSERT INTO Account_Sheet_9001 (SID, IO, Date, Entity, Entity_Name, Title, RNo, Warehouse, Doer, Recorder, Remark, Ac_Book_ID, Bu_ID, Audit, Delivery_ID, Deleted, IsRed, Y, M, D) VALUES
- (1, 1, DATEADD(day, -57, GETDATE()), 9001, N'WL9001', 801, N'RK9001', 9001, 9001, 9001, N'', 9001, 9001, 0, 9001, 0, 0, YEAR(DATEADD(day, -57, GETDATE())), MONTH(DATEADD(day, -57, GETDATE())), DAY(DATEADD(day, -57, GETDATE()))),
- (2, -1, DATEADD(day, -40, GETDATE()), 9001, N'测试主机厂一厂', 802, N'CK9001', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -40, GETDATE())), MONTH(DATEADD(day, -40, GETDATE())), DAY(DATEADD(day, -40, GETDATE()))),
- (3, -1, DATEADD(day, -30, GETDATE()), 9001, N'测试主机厂一厂', 802, N'CK9002', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -30, GETDATE())), MONTH(DATEADD(day, -30, GETDATE())), DAY(DATEADD(day, -30, GETDATE()))),
- (4, -1, DATEADD(day, -20, GETDATE()), 9001, N'测试主机厂一厂', 802, N'CK9003', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -20, GETDATE())), MONTH(DATEADD(day, -20, GETDATE())), DAY(DATEADD(day, -20, GETDATE()))),
- (5, -1, DATEADD(day, -10, GETDATE()), 9001, N'测试主机厂一厂', 811, N'BP9001', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -10, GETDATE())), MONTH(DATEADD(day, -10, GETDATE())), DAY(DATEADD(day, -10, GETDATE()))),
- (6, 1, DATEADD(day, -5, GETDATE()), 9001, N'测试主机厂一厂', 820, N'TH9001', 9001, 9001, 9001, N'装车前发现刮片变形', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -5, GETDATE())), MONTH(DATEADD(day, -5, GETDATE())), DAY(DATEADD(day, -5, GETDATE())));
+INSERT INTO Account_Sheet_9001 (SID, IO, Date, Entity, Entity_Name, Title, RNo, Warehouse, Doer, Recorder, Remark, Ac_Book_ID, Bu_ID, Audit, Delivery_ID, Deleted, IsRed, Y, M, D, WID) VALUES
+ (1, 1, DATEADD(day, -57, GETDATE()), 9001, N'WL9001', 801, N'RK9001', 9001, 9001, 9001, N'', 9001, 9001, 0, 9001, 0, 0, YEAR(DATEADD(day, -57, GETDATE())), MONTH(DATEADD(day, -57, GETDATE())), DAY(DATEADD(day, -57, GETDATE())), 9001),
+ (2, -1, DATEADD(day, -40, GETDATE()), 9001, N'测试主机厂一厂', 802, N'CK9001', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -40, GETDATE())), MONTH(DATEADD(day, -40, GETDATE())), DAY(DATEADD(day, -40, GETDATE())), 9001),
+ (3, -1, DATEADD(day, -30, GETDATE()), 9001, N'测试主机厂一厂', 802, N'CK9002', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -30, GETDATE())), MONTH(DATEADD(day, -30, GETDATE())), DAY(DATEADD(day, -30, GETDATE())), 9001),
+ (4, -1, DATEADD(day, -20, GETDATE()), 9001, N'测试主机厂一厂', 802, N'CK9003', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -20, GETDATE())), MONTH(DATEADD(day, -20, GETDATE())), DAY(DATEADD(day, -20, GETDATE())), 9001),
+ (5, -1, DATEADD(day, -10, GETDATE()), 9001, N'测试主机厂一厂', 811, N'BP9001', 9001, 9001, 9001, N'', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -10, GETDATE())), MONTH(DATEADD(day, -10, GETDATE())), DAY(DATEADD(day, -10, GETDATE())), 9001),
+ (6, 1, DATEADD(day, -5, GETDATE()), 9001, N'测试主机厂一厂', 820, N'TH9001', 9001, 9001, 9001, N'装车前发现刮片变形', 9001, 9001, 0, NULL, 0, 0, YEAR(DATEADD(day, -5, GETDATE())), MONTH(DATEADD(day, -5, GETDATE())), DAY(DATEADD(day, -5, GETDATE())), 9001);
 GO
 SET IDENTITY_INSERT Account_Sheet_9001 OFF;
 GO
@@ -471,4 +481,38 @@ BEGIN
 	WHERE NOT EXISTS (SELECT 1 FROM [Inv_SO_9001] AS J WHERE J.LotID = deleted.LotID AND J.PS_ID = deleted.PS_ID) GROUP BY LotID, PS_ID;
 	DELETE FROM [Inv_SO_9001] WHERE Inv_Qty = 0
 END
+GO
+
+-- The sales the plant's take-outs and its return make (Sale_Value, as t_sale_value.op_Sale_AW_sub writes them: 802 under
+-- 2303, 811 under 2306, the zero-kilometre return 820 under 2350 going back, at the contract prices of Cu_Pr), which the settlement tab, the invoice window and the sale report read;
+-- the two older ones reconciled with the customer (Checked), so that an invoice can take them.
+SET IDENTITY_INSERT Sale_Value ON;
+GO
+INSERT INTO Sale_Value (SV_ID, S_Date, CF_ID, CF_Name, Customer_ID, Company_ID, Bu_ID, Ac_Book_ID, Ac_ID, SID, Ac_Title_ID, Ac_IO, Program_ID, Product_ID, PS_ID, Item_ID, IV_ID,
+    S_Qty, S_Price, S_PricePlusTax, S_TaxRate, S_Value, S_ValueTax, S_ValuePlusTax, Currency, S_Invoice, S_Qty_Invoice, S_Real_Invoiced_Qty, Payed, Checked,
+    Sub_Entity_ID, Sub_Entity_Name, SV_LotID, SV_LotTable, Account_Sheet_Table, opDate)
+SELECT V.SV_ID, Ac.Ac_Date, 9001, N'测试主机厂一厂', 9001, 9001, 9001, 9001, Ac.Ac_ID, Ac.SID, V.Title, V.IO, 9001, Ac.Product_ID, Ac.PS_ID, Ac.Item_ID, Ac.IV_ID,
+    Ac.Ac_Quantity, V.Price, V.PlusTax, 0.13, Ac.Ac_Quantity * V.Price, Ac.Ac_Quantity * (V.PlusTax - V.Price), Ac.Ac_Quantity * V.PlusTax, 1, 0, 0, 0, 0, V.Checked,
+    Ac.Sub_Entity_ID, Ac.Sub_Entity_Name, Ac.LotID, N'Lot_9001', N'Account_Sheet_9001', Ac.Ac_Date
+FROM (VALUES (9001, 3, 2303, 1, 48.6726, 55, 1), (9002, 4, 2303, 1, 40.7080, 46, 1), (9003, 5, 2303, 1, 48.6726, 55, 0), (9004, 6, 2306, 1, 53.0973, 60, 0),
+    (9005, 7, 2350, -1, 48.6726, 55, 0)) AS V (SV_ID, Ac_ID, Title, IO, Price, PlusTax, Checked)
+INNER JOIN Ac_SO_9001 AS Ac ON Ac.Ac_ID = V.Ac_ID;
+GO
+SET IDENTITY_INSERT Sale_Value OFF;
+GO
+UPDATE Ac_SO_9001 SET SV_ID = Sale_Value.SV_ID FROM Sale_Value WHERE Sale_Value.Ac_Book_ID = 9001 AND Sale_Value.Ac_ID = Ac_SO_9001.Ac_ID;
+GO
+
+-- The person's permits (FM_Permit, scope 1: everywhere) for the functions frmSO checks before the settlement, invoice and
+-- report jobs (t_FM_Fun.en_Fun: 月报表 1, 查看销售价格 3, FUN_Prod_Check 4, SO_Invoice_View 5, SO_Invoice_Query_Auto 6,
+-- SO_Invoice_Mark_AsKT 7); the functions are named in FM_Fun when no other data has named them.
+SET IDENTITY_INSERT FM_Fun ON;
+GO
+INSERT INTO FM_Fun (Fun_ID, Fun_Name)
+SELECT V.Fun_ID, V.Fun_Name FROM (VALUES (1, N'月报表'), (3, N'查看销售价格'), (4, N'产品核对'), (5, N'查看发票'), (6, N'发票管理'), (7, N'发票标记')) AS V (Fun_ID, Fun_Name)
+WHERE NOT EXISTS (SELECT 1 FROM FM_Fun AS F WHERE F.Fun_ID = V.Fun_ID);
+GO
+SET IDENTITY_INSERT FM_Fun OFF;
+GO
+INSERT INTO FM_Permit (HR_ID, Fun_ID, FA_Scope_ID, Enabled, Permit) VALUES (9001, 1, 1, 1, 1), (9001, 3, 1, 1, 1), (9001, 4, 1, 1, 1), (9001, 5, 1, 1, 1), (9001, 6, 1, 1, 1), (9001, 7, 1, 1, 1);
 GO
