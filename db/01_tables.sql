@@ -126,6 +126,12 @@ CREATE TABLE [dbo].[Account_Pallet](
 	[Pallet_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Bu_ID] [int] NULL,
 	[Status_ID] [int] NULL,
+	[Delivery_ID] [bigint] NULL,
+	[PS_ID] [int] NULL,
+	[Product_ID] [int] NULL,
+	[Pallet_SerialNo] [nvarchar](100) NULL,
+	[Pallet_Delivery_SerialNo] [int] NULL,
+	[Pallet_Quantity] [decimal](19, 4) NULL,
 	CONSTRAINT [PK_Account_Pallet] PRIMARY KEY CLUSTERED ([Pallet_ID] ASC)
 ) ON [PRIMARY]
 GO

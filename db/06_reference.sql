@@ -38,3 +38,14 @@ GO
 -- The invoice states a sale's S_Invoice takes (t_sale_value.Update_Real_Invoiced_Status), which the invoice lists name.
 INSERT INTO Invoice_Status (IS_ID, Is_status) VALUES (0, N'未开票'), (1, N'部分开票'), (2, N'已开票'), (3, N'过量开票');
 GO
+
+-- The parts-book titles a put-away books its incoming entry under (t_DS_Item_Income.In_Title, by how the goods came in:
+-- 1 bought from a supplier, 4 returned to the warehouse, 5 made inside the group, 13 any other); the put-away's result
+-- screen (frmShowToWarehouseResult, Ac_Book.Get_Box_Send_In) lists the booked boxes joined with Ac_Title.
+SET IDENTITY_INSERT Ac_Title ON;
+GO
+INSERT INTO Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Real_IO) VALUES
+ (1, N'采购零部件入库', 1, 1), (4, N'供应仓库退回', 1, 1), (5, N'加工直入', 1, 1), (13, N'其他入', 1, 1);
+GO
+SET IDENTITY_INSERT Ac_Title OFF;
+GO

@@ -5,12 +5,14 @@
 ''' the external (sale office) warehouses (bu_Ac.Ac_Type=4 joined to AWarehouse), 5 = the sale book
 ''' of a Bu (GetiBookSale asks for Get_Active_Book(5)). Several names are kept for one kind where
 ''' the code of one part calls a kind by another name (SO, OS and 在外仓库帐 are the same book; the
-''' sale-office program's WExe_SO names it 进销存管理 and 销售管理).
+''' sale-office program's WExe_SO names it 进销存管理 and 销售管理; the logistics put-away result screen
+''' reads back as 原材料与成品 the parts book that t_DS_Item_Income's put-away books into).
 ''' Kinds no literal shows get numbers of their own from 6 up.
 ''' </summary>
 Public Enum Ac_Book_Type
     None = 0
     零部件帐 = 1
+    原材料与成品 = 1
     成品帐 = 2
     Product = 2
     成品库 = 2
@@ -32,7 +34,6 @@ Public Enum Ac_Book_Type
     业务出库帐 = 13
     销售部业务帐 = 14
     出货确认单 = 15
-    原材料与成品 = 18
     主帐 = 19
     General_Book_Of_Account = 20
     ZhangWuBook = 21

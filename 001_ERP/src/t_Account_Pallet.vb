@@ -1,5 +1,7 @@
 ''' <summary>Table: Account_Pallet (t_Account_Pallet)
-''' A pallet of a business unit, with its status.
+''' A pallet of a business unit, with its status, and the delivery it goes out in: the product and
+''' version it holds, its pallet number, its number within the delivery and its quantity (frmLogis_Main
+''' lists a delivery's pallets by a Query joining PS_Version, Product and Bu on these columns).
 ''' </summary>
 Public Class t_Account_Pallet
     Inherits BaseTable
@@ -11,8 +13,8 @@ Public Class t_Account_Pallet
     ''' <summary>
     ''' Same names and order as mCols, but in their original case.
     ''' </summary>
-    Public Const cl_Field As String = "Pallet_ID,Bu_ID,Status_ID"
-    Public Const cl_Field_C As String = "Pallet_ID,Bu_ID,Status_ID"
+    Public Const cl_Field As String = "Pallet_ID,Bu_ID,Status_ID,Delivery_ID,PS_ID,Product_ID,Pallet_SerialNo,Pallet_Delivery_SerialNo,Pallet_Quantity"
+    Public Const cl_Field_C As String = "Pallet_ID,Bu_ID,Status_ID,Delivery_ID,PS_ID,Product_ID,Pallet_SerialNo,Pallet_Delivery_SerialNo,Pallet_Quantity"
     Public Const cl_Sum As String = ""
     Public Const cl_Sum_C As String = ""
     Public Const cl_Dot2 As String = ""
@@ -30,7 +32,7 @@ Public Class t_Account_Pallet
     ''' <summary>
     ''' Lower-case column names in the order of en_Account_Pallet; GetColName indexes this list by the enum.
     ''' </summary>
-    Private Shared ReadOnly mCols As New List(Of String)(New String() {"pallet_id", "bu_id", "status_id"})
+    Private Shared ReadOnly mCols As New List(Of String)(New String() {"pallet_id", "bu_id", "status_id", "delivery_id", "ps_id", "product_id", "pallet_serialno", "pallet_delivery_serialno", "pallet_quantity"})
 
 #Region "固定代码"
     Public Overrides ReadOnly Property s_FDot2 As String
@@ -184,6 +186,12 @@ Public Class t_Account_Pallet
         e_Pallet_ID = 0
         e_Bu_ID
         e_Status_ID
+        e_Delivery_ID
+        e_PS_ID
+        e_Product_ID
+        e_Pallet_SerialNo
+        e_Pallet_Delivery_SerialNo
+        e_Pallet_Quantity
     End Enum
 #End Region
 End Class

@@ -1454,7 +1454,7 @@ Public Partial Class t_DS_Item_Income
     Private Shared Function In_Title(Case_ As t_DS_Item_Income_Case.enWSS_Case, Inner_Bu As Boolean) As Integer
         If Inner_Bu Then Return 5
         If Cases_Return.Contains(Case_) Then Return 4
-        If Cases_Supplier.Contains(Case_) OrElse Case_ = t_DS_Item_Income_Case.enWSS_Case.Outer OrElse Case_ = t_DS_Item_Income_Case.enWSS_Case.转厂 Then Return 1
+        If Cases_Supplier.Contains(Case_) OrElse Case_ = t_DS_Item_Income_Case.enWSS_Case.转厂 Then Return 1
         If Cases_Inner.Contains(Case_) Then Return 5
         Return 13
     End Function
@@ -1726,8 +1726,10 @@ Public Partial Class t_DS_Item_Income
         "From DS_Item_Income_Item As DI Inner Join DS_Item_Income As D On D.DII_ID=DI.DII_ID " &
         "Left Join Item On Item.Item_ID=DI.Item_ID Left Join Item_Version On Item_Version.IV_ID=DI.IV_ID"
 
+    ''' <summary>Goods from a supplier; 外部物品进货到库 too, which frmExe_Logistics lists under its supplier filter.</summary>
     Private Shared ReadOnly Cases_Supplier() As t_DS_Item_Income_Case.enWSS_Case = {
-        t_DS_Item_Income_Case.enWSS_Case.Supplier, t_DS_Item_Income_Case.enWSS_Case.供应商直接送货到车间配件站,
+        t_DS_Item_Income_Case.enWSS_Case.Supplier, t_DS_Item_Income_Case.enWSS_Case.外部物品进货到库,
+        t_DS_Item_Income_Case.enWSS_Case.供应商直接送货到车间配件站,
         t_DS_Item_Income_Case.enWSS_Case.供应商未发货至接货处, t_DS_Item_Income_Case.enWSS_Case.维修配件自行采购入库,
         t_DS_Item_Income_Case.enWSS_Case.采购_非订单物料_}
     Private Shared ReadOnly Cases_Inner() As t_DS_Item_Income_Case.enWSS_Case = {
