@@ -55,12 +55,13 @@ IF NOT EXISTS (SELECT 1 FROM Account_Delivery WHERE TrackNo = N'DEMO-TRACK-1')
     INSERT INTO Account_Delivery (TrackNo, Delivery_Date, Company_ID, Bu_ID, Dc_No, CF_Address, Driver, Mass, Abroad, Done, Part_Done, Sender_Remark)
     VALUES (N'DEMO-TRACK-1', GETDATE(), 1, 1, N'DC-001', N'客户工厂地址', N'司机', 1, 0, 0, 0, N'示例发货')
 GO
--- A pallet of Bu 1's product PN-DEMO-1 (version A) on that delivery (its 包装/托盘清单 lists it).
+-- A pallet of Bu 1's product PN-DEMO-1 (version A, its parts list named PS_<Product_ID>_A as Product names it) on that
+-- delivery (its 包装/托盘清单 lists it).
 IF NOT EXISTS (SELECT 1 FROM Product WHERE Product_PartNo = N'PN-DEMO-1')
     INSERT INTO Product (Product_Chinese_Name, Product_PartNo, Abb, Bu_ID) VALUES (N'示例产品', N'PN-DEMO-1', N'示例通称', 1)
 GO
 IF NOT EXISTS (SELECT 1 FROM PS_Version V INNER JOIN Product P ON P.Product_ID = V.Product_ID WHERE P.Product_PartNo = N'PN-DEMO-1')
-    INSERT INTO PS_Version (Product_ID, PS_Version, Active) SELECT Product_ID, N'A', 1 FROM Product WHERE Product_PartNo = N'PN-DEMO-1'
+    INSERT INTO PS_Version (Product_ID, PS_Version, PS_Table, Active) SELECT Product_ID, N'A', N'PS_' + CONVERT(nvarchar(20), Product_ID) + N'_A', 1 FROM Product WHERE Product_PartNo = N'PN-DEMO-1'
 GO
 IF NOT EXISTS (SELECT 1 FROM Account_Pallet WHERE Pallet_SerialNo = N'TP-DEMO-1')
     INSERT INTO Account_Pallet (Bu_ID, Delivery_ID, PS_ID, Product_ID, Pallet_SerialNo, Pallet_Delivery_SerialNo, Pallet_Quantity)
