@@ -11,23 +11,11 @@ Imports Xunit
 ''' </summary>
 Public Class ErpCoreTests
 
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid.ToString("N").Substring(0, 8)
-    End Function
-
     ''' <summary>A company with every column the Company constructor reads, and one unit of it.</summary>
     Private Shared Function NewCompany(ByVal Name As String, ByRef Bu_ID As Integer) As Integer
-        Dim C As Integer = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
-                                          New Object() {Name, "Co " & Name, "B" & Name, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim C As Integer = AddCompany("", Name)
         Bu_ID = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & Name, C, True}, "Bu_ID"))
         Return C
-    End Function
-
-    ''' <summary>Loads the group as modSaleOffice.main does and makes company C the current one.</summary>
-    Private Shared Function LoadGroup(ByVal C As Integer) As Company
-        ERP_RALDATEC.RALDATECGroup = New Group(True)
-        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(C))
-        Return ERP_RALDATEC.RALDATEC
     End Function
 
     <Fact>

@@ -17,10 +17,6 @@ Imports Xunit
 ''' </summary>
 Public Class FileLibraryTests
 
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid.ToString("N").Substring(0, 8)
-    End Function
-
     ''' <summary>The path of db/05_filelib.sql, found from this source file's own place in the tree.</summary>
     Private Shared Function LibScript(<CallerFilePath> Optional Here As String = "") As String
         Return Path.Combine(Path.GetDirectoryName(Here), "..", "db", "05_filelib.sql")
@@ -42,10 +38,6 @@ Public Class FileLibraryTests
             Next
         End Using
         Return Db
-    End Function
-
-    Private Shared Function NewHR(Name As String) As Integer
-        Return CInt(DC.Insert("HR", "HR_Name", New Object() {Name}, "HR_ID"))
     End Function
 
     ''' <summary>The signed-in person, as the programs set ERP_RALDATEC.theRole, on this machine's address.</summary>
@@ -454,10 +446,6 @@ Public Class FileLibraryTests
             W.Write(New Byte(63) {})
             Return M.ToArray
         End Using
-    End Function
-
-    Private Shared Function Find(Of T As Control)(F As Control, Name As String) As T
-        Return CType(F.Controls.Find(Name, True)(0), T)
     End Function
 
     ''' <summary>

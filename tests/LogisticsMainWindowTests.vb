@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports DataControl
 Imports ERP
@@ -19,7 +18,7 @@ Public Class LogisticsMainWindowTests
         Dim OnWay As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.waitIncomeN, False)
 
         Using F As New frmLogisIncomeManage(B, t_DS_Item_Income.Logis_Role.Logistics)
-            Raise(F, "rcbRole_SelectedIndexChanged", Member(F, "rbRoleIQC"), EventArgs.Empty)
+            Run(F, "rcbRole_SelectedIndexChanged", Member(F, "rbRoleIQC"), EventArgs.Empty)
             Dim Shown As List(Of Long) = IDs_In(Member(F, "fgII"))
             Assert.Contains(ToCheck.IDValue, Shown)
             Assert.DoesNotContain(OnWay.IDValue, Shown)

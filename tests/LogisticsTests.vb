@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports DataControl
 Imports ERP
@@ -12,10 +11,6 @@ Imports Xunit
 ''' way Module1.Main sets it.
 ''' </summary>
 Public Class LogisticsTests
-
-    Friend Shared Function NewName() As String
-        Return "测试" & Guid.NewGuid.ToString("N").Substring(0, 10)
-    End Function
 
     ''' <summary>A company with one business unit, and a signed-in user of it (theRole).</summary>
     Friend Shared Function NewSession() As Bu
@@ -59,17 +54,7 @@ Public Class LogisticsTests
         Return D
     End Function
 
-    Friend Shared Function Member(ByVal O As Object, ByVal Name As String) As Object
-        Dim P As PropertyInfo = O.GetType().GetProperty(Name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
-        If P IsNot Nothing Then Return P.GetValue(O)
-        Return O.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(O)
-    End Function
-
     ''' <summary>Runs the form's event handler Name as its control would.</summary>
-    Friend Shared Sub Raise(ByVal O As Object, ByVal Name As String, ByVal Sender As Object, ByVal E As EventArgs)
-        O.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(O, New Object() {Sender, E})
-    End Sub
-
     Friend Shared Function IDs_In(ByVal Grid As Object) As List(Of Long)
         Dim L As New List(Of Long)
         Dim dt As DataTable = TryCast(CType(Grid, C1.Win.C1FlexGrid.C1FlexGrid).DataSource, DataTable)
@@ -93,8 +78,8 @@ Public Class LogisticsTests
         Using F As New frmScanManifest
             Dim Scan As TextBox = Member(F, "txtScan")
             Scan.Text = RaldatecBarcode.Code_DII(D2)
-            Raise(F, "txtScan_KeyPress", Scan, New KeyPressEventArgs(ControlChars.Cr))
-            Raise(F, "btnAccept_Click", Member(F, "btnAccept"), EventArgs.Empty)
+            Run(F, "txtScan_KeyPress", Scan, New KeyPressEventArgs(ControlChars.Cr))
+            Run(F, "btnAccept_Click", Member(F, "btnAccept"), EventArgs.Empty)
             Assert.Equal(DialogResult.OK, F.DialogResult)
         End Using
 
@@ -119,7 +104,7 @@ Public Class LogisticsTests
             CType(Member(F, "txtLotNo"), TextBox).Text = Lot
             CType(Member(F, "txtQty"), TextBox).Text = "10"
             CType(Member(F, "txtPackageQty"), TextBox).Text = "4"
-            Raise(F, "btnOk_Click", Member(F, "btnOk"), EventArgs.Empty)
+            Run(F, "btnOk_Click", Member(F, "btnOk"), EventArgs.Empty)
             Assert.Equal(DialogResult.OK, F.DialogResult)
         End Using
 

@@ -9,13 +9,6 @@ Imports Xunit
 ''' </summary>
 Public Class OrgLoginTests
 
-    Private Shared Function NewName() As String
-        Return "测试" & Guid.NewGuid.ToString("N").Substring(0, 10)
-    End Function
-    Private Shared Function NewHR(ByVal Name As String) As Integer
-        Return CInt(DC.Insert("HR", "HR_Name", New Object() {Name}, "HR_ID"))
-    End Function
-
     <Fact>
     Public Sub Stored_passwords_decrypt_to_what_was_encrypted()
         Dim D As New Simple3Des

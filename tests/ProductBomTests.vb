@@ -11,7 +11,7 @@ Imports Xunit
 Public Class ProductBomTests
 
     Private Shared Function NewName(ByVal Prefix As String) As String
-        Return Prefix & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Return Prefix & Tag()
     End Function
 
     Private Shared Function NewProgram() As Program

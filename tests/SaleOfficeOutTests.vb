@@ -17,22 +17,10 @@ Public Class SaleOfficeOutTests
 
     ''' <summary>What one test made.</summary>
     Private Class Site
-        Public T As String
-        Public C As Integer
-        Public B As Bu
-        Public Book As Ac_Book
-        Public Wa As WareHouse
-        Public AW As t_Awarehouse
-        Public CF_ID As Integer
+        Inherits SaleSite
         Public CF_Name As String
         Public Program_ID As Long
-        Public PS_ID As Integer
-        Public Product_ID As Integer
     End Class
-
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid.ToString("N").Substring(0, 8)
-    End Function
 
     ''' <summary>The lot status of spare-part stock (成品备货), beside those of db/06_reference.sql.</summary>
     Private Shared Sub EnsureSparePartStatus()
@@ -51,45 +39,21 @@ Public Class SaleOfficeOutTests
         EnsureSparePartStatus()
         Dim S As New Site With {.T = Tag()}
         Dim T As String = S.T
-        S.C = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
-                             New Object() {"外库出" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        S.C = AddCompany("外库出", T)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"外库" & T, S.C, True, -1}, "Bu_ID"))
-        Dim W_ID As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {S.C, "仓库" & T, 0}, "Warehouse_ID"))
-        Dim AW_ID As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W_ID, S.C, "外库" & T}, "AW_ID"))
-        DC.Update("Warehouse", "AW_ID", New Object() {AW_ID}, "Warehouse_ID", W_ID)
+        Dim W_ID As Integer
+        Dim AW_ID As Integer = AddOutsideWarehouse(S.C, "仓库" & T, "外库" & T, W_ID)
+        AddUnitTables(Bu_ID)
+        Dim Book_ID As Long = AddOutsideBook(S.C, Bu_ID, W_ID, T)
 
-        ' The unit's tables, as 003_SaleOffice/run/data.sql makes them for its unit.
-        DC.ExecuteNonQuery("CREATE TABLE [dbo].[Account_Sheet_" & Bu_ID & "] ([SID] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY, [IO] [int] NULL, [Date] [datetime] NULL, " &
-                           "[Entity] [int] NULL, [Entity_Name] [nvarchar](200) NULL, [Title] [int] NULL, [RNo] [nvarchar](50) NULL, [Warehouse] [int] NULL, [Doer] [int] NULL, " &
-                           "[Recorder] [int] NULL, [Quality] [int] NULL, [Remark] [ntext] NULL, [Account] [nvarchar](20) NULL, [WID] [int] NULL, [Ac_Book_ID] [int] NULL, " &
-                           "[Bu_ID] [int] NULL, [RID] [bigint] NULL, [Audit] [bit] NOT NULL DEFAULT 0, [OutItem_ID] [int] NULL, [OutIV_ID] [int] NULL, [OutBu_ID] [int] NULL, " &
-                           "[Out_Program_ID] [bigint] NULL, [OutFPT_ID] [bigint] NULL, [ASC_ID] [bigint] NULL, [Fi_Product_Type_ID] [int] NULL, [Fi_Product_Status_ID] [int] NULL, " &
-                           "[Y] [int] NULL, [M] [int] NULL, [D] [int] NULL, [Delivery_ID] bigint NULL, [Sub_Entity_ID] [int] NULL, [Sub_Entity_Name] [nvarchar](200) NULL, " &
-                           "[IsRed] [bit] NULL, [NeedToSpecifyProgram] [bit] NULL, [Deleted] [bit] NULL, [DeletedBy] [int] NULL, [DeletedByName] [nvarchar](200) NULL, " &
-                           "[Delete_Time] [datetime] NULL, [WM_ApplicationID] [int] NULL, [DSP_ID] [int] NULL, [MPIWC_ID] [bigint] NULL)")
-        DC.ExecuteNonQuery("CREATE TABLE [dbo].[Lot_" & Bu_ID & "] ([LotDate] [datetime] NULL, [IV_ID] [int] NULL, [LotNo] [nvarchar](50) NULL, [LotStatus_ID] [smallint] NULL DEFAULT 101, " &
-                           "[LotID] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotEndDate] [datetime] NULL, [LotQty] [decimal](18, 4) NULL, [LotBu_ID] [int] NULL, " &
-                           "[LotAc_Book_ID] [int] NULL, [LotSID] [bigint] NULL, [Source_ID] [bigint] NULL, [Des_ID] [bigint] NULL, [LotDescription] nvarchar(1000) NULL)")
-        Dim Ac As String = "Ac_SO_" & T, Inv As String = "Inv_SO_" & T
-        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
-        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotID] bigint NULL, [Product_ID] int NULL, [PS_ID] int NULL, " &
-                           "[Item_ID] int NULL, [IV_ID] int NULL, [Status_ID] int NULL, [AcLotNo] nvarchar(30) NULL, [Inv_Qty] decimal(24,4) NULL)")
-        Dim Book_ID As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
-                                        New Object() {Bu_ID, S.C, "外库帐" & T, CInt(Ac_Book_Type.在外仓库帐), Ac, Inv, True, #1/1/2026#}, "Ac_Book_ID")
-        DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book_ID, W_ID}, "")
-
-        Dim Cu As Integer = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name,Company_ID", New Object() {"客户" & T, "Cu " & T, S.C}, "Customer_ID"))
         S.CF_Name = "工厂" & T
-        S.CF_ID = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name,OutInvDays", New Object() {Cu, S.CF_Name, 30}, "CF_ID"))
-        DC.Insert("CF_AW", "CF_ID,AW_ID", New Object() {S.CF_ID, AW_ID}, "")
-        DC.Insert("Bu_Customer", "Customer_ID,Bu_ID,BigCustomer", New Object() {Cu, Bu_ID, 0}, "")
+        S.CF_ID = AddFacility(S.C, Bu_ID, AW_ID, T, 30)
 
         S.Program_ID = DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & T, Today, S.C, Bu_ID}, "Program_ID")
         S.Product_ID = NewProduct(S, "雨刮", S.PS_ID)
         DC.Insert("Cu_Pm", "CF_PM_NO,CF_ID,Program_ID", New Object() {1, S.CF_ID, S.Program_ID}, "Cu_PM_ID")
 
-        ERP_RALDATEC.RALDATECGroup = New Group(True)
-        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(S.C))
+        LoadGroup(S.C)
         ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "外库测试"}
         S.B = ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
         ERP_RALDATEC.theBu = S.B
@@ -124,91 +88,6 @@ Public Class SaleOfficeOutTests
 #End Region
 
 #Region " The user "
-
-    ''' <summary>
-    ''' Works the windows the program opens while a ShowDialog waits: each step waits for an open form
-    ''' it fits, then acts on it. Message boxes are read and closed; their texts are kept.
-    ''' </summary>
-    Private Class User
-        Implements IDisposable
-        Private ReadOnly Steps As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
-        Private WithEvents Tm As New Timer With {.Interval = 50}
-        Private ReadOnly Done As New HashSet(Of Form)
-        Private ReadOnly Seen As New HashSet(Of Form)
-        Public ReadOnly Messages As New List(Of String)
-        Public ReadOnly Errors As New List(Of Exception)
-
-        Public Sub New()
-            Tm.Start()
-        End Sub
-
-        ''' <summary>Next step: on the first open form of type F, run A.</summary>
-        Public Function Then_On(Of F As Form)(ByVal A As Action(Of F)) As User
-            Steps.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Function(x) TypeOf x Is F, Sub(x) A(CType(x, F))))
-            Return Me
-        End Function
-
-        Private ReadOnly Deadline As Date = Now.AddSeconds(60)
-
-        Private Sub Tm_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tm.Tick
-            If Now > Deadline Then
-                ' Nothing the test expects came: the open dialogs are cancelled so the test ends.
-                If Errors.Count = 0 Then Errors.Add(New TimeoutException("Still open: " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.GetType.Name))))
-                For Each Fo As Form In Application.OpenForms.Cast(Of Form).ToList
-                    If Fo.Modal Then Fo.DialogResult = DialogResult.Cancel
-                Next
-                Return
-            End If
-            For Each Fo As Form In Application.OpenForms.Cast(Of Form).ToList
-                If Not Fo.Visible OrElse Done.Contains(Fo) Then Continue For
-                If Fo.GetType.Name = "MessageBoxForm" Then
-                    Done.Add(Fo)
-                    Dim Fi = Fo.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                    Messages.Add(If(Fi Is Nothing, Fo.Text, CStr(Fi.GetValue(Fo))))
-                    Fo.DialogResult = DialogResult.OK
-                    Fo.Close()
-                    Return
-                End If
-                If Steps.Count > 0 AndAlso Steps(0).Key(Fo) Then
-                    ' A form is worked from the tick after the one that first saw it, once its Shown
-                    ' handlers have run.
-                    If Seen.Add(Fo) Then Return
-                    Done.Add(Fo)
-                    Dim A As Action(Of Form) = Steps(0).Value
-                    Steps.RemoveAt(0)
-                    ' Run from the form's message queue, not inside the tick, so that the timer keeps
-                    ' ticking in the dialogs the step opens.
-                    Dim Target As Form = Fo
-                    Fo.BeginInvoke(New MethodInvoker(
-                        Sub()
-                            Try
-                                A(Target)
-                            Catch ex As Exception
-                                Errors.Add(ex)
-                                Target.DialogResult = DialogResult.Cancel
-                            End Try
-                        End Sub))
-                    Return
-                End If
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Tm.Stop()
-            Tm.Dispose()
-        End Sub
-    End Class
-
-    Private Shared Function Find(Of T As Control)(ByVal F As Control, ByVal Name As String) As T
-        Return CType(F.Controls.Find(Name, True)(0), T)
-    End Function
-
-    ''' <summary>A member of a form the designer declares (Friend WithEvents), by name.</summary>
-    Private Shared Function Member(Of T)(ByVal F As Object, ByVal Name As String) As T
-        Dim P = F.GetType.GetProperty(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
-        If P IsNot Nothing Then Return CType(P.GetValue(F, Nothing), T)
-        Return CType(F.GetType.GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(F), T)
-    End Function
 
     ''' <summary>Picks in a pick list the row whose column Col holds V and confirms it.</summary>
     Private Shared Sub Pick(ByVal F As frmSelectAnything, ByVal Col As String, ByVal V As Object)
@@ -261,24 +140,6 @@ Public Class SaleOfficeOutTests
         If Remark IsNot Nothing Then fg(fg.Rows.Fixed, "备注") = Remark
     End Sub
 
-    ''' <summary>The main window as frmSOLogin.Start_Specific_Program opens it, shown.</summary>
-    Private Shared Function Open_Main(ByVal S As Site) As SaleOffice.frmSO
-        Dim F As New SaleOffice.frmSO(S.AW, ERP_RALDATEC.RALDATEC.GetWarehouse(S.AW.f_Warehouse_ID))
-        F.Show()
-        Application.DoEvents()
-        Return F
-    End Function
-
-    ''' <summary>Presses a ribbon button of the main window.</summary>
-    Private Shared Sub Press(ByVal F As SaleOffice.frmSO, ByVal Button As String)
-        Member(Of C1.Win.C1Ribbon.RibbonButton)(F, Button).PerformClick()
-    End Sub
-
-    ''' <summary>Runs a handler of the form by name, as the event it handles does.</summary>
-    Private Shared Sub Handler(ByVal F As Form, ByVal Name As String, ByVal ParamArray Args As Object())
-        F.GetType.GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(F, Args)
-    End Sub
-
     ''' <summary>
     ''' The combination 简单装配 (Title_Combine.简单装配, 17) with its two sheets: the parts out under 807
     ''' and the assembled product in under 808, the manufacturing titles the stock reports count as out
@@ -322,9 +183,9 @@ Public Class SaleOfficeOutTests
         Dim ST_ID As Long = DC.Insert("Sheet_Template", "CF_ID,Template_Name,Bu_ID,Company_ID,Deleted", New Object() {S.CF_ID, "模板" & S.T, S.B.ID, S.C, False}, "ST_ID")
         DC.Insert("Sheet_Template_Item", "ST_ID,No,PS_ID", New Object() {ST_ID, 1, S.PS_ID}, "STI_ID")
 
-        Using Main As SaleOffice.frmSO = Open_Main(S)
-            Using U As New User
-                U.Then_On(Of SaleOffice.frmSOSheet)(
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet)(
                     Sub(F)
                         Find(Of DateTimePicker)(F, "dtpDate").Value = #3/10/2026#
                         Find(Of Button)(F, "btnEntity").PerformClick()
@@ -333,8 +194,8 @@ Public Class SaleOfficeOutTests
                         fg(fg.Rows.Fixed, "数量") = 25D
                         Find(Of Button)(F, "btnFillNo").PerformClick()
                         Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "ST_ID", ST_ID))
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of frmSelectAnything)(Sub(F) Pick(F, "ST_ID", ST_ID))
                 Press(Main, "rb_Customer_Take_802")
                 Assert.Empty(U.Errors)
                 Assert.Empty(U.Messages)
@@ -363,9 +224,9 @@ Public Class SaleOfficeOutTests
         NewLot(S, S.PS_ID, "G", #3/1/2026#, 101, 50D)
         Dim Bak As Long = NewLot(S, S.PS_ID, "K", #3/2/2026#, 120, 8D)
 
-        Using Main As SaleOffice.frmSO = Open_Main(S)
-            Using U As New User
-                U.Then_On(Of SaleOffice.frmSOSheet)(
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet)(
                     Sub(F)
                         Find(Of Button)(F, "btnEntity").PerformClick()
                         Find(Of Button)(F, "btnAddRow").PerformClick()
@@ -373,8 +234,8 @@ Public Class SaleOfficeOutTests
                         Type_Row(F, 5D)
                         Find(Of TextBox)(F, "txtRecord").Text = "BP" & S.T
                         Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .Then_On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
                 Press(Main, "rb_Backup_811")
                 Assert.Empty(U.Errors)
                 Assert.Empty(U.Messages)
@@ -401,9 +262,9 @@ Public Class SaleOfficeOutTests
         Dim S As Site = NewSite()
         Dim L As Long = NewLot(S, S.PS_ID, "G", #3/1/2026#, 101, 50D)
 
-        Using Main As SaleOffice.frmSO = Open_Main(S)
-            Using U As New User
-                U.Then_On(Of SaleOffice.frmSOSheet)(
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet)(
                     Sub(F)
                         Find(Of Button)(F, "btnEntity").PerformClick()
                         Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
@@ -411,8 +272,8 @@ Public Class SaleOfficeOutTests
                         Type_Row(F, 12D)
                         Find(Of TextBox)(F, "txtRecord").Text = "AM" & S.T
                         Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .Then_On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
                 Press(Main, Button)
                 Assert.Empty(U.Errors)
                 Assert.Empty(U.Messages)
@@ -442,17 +303,17 @@ Public Class SaleOfficeOutTests
     Public Sub J13_J14_J15_customer_returns_come_in_on_a_new_lot_of_the_facility(ByVal Title As Integer, ByVal Button As String, ByVal Status As Integer)
         Dim S As Site = NewSite()
 
-        Using Main As SaleOffice.frmSO = Open_Main(S)
-            Using U As New User
-                U.Then_On(Of SaleOffice.frmSOSheet)(
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet)(
                     Sub(F)
                         Find(Of Button)(F, "btnEntity").PerformClick()
                         Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
                         Type_Row(F, 3D, "外壳开裂")
                         Find(Of TextBox)(F, "txtRecord").Text = "TH" & S.T
                         Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .Then_On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
                 Press(Main, Button)
                 Assert.Empty(U.Errors)
                 Assert.Empty(U.Messages)
@@ -486,9 +347,9 @@ Public Class SaleOfficeOutTests
         NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
         NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
 
-        Using Main As SaleOffice.frmSO = Open_Main(S)
-            Using U As New User
-                U.Then_On(Of SaleOffice.frmSOSheet)(
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet)(
                     Sub(F)
                         Find(Of Button)(F, "btnEntity").PerformClick()
                         Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
@@ -497,8 +358,8 @@ Public Class SaleOfficeOutTests
                         Find(Of TextBox)(F, "txtRecord").Text = "X" & S.T
                         Find(Of Button)(F, "btnOK").PerformClick()
                         Find(Of Button)(F, "btnCancel").PerformClick()
-                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .Then_On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
                 Press(Main, "rb_Customer_Take_802")
                 Assert.Empty(U.Errors)
                 Assert.Single(U.Messages)
@@ -518,15 +379,15 @@ Public Class SaleOfficeOutTests
     <Fact>
     Public Sub J10_a_new_pick_up_template_is_stored_with_its_products()
         Dim S As Site = NewSite()
-        Using Main As SaleOffice.frmSO = Open_Main(S)
-            Using U As New User
-                U.Then_On(Of SaleOffice.frmSheetTemplate)(
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSheetTemplate)(
                     Sub(F)
                         Find(Of ComboBox)(F, "cboCF").SelectedValue = S.CF_ID
                         Find(Of TextBox)(F, "txtTemplateName").Text = "模板" & S.T
                         Find(Of Button)(F, "btnAddPS").PerformClick()
                         Find(Of Button)(F, "btnOk").PerformClick()
-                    End Sub).Then_On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+                    End Sub).On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
                 Press(Main, "rbNewSheetTemplate")
                 Assert.Empty(U.Errors)
                 Assert.Empty(U.Messages)
@@ -552,12 +413,12 @@ Public Class SaleOfficeOutTests
         Dim S As Site = NewSite()
         Dim C_PS As Integer
         NewProduct(S, "电机", C_PS)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Press(Main, "rb_AssembleSetup")
             Application.DoEvents()
             Dim BOM As SaleOffice.frmProductBOM = Application.OpenForms.OfType(Of SaleOffice.frmProductBOM).Single
-            Using U As New User
-                U.Then_On(Of SaleOffice.frmProductBomEdit)(
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmProductBomEdit)(
                     Sub(F)
                         Find(Of Button)(F, "btnSelectBigProduct").PerformClick()
                         Find(Of Button)(F, "btnAddBom").PerformClick()
@@ -565,8 +426,8 @@ Public Class SaleOfficeOutTests
                         Tb.Rows(0)("每套个数") = 2D
                         Tb.Rows(0)("备注") = "一套两只"
                         Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).Then_On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID)) _
-                          .Then_On(Of frmSelectProduct)(Sub(F) Choose(F, C_PS))
+                    End Sub).On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID)) _
+                          .On(Of frmSelectProduct)(Sub(F) Choose(F, C_PS))
                 Member(Of ToolStripButton)(BOM, "tsbNewBigProduct").PerformClick()
                 Assert.Empty(U.Errors)
                 Assert.Empty(U.Messages)
@@ -597,7 +458,7 @@ Public Class SaleOfficeOutTests
                   New Object() {#3/5/2026#, -1, 802, S.CF_ID, L, "PT" & S.T, 4D, PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, SID, 101}, "Ac_ID")
         Dim Title As Func(Of Integer) = Function() CInt(DC.GetRow("Select Ac_Title_ID From " & S.Book.Ac_Table & " Where Ac_ID=" & Ac_ID, Nothing)(0))
 
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Dim fgAc As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgAc")
             Assert.Equal(fgAc.Rows.Fixed + 1, fgAc.Rows.Count)
             fgAc.Select(fgAc.Rows.Fixed, fgAc.Cols("单据号").Index)
@@ -629,9 +490,9 @@ Public Class SaleOfficeOutTests
         Dim L2 As Long = NewLot(S, C_PS, "C2", #3/2/2026#, 101, 10D)
         Dim LotNo As String = Nothing
 
-        Using Main As SaleOffice.frmSO = Open_Main(S)
-            Using U As New User
-                U.Then_On(Of SaleOffice.frmSOSheet_ProductCombine)(
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet_ProductCombine)(
                     Sub(F)
                         Find(Of Button)(F, "btnEntity").PerformClick()
                         Find(Of Button)(F, "btnSelectCombined").PerformClick()
@@ -641,8 +502,8 @@ Public Class SaleOfficeOutTests
                         LotNo = Find(Of TextBox)(F, "txtLotNo").Text
                         Find(Of TextBox)(F, "txtRecord").Text = "ZZ" & S.T
                         Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).Then_On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .Then_On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
                 Press(Main, "rb_Assemble")
                 Assert.Empty(U.Errors)
                 Assert.Empty(U.Messages)
@@ -686,8 +547,8 @@ Public Class SaleOfficeOutTests
                       New Object() {#3/3/2026#, 1, 800, S.CF_ID, Lot(0), "INI" & S.T, Lot(1), PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, Lot(2), Lot(1)}, "Ac_ID")
         Next
 
-        Using Main As SaleOffice.frmSO = Open_Main(S)
-            Using U As New User
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
                 Member(Of TabControl)(Main, "cdtSO").SelectedTab = Member(Of TabPage)(Main, "tpFastOut")
                 Application.DoEvents()
                 Find(Of ComboBox)(Main, "cboOutCF").SelectedValue = S.CF_ID
@@ -699,9 +560,9 @@ Public Class SaleOfficeOutTests
                 Dim R As Integer = Enumerable.Range(fg.Rows.Fixed, fg.Rows.Count - fg.Rows.Fixed).Single(Function(x) CInt(fg(x, "Product_ID")) = S.Product_ID)
                 Assert.Equal(30, CInt(fg(R, "结存" & D.AddDays(-1).ToShortDateString)))
                 Dim C As Integer = fg.Cols("出库" & D.ToShortDateString).Index
-                Handler(Main, "fgFastOut_StartEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
+                Run(Main, "fgFastOut_StartEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
                 fg(R, C) = 25
-                Handler(Main, "fgFastOut_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
+                Run(Main, "fgFastOut_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
                 Assert.Empty(U.Errors)
                 Assert.Empty(U.Messages)
                 Assert.Equal(25, CInt(fg(R, "出库合计")))
@@ -738,7 +599,7 @@ Public Class SaleOfficeOutTests
         DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,LotID,Ac_RecordNo,Ac_Quantity,Item_ID,IV_ID,Product_ID,PS_ID,SID,Status_ID",
                   New Object() {#3/1/2026#, 1, 800, S.CF_ID, L, "INI" & S.T, 10D, PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, SID, 101}, "Ac_ID")
 
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Dim fgAc As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgAc")
             Assert.EndsWith("帐本 [二号帐" & S.T & "]", Main.Text)
             Assert.Equal(fgAc.Rows.Fixed, fgAc.Rows.Count)

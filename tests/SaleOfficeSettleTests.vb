@@ -16,32 +16,11 @@ Public Class SaleOfficeSettleTests
 
     ''' <summary>What one test made.</summary>
     Private Class Site
-        Public B As Bu
-        Public Book As Ac_Book
-        Public Wa As WareHouse
-        Public AW As t_Awarehouse
+        Inherits SaleSite
         Public Cu As Integer
-        Public CF_ID As Integer
-        Public Product_ID As Integer
-        Public PS_ID As Integer
         Public HR_ID As Integer
         Public CC_ID As Integer
-        Public T As String
     End Class
-
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid.ToString("N").Substring(0, 8)
-    End Function
-
-    ''' <summary>The function Fun_ID exists (FM_Fun), so that a permit can name it.</summary>
-    Private Shared Sub Ensure_Fun(ByVal Fun_ID As Integer)
-        If DC.GetRow("Select Fun_ID From FM_Fun Where Fun_ID=" & Fun_ID) IsNot Nothing Then Return
-        Try
-            DC.ExecuteNonQuery("SET IDENTITY_INSERT FM_Fun ON; Insert Into FM_Fun (Fun_ID, Fun_Name) Values (" & Fun_ID & ", N'功能" & Fun_ID & "'); SET IDENTITY_INSERT FM_Fun OFF;")
-        Catch ex As Exception
-            ' Another test made it meanwhile.
-        End Try
-    End Sub
 
     ''' <summary>
     ''' A company with one unit (the current company), a signed-in person allowed the settlement and
@@ -53,8 +32,7 @@ Public Class SaleOfficeSettleTests
         Dim S As New Site
         S.T = Tag()
         Dim T As String = S.T
-        Dim C As Integer = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
-                                          New Object() {"结算" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim C As Integer = AddCompany("结算", T)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"外库" & T, C, True, -1}, "Bu_ID"))
         ' The group as Load_V2 loads it, of this company alone (the shared database holds every test's companies).
         Dim G As New Group
@@ -74,35 +52,15 @@ Public Class SaleOfficeSettleTests
             DC.Insert("FM_Permit", "HR_ID,Fun_ID,FA_Scope_ID,Enabled,Permit", New Object() {S.HR_ID, CInt(F), 1, True, True}, "FP_ID")
         Next
 
-        Dim W As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {C, "外库" & T, 0}, "Warehouse_ID"))
-        Dim AW_ID As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W, C, "外库" & T}, "AW_ID"))
-        DC.Update("Warehouse", "AW_ID", New Object() {AW_ID}, "Warehouse_ID", W)
-        DC.ExecuteNonQuery("CREATE TABLE [dbo].[" & S.B.Lot_Table & "] ([LotDate] [datetime] NULL, [IV_ID] [int] NULL, [LotNo] [nvarchar](50) NULL, " &
-                           "[LotStatus_ID] [smallint] NULL, [LotID] [bigint] IDENTITY(1,1) NOT NULL, [LotEndDate] [datetime] NULL, [LotQty] [decimal](18, 4) NULL, " &
-                           "[LotBu_ID] [int] NULL, [LotAc_Book_ID] [int] NULL, [LotSID] [bigint] NULL, [Source_ID] [bigint] NULL, [Des_ID] [bigint] NULL, " &
-                           "[LotDescription] [nvarchar](1000) NULL)")
-        DC.ExecuteNonQuery("CREATE TABLE [dbo].[" & S.B.Account_Sheet_Table & "] ([SID] [bigint] IDENTITY(1,1) NOT NULL, [IO] [int] NULL, [Date] [datetime] NULL, " &
-                           "[Entity] [int] NULL, [Entity_Name] [nvarchar](200) NULL, [Title] [int] NULL, [RNo] [nvarchar](50) NULL, [Warehouse] [int] NULL, " &
-                           "[Doer] [int] NULL, [Recorder] [int] NULL, [Quality] [int] NULL, [Remark] [ntext] NULL, [Account] [nvarchar](20) NULL, [WID] [int] NULL, " &
-                           "[Ac_Book_ID] [int] NULL, [Bu_ID] [int] NULL, [RID] [bigint] NULL, [Audit] [bit] NOT NULL DEFAULT 0, [OutItem_ID] [int] NULL, " &
-                           "[OutIV_ID] [int] NULL, [OutBu_ID] [int] NULL, [Out_Program_ID] [bigint] NULL, [OutFPT_ID] [bigint] NULL, [ASC_ID] [bigint] NULL, " &
-                           "[Fi_Product_Type_ID] [int] NULL, [Fi_Product_Status_ID] [int] NULL, [Y] [int] NULL, [M] [int] NULL, [D] [int] NULL, " &
-                           "[Delivery_ID] [bigint] NULL, [Sub_Entity_ID] [int] NULL, [Sub_Entity_Name] [nvarchar](200) NULL, [IsRed] [bit] NULL, " &
-                           "[NeedToSpecifyProgram] [bit] NULL, [Deleted] [bit] NULL, [DeletedBy] [int] NULL, [DeletedByName] [nvarchar](200) NULL, " &
-                           "[Delete_Time] [datetime] NULL, [WM_ApplicationID] [int] NULL, [DSP_ID] [int] NULL, [MPIWC_ID] [bigint] NULL)")
-        Dim Ac As String = "Ac_SO_" & T
-        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
-        Dim Book_ID As Integer = CInt(DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
-                                                New Object() {Bu_ID, C, "外库帐" & T, CInt(Ac_Book_Type.在外仓库帐), Ac, "Inv_SO_" & T, True, #1/1/2026#}, "Ac_Book_ID"))
-        DC.ExecuteNonQuery("Insert Into Bu_W_Ac (Ac_Book_ID, Warehouse_ID) Values (" & Book_ID & ", " & W & ")")
-        S.Book = New Ac_Book(CLng(Book_ID))
+        Dim W As Integer
+        Dim AW_ID As Integer = AddOutsideWarehouse(C, "外库" & T, "外库" & T, W)
+        AddUnitTables(Bu_ID)
+        Dim Book_ID As Long = AddOutsideBook(C, Bu_ID, W, T)
+        S.Book = New Ac_Book(Book_ID)
         S.Wa = ERP_RALDATEC.RALDATEC.GetWarehouse(W)
         S.AW = New t_Awarehouse(AW_ID)
 
-        S.Cu = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name,Company_ID", New Object() {"客户" & T, "Cu " & T, C}, "Customer_ID"))
-        S.CF_ID = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name,OutInvDays", New Object() {S.Cu, "工厂" & T, 10}, "CF_ID"))
-        DC.Insert("CF_AW", "CF_ID,AW_ID", New Object() {S.CF_ID, AW_ID}, "CF_ID")
-        DC.Insert("Bu_Customer", "Customer_ID,Bu_ID,BigCustomer", New Object() {S.Cu, Bu_ID, 0}, "Customer_ID")
+        S.CF_ID = AddFacility(C, Bu_ID, AW_ID, T, 10, S.Cu)
 
         Dim Program_ID As Long = DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & T, Today, C, Bu_ID}, "Program_ID")
         S.Product_ID = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb",
@@ -114,20 +72,8 @@ Public Class SaleOfficeSettleTests
     ''' <summary>frmSO opened on the site's outside warehouse and shown, as Start_Specific_Program opens it.</summary>
     Private Shared Function Open(ByVal S As Site) As SaleOffice.frmSO
         Dim F As SaleOffice.frmSO = Nothing
-        Assert.Empty(Answering(Sub()
-                                   F = New SaleOffice.frmSO(S.AW, S.Wa)
-                                   F.Show()
-                                   Application.DoEvents()
-                               End Sub))
+        Assert.Empty(Answering(DialogResult.Yes, Sub() F = Open_Main(S.AW)))
         Return F
-    End Function
-
-    ''' <summary>A member (control, ribbon item, WithEvents field) of the form by name.</summary>
-    Private Shared Function Member(Of T)(ByVal F As Object, ByVal Name As String) As T
-        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
-        Dim P As Reflection.PropertyInfo = F.GetType.GetProperty(Name, Flags)
-        If P IsNot Nothing Then Return CType(P.GetValue(F, Nothing), T)
-        Return CType(F.GetType.GetField(Name, Flags).GetValue(F), T)
     End Function
 
     ''' <summary>Brings up tab 客户结算 and its inner page Name (tpSalePrice, tpSale, tpCheck, tpInvoice).</summary>
@@ -137,76 +83,13 @@ Public Class SaleOfficeSettleTests
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Clicks a button or ribbon button of the form.</summary>
     ''' <summary>
     ''' Clicks a button or ribbon button of the form; a message box it shows is answered with Answer and its
     ''' text returned, another dialog is handed to Fill (see Answering).
     ''' </summary>
     Private Shared Function Click(ByVal F As Object, ByVal Name As String, Optional ByVal Fill As Action(Of Form) = Nothing,
                                   Optional ByVal Answer As DialogResult = DialogResult.Yes) As List(Of String)
-        Dim O As Object = Member(Of Object)(F, Name)
-        Return Answering(Sub()
-                             O.GetType.GetMethod("PerformClick", Type.EmptyTypes).Invoke(O, Nothing)
-                             Application.DoEvents()
-                         End Sub, Fill, Answer)
-    End Function
-
-    ''' <summary>
-    ''' Runs Act (a click that opens dialogs) while a timer, ticking inside each dialog's own message
-    ''' loop, answers them as the user would: a message box is closed with Answer and its text kept in the
-    ''' list returned; any other dialog is handed to Fill (closed with Cancel when there is no Fill).
-    ''' </summary>
-    Private Shared Function Answering(ByVal Act As Action, Optional ByVal Fill As Action(Of Form) = Nothing,
-                                      Optional ByVal Answer As DialogResult = DialogResult.Yes) As List(Of String)
-        Dim Said As New List(Of String)
-        Dim Done As New Dictionary(Of Form, Integer)
-        Dim Tm As New Timer With {.Interval = 100}
-        AddHandler Tm.Tick, Sub(sender, e)
-                                For Each Fm As Form In Application.OpenForms.Cast(Of Form).ToArray
-                                    If Not Fm.Modal OrElse Not Fm.Visible Then Continue For
-                                    If Done.ContainsKey(Fm) Then
-                                        ' A dialog its answer left open (refused input) is closed after 3 s, and said.
-                                        Done(Fm) += 1
-                                        If Done(Fm) = 30 Then
-                                            Said.Add("left open: " & Fm.GetType.Name)
-                                            Fm.DialogResult = DialogResult.Cancel
-                                        End If
-                                        Continue For
-                                    End If
-                                    Done.Add(Fm, 0)
-                                    If Fm.GetType.Name = "MessageBoxForm" Then
-                                        Said.Add(Box_Text(Fm))
-                                        Fm.DialogResult = Answer
-                                    ElseIf Fill IsNot Nothing Then
-                                        ' Posted, so that the timer goes on answering the boxes the answer brings up.
-                                        Dim D As Form = Fm
-                                        D.BeginInvoke(New MethodInvoker(Sub() Fill(D)))
-                                    Else
-                                        Said.Add(Fm.GetType.Name)
-                                        Fm.DialogResult = DialogResult.Cancel
-                                    End If
-                                Next
-                            End Sub
-        Tm.Start()
-        Try
-            Act()
-        Finally
-            Tm.Stop()
-            Tm.Dispose()
-            ' The dialogs the program opened and left to the collector are let go here, so that none is
-            ' finalized (under Mono, with a failing font) while another test runs.
-            For Each Fm As Form In Done.Keys
-                If Not Fm.IsDisposed Then Fm.Dispose()
-            Next
-        End Try
-        Return Said
-    End Function
-
-    ''' <summary>The text a message box shows.</summary>
-    Private Shared Function Box_Text(ByVal Fm As Form) As String
-        Dim Fi As Reflection.FieldInfo = Fm.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        If Fi Is Nothing Then Return Fm.Text
-        Return CStr(Fi.GetValue(Fm))
+        Return Answering(Answer, Sub() Press(F, Name), Fill)
     End Function
 
     ''' <summary>Types Text into cell (Row, Col) of the grid as the user does: opens the editor, types, and commits.</summary>
@@ -252,25 +135,11 @@ Public Class SaleOfficeSettleTests
 
     ''' <summary>A stored sale of Qty at Price (tax 0.13) of the site's version to its facility, dated D.</summary>
     Private Shared Function NewSale(ByVal S As Site, ByVal Qty As Integer, ByVal Price As Decimal, ByVal D As Date, Optional ByVal Title As Integer = Ac_Title_SV.主营业务收入) As t_sale_value
-        Dim SV As New t_sale_value
-        SV.f_Bu_ID = S.B.ID
-        SV.f_Company_ID = S.B.Company.ID
-        SV.f_Customer_ID = S.Cu
-        SV.f_CF_ID = S.CF_ID
+        Dim SV As t_sale_value = SaleOf(S.B, S.Cu, S.CF_ID, Title, D, Qty, Price)
         SV.f_Product_ID = S.Product_ID
         SV.f_PS_ID = S.PS_ID
         SV.f_Ac_Book_ID = S.Book.ID
-        SV.f_Ac_Title_ID = Title
-        SV.f_Ac_IO = 1
-        SV.f_S_Date = D
-        SV.f_S_Qty = Qty
-        SV.f_S_Price = Price
-        SV.f_S_TaxRate = 0.13D
-        SV.f_S_Value = Price * Qty
-        SV.f_S_ValuePlusTax = SV.f_S_Value * 1.13D
-        SV.f_S_Invoice = 0
         SV.f_Currency = 1
-        SV.f_Checked = False
         SV.Insert()
         Return SV
     End Function
@@ -280,38 +149,12 @@ Public Class SaleOfficeSettleTests
     ''' PayBy), with one line invoicing Qty of sale SV.
     ''' </summary>
     Private Shared Function NewInvoice(ByVal S As Site, ByVal SV As t_sale_value, ByVal Qty As Decimal, ByVal D As Date, ByVal PayBy As Date) As t_Cu_Invoice
-        Dim CI As New t_Cu_Invoice
-        CI.f_Bu_ID = S.B.ID
-        CI.f_Company_ID = S.B.Company.ID
-        CI.f_Customer_ID = S.Cu
-        CI.f_CF_ID = S.CF_ID
-        CI.f_CI_No = "INV" & Tag()
-        CI.f_CI_Date = D
+        Dim CI As t_Cu_Invoice = InvoiceOf(S.B, SV, Qty, D)
         CI.f_Expect_Pay_Date = PayBy
         CI.f_Editor = S.HR_ID
         CI.f_SubjectCompany_ID = S.B.Company.ID
         CI.f_SubjectCC_ID = S.CC_ID
-        CI.f_CI_Money = Qty * SV.f_S_Price
-        CI.f_CI_Tax = CI.f_CI_Money * 0.13D
-        CI.f_CI_MoneyPlusTax = CI.f_CI_Money + CI.f_CI_Tax
-        CI.ListOf_CII = New List(Of t_CII)
-        Dim Line As New t_CII
-        Line.f_Qty = Qty
-        Line.f_Price = SV.f_S_Price
-        Line.f_Money = CI.f_CI_Money
-        Line.f_TaxRate = 0.13D
-        Line.f_Tax = CI.f_CI_Tax
-        Line.f_MoneyPlusTax = CI.f_CI_MoneyPlusTax
-        Line.f_Currency = 1
-        Line.ListOf_SV_CII = New List(Of t_SV_CII)
-        Dim L As New t_SV_CII
-        L.f_SV_ID = SV.IDValue
-        L.f_Qty = Qty
-        L.f_Price = SV.f_S_Price
-        L.f_TaxRate = 0.13D
-        L.f_Money = CI.f_CI_Money
-        Line.ListOf_SV_CII.Add(L)
-        CI.ListOf_CII.Add(Line)
+        CI.ListOf_CII(0).f_Currency = 1
         Assert.NotNull(CI.op_Customer_Invoice_Insert())
         Return CI
     End Function

@@ -15,23 +15,11 @@ Public Class SaleOfficeStockTests
 
 #Region " Site "
 
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid.ToString("N").Substring(0, 8)
-    End Function
-
     ''' <summary>What one test made.</summary>
     Private Class Site
-        Public T As String
-        Public C As Integer
-        Public B As Bu
-        Public Book As Ac_Book
-        Public Wa As WareHouse
-        Public AW As t_Awarehouse
-        Public CF_ID As Integer
+        Inherits SaleSite
         Public CF_Name As String
         Public Customer_ID As Integer
-        Public Product_ID As Integer
-        Public PS_ID As Integer
         Public IV_ID As Integer
         Public Item_ID As Integer
         Public Book_ID As Integer
@@ -54,8 +42,7 @@ Public Class SaleOfficeStockTests
         Dim S As New Site
         Dim T As String = Tag()
         S.T = T
-        S.C = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
-                                          New Object() {"驻外" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        S.C = AddCompany("驻外", T)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"外库车间" & T, S.C, True, -1}, "Bu_ID"))
         ModSub("Create_Account_Table", CShort(Bu_ID))
         ModSub("Create_Lot_Table", Bu_ID)
@@ -116,8 +103,7 @@ Public Class SaleOfficeStockTests
     ''' company current and a signed-in role.
     ''' </summary>
     Private Shared Sub Load(ByVal S As Site)
-        ERP_RALDATEC.RALDATECGroup = New Group(True)
-        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(S.C))
+        LoadGroup(S.C)
         ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "驻外测试"}
         ' As frmSOLogin.Start_Specific_Program, after the sign-in set the unit.
         S.Wa = ERP_RALDATEC.RALDATEC.GetWarehouse(S.AW.f_Warehouse_ID)
@@ -126,108 +112,10 @@ Public Class SaleOfficeStockTests
         ERP_RALDATEC.theBu = S.B
     End Sub
 
-    ''' <summary>frmSO as frmSOLogin.Start_Specific_Program makes it, shown.</summary>
-    Private Shared Function OpenSO(ByVal S As Site) As SaleOffice.frmSO
-        Dim F As New SaleOffice.frmSO(S.AW, ERP_RALDATEC.RALDATEC.GetWarehouse(S.AW.f_Warehouse_ID))
-        F.Show()
-        Application.DoEvents()
-        Return F
-    End Function
-
 #End Region
 
 #Region " Driving the forms "
 
-    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
-
-    ''' <summary>A member (control, field) of a form by name.</summary>
-    Private Shared Function Member(ByVal O As Object, ByVal Name As String) As Object
-        Dim Ty As Type = O.GetType
-        Do While Ty IsNot Nothing
-            Dim P As PropertyInfo = Ty.GetProperty(Name, Flags Or BindingFlags.DeclaredOnly)
-            If P IsNot Nothing Then Return P.GetValue(O)
-            Dim F As FieldInfo = Ty.GetField(Name, Flags Or BindingFlags.DeclaredOnly)
-            If F IsNot Nothing Then Return F.GetValue(O)
-            Ty = Ty.BaseType
-        Loop
-        Throw New MissingMemberException(O.GetType.Name, Name)
-    End Function
-
-    ''' <summary>Runs a method of a form as its caller would.</summary>
-    Private Shared Function Run(ByVal O As Object, ByVal Name As String, ByVal ParamArray Args() As Object) As Object
-        Return O.GetType.GetMethods(Flags).First(Function(m) m.Name = Name AndAlso m.GetParameters.Length = Args.Length).Invoke(O, Args)
-    End Function
-
-    ''' <summary>Presses a ribbon button of frmSO.</summary>
-    Private Shared Sub Press(ByVal F As Object, ByVal Name As String)
-        Dim B As Object = Member(F, Name)
-        B.GetType.GetMethod("PerformClick").Invoke(B, Nothing)
-        Application.DoEvents()
-    End Sub
-
-    Private Shared Function Find(Of T As Control)(ByVal F As Control, ByVal Name As String) As T
-        Return CType(F.Controls.Find(Name, True)(0), T)
-    End Function
-
-    ''' <summary>
-    ''' Answers the modal windows the code opens while a button's work runs, as a user at the screen
-    ''' would: each window of a type given to On is handed to its answer once it shows; message boxes
-    ''' are read into Messages and closed with their first button.
-    ''' </summary>
-    Private Class Modals
-        Implements IDisposable
-        Private WithEvents Tm As New Timer With {.Interval = 30}
-        Private ReadOnly Answers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
-        Private ReadOnly Done As New HashSet(Of Form)
-        Public ReadOnly Messages As New List(Of String)
-        Public ReadOnly Errors As New List(Of Exception)
-        Public Reply As DialogResult = DialogResult.OK
-
-        Public Sub New()
-            Tm.Start()
-        End Sub
-
-        Public Function [On](Of T As Form)(ByVal Answer As Action(Of T)) As Modals
-            Answers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) Answer(CType(f, T))))
-            Return Me
-        End Function
-
-        Private Sub Tm_Tick(sender As Object, e As EventArgs) Handles Tm.Tick
-            For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-                If Not F.Visible OrElse Not F.Modal OrElse Done.Contains(F) Then Continue For
-                If F.GetType.Name.Contains("MessageBox") Then
-                    Done.Add(F)
-                    Dim Text As String = ""
-                    For Each Fi As FieldInfo In F.GetType.GetFields(Flags)
-                        If Fi.FieldType Is GetType(String) AndAlso Fi.Name.ToLower.Contains("text") Then Text = CStr(Fi.GetValue(F))
-                    Next
-                    Messages.Add(Text)
-                    F.DialogResult = Reply
-                    Continue For
-                End If
-                For i As Integer = 0 To Answers.Count - 1
-                    If Answers(i).Key.IsInstanceOfType(F) Then
-                        Done.Add(F)
-                        Dim A As Action(Of Form) = Answers(i).Value
-                        Answers.RemoveAt(i)
-                        Try
-                            A(F)
-                        Catch ex As Exception
-                            Errors.Add(ex)
-                            F.DialogResult = DialogResult.Cancel
-                        End Try
-                        Exit For
-                    End If
-                Next
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Tm.Stop()
-            Tm.Dispose()
-            If Errors.Count > 0 Then Throw New Exception("Answering a dialog failed", Errors(0))
-        End Sub
-    End Class
 
     ''' <summary>
     ''' The sheet's 选择 answered with facility CF_ID: the picker frmSelectAnything lists the
@@ -253,11 +141,11 @@ Public Class SaleOfficeStockTests
     Private Shared Sub FillSheet(ByVal F As SaleOffice.frmSOSheet, ByVal S As Site, ByVal D As Date, ByVal No As String, ByVal Qty As Decimal)
         Find(Of DateTimePicker)(F, "dtpDate").Value = D
         Find(Of TextBox)(F, "txtRecord").Text = No
-        Using M As New Modals
+        Using M As New Dialogs
             M.On(Of ERP.frmSelectAnything)(Sub(P) PickRow(P, "CF_ID", S.CF_ID))
             Find(Of Button)(F, "btnEntity").PerformClick()
         End Using
-        Using M As New Modals
+        Using M As New Dialogs
             M.On(Of SaleOffice.frmSelectProgram)(Sub(P) TickVersion(P, S.PS_ID))
             Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
         End Using
@@ -277,7 +165,7 @@ Public Class SaleOfficeStockTests
 
     ''' <summary>The sheet's OK, with the messages it shows.</summary>
     Private Shared Function PressOK(ByVal F As Form) As List(Of String)
-        Using M As New Modals
+        Using M As New Dialogs
             Find(Of Button)(F, "btnOK").PerformClick()
             Return M.Messages
         End Using
@@ -305,9 +193,9 @@ Public Class SaleOfficeStockTests
     <Fact>
     Public Sub J16_opening_stock_is_booked_with_a_new_lot_for_the_facility()
         Dim S As Site = NewSite()
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Dim Msgs As List(Of String) = Nothing
-            Using M As New Modals
+            Using M As New Dialogs
                 M.On(Of SaleOffice.frmSOSheet)(Sub(F)
                                                    FillSheet(F, S, #3/2/2026#, "INI" & S.T, 60D)
                                                    Msgs = PressOK(F)
@@ -370,7 +258,7 @@ Public Class SaleOfficeStockTests
     Private Shared Function Book(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal Button As String, ByVal D As Date, ByVal No As String, ByVal Qty As Decimal,
                                  Optional ByVal Status As Integer = 0, Optional ByVal Remark As String = "", Optional ByVal AutoLot As Boolean = False) As List(Of String)
         Dim Msgs As List(Of String) = Nothing
-        Using M As New Modals
+        Using M As New Dialogs
             M.On(Of SaleOffice.frmSOSheet)(Sub(F)
                                                If AutoLot Then Find(Of CheckBox)(F, "cbAutoLot").Checked = True
                                                FillSheet(F, S, D, No, Qty)
@@ -399,12 +287,12 @@ Public Class SaleOfficeStockTests
     Public Sub J17_a_factory_shipment_is_received_with_what_it_carries_and_marked_received()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Dim Msgs As List(Of String) = Nothing
             Dim Day As Date
-            Using M As New Modals
+            Using M As New Dialogs
                 M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                                   Using M2 As New Modals
+                                                   Using M2 As New Dialogs
                                                        M2.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
                                                                                                   Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
                                                                                                   G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("Delivery_ID").Value) = D).Cells("目的地")
@@ -446,7 +334,7 @@ Public Class SaleOfficeStockTests
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Load(S)
         Entry(S, #3/5/2026#, 801, 1, 30D, 101, Delivery_ID:=D)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpOnWay")
             Find(Of ComboBox)(SO, "cboOnWayDesCF").SelectedValue = S.CF_ID
             Find(Of DateTimePicker)(SO, "dtpOnWaySD").Value = #3/1/2026#
@@ -458,7 +346,7 @@ Public Class SaleOfficeStockTests
             fg.Row = R
             fg.Col = fg.Cols("发货0").Index
             Dim Msgs As List(Of String) = Nothing
-            Using M As New Modals
+            Using M As New Dialogs
                 M.On(Of SaleOffice.frmSOSheet)(Sub(F)
                                                    Find(Of TextBox)(F, "txtRecord").Text = "BRD" & S.T
                                                    Msgs = PressOK(F)
@@ -488,7 +376,7 @@ Public Class SaleOfficeStockTests
     <Fact>
     Public Sub J19_J20_other_inbound_then_other_outbound_takes_from_its_lot()
         Dim S As Site = NewSite()
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Assert.Empty(Book(SO, S, "rb_OtherIn_809", #3/2/2026#, "IN" & S.T, 40D, 106, "退回库存"))
             Dim InRow As DataRow = Ledger(S).Rows(0)
             Assert.Equal(809, CInt(InRow("Ac_Title_ID")))
@@ -512,7 +400,7 @@ Public Class SaleOfficeStockTests
     <Fact>
     Public Sub J21_return_to_factory_books_the_out_row_and_a_return_shipment()
         Dim S As Site = NewSite()
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Assert.Empty(Book(SO, S, "rb_OtherIn_809", #3/2/2026#, "IN" & S.T, 30D, 108, "三包退回"))
             Assert.Empty(Book(SO, S, "rb_ReturnToFactory_830", #3/9/2026#, "RT" & S.T, 10D, AutoLot:=True))
             Dim L As DataTable = Ledger(S, "Ac_Title_ID=830")
@@ -599,7 +487,7 @@ Public Class SaleOfficeStockTests
         Dim A2 As DataRow = Entry(S, New Date(Y, 1, 9), 802, -1, 20D, 101, CLng(A1("LotID")))
         Entry(S, New Date(Y - 1, 12, 30), 800, 1, 7D, 101)
         Entry(S, New Date(Y, 1, 6), 820, 1, 3D, 107)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Find(Of ComboBox)(SO, "cboAccount_Date").SelectedItem = "本年"
             Find(Of ComboBox)(SO, "cboAc_Filter").Text = "PN" & S.T
             Find(Of Button)(SO, "btnAc_Filter").PerformClick()
@@ -621,7 +509,7 @@ Public Class SaleOfficeStockTests
         Entry(S, New Date(Y, 1, 5), 800, 1, 50D, 101)
         Dim N1 As DataRow = Entry(S, New Date(Y, 1, 6), 820, 1, 3D, 107)
         Dim N2 As DataRow = Entry(S, New Date(Y, 1, 7), 817, 1, 2D, 108)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Find(Of ComboBox)(SO, "cboAccount_Date_NG").SelectedItem = "本年"
             Find(Of ComboBox)(SO, "cboAcNG_Filter").Text = "PN" & S.T
             Find(Of Button)(SO, "btnAcNG_Filter").PerformClick()
@@ -642,7 +530,7 @@ Public Class SaleOfficeStockTests
         Entry(S, #2/9/2026#, 802, -1, 20D, 101, CLng(A1("LotID")))
         Dim A3 As DataRow = Entry(S, #3/1/2026#, 801, 1, 12D, 101)
         Entry(S, #3/6/2026#, 820, 1, 3D, 107)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpInv")
             Find(Of TextBox)(SO, "txtInv_Filter").Text = "PN" & S.T
             Find(Of Button)(SO, "btnInv_Filter").PerformClick()
@@ -667,11 +555,11 @@ Public Class SaleOfficeStockTests
     Public Sub J27_modifying_a_sheet_moves_its_header_and_rows_to_the_new_date_and_number()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpAc")
             GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A1("Ac_ID"))
             Dim Msgs As List(Of String) = Nothing
-            Using M As New Modals
+            Using M As New Dialogs
                 M.On(Of SaleOffice.frmSOSheet)(Sub(F)
                                                    Find(Of DateTimePicker)(F, "dtpDate").Value = Today.AddDays(-1)
                                                    Find(Of TextBox)(F, "txtRecord").Text = "MOD" & S.T
@@ -704,11 +592,11 @@ Public Class SaleOfficeStockTests
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
         Dim A2 As DataRow = Entry(S, Today, 825, -1, 8D, 101, CLng(A1("LotID")))
         Assert.Equal(42D, Stock(S))
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpAc")
             GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
             Dim Msgs As List(Of String)
-            Using M As New Modals
+            Using M As New Dialogs
                 M.Reply = DialogResult.Yes
                 Press(SO, "rb_Delete_Sheet")
                 Msgs = M.Messages
@@ -734,7 +622,7 @@ Public Class SaleOfficeStockTests
         Dim A1 As DataRow = Entry(S, New Date(Y, 3, 2), 800, 1, 50D, 101)
         Dim Early As DataRow = Entry(S, New Date(Y, 2, 20), 802, -1, 5D, 101, CLng(A1("LotID")))
         Entry(S, New Date(Y, 3, 9), 802, -1, 6D, 101, CLng(A1("LotID")))
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Find(Of ComboBox)(SO, "cboAccount_Date").SelectedItem = "本年"
             Find(Of ComboBox)(SO, "cboAc_Filter").Text = "PN" & S.T
             Press(SO, "rbAcQueryOutDateErr")
@@ -751,7 +639,7 @@ Public Class SaleOfficeStockTests
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 800, 1, 50D, 101)
         Dim Out1 As DataRow = Entry(S, Today.AddDays(-3), 802, -1, 5D, 101, CLng(A1("LotID")))
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", Out1("Ac_ID"))
             Press(SO, "rbModifyDate")
         End Using
@@ -772,7 +660,7 @@ Public Class SaleOfficeStockTests
         Dim A3 As DataRow = Entry(S, #3/1/2026#, 801, 1, 12D, 101)
         Dim N1 As DataRow = Entry(S, #3/6/2026#, 820, 1, 3D, 107)
         DC.ExecuteNonQuery("Update " & S.Book.Ac_Table & " Set Ac_Left=0")
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Press(SO, "rbUpdateAcLeft")
         End Using
         Dim Left = Function(R As DataRow) CDec(DC.GetRow("Select Ac_Left From " & S.Book.Ac_Table & " Where Ac_ID=" & CLng(R("Ac_ID")))("Ac_Left"))
@@ -790,7 +678,7 @@ Public Class SaleOfficeStockTests
         Dim D As Long = NewShipment(S, Today.AddDays(-10), 40D)
         Load(S)
         Dim R1 As DataRow = Entry(S, Today.AddDays(-6), 801, 1, 25D, 101, Delivery_ID:=D, No:="ARR" & S.T)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpDelivery")
             Find(Of ComboBox)(SO, "cboDeliveryDate").SelectedItem = "不限"
             Find(Of ComboBox)(SO, "cboDeliveryDoneOption").SelectedIndex = 0
@@ -818,7 +706,7 @@ Public Class SaleOfficeStockTests
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, Today.AddDays(-10), 40D)
         Load(S)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpDelivery")
             Find(Of ComboBox)(SO, "cboDeliveryDate").SelectedItem = "不限"
             Find(Of ComboBox)(SO, "cboDeliveryFilter").Text = "TN"
@@ -863,7 +751,7 @@ Public Class SaleOfficeStockTests
         NewShipment(S, #3/4/2026#, 25D)
         Load(S)
         Entry(S, #3/5/2026#, 801, 1, 40D, 101, Delivery_ID:=D1)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             CheckPage(SO, "tpCheckBySum")
             Find(Of DateTimePicker)(SO, "dtpCheckSumSHBStart").Value = #3/1/2026#
             Find(Of DateTimePicker)(SO, "dtpCheckSumSHBEnd").Value = #3/31/2026#
@@ -895,7 +783,7 @@ Public Class SaleOfficeStockTests
         Load(S)
         Dim Ghost As DataRow = Entry(S, #3/5/2026#, 801, 1, 10D, 101, Delivery_ID:=D + 100000)
         Dim Early As DataRow = Entry(S, #3/20/2026#, 801, 1, 40D, 101, Delivery_ID:=D)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             CheckPage(SO, "tpNullDelivery")
             Find(Of Button)(SO, "btnAcIn_Without_Real_Delivery").PerformClick()
             Dim G1 As DataTable = CType(CType(Member(SO, "dgvNullDelivery"), DataGridView).DataSource, DataTable)
@@ -919,7 +807,7 @@ Public Class SaleOfficeStockTests
         Dim AD As Long = DC.Insert("Account_Delivery", "Ac_Book_ID,Ac_Title_ID,AWarehouse,AW_ID,CF_ID,Company_ID,Bu_ID,IsReturn,Delivery_Date,MixedCF,MixedCompany,SID",
                                    New Object() {S.Book.ID, 830, True, S.AW.f_AW_ID, S.CF_ID, S.C, S.B.ID, True, #3/9/2026#, False, False, CLng(R("SID"))}, "Delivery_ID")
         DC.Insert("Account_Delivery_Sheet", "Ac_Book_ID,SID,Delivery_ID,Done,Ac_Title_ID,CF_ID", New Object() {S.Book.ID, CLng(R("SID")), AD, False, 830, S.CF_ID}, "ADS_ID")
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             CheckPage(SO, "tpCheckReturnToFactory")
             Find(Of DateTimePicker)(SO, "dtpReStart").Value = #3/1/2026#
             Find(Of DateTimePicker)(SO, "dtpReEnd").Value = #3/31/2026#
@@ -946,7 +834,7 @@ Public Class SaleOfficeStockTests
         Entry(S, #3/3/2026#, 802, -1, 10D, 101, CLng(A1("LotID")))
         Entry(S, #3/4/2026#, 802, -1, 5D, 101, CLng(A1("LotID")))
         Entry(S, #3/11/2026#, 802, -1, 7D, 101, CLng(A1("LotID")))
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpChart")
             Find(Of Button)(SO, "btnWeekUseChart").PerformClick()
             Dim Ch As System.Windows.Forms.DataVisualization.Charting.Chart = CType(Member(SO, "ctUse"), System.Windows.Forms.DataVisualization.Charting.Chart)
@@ -965,9 +853,9 @@ Public Class SaleOfficeStockTests
         Dim S As Site = NewSite()
         Entry(S, Today, 800, 1, 60D, 101, No:="EXP" & S.T)
         Dim File As String = "/tmp/so2_export_" & S.T & ".xls"
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpAc")
-            Using M As New Modals
+            Using M As New Dialogs
                 M.On(Of Form)(Sub(F) SaveAs(F, File))
                 Press(SO, "rbExportGridExcel")
             End Using
@@ -1019,7 +907,7 @@ Public Class SaleOfficeStockTests
         Dim IV_B As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {S.Item_ID, "B"}, "IV_ID"))
         Dim PS_B As Integer = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active,IV_ID", New Object() {S.Product_ID, "B", "PS_" & S.Product_ID & "_B", #3/5/2026#, True, IV_B}, "PS_ID"))
         DC.Update("Product", "Product_Version", New Object() {"B"}, "Product_ID", S.Product_ID)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Press(SO, "rbUpdate_AcSOVerERR")
             Assert.Empty(Application.OpenForms.OfType(Of SaleOffice.frmSO_PS_ERR))
             ERP_RALDATEC.theRole.HR_Name = "王建国"
@@ -1057,14 +945,14 @@ Public Class SaleOfficeStockTests
                                            New Object() {Program_ID, S.B.ID, Item2, "刮片" & S.T, "PN2" & S.T, "A", "GP" & S.T}, "Product_ID"))
         Dim PS2 As Integer = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active,IV_ID", New Object() {P2, "A", "PS_" & P2 & "_A", #1/1/2026#, True, IV2}, "PS_ID"))
         DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {Program_ID, P2, 2, True}, "PM_PD_ID")
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Press(SO, "rbUpdate_AcSO_PS_Err")
             Using F As SaleOffice.frmSO_Product_Err = Opened(Of SaleOffice.frmSO_Product_Err)()
                 Find(Of TextBox)(F, "txtPS_ID").Text = CStr(S.PS_ID)
                 Find(Of TextBox)(F, "txtLotNo").Text = CStr(A1("AcLotNo"))
                 Find(Of Button)(F, "btnQuery").PerformClick()
                 Assert.Equal(1, CType(Member(F, "dgvQuery"), DataGridView).Rows.Count)
-                Using M As New Modals
+                Using M As New Dialogs
                     M.On(Of ERP.frmSelectProduct)(Sub(P)
                                                       Dim G As DataGridView = P.dgv
                                                       G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("PS_ID").Value) = PS2).Cells("产品通称")
@@ -1090,7 +978,7 @@ Public Class SaleOfficeStockTests
     <Fact>
     Public Sub A_sheet_is_refused_until_its_number_signs_remarks_and_stock_are_right()
         Dim S As Site = NewSite()
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Dim Refused = Sub(Button As String, Qty As Decimal, No As String, Status As Integer, Remark As String, Msg As String)
                               Dim Msgs As List(Of String) = Book(SO, S, Button, #3/2/2026#, No, Qty, Status, Remark, AutoLot:=Button = "rb_OtherOut_825")
                               Assert.Contains(Msgs, Function(x) x.Contains(Msg))
@@ -1115,11 +1003,11 @@ Public Class SaleOfficeStockTests
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Load(S)
         Entry(S, #3/5/2026#, 801, 1, 25D, 101, Delivery_ID:=D)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Dim Offered As Decimal = -1
-            Using M As New Modals
+            Using M As New Dialogs
                 M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                                   Using M2 As New Modals
+                                                   Using M2 As New Dialogs
                                                        M2.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
                                                                                                   Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
                                                                                                   G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("Delivery_ID").Value) = D).Cells("目的地")
@@ -1146,10 +1034,10 @@ Public Class SaleOfficeStockTests
     Public Sub J18_manual_arrival_is_refused_for_other_units()
         Dim S As Site = NewSite()
         Assert.NotEqual(CInt(en_Bu.Norbenix_Zenlevo), S.B.ID)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Dim Opened As Boolean = False
             Dim Msgs As List(Of String)
-            Using M As New Modals
+            Using M As New Dialogs
                 M.On(Of SaleOffice.frmSOSheet)(Sub(F)
                                                    Opened = True
                                                    F.DialogResult = DialogResult.Cancel
@@ -1167,10 +1055,10 @@ Public Class SaleOfficeStockTests
     Public Sub A_sheet_delete_answered_No_keeps_the_sheet()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpAc")
             GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A1("Ac_ID"))
-            Using M As New Modals
+            Using M As New Dialogs
                 M.Reply = DialogResult.No
                 Press(SO, "rb_Delete_Sheet")
             End Using
@@ -1189,7 +1077,7 @@ Public Class SaleOfficeStockTests
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Load(S)
         Dim R As DataRow = Entry(S, #3/5/2026#, 801, 1, 40D, 101, Delivery_ID:=D)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Press(SO, "rbUpdateLot_Source_LotID")
         End Using
         Dim Src As Object = DC.GetRow("Select Source_LotID From " & S.B.Lot_Table & " Where LotID=" & CLng(R("LotID")))("Source_LotID")
@@ -1207,7 +1095,7 @@ Public Class SaleOfficeStockTests
         NewShipment(S, #3/4/2026#, 25D)
         Load(S)
         Entry(S, #3/5/2026#, 801, 1, 30D, 101, Delivery_ID:=D1)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Tab(SO, "tpOnWay")
             Find(Of ComboBox)(SO, "cboOnWayDesCF").SelectedValue = S.CF_ID
             Find(Of DateTimePicker)(SO, "dtpOnWaySD").Value = #3/1/2026#
@@ -1232,7 +1120,7 @@ Public Class SaleOfficeStockTests
         Load(S)
         Entry(S, Today.AddDays(-5), 801, 1, 40D, 101, Delivery_ID:=Full)
         Entry(S, Today.AddDays(-5), 801, 1, 20D, 101, Delivery_ID:=Part)
-        Using SO As SaleOffice.frmSO = OpenSO(S)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             CheckPage(SO, "tpCheckByDelivery")
             Find(Of ComboBox)(SO, "cboCheckDeliveryDate").SelectedItem = "不限"
             Find(Of Button)(SO, "btnCheckDelivery").PerformClick()

@@ -9,20 +9,13 @@ Imports Xunit
 ''' </summary>
 Public Class SaleOfficeTests
 
-    Private Shared Function NewHR(ByVal Name As String) As Integer
-        Return CInt(DC.Insert("HR", "HR_Name", New Object() {Name}, "HR_ID"))
-    End Function
-    Private Shared Function Find(Of T As Control)(ByVal F As Control, ByVal Name As String) As T
-        Return CType(F.Controls.Find(Name, True)(0), T)
-    End Function
-
     ''' <summary>
     ''' J02: at the first sign-in frmHR_Password takes the old password and the new one twice; OK stores
     ''' the new one and the account is no longer on its initial password.
     ''' </summary>
     <Fact>
     Public Sub First_sign_in_changes_the_initial_password()
-        Dim HR_ID As Integer = NewHR("驻外" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Dim HR_ID As Integer = NewHR("驻外" & Tag())
         DC.Insert("Login", "HR_ID,Password,Initial_PW", New Object() {HR_ID, New Simple3Des().EncryptData("init1"), True}, "Login_ID")
         Dim L As t_Login = t_Login.Check_PassWord(HR_ID, "init1")
         Assert.True(L.f_Initial_PW)
@@ -50,7 +43,7 @@ Public Class SaleOfficeTests
     ''' </summary>
     <Fact>
     Public Sub Sign_in_form_offers_the_latest_sign_in_on_this_PC()
-        Dim Name As String = "驻外" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim Name As String = "驻外" & Tag()
         Dim HR_ID As Integer = NewHR(Name)
         DC.Insert("Login", "HR_ID,Password,Initial_PW,RemLoginPassword", New Object() {HR_ID, New Simple3Des().EncryptData("pw1"), False, False}, "Login_ID")
         DC.Insert("HR_Adm", "HR_ID,Department_ID,Role_ID,Prime", New Object() {HR_ID, 1, 1, True}, "HR_Adm_ID")
@@ -73,19 +66,14 @@ Public Class SaleOfficeTests
     ''' </summary>
     <Fact>
     Public Sub A_new_take_out_sheet_offers_lots_in_every_new_sheet_mode()
-        Dim T As String = Guid.NewGuid.ToString("N").Substring(0, 8)
-        Dim C As Integer = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
-                                          New Object() {"驻外" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim T As String = Tag()
+        Dim C As Integer = AddCompany("驻外", T)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
         Dim W As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {C, "外库" & T, 0}, "Warehouse_ID"))
-        Dim Ac As String = "Ac_SO_" & T
-        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
-        Dim Book_ID As Integer = CInt(DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
-                                                New Object() {Bu_ID, C, "外库帐" & T, CInt(Ac_Book_Type.在外仓库帐), Ac, "Inv_SO_" & T, True, #1/1/2026#}, "Ac_Book_ID"))
-        ERP_RALDATEC.RALDATECGroup = New Group(True)
-        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(C))
+        Dim Book_ID As Long = AddOutsideBook(C, Bu_ID, W, T)
+        LoadGroup(C)
         Dim Wa As WareHouse = ERP_RALDATEC.RALDATEC.GetWarehouse(W)
-        Dim Bo As New Ac_Book(CLng(Book_ID))
+        Dim Bo As New Ac_Book(Book_ID)
 
         For Each Mode As OP_Mode In New OP_Mode() {OP_Mode.Insert, OP_Mode.Add, OP_Mode.New_Mode}
             Using F As New SaleOffice.frmSOSheet(Mode, Wa, Bo, New Ac_Title(Ac_Title.Title_No.Title_802_Customer_Take))

@@ -17,19 +17,9 @@ Public Class SaleReportTests
 
     ''' <summary>What one test made.</summary>
     Private Class Site
-        Public B As Bu
-        Public Book As Ac_Book
-        Public Wa As WareHouse
-        Public AW As t_Awarehouse
-        Public CF_ID As Integer
-        Public Product_ID As Integer
-        Public PS_ID As Integer
+        Inherits SaleSite
         Public LotID As Long
     End Class
-
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid.ToString("N").Substring(0, 8)
-    End Function
 
     ''' <summary>
     ''' A company with one unit (the current company), the unit's lot table, an SO book with its
@@ -40,11 +30,9 @@ Public Class SaleReportTests
         DC.Ini(True)
         Dim T As String = Tag()
         Dim S As New Site
-        Dim C As Integer = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
-                                          New Object() {"报表" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim C As Integer = AddCompany("报表", T)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"外库" & T, C, True}, "Bu_ID"))
-        ERP_RALDATEC.RALDATECGroup = New Group(True)
-        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(C))
+        LoadGroup(C)
         ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "报表测试"}
         S.B = ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
 
@@ -102,7 +90,7 @@ Public Class SaleReportTests
                   New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
         Dim L As Long = Entry(S, New Date(Y, M, 2), 801, 1, 100D, 0)
         Entry(S, New Date(Y, M, 20), 802, -1, 52D, L)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpInvTooMuch")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpInvTM").Value = New Date(Y, M, 15)
             Press(Main, "rbInvTM")
@@ -193,7 +181,7 @@ Public Class SaleReportTests
         Entry(S, New Date(Y, M, 2), 801, 1, 100D, L)
         Entry(S, New Date(Y, M, 20), 802, -1, 52D, L)
         Entry(S, New Date(Y, M, 21), 811, -1, 5D, L)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpReport")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = New Date(Y, M, 15)
             Press(Main, "rbStat")
@@ -215,15 +203,8 @@ Public Class SaleReportTests
 
     ''' <summary>What a main-window test made: an outside warehouse of a unit with its book, a facility it serves, a product of the facility's program.</summary>
     Private Class MainSite
-        Public T As String
-        Public C As Integer
-        Public B As Bu
-        Public Book As Ac_Book
-        Public AW As t_Awarehouse
-        Public CF_ID As Integer
+        Inherits SaleSite
         Public Program_ID As Integer
-        Public Product_ID As Integer
-        Public PS_ID As Integer
     End Class
 
     ''' <summary>
@@ -235,30 +216,13 @@ Public Class SaleReportTests
         DC.Ini(True)
         Dim S As New MainSite With {.T = Tag()}
         Dim T As String = S.T
-        S.C = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
-                             New Object() {"外库" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        S.C = AddCompany("外库", T)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"外库" & T, S.C, True, -1}, "Bu_ID"))
-        Dim W_ID As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {S.C, "仓库" & T, 0}, "Warehouse_ID"))
-        Dim AW_ID As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W_ID, S.C, "外库" & T}, "AW_ID"))
-        DC.Update("Warehouse", "AW_ID", New Object() {AW_ID}, "Warehouse_ID", W_ID)
-        DC.ExecuteNonQuery("CREATE TABLE [dbo].[Account_Sheet_" & Bu_ID & "] ([SID] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY, [IO] [int] NULL, [Date] [datetime] NULL, " &
-                           "[Entity] [int] NULL, [Entity_Name] [nvarchar](200) NULL, [Title] [int] NULL, [RNo] [nvarchar](50) NULL, [Warehouse] [int] NULL, [Doer] [int] NULL, " &
-                           "[Recorder] [int] NULL, [Remark] [ntext] NULL, [Ac_Book_ID] [int] NULL, [Bu_ID] [int] NULL, [RID] [bigint] NULL, [Audit] [bit] NOT NULL DEFAULT 0, " &
-                           "[Y] [int] NULL, [M] [int] NULL, [D] [int] NULL, [Delivery_ID] bigint NULL, [Sub_Entity_ID] [int] NULL, [Sub_Entity_Name] [nvarchar](200) NULL, " &
-                           "[IsRed] [bit] NULL, [Deleted] [bit] NULL)")
-        DC.ExecuteNonQuery("CREATE TABLE [dbo].[Lot_" & Bu_ID & "] ([LotDate] [datetime] NULL, [IV_ID] [int] NULL, [LotNo] [nvarchar](50) NULL, [LotStatus_ID] [smallint] NULL DEFAULT 101, " &
-                           "[LotID] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotQty] [decimal](18, 4) NULL, [LotSID] [bigint] NULL, [Des_ID] [bigint] NULL, [LotDescription] nvarchar(1000) NULL)")
-        Dim Ac As String = "Ac_SO_" & T, Inv As String = "Inv_SO_" & T
-        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
-        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotID] bigint NULL, [Product_ID] int NULL, [PS_ID] int NULL, " &
-                           "[Item_ID] int NULL, [IV_ID] int NULL, [Status_ID] int NULL, [AcLotNo] nvarchar(30) NULL, [Inv_Qty] decimal(24,4) NULL)")
-        Dim Book_ID As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
-                                        New Object() {Bu_ID, S.C, "外库帐" & T, CInt(Ac_Book_Type.在外仓库帐), Ac, Inv, True, #1/1/2026#}, "Ac_Book_ID")
-        DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book_ID, W_ID}, "")
-
-        Dim Cu As Integer = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name,Company_ID", New Object() {"客户" & T, "Cu " & T, S.C}, "Customer_ID"))
-        S.CF_ID = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name,OutInvDays", New Object() {Cu, "工厂" & T, 30}, "CF_ID"))
-        DC.Insert("CF_AW", "CF_ID,AW_ID", New Object() {S.CF_ID, AW_ID}, "")
+        Dim W_ID As Integer
+        Dim AW_ID As Integer = AddOutsideWarehouse(S.C, "仓库" & T, "外库" & T, W_ID)
+        AddUnitTables(Bu_ID)
+        Dim Book_ID As Long = AddOutsideBook(S.C, Bu_ID, W_ID, T)
+        S.CF_ID = AddFacility(S.C, Bu_ID, AW_ID, T, 30)
         S.Program_ID = CInt(DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & T, Today, S.C, Bu_ID}, "Program_ID"))
         Dim CFB As Integer = CInt(DC.Insert("CF_Base", "CF_Base_Name,CF_ID", New Object() {"车间" & T, S.CF_ID}, "CFB_ID"))
         DC.Insert("CF_Base_Program", "CFB_ID,Program_ID", New Object() {CFB, S.Program_ID}, "CFBP_ID")
@@ -273,19 +237,11 @@ Public Class SaleReportTests
 
         Dim HR As Integer = CInt(DC.Insert("HR", "HR_Name", New Object() {"报表员" & T}, "HR_ID"))
         For Each F As t_FM_Fun.en_Fun In Permits
-            If DC.GetRow("Select Fun_ID From FM_Fun Where Fun_ID=" & CInt(F)) Is Nothing Then
-                Try
-                    DC.ExecuteNonQuery("SET IDENTITY_INSERT FM_Fun ON; Insert Into FM_Fun (Fun_ID, Fun_Name) Values (" & CInt(F) & ", N'功能" & CInt(F) & "'); SET IDENTITY_INSERT FM_Fun OFF;")
-                Catch ex As Exception
-                    ' Another test made it meanwhile.
-                End Try
-            End If
+            Ensure_Fun(CInt(F))
             DC.Insert("FM_Permit", "HR_ID,Fun_ID,FA_Scope_ID,Enabled,Permit", New Object() {HR, CInt(F), 1, True, True}, "FP_ID")
         Next
 
-
-        ERP_RALDATEC.RALDATECGroup = New Group(True)
-        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(S.C))
+        LoadGroup(S.C)
         ERP_RALDATEC.theRole = New Role With {.HR_ID = HR, .HR_Name = "报表员" & T, .Department_ID = Dep}
         S.B = ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
         S.AW = New t_Awarehouse(AW_ID)
@@ -305,31 +261,10 @@ Public Class SaleReportTests
                   New Object() {D, S.CF_ID, S.PS_ID, S.Product_ID, S.Program_ID, 802, 1, Qty, S.B.ID, S.Book.ID, S.C}, "SV_ID")
     End Sub
 
-    ''' <summary>The main window as frmSOLogin.Start_Specific_Program opens it, shown.</summary>
-    Private Shared Function Open_Main(ByVal S As MainSite) As SaleOffice.frmSO
-        Dim F As New SaleOffice.frmSO(S.AW, ERP_RALDATEC.RALDATEC.GetWarehouse(S.AW.f_Warehouse_ID))
-        F.Show()
-        System.Windows.Forms.Application.DoEvents()
-        Return F
-    End Function
-
-    ''' <summary>A member of a form the designer declares (WithEvents), by name.</summary>
-    Private Shared Function Member(Of T)(ByVal F As Object, ByVal Name As String) As T
-        Dim Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-        Dim P = F.GetType.GetProperty(Name, Flags)
-        If P IsNot Nothing Then Return CType(P.GetValue(F, Nothing), T)
-        Return CType(F.GetType.GetField(Name, Flags).GetValue(F), T)
-    End Function
-
     ''' <summary>Opens a page of the main window's tab control, as the user clicks its tab.</summary>
     Private Shared Sub Open_Tab(ByVal F As Object, ByVal Page As String)
         Member(Of System.Windows.Forms.TabControl)(F, "cdtSO").SelectedTab = Member(Of System.Windows.Forms.TabPage)(F, Page)
         System.Windows.Forms.Application.DoEvents()
-    End Sub
-
-    ''' <summary>Presses a ribbon button of the main window.</summary>
-    Private Shared Sub Press(ByVal F As Object, ByVal Button As String)
-        Member(Of C1.Win.C1Ribbon.RibbonButton)(F, Button).PerformClick()
     End Sub
 
     ''' <summary>Puts V into a cell of a grid as the user's edit does, then runs the form's AfterEdit handler of the grid.</summary>
@@ -339,33 +274,6 @@ Public Class SaleReportTests
         F.GetType.GetMethod(Grid & "_AfterEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
             .Invoke(F, New Object() {fg, New C1.Win.C1FlexGrid.RowColEventArgs(Row, fg.Cols(Col).Index)})
     End Sub
-
-    ''' <summary>
-    ''' Answers the message boxes the program shows while a handler runs (Yes to a question), keeping their texts.
-    ''' </summary>
-    Private Class Answerer
-        Implements IDisposable
-        Private WithEvents Tm As New System.Windows.Forms.Timer With {.Interval = 50}
-        Public ReadOnly Messages As New List(Of String)
-        Public Sub New()
-            Tm.Start()
-        End Sub
-        Private Sub Tm_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tm.Tick
-            For Each Fo As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList
-                If Fo.Visible AndAlso Fo.GetType.Name = "MessageBoxForm" Then
-                    Dim Fi = Fo.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                    Messages.Add(If(Fi Is Nothing, Fo.Text, CStr(Fi.GetValue(Fo))))
-                    Dim Yes As Boolean = Fo.Controls.OfType(Of System.Windows.Forms.Button).Any(Function(b) b.DialogResult = System.Windows.Forms.DialogResult.Yes)
-                    Fo.DialogResult = If(Yes, System.Windows.Forms.DialogResult.Yes, System.Windows.Forms.DialogResult.OK)
-                    Fo.Close()
-                End If
-            Next
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Tm.Stop()
-            Tm.Dispose()
-        End Sub
-    End Class
 
     ''' <summary>A good-stock entry of the site's book on a lot of its facility (the lot is made for a receipt, LotID 0).</summary>
     Private Shared Function Entry(ByVal S As MainSite, ByVal D As Date, ByVal Title As Integer, ByVal IO As Integer, ByVal Qty As Decimal, ByVal LotID As Long) As Long
@@ -395,10 +303,10 @@ Public Class SaleReportTests
         Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
         Entry(S, #3/2/2026#, 801, 1, 100D, L)
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpReport")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
-            Using A As New Answerer
+            Using A As New Dialogs
                 Press(Main, "rbMergeManySHB")
             End Using
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
@@ -423,10 +331,10 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Dim L As Long = Entry(S, #3/2/2026#, 801, 1, 100D, 0)
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpReport")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
-            Using A As New Answerer
+            Using A As New Dialogs
                 Press(Main, "rbMergeManySHB")
                 Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
                 Dim R As Integer = fg.FindRow(S.PS_ID, fg.Rows.Fixed, fg.Cols("PS_ID").Index, False)
@@ -453,10 +361,10 @@ Public Class SaleReportTests
         Dim L As Long = Entry(S, #3/2/2026#, 801, 1, 100D, 0)
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
         Dim Since As Date = Now.AddSeconds(-1)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpReport")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
-            Using A As New Answerer
+            Using A As New Dialogs
                 Press(Main, "rbMergeManySHB")
             End Using
             Press(Main, "rbExportExcel")
@@ -486,7 +394,7 @@ Public Class SaleReportTests
     <Fact>
     Public Sub J78_project_list_shows_the_programs_products_and_stores_their_order_and_plan_flag()
         Dim S As MainSite = NewMainSite()
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpPro")
             Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
@@ -514,7 +422,7 @@ Public Class SaleReportTests
     Public Sub J79_product_format_is_saved_for_the_warehouse_and_removed()
         Dim S As MainSite = NewMainSite()
         Dim Q As String = "Select * From AW_Product_Format Where AW_ID=" & S.AW.IDValue & " And Product_ID=" & S.Product_ID
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpPro")
             Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
@@ -543,7 +451,7 @@ Public Class SaleReportTests
         Stock(S, 30D)
         Sale(S, #5/10/2026#, 40)
         Sale(S, #5/25/2026#, 7)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpSOPlan")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
             Press(Main, "rbSOPlan_NewMonth")
@@ -574,7 +482,7 @@ Public Class SaleReportTests
     Public Sub J81_plan_edits_are_stored_and_a_removed_product_leaves_the_plan()
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpSOPlan")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
             Press(Main, "rbSOPlan_NewMonth")
@@ -604,7 +512,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Stock(S, 30D)
         Sale(S, #5/10/2026#, 40)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpSOPlan")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
             Press(Main, "rbSOPlan_NewMonth")
@@ -629,11 +537,11 @@ Public Class SaleReportTests
     Public Sub J82_only_an_unreleased_plan_is_deleted()
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpSOPlan")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
             Press(Main, "rbSOPlan_NewMonth")
-            Using A As New Answerer
+            Using A As New Dialogs
                 Press(Main, "rbSOPlan_Release")
                 Assert.False(Member(Of C1.Win.C1Ribbon.RibbonButton)(Main, "rbSOPlan_ToDelete").Enabled)
                 Press(Main, "rbSOPlan_RevokeRelease")
@@ -656,7 +564,7 @@ Public Class SaleReportTests
     Public Sub J83_release_locks_the_plan_and_revoke_opens_it()
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpSOPlan")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
             Press(Main, "rbSOPlan_NewMonth")
@@ -699,7 +607,7 @@ Public Class SaleReportTests
         Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
         Entry(S, #3/2/2026#, 801, 1, 100D, L)
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Press(Main, "rbNewSaleReport")
             Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
                 Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
@@ -744,7 +652,7 @@ Public Class SaleReportTests
         DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book2, S.AW.f_Warehouse_ID}, "")
         DC.Insert(Ac2, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Product_ID,PS_ID,Status_ID,Y,M,D",
                   New Object() {#3/5/2026#, 1, 801, 20D, L, S.CF_ID, S.Product_ID, S.PS_ID, 101, 2026, 3, 5}, "Ac_ID")
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Press(Main, "rbSR_WA_Bus")
             Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
                 Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
@@ -774,7 +682,7 @@ Public Class SaleReportTests
         Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
         Entry(S, #3/2/2026#, 801, 1, 100D, L)
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
-        Using Main As SaleOffice.frmSO = Open_Main(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Press(Main, "rbNewSaleReport")
             Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
                 Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#

@@ -29,10 +29,6 @@ Public Class SalesJobsTests
         Public Books As New Dictionary(Of Ac_Book_Type, Ac_Book)
     End Class
 
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid.ToString("N").Substring(0, 8)
-    End Function
-
     ''' <summary>
     ''' A company with one unit and, for each type in Types, a book of the unit with its own ledger table;
     ''' a customer facility that takes a program (Cu_PM) whose product (item, version) is item 1 of it.
@@ -42,8 +38,7 @@ Public Class SalesJobsTests
         DC.Ini(True)
         Dim S As New Site With {.T = Tag()}
         Dim T As String = S.T
-        S.Company_ID = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
-                                      New Object() {"销售" & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        S.Company_ID = AddCompany("销售", T)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, S.Company_ID, True}, "Bu_ID"))
         Dim Book_IDs As New Dictionary(Of Ac_Book_Type, Long)
         For Each Ty As Ac_Book_Type In Types
@@ -52,8 +47,7 @@ Public Class SalesJobsTests
             Book_IDs(Ty) = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
                                      New Object() {Bu_ID, S.Company_ID, "帐" & CInt(Ty) & T, CInt(Ty), Ac, "Inv_SJ_" & T, True, #1/1/2025#}, "Ac_Book_ID")
         Next
-        ERP_RALDATEC.RALDATECGroup = New Group(True)
-        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(S.Company_ID))
+        LoadGroup(S.Company_ID)
         ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "销售测试"}
         S.B = ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
         For Each Ty As Ac_Book_Type In Types
@@ -104,32 +98,6 @@ Public Class SalesJobsTests
     End Function
 
     ''' <summary>
-    ''' Runs Act and answers every message box it shows with Answer (as a user pressing that button);
-    ''' returns the texts of the boxes shown.
-    ''' </summary>
-    Private Shared Function Answering(ByVal Answer As DialogResult, ByVal Act As Action) As List(Of String)
-        Dim Seen As New List(Of String)
-        Dim Tm As New Timer With {.Interval = 50}
-        AddHandler Tm.Tick, Sub()
-                                For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                    If F.GetType.Name = "MessageBoxForm" AndAlso F.Visible Then
-                                        Dim Fi As Reflection.FieldInfo = F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                        Seen.Add(If(Fi Is Nothing, F.Text, CStr(Fi.GetValue(F))))
-                                        F.DialogResult = Answer
-                                    End If
-                                Next
-                            End Sub
-        Tm.Start()
-        Try
-            Act()
-        Finally
-            Tm.Stop()
-            Tm.Dispose()
-        End Try
-        Return Seen
-    End Function
-
-    ''' <summary>
     ''' E2: an 802 entry (customer takes goods) of an outside-warehouse book becomes a 2303 sale of the
     ''' facility's program, linked both ways; undoing it deletes the sale and frees the entry; a sale
     ''' already invoiced is not undone.
@@ -171,28 +139,14 @@ Public Class SalesJobsTests
 
     ''' <summary>A stored sale of the site, Qty at Price (tax 0.13), title 2302, not reconciled, not invoiced.</summary>
     Private Shared Function NewSale(ByVal S As Site, ByVal Qty As Integer, ByVal Price As Decimal, Optional ByVal D As Date = #3/5/2026#) As t_sale_value
-        Dim SV As New t_sale_value
-        SV.f_Bu_ID = S.B.ID
-        SV.f_Company_ID = S.Company_ID
-        SV.f_Customer_ID = S.Cu
-        SV.f_CF_ID = S.CF
+        Dim SV As t_sale_value = SaleOf(S.B, S.Cu, S.CF, 2302, D, Qty, Price)
         SV.f_Program_ID = S.Program_ID
         SV.f_Product_ID = S.Product_ID
         SV.f_PS_ID = S.PS_ID
         SV.f_Item_ID = S.Item_ID
         SV.f_IV_ID = S.IV_ID
-        SV.f_Ac_Title_ID = 2302
-        SV.f_Ac_IO = 1
-        SV.f_S_Date = D
-        SV.f_S_Qty = Qty
-        SV.f_S_Price = Price
-        SV.f_S_TaxRate = 0.13D
-        SV.f_S_Value = Price * Qty
-        SV.f_S_ValuePlusTax = SV.f_S_Value * 1.13D
         SV.f_Currency = 1
-        SV.f_S_Invoice = 0
         SV.f_Payed = 0
-        SV.f_Checked = False
         SV.Insert()
         Return SV
     End Function

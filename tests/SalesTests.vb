@@ -10,17 +10,11 @@ Imports Xunit
 ''' </summary>
 Public Class SalesTests
 
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid.ToString("N").Substring(0, 8)
-    End Function
-
     ''' <summary>A company with one unit, loaded as the current company, and a signed-in role.</summary>
     Private Shared Function NewBu(ByVal Name As String) As Bu
-        Dim C As Integer = CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
-                                          New Object() {Name, "Co " & Name, "B" & Name, True, "地址", "", "", "", "", 0}, "Company_ID"))
+        Dim C As Integer = AddCompany("", Name)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & Name, C, True}, "Bu_ID"))
-        ERP_RALDATEC.RALDATECGroup = New Group(True)
-        ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(C))
+        LoadGroup(C)
         ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "销售测试"}
         Return ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
     End Function
@@ -35,21 +29,7 @@ Public Class SalesTests
 
     ''' <summary>A stored sale of Qty at Price (tax 0.13) from unit B to facility CF_ID.</summary>
     Private Shared Function NewSale(ByVal B As Bu, ByVal Customer_ID As Integer, ByVal CF_ID As Integer, ByVal Qty As Integer, ByVal Price As Decimal, ByVal Remark As String) As t_sale_value
-        Dim SV As New t_sale_value
-        SV.f_Bu_ID = B.ID
-        SV.f_Company_ID = B.Company.ID
-        SV.f_Customer_ID = Customer_ID
-        SV.f_CF_ID = CF_ID
-        SV.f_Ac_Title_ID = Ac_Title_SV.主营业务收入
-        SV.f_Ac_IO = 1
-        SV.f_S_Date = Today
-        SV.f_S_Qty = Qty
-        SV.f_S_Price = Price
-        SV.f_S_TaxRate = 0.13D
-        SV.f_S_Value = Price * Qty
-        SV.f_S_ValuePlusTax = SV.f_S_Value * 1.13D
-        SV.f_S_Invoice = 0
-        SV.f_Checked = False
+        Dim SV As t_sale_value = SaleOf(B, Customer_ID, CF_ID, Ac_Title_SV.主营业务收入, Today, Qty, Price)
         SV.f_SV_Remark = Remark
         SV.Insert()
         Return SV
@@ -57,33 +37,7 @@ Public Class SalesTests
 
     ''' <summary>An invoice of unit B to the facility with one line invoicing Qty of sale SV.</summary>
     Private Shared Function NewInvoice(ByVal B As Bu, ByVal SV As t_sale_value, ByVal Qty As Decimal) As t_Cu_Invoice
-        Dim CI As New t_Cu_Invoice
-        CI.f_Bu_ID = B.ID
-        CI.f_Company_ID = B.Company.ID
-        CI.f_Customer_ID = SV.f_Customer_ID
-        CI.f_CF_ID = SV.f_CF_ID
-        CI.f_CI_No = "INV" & Tag()
-        CI.f_CI_Date = Today
-        CI.f_CI_Money = Qty * SV.f_S_Price
-        CI.f_CI_Tax = CI.f_CI_Money * 0.13D
-        CI.f_CI_MoneyPlusTax = CI.f_CI_Money + CI.f_CI_Tax
-        CI.ListOf_CII = New List(Of t_CII)
-        Dim Line As New t_CII
-        Line.f_Qty = Qty
-        Line.f_Price = SV.f_S_Price
-        Line.f_Money = CI.f_CI_Money
-        Line.f_TaxRate = 0.13D
-        Line.f_Tax = CI.f_CI_Tax
-        Line.f_MoneyPlusTax = CI.f_CI_MoneyPlusTax
-        Line.ListOf_SV_CII = New List(Of t_SV_CII)
-        Dim L As New t_SV_CII
-        L.f_SV_ID = SV.IDValue
-        L.f_Qty = Qty
-        L.f_Price = SV.f_S_Price
-        L.f_TaxRate = 0.13D
-        L.f_Money = CI.f_CI_Money
-        Line.ListOf_SV_CII.Add(L)
-        CI.ListOf_CII.Add(Line)
+        Dim CI As t_Cu_Invoice = InvoiceOf(B, SV, Qty, Today)
         Assert.NotNull(CI.op_Customer_Invoice_Insert())
         Return CI
     End Function
