@@ -644,4 +644,46 @@ Public Class IncomingGoodsTests
     End Sub
 #End Region
 
+    ''' <summary>
+    ''' After 确定入库, frmToWarehouse shows frmShowToWarehouseResult, which reads the run back from the unit's
+    ''' 原材料与成品 book: the parts book (Ac_Type 1) that op_Logis_Send_To_Warehouse booked it in, under
+    ''' title 1 采购零部件入库 (db/06_reference.sql).
+    ''' </summary>
+    <Fact>
+    Public Sub E2_the_put_away_result_screen_lists_the_boxes_the_run_booked()
+        Dim B As Bu = LogisticsTests.NewSession()
+        Dim Tag As String = NewName()
+        Dim TypeID As Long = DC.Insert("Item_Type", "Item_Type_Name,Is_Equip_Type,Is_WuJin_Type", New Object() {Tag, False, False}, "Item_Type_ID")
+        Dim Item As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_Unit,Item_Type_ID", New Object() {Tag, "垫片", "个", TypeID}, "Item_ID"))
+        Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {Item, "A"}, "IV_ID"))
+        Dim Ledger As String = "Ac_Part_R" & B.ID
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ledger))
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active", New Object() {B.ID, B.Company.ID, "零部件", CInt(Ac_Book_Type.零部件帐), Ledger, "Inv_" & Ledger, True}, "Ac_Book_ID")
+        Dim Boxes As String = "Bu_Part_Box_Basic,Bu_Part_Box_Middle,Bu_Part_Box_Top,Bu_Part_Box_Basic_IO,Bu_Part_Box_Middle_IO,Bu_Part_Box_Top_IO"
+        DC.Insert("Bu_Part_Box_Definition", "Bu_ID," & Boxes, New Object() {B.ID}.Concat(Boxes.Split(","c)).ToArray, "")
+        DC.Insert("Account_Storage_Part2_Definition", "Bu_ID,Table_Storage_Inv,Table_Storage_Account", New Object() {B.ID, "Account_Storage_Part2_Inv", "Account_Storage_Part2_IO"}, "")
+        Dim Place As New t_Item_Storage With {.f_Ist_Name = "A区", .f_Ist_No = "A01", .f_Bu_ID = CInt(B.ID), .f_Ac_Type = 1}
+        Place.Insert()
+        Dim Lot As Op = t_Supplier_Manu_Lot.op_Insert_Supplier_Manu_Lot(t_DS_Item_Income_Case.enWSS_Case.Supplier, Item, IV, Tag, Today, t_Item_Box_Style.enBox_Style.标准箱,
+                                                                        0, 0, 0, 0, "箱", 7D, 1, New List(Of Tuple(Of Integer, Decimal)) From {New Tuple(Of Integer, Decimal)(1, 7D)}, "", Nothing)
+        Dim Pk As List(Of Long) = DC.Column_To_ListOfLong(DC.GetTable("Select SMLI_ID From Supplier_Manu_Lot_Item Where SML_ID=" & CLng(Lot.OP_Result), True), "SMLI_ID")
+        t_DS_Item_Income.op_Insert_Supplier_Income_Box(CInt(B.Company.ID), CInt(B.ID), 0, Item, IV, Today, Tag, Tag, "箱", "个", 1, 7D, Pk,
+                                                       New List(Of Long), New List(Of Long), "", t_DS_Item_Income_Case.enWSS_Case.Supplier, "供方" & Tag,
+                                                       Nothing, Nothing, Nothing, Nothing)
+        ' The run as 装载完毕，走起 saves it, then 确定入库's booking of its one box.
+        Dim S As New t_DS_Item_Income_Send
+        S.Fill_All(ERP_RALDATEC.theRole.HR_ID, ERP_RALDATEC.theRole.HR_Name, CInt(B.Company.ID), Now, #1/1/1900#, False)
+        S.f_OP_Done = False
+        S.SMLI_List = Pk
+        Assert.NotNull(S.op_Save_New_Send())
+        Dim Line As t_DS_Item_Income_Item = t_DS_Item_Income_Item.Get_DIII(Pk(0), 0, 0)
+        Assert.NotNull(t_DS_Item_Income.op_Logis_Send_To_Warehouse(S, Line, CInt(Place.IDValue), 0))
+
+        Using F As New Logistics.frmShowToWarehouseResult(B, S)
+            Dim dt As DataTable = CType(Member(F, "fgAc"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource
+            Assert.Equal(1, dt.Rows.Count)
+            Assert.Equal(7D, CDec(dt.Rows(0)("入库")))
+            Assert.Equal(Place.Get_Full_Name, CStr(dt.Rows(0)("区域")))
+        End Using
+    End Sub
 End Class

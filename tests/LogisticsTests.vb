@@ -121,4 +121,18 @@ Public Class LogisticsTests
         Assert.False(D.f_DII_Commited_BySupplier)
     End Sub
 
+    ''' <summary>frmExe_IQC's list of supplier goods to inspect holds goods bought from outside (way 3), not goods made inside.</summary>
+    <Fact>
+    Public Sub The_supplier_inspection_list_holds_goods_bought_from_outside()
+        Dim B As Bu = NewSession()
+        Dim Bought As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.待检验, True, 0, CInt(t_DS_Item_Income_Case.enWSS_Case.外部物品进货到库))
+        Dim Inner As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.待检验, True, 0, CInt(t_DS_Item_Income_Case.enWSS_Case.自制车间))
+
+        Using F As New frmExe_IQC
+            Run(F, "rbQueryDII_ToBeIQC_Click", F, EventArgs.Empty)
+            Dim Shown As List(Of Long) = IDs_In(Member(F, "fgII"))
+            Assert.Contains(Bought.IDValue, Shown)
+            Assert.DoesNotContain(Inner.IDValue, Shown)
+        End Using
+    End Sub
 End Class

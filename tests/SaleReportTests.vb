@@ -713,4 +713,74 @@ Public Class SaleReportTests
             Main.Close()
         End Using
     End Sub
+
+    ''' <summary>
+    ''' J70 in a second currency: the facility's version is priced in RMB and another of its products in a foreign
+    ''' currency, so the report offers both currencies (币种). Picking the foreign one, in which nothing moved, shows
+    ''' an empty report: the conversion to RMB (SaleReport2018_AW.Add_Or_Update_MoneyExchange_Row) converts only
+    ''' figures and leaves the header captions such as 上月结余金额 alone.
+    ''' </summary>
+    <Fact>
+    Public Sub J70_report_in_a_currency_without_figures_is_empty()
+        Dim S As MainSite = NewMainSite()
+        Dim CID As Integer = CInt(DC.Insert("Currency", "Currency,Symbol,RMB_Rate", New Object() {"美元" & S.T, "$", 7D}, "CID"))
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Dim Other As Integer = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb",
+                                              New Object() {S.Program_ID, "外币件" & S.T, "PX" & S.T, "A", "WB" & S.T}, "Product_ID"))
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PricePlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, Other, 2D, #1/1/2025#, #1/1/2028#, CID}, "CPR_ID")
+        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
+        Entry(S, #3/2/2026#, 801, 1, 100D, L)
+        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Press(Main, "rbNewSaleReport")
+            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
+                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
+                Press(R, "rbQueryAgain")
+                Dim Kinds = Member(Of C1.Win.C1Ribbon.RibbonComboBox)(R, "cboMoneyKind").Items.Cast(Of C1.Win.C1Ribbon.RibbonButton)()
+                Kinds.First(Function(b) b.Text = "美元" & S.T).PerformClick()
+                Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMR")
+                Assert.Equal(-1, fg.FindRow(S.CF_ID, fg.Rows.Fixed, fg.Cols("CF_ID").Index, False))
+                Assert.Equal("上月结余金额", CStr(fg(2, "上月结余金额")))
+                R.Close()
+            End Using
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J70 for a facility priced in a foreign currency (rate 7): the report is in that currency, and picking it in
+    ''' 币种 shows the facility's report again with the RMB row below the total: 上月结余金额 30 × 5 = 150 becomes
+    ''' 1050 and 库存金额 390 becomes 2730.
+    ''' </summary>
+    <Fact>
+    Public Sub J70_report_in_a_foreign_currency_shows_the_RMB_row()
+        Dim S As MainSite = NewMainSite()
+        Dim CID As Integer = CInt(DC.Insert("Currency", "Currency,Symbol,RMB_Rate", New Object() {"美元" & S.T, "$", 7D}, "CID"))
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, CID}, "CPR_ID")
+        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
+        Entry(S, #3/2/2026#, 801, 1, 100D, L)
+        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Press(Main, "rbNewSaleReport")
+            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
+                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
+                Press(R, "rbQueryAgain")
+                Dim Kinds = Member(Of C1.Win.C1Ribbon.RibbonComboBox)(R, "cboMoneyKind").Items.Cast(Of C1.Win.C1Ribbon.RibbonButton)()
+                Kinds.First(Function(b) b.Text = "美元" & S.T).PerformClick()
+                Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMR")
+                Assert.True(fg.Visible)
+                Dim Ro As Integer = Report_Row(fg, "CF_ID", S.CF_ID)
+                Assert.Equal(390D, CDec(fg(Ro, "库存金额")))
+                Dim RMB As Integer = fg.Rows.Count - 1
+                Assert.Equal("人民币", CStr(fg(RMB, "客户")))
+                Assert.Equal(1050D, CDec(fg(RMB, "上月结余金额")))
+                Assert.Equal(2730D, CDec(fg(RMB, "库存金额")))
+                R.Close()
+            End Using
+            Main.Close()
+        End Using
+    End Sub
 End Class
