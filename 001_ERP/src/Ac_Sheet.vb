@@ -220,13 +220,18 @@ Public Class Ac_Sheet
 
     ''' <summary>
     ''' The columns of a sheet's rows: ledger keys, product, quantity, stock, lot and status, remark
-    ''' and the row's edit state.
+    ''' and the row's edit state. 库存 of a stored row is what the row may take out when its sheet is
+    ''' edited (frmSOSheet checks 数量 against it): its lot's stock of that version and status in the
+    ''' book's stock table, with the row's own movement taken back (an out row of 20 on a lot now
+    ''' holding 30 gives 50).
     ''' </summary>
     Private Function Content_Select() As String
         Dim T As String = "[" & mAc_Book.Ac_Table & "]"
+        Dim I As String = "[" & mAc_Book.Inv_Table & "]"
         Return "Select A.Ac_ID, A.Item_ID, A.IV_ID, A.Product_ID, A.PS_ID, Product.Product_Chinese_Name As 名称, Product.Abb As 产品通称, " &
                "Product.Product_PartNo As 客户零件号, PS_Version.PS_Version As 版本, A.Ac_Unit As 单位, A.Ac_Quantity As 数量, " &
-               "Cast(Null As decimal(24,4)) As 库存, A.AcLotNo As 批次, A.LotID, A.Status_ID As LotStatus_ID, LotStatus.LotStatus As 状态, " &
+               "Cast(Isnull((Select Sum(Inv.Inv_Qty) From " & I & " As Inv Where Inv.LotID=A.LotID And Inv.PS_ID=A.PS_ID And Inv.Status_ID=A.Status_ID),0) " &
+               "- Isnull(A.Ac_IO,0)*Isnull(A.Ac_Quantity,0) As decimal(24,4)) As 库存, A.AcLotNo As 批次, A.LotID, A.Status_ID As LotStatus_ID, LotStatus.LotStatus As 状态, " &
                "Cast(A.Ac_Remark As nvarchar(500)) As 备注, Cast('' As nvarchar(10)) As State " &
                "From " & T & " As A " &
                "Left Join Product On Product.Product_ID=A.Product_ID " &

@@ -67,7 +67,8 @@ Public Class WExe_SO
 
     ''' <summary>
     ''' Routes to the in or out delete by title; the other titles (the outside warehouse's goods
-    ''' titles) by the title's direction.
+    ''' titles) by the title's direction, and the row's sale goes with it (a reconciled one blocks
+    ''' the delete), as the fast take-out drops the sales of the rows it takes back.
     ''' </summary>
     Private Sub Delete_Act_Row_Other(ByVal mOp As Op, ByVal ns As Ac_Sheet, ByVal Ac_ID As Long)
         Select Case ns.Ac_Title.ID_SO
@@ -89,6 +90,7 @@ Public Class WExe_SO
                 ns.Ac_Title.Inv_Out_Delete_Row(mOp, ns, Ac_ID)
             Case Else
                 If ns.Ac_Title.Is_Real_In Then ns.Ac_Title.Inv_In_Delete_Row(mOp, ns, Ac_ID) Else ns.Ac_Title.Inv_Out_Delete_Row(mOp, ns, Ac_ID)
+                Delete_Associted_Sale_Value(mOp, ns, Ac_ID)
         End Select
     End Sub
 
@@ -113,7 +115,9 @@ Public Class WExe_SO
 
         ' The old row and its sale value are deleted before the row is re-inserted. The new row
         ' gets a new Ac_ID, and the sale value is re-linked to rti.Ac_ID. A reconciled sale value
-        ' throws and blocks the whole edit. Titles not listed do nothing for rows marked "Update".
+        ' throws and blocks the whole edit. Of the titles not listed (the outside warehouse's goods
+        ' titles) out rows are redone so, their sale dropped until 对帐 registers it again; their in
+        ' rows marked "Update" are left as they are.
         Select Case Acs.Ac_Title.ID_SO
             Case Ac_Title.Title_No_SaleOffice.出口退回, Ac_Title.Title_No_SaleOffice.出口自提, Ac_Title.Title_No_SaleOffice.采购退回入库, Ac_Title.Title_No_SaleOffice.其他往来入库, Ac_Title.Title_No_SaleOffice.采购收入, Ac_Title.Title_No_SaleOffice.费用收入, Ac_Title.Title_No_SaleOffice.客户收现金, Ac_Title.Title_No_SaleOffice.采购暂估
                 '先删除再添加
@@ -136,6 +140,12 @@ Public Class WExe_SO
                 Delete_Associted_Sale_Value(mOP, Acs, CLng(Dr("Ac_ID")))
                 Dim rti As Ac_Row = Acs.Ac_Title.Inv_Pro_SO_Insert_Row(mOP, Acs, Dr, Acs.Bu.ID, OtherCFID)
                 Insert_Associated_Sale_Value(mOP, Acs, rti.Ac_ID)
+            Case Else
+                If Not Acs.Ac_Title.Is_Real_In Then
+                    Acs.Ac_Title.Inv_Out_Delete_Row(mOP, Acs, CLng(Dr("Ac_ID")))
+                    Delete_Associted_Sale_Value(mOP, Acs, CLng(Dr("Ac_ID")))
+                    Insert_Associated_Sale_Value(mOP, Acs, Acs.Ac_Title.Inv_Pro_SO_Insert_Row(mOP, Acs, Dr, Acs.Bu.ID, OtherCFID).Ac_ID)
+                End If
         End Select
 
     End Sub
