@@ -1033,7 +1033,8 @@ Public Class SaleOfficeStockTests
     <Fact>
     Public Sub J18_manual_arrival_is_refused_for_other_units()
         Dim S As Site = NewSite()
-        Assert.NotEqual(CInt(en_Bu.Norbenix_Zenlevo), S.B.ID)
+        ' A fresh database may number this unit as that one: then the next unit is another.
+        If S.B.ID = CInt(en_Bu.Norbenix_Zenlevo) Then S = NewSite()
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Dim Opened As Boolean = False
             Dim Msgs As List(Of String)
