@@ -612,6 +612,61 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
+    ''' J27 修改单据 on an out-sheet: the take-out of 20 lowered to 15 in the sheet opened from the journal row
+    ''' is saved; the ledger row holds 15 and 5 go back to stock.
+    ''' </summary>
+    <Fact>
+    Public Sub J27_a_take_out_lowered_in_its_sheet_is_saved_and_gives_back_the_difference()
+        Dim S As Site = NewSite()
+        Dim A1 As DataRow = Entry(S, Today.AddDays(-1), 809, 1, 50D, 101)
+        Dim A2 As DataRow = Entry(S, Today, 802, -1, 20D, 101, CLng(A1("LotID")))
+        Assert.Equal(30D, Stock(S))
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Tab(SO, "tpAc")
+            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
+            Dim Msgs As List(Of String) = Nothing
+            Using M As New Dialogs
+                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
+                                                   Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
+                                                   Dim R As Integer = fg.Rows.Fixed
+                                                   fg(R, "数量") = 15D
+                                                   Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, fg.Cols("数量").Index))
+                                                   Msgs = PressOK(F)
+                                                   If F.DialogResult = DialogResult.None Then F.DialogResult = DialogResult.Cancel
+                                               End Sub)
+                Press(SO, "rb_Modify_Sheet")
+            End Using
+            Assert.Empty(Msgs)
+            Assert.Equal(15D, CDec(Ledger(S, "SID=" & CLng(A2("SID"))).Rows(0)("Ac_Quantity")))
+            Assert.Equal(35D, Stock(S))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J28 删除单据 of a take-out whose sale was registered (对帐, t_sale_value.op_Sale_AW): the sale goes with
+    ''' the deleted row, as the fast take-out drops the sales of the rows it takes back.
+    ''' </summary>
+    <Fact>
+    Public Sub J28_a_deleted_take_out_takes_its_sale_with_it()
+        Dim S As Site = NewSite()
+        Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
+        Dim A2 As DataRow = Entry(S, Today, 802, -1, 8D, 101, CLng(A1("LotID")))
+        Assert.NotNull(t_sale_value.op_Sale_AW(S.Book, CLng(A2("Ac_ID"))))
+        Dim SaleOf As String = "Select Count(*) As N From Sale_Value Where Ac_Book_ID=" & S.Book.ID & " And Ac_ID=" & CLng(A2("Ac_ID"))
+        Assert.Equal(1, CInt(DC.GetRow(SaleOf)("N")))
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Tab(SO, "tpAc")
+            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
+            Using M As New Dialogs
+                M.Reply = DialogResult.Yes
+                Press(SO, "rb_Delete_Sheet")
+            End Using
+        End Using
+        Assert.Empty(Ledger(S, "SID=" & CLng(A2("SID"))).Rows)
+        Assert.Equal(0, CInt(DC.GetRow(SaleOf)("N")))
+    End Sub
+
+    ''' <summary>
     ''' J30 检索出库日期早于入库日期(跨月): a set-out dated the month before its lot's receipt is
     ''' listed; one after it is not.
     ''' </summary>
@@ -1140,61 +1195,6 @@ Public Class SaleOfficeStockTests
     End Sub
 
 #End Region
-
-    ''' <summary>
-    ''' J27 修改单据 on an out-sheet: the take-out of 20 lowered to 15 in the sheet opened from the journal row
-    ''' is saved; the ledger row holds 15 and 5 go back to stock.
-    ''' </summary>
-    <Fact>
-    Public Sub J27_a_take_out_lowered_in_its_sheet_is_saved_and_gives_back_the_difference()
-        Dim S As Site = NewSite()
-        Dim A1 As DataRow = Entry(S, Today.AddDays(-1), 809, 1, 50D, 101)
-        Dim A2 As DataRow = Entry(S, Today, 802, -1, 20D, 101, CLng(A1("LotID")))
-        Assert.Equal(30D, Stock(S))
-        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
-            Dim Msgs As List(Of String) = Nothing
-            Using M As New Dialogs
-                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                                   Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
-                                                   Dim R As Integer = fg.Rows.Fixed
-                                                   fg(R, "数量") = 15D
-                                                   Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, fg.Cols("数量").Index))
-                                                   Msgs = PressOK(F)
-                                                   If F.DialogResult = DialogResult.None Then F.DialogResult = DialogResult.Cancel
-                                               End Sub)
-                Press(SO, "rb_Modify_Sheet")
-            End Using
-            Assert.Empty(Msgs)
-            Assert.Equal(15D, CDec(Ledger(S, "SID=" & CLng(A2("SID"))).Rows(0)("Ac_Quantity")))
-            Assert.Equal(35D, Stock(S))
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' J28 删除单据 of a take-out whose sale was registered (对帐, t_sale_value.op_Sale_AW): the sale goes with
-    ''' the deleted row, as the fast take-out drops the sales of the rows it takes back.
-    ''' </summary>
-    <Fact>
-    Public Sub J28_a_deleted_take_out_takes_its_sale_with_it()
-        Dim S As Site = NewSite()
-        Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
-        Dim A2 As DataRow = Entry(S, Today, 802, -1, 8D, 101, CLng(A1("LotID")))
-        Assert.NotNull(t_sale_value.op_Sale_AW(S.Book, CLng(A2("Ac_ID"))))
-        Dim SaleOf As String = "Select Count(*) As N From Sale_Value Where Ac_Book_ID=" & S.Book.ID & " And Ac_ID=" & CLng(A2("Ac_ID"))
-        Assert.Equal(1, CInt(DC.GetRow(SaleOf)("N")))
-        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
-            Using M As New Dialogs
-                M.Reply = DialogResult.Yes
-                Press(SO, "rb_Delete_Sheet")
-            End Using
-        End Using
-        Assert.Empty(Ledger(S, "SID=" & CLng(A2("SID"))).Rows)
-        Assert.Equal(0, CInt(DC.GetRow(SaleOf)("N")))
-    End Sub
 
     ''' <summary>
     ''' 新增多行's product picker (frmSelectProgram) shows as 不合格结存 the facility's stock the sale reports count as

@@ -86,8 +86,7 @@ Public Class SaleReportTests
     Public Sub J74_stock_over_the_allowed_days_is_reported_with_its_value_and_penalty()
         Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.月报表)
         DC.Update("Customer_Facility", "OutInvDays", New Object() {10}, "CF_ID", S.CF_ID)
-        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
-                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Price(S)
         Dim L As Long = Entry(S, New Date(Y, M, 2), 801, 1, 100D, 0)
         Entry(S, New Date(Y, M, 20), 802, -1, 52D, L)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
@@ -175,8 +174,7 @@ Public Class SaleReportTests
     <Fact>
     Public Sub J64_monthly_report_carries_last_month_stock_through_the_months_movements()
         Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.SO_Invoice_Mark_AsKT)
-        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
-                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Price(S)
         Dim L As Long = Entry(S, New Date(Y, M - 1, 10), 801, 1, 30D, 0)
         Entry(S, New Date(Y, M, 2), 801, 1, 100D, L)
         Entry(S, New Date(Y, M, 20), 802, -1, 52D, L)
@@ -300,9 +298,7 @@ Public Class SaleReportTests
     <Fact>
     Public Sub J66_report_over_all_books_of_the_warehouse_counts_the_month()
         Dim S As MainSite = NewMainSite()
-        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
-        Entry(S, #3/2/2026#, 801, 1, 100D, L)
-        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpReport")
             Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
@@ -582,6 +578,34 @@ Public Class SaleReportTests
             Main.Close()
         End Using
     End Sub
+    ''' <summary>The version's contract price 5 with tax (backup 4), in currency Currency.</summary>
+    Private Shared Sub Price(ByVal S As MainSite, Optional ByVal Currency As Integer = 1)
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, Currency}, "CPR_ID")
+    End Sub
+
+    ''' <summary>The reports' months on one lot: 30 received in February; 100 received and 52 taken out in March. Returns the lot.</summary>
+    Private Shared Function Feb_And_March(ByVal S As MainSite) As Long
+        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
+        Entry(S, #3/2/2026#, 801, 1, 100D, L)
+        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Return L
+    End Function
+
+    ''' <summary>frmSR as the main window's ribbon button Button opens it, with 统计报表 queried for March.</summary>
+    Private Shared Function March_Report(ByVal Main As SaleOffice.frmSO, ByVal Button As String) As SaleOffice.frmSR
+        Press(Main, Button)
+        Dim R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
+        Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
+        Press(R, "rbQueryAgain")
+        Return R
+    End Function
+
+    ''' <summary>Picks the currency named Name in the report's 币种 list.</summary>
+    Private Shared Sub Pick_Currency(ByVal R As SaleOffice.frmSR, ByVal Name As String)
+        Member(Of C1.Win.C1Ribbon.RibbonComboBox)(R, "cboMoneyKind").Items.Cast(Of C1.Win.C1Ribbon.RibbonButton)().First(Function(b) b.Text = Name).PerformClick()
+    End Sub
+
     ''' <summary>The open window of type F last opened.</summary>
     Private Shared Function Opened_Last(Of F As System.Windows.Forms.Form)() As F
         Return System.Windows.Forms.Application.OpenForms.OfType(Of F).Last
@@ -602,16 +626,10 @@ Public Class SaleReportTests
     <Fact>
     Public Sub J70_single_book_sales_report_counts_the_month()
         Dim S As MainSite = NewMainSite()
-        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
-                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
-        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
-        Entry(S, #3/2/2026#, 801, 1, 100D, L)
-        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Price(S)
+        Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Press(Main, "rbNewSaleReport")
-            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
-                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
-                Press(R, "rbQueryAgain")
+            Using R As SaleOffice.frmSR = March_Report(Main, "rbNewSaleReport")
                 For Each G As String In {"fgMR", "fgMrP"}
                     Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, G)
                     Dim Ro As Integer = Report_Row(fg, "CF_ID", S.CF_ID)
@@ -638,11 +656,8 @@ Public Class SaleReportTests
     <Fact>
     Public Sub J71_report_over_the_warehouses_books_adds_their_movements()
         Dim S As MainSite = NewMainSite()
-        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
-                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
-        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
-        Entry(S, #3/2/2026#, 801, 1, 100D, L)
-        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Price(S)
+        Dim L As Long = Feb_And_March(S)
         Dim Ac2 As String = "Ac_SO2_" & S.T, Inv2 As String = "Inv_SO2_" & S.T
         DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac2))
         DC.ExecuteNonQuery("Create Table [" & Inv2 & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [LotID] bigint NULL, [Product_ID] int NULL, [PS_ID] int NULL, " &
@@ -653,10 +668,7 @@ Public Class SaleReportTests
         DC.Insert(Ac2, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Product_ID,PS_ID,Status_ID,Y,M,D",
                   New Object() {#3/5/2026#, 1, 801, 20D, L, S.CF_ID, S.Product_ID, S.PS_ID, 101, 2026, 3, 5}, "Ac_ID")
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Press(Main, "rbSR_WA_Bus")
-            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
-                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
-                Press(R, "rbQueryAgain")
+            Using R As SaleOffice.frmSR = March_Report(Main, "rbSR_WA_Bus")
                 Dim fp As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMrP")
                 Dim Ro As Integer = Report_Row(fp, "PS_ID", S.PS_ID)
                 Assert.Equal(30D, CDec(fp(Ro, "上月结余")))
@@ -677,16 +689,10 @@ Public Class SaleReportTests
     <Fact>
     Public Sub J73_product_history_lists_the_months_of_the_version()
         Dim S As MainSite = NewMainSite()
-        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
-                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
-        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
-        Entry(S, #3/2/2026#, 801, 1, 100D, L)
-        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Price(S)
+        Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Press(Main, "rbNewSaleReport")
-            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
-                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
-                Press(R, "rbQueryAgain")
+            Using R As SaleOffice.frmSR = March_Report(Main, "rbNewSaleReport")
                 Dim fp As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMrP")
                 fp.Row = Report_Row(fp, "PS_ID", S.PS_ID)
                 Press(R, "rbMR_ByProduct")
@@ -724,22 +730,15 @@ Public Class SaleReportTests
     Public Sub J70_report_in_a_currency_without_figures_is_empty()
         Dim S As MainSite = NewMainSite()
         Dim CID As Integer = CInt(DC.Insert("Currency", "Currency,Symbol,RMB_Rate", New Object() {"美元" & S.T, "$", 7D}, "CID"))
-        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
-                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Price(S)
         Dim Other As Integer = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb",
                                               New Object() {S.Program_ID, "外币件" & S.T, "PX" & S.T, "A", "WB" & S.T}, "Product_ID"))
         DC.Insert("Cu_Pr", "CF_ID,Product_ID,PricePlusTax,EffectiveDate,ExpireDate,Currency",
                   New Object() {S.CF_ID, Other, 2D, #1/1/2025#, #1/1/2028#, CID}, "CPR_ID")
-        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
-        Entry(S, #3/2/2026#, 801, 1, 100D, L)
-        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Press(Main, "rbNewSaleReport")
-            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
-                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
-                Press(R, "rbQueryAgain")
-                Dim Kinds = Member(Of C1.Win.C1Ribbon.RibbonComboBox)(R, "cboMoneyKind").Items.Cast(Of C1.Win.C1Ribbon.RibbonButton)()
-                Kinds.First(Function(b) b.Text = "美元" & S.T).PerformClick()
+            Using R As SaleOffice.frmSR = March_Report(Main, "rbNewSaleReport")
+                Pick_Currency(R, "美元" & S.T)
                 Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMR")
                 Assert.Equal(-1, fg.FindRow(S.CF_ID, fg.Rows.Fixed, fg.Cols("CF_ID").Index, False))
                 Assert.Equal("上月结余金额", CStr(fg(2, "上月结余金额")))
@@ -758,18 +757,11 @@ Public Class SaleReportTests
     Public Sub J70_report_in_a_foreign_currency_shows_the_RMB_row()
         Dim S As MainSite = NewMainSite()
         Dim CID As Integer = CInt(DC.Insert("Currency", "Currency,Symbol,RMB_Rate", New Object() {"美元" & S.T, "$", 7D}, "CID"))
-        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
-                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, CID}, "CPR_ID")
-        Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
-        Entry(S, #3/2/2026#, 801, 1, 100D, L)
-        Entry(S, #3/20/2026#, 802, -1, 52D, L)
+        Price(S, CID)
+        Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Press(Main, "rbNewSaleReport")
-            Using R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
-                Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(R, "dpReport").Value = #3/1/2026#
-                Press(R, "rbQueryAgain")
-                Dim Kinds = Member(Of C1.Win.C1Ribbon.RibbonComboBox)(R, "cboMoneyKind").Items.Cast(Of C1.Win.C1Ribbon.RibbonButton)()
-                Kinds.First(Function(b) b.Text = "美元" & S.T).PerformClick()
+            Using R As SaleOffice.frmSR = March_Report(Main, "rbNewSaleReport")
+                Pick_Currency(R, "美元" & S.T)
                 Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMR")
                 Assert.True(fg.Visible)
                 Dim Ro As Integer = Report_Row(fg, "CF_ID", S.CF_ID)
