@@ -1250,7 +1250,9 @@ GO
 
 CREATE TABLE [dbo].[FM_xScope](
 	[Fun_ID] [int] NULL,
-	[xIDCol] [nvarchar](200) NULL
+	[xIDCol] [nvarchar](200) NULL,
+	[ExQueryIDCol] [nvarchar](200) NULL,
+	[ExQueryString] [nvarchar](max) NULL
 ) ON [PRIMARY]
 GO
 
@@ -1376,7 +1378,8 @@ GO
 
 CREATE TABLE [dbo].[Item_Assist](
 	[Item_ID] [int] NULL,
-	[PItem_ID] [int] NULL
+	[PItem_ID] [int] NULL,
+	[Qty] [decimal](19, 4) NULL
 ) ON [PRIMARY]
 GO
 
@@ -1646,7 +1649,8 @@ CREATE TABLE [dbo].[MPI](
 	[IV_ID] [int] NULL,
 	[MPI_Quantity] [decimal](19, 4) NULL,
 	[Product_ID] [int] NULL,
-	[PS_ID] [int] NULL
+	[PS_ID] [int] NULL,
+	[Deleted] [bit] NULL DEFAULT 0
 ) ON [PRIMARY]
 GO
 
@@ -1826,7 +1830,8 @@ GO
 
 CREATE TABLE [dbo].[Package_Bom](
 	[Package_ID] [int] NULL,
-	[Item_ID] [int] NULL
+	[Item_ID] [int] NULL,
+	[PBOM_Quantity] [decimal](19, 4) NULL
 ) ON [PRIMARY]
 GO
 
@@ -1915,7 +1920,9 @@ CREATE TABLE [dbo].[PPP](
 	[Item_ID] [int] NULL,
 	[IV_ID] [int] NULL,
 	[Bu_ID] [int] NULL,
-	[PPP_Date] [datetime] NULL
+	[PPP_Date] [datetime] NULL,
+	[PPP_Quantity] [decimal](19, 4) NULL,
+	[Deleted] [bit] NULL DEFAULT 0
 ) ON [PRIMARY]
 GO
 
@@ -1923,7 +1930,9 @@ CREATE TABLE [dbo].[PPP_Supplier](
 	[Item_ID] [int] NULL,
 	[IV_ID] [int] NULL,
 	[Bu_ID] [int] NULL,
-	[PPP_Date] [datetime] NULL
+	[PPP_Date] [datetime] NULL,
+	[PPP_Quantity] [decimal](19, 4) NULL,
+	[Deleted] [bit] NULL DEFAULT 0
 ) ON [PRIMARY]
 GO
 
@@ -1993,6 +2002,7 @@ CREATE TABLE [dbo].[Program](
 	[Root] [int] NULL,
 	[Remark] [ntext] NULL,
 	[ZenleVo] [int] NULL,
+	[CarType] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Program] PRIMARY KEY CLUSTERED ([Program_ID] ASC)
 ) ON [PRIMARY]
 GO
@@ -2062,6 +2072,9 @@ CREATE TABLE [dbo].[Role](
 	[Description] [nvarchar](200) NULL,
 	[Department_ID] [int] NULL,
 	[IsMaster] [bit] NULL,
+	[Telephone] [nvarchar](200) NULL,
+	[Cellphone] [nvarchar](200) NULL,
+	[Email] [nvarchar](200) NULL,
 	CONSTRAINT [PK_Role] PRIMARY KEY CLUSTERED ([Role_ID] ASC)
 ) ON [PRIMARY]
 GO
@@ -2072,8 +2085,8 @@ CREATE TABLE [dbo].[SafeInv](
 	[Deleted] [bit] NULL,
 	[Item_ID] [int] NULL,
 	[IV_ID] [int] NULL,
-	[Safe_Abso_Max] [nvarchar](200) NULL,
-	[Safe_Abso_Min] [nvarchar](200) NULL,
+	[Safe_Abso_Max] [decimal](19, 4) NULL,
+	[Safe_Abso_Min] [decimal](19, 4) NULL,
 	[Safe_Days_Max] [int] NULL,
 	[Safe_Days_Min] [int] NULL,
 	[Deleted_Time] [datetime] NULL
@@ -2640,6 +2653,7 @@ CREATE TABLE [dbo].[WMR_Item](
 	[Y_OtherIn_V] [decimal](19, 4) NULL,
 	[Y_In_V] [decimal](19, 4) NULL,
 	[Y_Out_V] [decimal](19, 4) NULL,
+	[Ave_Use] [decimal](19, 4) NULL,
 	[Remark] [ntext] NULL,
 	CONSTRAINT [PK_WMR_Item] PRIMARY KEY CLUSTERED ([WRI_ID] ASC)
 ) ON [PRIMARY]

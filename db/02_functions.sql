@@ -31,12 +31,13 @@ RETURN (
 )
 GO
 
--- The components (child item versions) of the active bill of materials of an item version.
+-- The components (child item versions) of the active bill of materials of an item version, with
+-- the parent version (PIV_ID) each belongs to.
 CREATE FUNCTION [dbo].[GS_Get_Bom](@IV_ID int, @Level int)
 RETURNS TABLE
 AS
 RETURN (
-	SELECT Abom.IV_ID AS CIV_ID, Abom.Item_ID AS CItem_ID, Abom.Qty
+	SELECT Abomv.IV_ID AS PIV_ID, Abom.IV_ID AS CIV_ID, Abom.Item_ID AS CItem_ID, Abom.Qty
 	FROM Abomv
 	INNER JOIN Abom ON Abom.Abv_ID = Abomv.Abv_ID
 	WHERE Abomv.IV_ID = @IV_ID AND Abomv.Active = 1
