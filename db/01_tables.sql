@@ -1084,13 +1084,6 @@ CREATE TABLE [dbo].[FA_Source](
 ) ON [PRIMARY]
 GO
 
-CREATE TABLE [dbo].[Facility_Definition](
-	[Facility_Definition] [nvarchar](200) NULL,
-	[ID] [int] NULL,
-	[Remark] [ntext] NULL
-) ON [PRIMARY]
-GO
-
 CREATE TABLE [dbo].[Facility_Type](
 	[Facility_Type_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Facility_Type] [nvarchar](200) NULL,
@@ -1108,6 +1101,10 @@ CREATE TABLE [dbo].[FacilityDefinition](
 	[Remark] [ntext] NULL,
 	CONSTRAINT [PK_FacilityDefinition] PRIMARY KEY CLUSTERED ([ID] ASC)
 ) ON [PRIMARY]
+GO
+
+-- Company.LoadFacilityDefinition reads the definitions FacilityDefinition.Save writes under this name.
+CREATE VIEW [dbo].[Facility_Definition] AS SELECT * FROM [dbo].[FacilityDefinition]
 GO
 
 CREATE TABLE [dbo].[FAS_Title](

@@ -329,6 +329,7 @@ Public Class Company
             FD.ID = CLng(dt.Rows(i)("ID"))
             FD.FacilityDifinition = CStr(dt.Rows(i)("Facility_Definition"))
             FD.Remark = DC.NotNull(dt.Rows(i)("Remark"))
+            mFacilityDefinitions.Add(FD)
         Next
     End Sub
 
