@@ -417,4 +417,52 @@ Public Class ErpCoreTests
         MW.f_IV_ID = PIV + 1
         Assert.Equal(0, B.Get_Part_Inv_MPIWC(MW).Rows.Count)
     End Sub
+
+    ' B10
+    <Fact>
+    Public Sub Part_stock_of_the_company_gives_each_versions_daily_use_from_its_latest_month_report_and_days_of_cover()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("日均测试" & T, Bu_ID)
+        Dim Inv As String = "Inv_PartDU_" & T
+        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL, [IV_ID] int NULL, [LotID] bigint NULL, [Status_ID] smallint NULL, [Inv_Qty] decimal(24,4) NULL)")
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active", New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), "Ac_PartDU_" & T, Inv, True}, "Ac_Book_ID")
+        Dim It As Integer = CInt(DC.Insert("Item", "Item,Item_Name", New Object() {"DU" & T, "零件" & T}, "Item_ID"))
+        Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {It, "A"}, "IV_ID"))
+        Dim Good As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"G" & T, 101, IV}, "LotID")
+        Dim Bad As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"B" & T, 102, IV}, "LotID")
+        For Each R As Object() In New Object()() {New Object() {Good, 30D}, New Object() {Bad, 7D}}
+            DC.Insert(Inv, "Item_ID,IV_ID,LotID,Status_ID,Inv_Qty", New Object() {It, IV, R(0), 101, R(1)}, "Inv_ID")
+        Next
+        For Each Use As Decimal In New Decimal() {1D, 3D}
+            Dim WR As Long = DC.Insert("WMR", "Bu_ID,Year,Month", New Object() {Bu_ID, 2026, CInt(Use)}, "WR_ID")
+            DC.Insert("WMR_Item", "WR_ID,Item_ID,IV_ID,Ave_Use", New Object() {WR, It, IV, Use}, "WRI_ID")
+        Next
+
+        Dim R0 As DataRow = LoadGroup(C).db_Get_Part_Inventory("DU" & T).Rows.Cast(Of DataRow).Single
+        Assert.Equal(New Single() {30, 3, 10}, New String() {"库存", "日均用量", "库存可用天数"}.Select(Function(x) CSng(R0(x))).ToArray)
+        Assert.Equal(IV, CInt(R0("IV_ID")))
+    End Sub
+
+    ' I3
+    <Fact>
+    Public Sub The_stock_count_window_lists_the_warehouses_counts_of_the_last_three_months()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("盘存测试" & T, Bu_ID)
+        Dim W As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name", New Object() {C, "仓库" & T}, "Warehouse_ID"))
+        Dim Count = Sub(Name As String, Ty As Ac_Book_Type, At As Date)
+                        DC.Insert("CheckInventory", "CI_Name,Ac_Type,Bu_ID,Warehouse_ID,Insert_Time", New Object() {Name & T, CInt(Ty), Bu_ID, W, At}, "CI_ID")
+                    End Sub
+        Count("本月", Ac_Book_Type.零部件帐, Now)
+        Count("半年前", Ac_Book_Type.零部件帐, Now.AddMonths(-6))
+        Count("成品", Ac_Book_Type.成品帐, Now)
+        Dim Co As Company = LoadGroup(C)
+
+        Using F As New frmCheckInventory(Co.WareHouses.ItemByID(W), Co.GetBu(CLng(Bu_ID)), Ac_Book_Type.零部件帐)
+            F.Show()
+            Dim dt As DataTable = Member(F, "fgCIQuery").DataSource
+            Assert.Equal(New String() {"本月" & T}, dt.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("盘存名称"))).ToArray)
+        End Using
+    End Sub
 End Class

@@ -93,4 +93,51 @@ Public Class OrgLoginTests
         Assert.Equal(New_ID, t_Bu.GetBu_BySupplier_ID(900000 + Old_ID).IDValue)
         Assert.Null(t_Bu.GetBu_BySupplier_ID(-1))
     End Sub
+
+    ' A9
+    <Fact>
+    Public Sub My_programs_are_those_I_manage_or_am_on_the_team_of()
+        Dim HR_ID As Integer = NewHR(NewName())
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = HR_ID}
+        Dim Mine As Long = DC.Insert("Program", "Program_Name,Manager,CarType", New Object() {NewName(), HR_ID, "轿车"}, "Program_ID")
+        Dim OnTeam As Long = DC.Insert("Program", "Program_Name,Manager", New Object() {NewName(), HR_ID + 1}, "Program_ID")
+        DC.Insert("Program", "Program_Name,Manager", New Object() {NewName(), HR_ID + 1}, "Program_ID")
+        For Each M As Integer In New Integer() {HR_ID, HR_ID + 2}
+            DC.Insert("Team", "Hr_ID,Program_ID", New Object() {M, Mine}, "")
+        Next
+        DC.Insert("Team", "Hr_ID,Program_ID", New Object() {HR_ID, OnTeam}, "")
+
+        Dim dt As DataTable = ERP_RALDATEC.theRole.dtGetMyProgram()
+        Assert.Equal(New Long() {Mine, OnTeam}, dt.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("Program_ID"))).OrderBy(Function(x) x).ToArray)
+        Assert.Equal("轿车", CStr(dt.Select("Program_ID=" & Mine)(0)("CarType")))
+    End Sub
+
+    ' A12
+    <Fact>
+    Public Sub Without_a_permit_the_functions_own_query_decides_for_the_user_and_the_record()
+        Dim HR_ID As Integer = NewHR(NewName())
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = HR_ID, .HR_Name = "员工"}
+        Dim Fun As t_FM_Fun.en_Fun = t_FM_Fun.en_Fun.FUN_Prod_Check
+        Ensure_Fun(CInt(Fun))
+        Dim Col As String = "Program_ID" & Tag()
+        DC.Insert("FM_xScope", "Fun_ID,xIDCol,ExQueryIDCol,ExQueryString", New Object() {CInt(Fun), Col, "Program_ID",
+                  "Select Count(*) As Match From Program Where Program_ID=@Program_ID And Manager=@HR_ID"}, "")
+        Dim Mine As Long = DC.Insert("Program", "Program_Name,Manager", New Object() {NewName(), HR_ID}, "Program_ID")
+        Dim Other As Long = DC.Insert("Program", "Program_Name,Manager", New Object() {NewName(), HR_ID + 1}, "Program_ID")
+        Dim Co As New Company(DC.GetRow("Select * From Company Where Company_ID=" & AddCompany("权限", Tag())))
+
+        Assert.True(Co.Check_Permit(Fun, Col, 0, Mine, True))
+        Assert.False(Co.Check_Permit(Fun, Col, 0, Other, True))
+        Assert.False(Co.Check_Permit(Fun, "Program_ID" & Tag(), 0, Mine, True))
+    End Sub
+
+    ' A13
+    <Fact>
+    Public Sub A_refusal_names_whom_to_contact_in_the_post()
+        Dim T As String = Tag()
+        Dim Dep As Long = DC.Insert("Department", "Department_Name", New Object() {"部门" & T}, "Department_ID")
+        Dim RID As Long = DC.Insert("Role", "Role,Department_ID,Telephone,Cellphone,Email", New Object() {"主管" & T, Dep, "0577-1", "139", "a@b.cn"}, "Role_ID")
+        Dim Msgs As List(Of String) = Answering(Windows.Forms.DialogResult.OK, Sub() Company.MsgComunication(Dep, RID))
+        Assert.Contains("部门" & T & " 主管" & T & " 0577-1 139 a@b.cn", Msgs.Single)
+    End Sub
 End Class

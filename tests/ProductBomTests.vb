@@ -304,4 +304,47 @@ Public Class ProductBomTests
             f.Close()
         End Try
     End Sub
+
+    ' C12
+    <Fact>
+    Public Sub The_stock_of_a_products_BOM_parts_gives_good_and_overdue_stock_of_the_parts_book()
+        Dim T As String = Tag()
+        Dim C As Integer = AddCompany("", "BOM库存" & T)
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
+        Dim Inv As String = "Inv_PartBom_" & T
+        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL, [IV_ID] int NULL, [LotID] bigint NULL, [Status_ID] smallint NULL, [Inv_Qty] decimal(24,4) NULL)")
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active", New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), "Ac_PartBom_" & T, Inv, True}, "Ac_Book_ID")
+        Dim P As Product = NewProduct()
+        Dim A As Integer = NewPart("螺栓"), B As Integer = NewPart("垫片")
+        Dim Abv As Integer = CInt(DC.Insert("Abomv", "Active,IV_ID", New Object() {True, P.CurrentVersion.IV_ID}, "Abv_ID"))
+        For Each IV As Integer In New Integer() {A, B}
+            DC.Insert("Abom", "IV_ID,Abv_ID,Qty", New Object() {IV, Abv, 2D}, "AB_ID")
+        Next
+        ' A fresh good lot of A, an old good lot of B and a lot of B held as not good.
+        For Each R As Object() In New Object()() {New Object() {A, 0, 101, 30D}, New Object() {B, -400, 101, 8D}, New Object() {B, 0, 102, 5D}}
+            Dim Lot As Long = DC.Insert("Lot", "LotNo,LotDate,LotStatus_ID,IV_ID", New Object() {"L" & T, Today.AddDays(R(1)), R(2), R(0)}, "LotID")
+            DC.Insert(Inv, "Item_ID,IV_ID,LotID,Status_ID,Inv_Qty", New Object() {DC.GetRow("Select Item_ID From Item_Version Where IV_ID=" & R(0))("Item_ID"), R(0), Lot, R(2), R(3)}, "Inv_ID")
+        Next
+
+        Dim dt As DataTable = Ac_Book.Get_Inv_By_Product_Bom(LoadGroup(C).GetBu(CLng(Bu_ID)), P, 180)
+        Assert.Equal(2, dt.Rows.Count)
+        Dim RA As DataRow = dt.Select("IV_ID=" & A)(0), RB As DataRow = dt.Select("IV_ID=" & B)(0)
+        Assert.Equal(New Decimal() {30D, 8D, 8D}, New Decimal() {CDec(RA("数量")), CDec(RB("数量")), CDec(RB("过期库存"))})
+        Assert.True(IsDBNull(RA("过期库存")))
+    End Sub
+
+    ' B8
+    <Fact>
+    Public Sub The_company_loads_the_saved_facility_definitions()
+        Dim Name As String = NewName("冲床")
+        Dim Saved As New FacilityDefinition With {.FacilityDifinition = Name, .FacilityDefinitionNo = "", .Usage = "", .Supplier = "", .Remark = "三号线"}
+        Saved.Save()
+        Dim Co As New Company(DC.GetRow("Select * From Company Where Company_ID=" & AddCompany("", Tag())))
+
+        Co.LoadFacilityDefinition()
+        Dim S As FacilityDefinitionSet = Member(Co, "mFacilityDefinitions")
+        Dim FD As FacilityDefinition = Enumerable.Range(1, S.Count).Select(Function(i) S(i)).Single(Function(x) x.FacilityDifinition = Name)
+        Assert.Equal("三号线", FD.Remark)
+        Assert.Equal(CLng(DC.GetRow("Select ID From FacilityDefinition Where Facility_Definition='" & Name & "'")("ID")), FD.ID)
+    End Sub
 End Class
