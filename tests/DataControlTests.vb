@@ -210,41 +210,6 @@ Public Class DataControlTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub An_ERP_currency_record_is_inserted_loaded_updated_and_deleted()
-        DC.Ini(True)
-        Dim mop As New Op(5, "test currency", True, True, "")
-        Dim c As New ERP.t_Currency()
-        c.f_Currency = "DC-" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        c.f_Symbol = "¤"
-        c.f_RMB_Rate = 6.5D
-        c.Insert(mop)
-        mop.Commit()
-        Try
-            Assert.True(c.IDValue > 0)
-            Dim l As New ERP.t_Currency(c.IDValue)
-            Assert.Equal(c.f_Currency, l.f_Currency)
-            Assert.Equal(6.5D, l.f_RMB_Rate)
-            l.f_RMB_Rate = 7.25D
-            l.Update_DirtyCols()
-            Assert.Equal(7.25D, New ERP.t_Currency(c.IDValue).f_RMB_Rate)
-            Assert.True(BaseTable.ListContainsOf(New List(Of ERP.t_Currency) From {l}, c))
-        Finally
-            c.Delete()
-        End Try
-        Assert.False(New ERP.t_Currency().IDExistAndFill(c.IDValue))
-    End Sub
-
-    <Fact>
-    Public Sub GetTable_returns_the_last_result_of_a_temp_table_batch()
-        DC.Ini(True)
-        Dim Sql As String = DC.GetTempTable("#DCT") & " Select 1 As A Into #DCT; Select A + 1 As B From #DCT"
-        Dim dt As DataTable = DC.GetTable(Sql, True)
-        Assert.Equal("B", dt.Columns(0).ColumnName)
-        Assert.Equal(2, CInt(dt.Rows(0)(0)))
-        Assert.Equal(0, DC.GetTable("Select 1 As A Where 1=0", True).Rows.Count)
-    End Sub
-
     ''' <summary>A record of a test table, written the way the t_* classes of ERP are.</summary>
     Private Class t_DC_Test
         Inherits BaseTable

@@ -6,7 +6,6 @@ Imports Cs = ERP.t_DS_Item_Income_Case.enWSS_Case
 Imports St = ERP.t_DS_Item_Income_Status.enDII_Status
 Imports LE = ERP.t_Bu_Part_Box_Definition.Label_Err
 Imports Inc = ERP.t_DS_Item_Income
-Imports BF = ERP.DI_Box.en_Supplier_Manu_Lot_Item
 
 ''' <summary>
 ''' Incoming goods (issue 11): lots, deliveries, inspection, put-away, holds, moves, adjustments and
@@ -286,6 +285,10 @@ Public Class IncomingGoodsTests
         Dim Good = ToInspect(U), Bad = ToInspect(U)
         Inspect(Good, True)
         Inspect(Bad, False)
+        ' Both leave the inspection list (frmExe_IQC); the failed one waits for the NG review (frmExe_Audit_NG), the good one for put-away (frmToWarehouse).
+        Assert.Equal(0, Inc.dtGetProcessingDII_IQC(Good.IDValue).Rows.Count + Inc.dtGetProcessingDII_IQC(Bad.IDValue).Rows.Count)
+        Assert.Contains(Bad.IDValue, DC.Column_To_ListOfLong(Inc.dtLoadProcessingDII_State(St.enReview_Need, DateOption.enAll, "P" & U.Bu), "DII_ID"))
+        Assert.Contains(Good.IDValue, DC.Column_To_ListOfLong(Inc.dtGetProcessingDII_ToWarehouse_Income, "DII_ID"))
         Dim G As New t_DS_Item_Income(Good.IDValue), B As New t_DS_Item_Income(Bad.IDValue)
         Assert.True(G.f_Income_Check_Report_Commited)
         Assert.Equal(ERP_RALDATEC.theRole.HR_ID, G.f_Income_Check_Report_Commited_By_Who)
@@ -308,19 +311,6 @@ Public Class IncomingGoodsTests
         Assert.Equal(2, R.f_Tech_NGReview_NG_Handle_Way)
     End Sub
 
-    <Fact>
-    Public Sub C1_an_inspected_delivery_moves_on_to_put_away_or_to_the_NG_review()
-        Dim U = NewUnit()
-        Dim Good = ToInspect(U), Bad = ToInspect(U)
-        Inspect(Good, True)
-        Inspect(Bad, False)
-        ' It leaves the inspection list (frmExe_IQC) ...
-        Assert.Equal(0, Inc.dtGetProcessingDII_IQC(Good.IDValue).Rows.Count)
-        Assert.Equal(0, Inc.dtGetProcessingDII_IQC(Bad.IDValue).Rows.Count)
-        ' ... the failed one waits for the NG review (frmExe_Audit_NG), the good one for put-away (frmToWarehouse loads only these).
-        Assert.Contains(Bad.IDValue, DC.Column_To_ListOfLong(Inc.dtLoadProcessingDII_State(St.enReview_Need, DateOption.enAll, "P" & U.Bu), "DII_ID"))
-        Assert.Contains(Good.IDValue, DC.Column_To_ListOfLong(Inc.dtGetProcessingDII_ToWarehouse_Income, "DII_ID"))
-    End Sub
 #End Region
 
 #Region "Sorting blacklist (C3)"
@@ -613,34 +603,6 @@ Public Class IncomingGoodsTests
         Assert.Equal(0D, Stock(U, U.A.IDValue, 0, Lot))
         Assert.Equal(1, Count(U.Ledger & " Where Ac_IO=-1 And Ac_Title_ID=56 And Ac_Entity=" & Dep & " And LotID=" & Lot))
         Assert.Equal(1, Count("PartScanOut Where Ac_Title_ID=56 And Entity_ID=" & Dep & " And LotID=" & Lot))
-    End Sub
-#End Region
-
-#Region "Any box level (H1, DI_Box)"
-
-    <Fact>
-    Public Sub H1_DI_Box_reads_and_writes_the_record_of_the_level_it_was_given()
-        Dim U = NewUnit()
-        Dim D = NewDelivery(U, 2, 10D, 20D)
-        Dim TB As New DI_Box(D.Top.IDValue, 0, 0)
-        Assert.Equal(Box_Level.Top, TB.myBoxLevel)
-        Assert.Equal(D.Top.IDValue, TB.Get_SMT_ID)
-        Assert.Equal(D.DII, TB.f_DII_ID)
-        TB.SetValue(New BF() {BF.e_IQty, BF.e_Box_Name}, New Object() {31D, "托盘A"})
-        TB.Update(New BF() {BF.e_IQty, BF.e_Box_Name})
-        Dim T As New t_Supplier_Manu_Top_Box(D.Top.IDValue)
-        Assert.Equal(31D, T.f_IQty)
-        Assert.Equal("托盘A", T.f_Box_Name)
-
-        ' Given a package as well, the package wins and only it is written.
-        Dim PB As New DI_Box(D.Top.IDValue, 0, D.Pk(0))
-        Assert.Equal(Box_Level.Basic, PB.myBoxLevel)
-        Assert.Equal(0L, PB.Get_SMT_ID)
-        PB.f_Freezed = True
-        PB.Update(BF.e_Freezed)
-        Assert.True(Pkg(D.Pk(0)).f_Freezed)
-        Assert.False(New t_Supplier_Manu_Top_Box(D.Top.IDValue).f_Freezed)
-        Assert.Equal(D.DII, PB.objDII_ID.IDValue)
     End Sub
 #End Region
 

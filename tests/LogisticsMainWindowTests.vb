@@ -26,23 +26,31 @@ Public Class LogisticsMainWindowTests
         End Using
     End Sub
 
+    ''' <summary>The rework, outsourcing and put-away tabs, opened in turn, each list the deliveries at their own step.</summary>
     <Fact>
-    Public Sub The_outsourcing_and_put_away_tabs_load_their_own_lists_after_the_rework_tab()
+    Public Sub The_rework_outsourcing_and_put_away_tabs_list_the_deliveries_at_their_step()
         Dim B As Bu = NewSession()
+        Dim Rework As Long = NewDII(B, t_DS_Item_Income_Status.enDII_Status.DII_Rework, True).IDValue
+        Dim Outer As Long = NewDII(B, t_DS_Item_Income_Status.enDII_Status.待检验, True, WSS:=t_DS_Item_Income_Case.enWSS_Case.Outer).IDValue
+        Dim Store As Long = NewDII(B, t_DS_Item_Income_Status.enDII_Status.待入库, True).IDValue
+        Dim Mine As Long() = {Rework, Outer, Store}
         Using F As New frmLogisIncomeManage(B, t_DS_Item_Income.Logis_Role.Logistics)
             Dim Ribbon As C1.Win.C1Ribbon.C1Ribbon = Member(F, "cbbItemIncome")
             Ribbon.SelectedTab = Member(F, "rtRework")
-            Assert.NotNull(CType(Member(F, "fgII_Rework"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource)
+            Assert.Equal({Rework}, IDs_In(Member(F, "fgII_Rework")).Intersect(Mine))
             Ribbon.SelectedTab = Member(F, "rtOuterJob")
-            Assert.NotNull(CType(Member(F, "fgII_Outer"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource)
+            Assert.Equal({Outer}, IDs_In(Member(F, "fgII_Outer")).Intersect(Mine))
             Ribbon.SelectedTab = Member(F, "rtTakeToWarehouse")
-            Assert.NotNull(CType(Member(F, "fgII_Warehosue"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource)
+            Assert.Equal({Store}, IDs_In(Member(F, "fgII_Warehosue")).Intersect(Mine))
         End Using
     End Sub
 
-    ''' <summary>The delivery list (frmLogis_Main) shows the pallets of the delivery it enters, each with its own product.</summary>
+    ''' <summary>
+    ''' The delivery list (frmLogis_Main) shows the pallets of the delivery it enters, each with its own
+    ''' product; a freight line changed for it (H4) is stored with its subtotal and the delivery's fee.
+    ''' </summary>
     <Fact>
-    Public Sub The_delivery_list_shows_the_pallets_of_the_delivery_it_enters()
+    Public Sub The_delivery_list_shows_the_pallets_of_the_delivery_it_enters_and_stores_its_freight()
         Dim B As Bu = NewSession()
         LoadGroup(CInt(B.Company.ID))
         Dim Track As String = NewName()
@@ -69,6 +77,21 @@ Public Class LogisticsMainWindowTests
                 Assert.Equal("通称" & No & Track, CStr(R.Cells("产品通称").Value))
                 Assert.Equal(10D + No, CDec(R.Cells("数量").Value))
             Next
+
+            ' H4 输入物流费用明细: the stored line's quantity changed from 2 to 3 at 12.5 is saved with its
+            ' subtotal, and the lines' total is the delivery's fee.
+            Dim PT As Long = DC.Insert("Logistics_Fee_Price_Type", "CLO_Price_Type", New Object() {"按趟"}, "CLO_PT_ID")
+            Dim L As Long = DC.Insert("Logistics_Sheet_Item", "Delivery_ID,Title,CLO_PT_ID,Price,Qty,Item_Value", New Object() {DID, "运费", PT, 12.5D, 2, 25D}, "CLOD_ID")
+            Using U As New Dialogs
+                U.On(Of frmLogis_Sheet)(Sub(S)
+                                            Member(Of DataGridView)(S, "dgvLogis_Detail").Rows(0).Cells("数量").Value = 3
+                                            Press(S, "btnOk")
+                                        End Sub)
+                Run(F, "btnLogisFee_Detail_Click", Nothing, EventArgs.Empty)
+                Assert.Empty(U.Messages)
+            End Using
+            Assert.Equal(37.5D, CDec(DC.GetRow("Select Item_Value From Logistics_Sheet_Item Where Qty=3 And CLOD_ID=" & L)("Item_Value")))
+            Assert.Equal(37.5D, CDec(DC.GetRow("Select Fee From Account_Delivery Where Delivery_ID=" & DID)("Fee")))
         End Using
     End Sub
 End Class

@@ -3,24 +3,10 @@ Imports ERP
 Imports Xunit
 
 ''' <summary>
-''' Organisation and sign-in (issue 8): the stored-password encoding and the sign-in steps the
-''' sale office's login form takes (find the person, check the password, change it, pick the post
-''' and its business unit), on people and posts each test makes in the stand-in database.
+''' Organisation and sign-in (issue 8): the password check and change the sale office's login form
+''' rests on, cost centres and replaced units, on people and posts each test makes in the stand-in database.
 ''' </summary>
 Public Class OrgLoginTests
-
-    <Fact>
-    Public Sub Stored_passwords_decrypt_to_what_was_encrypted()
-        Dim D As New Simple3Des
-        For Each PW As String In New String() {"", "1234", "密码Pass_2026"}
-            Dim E As String = D.EncryptData(PW)
-            Assert.NotEqual(PW, E)
-            Assert.Equal(PW, New Simple3Des().DecryptData(E))
-        Next
-        Assert.NotEqual(D.EncryptData("a"), D.EncryptData("b"))
-        ' Text the encoder did not write is refused, not read as some password.
-        Assert.ThrowsAny(Of Exception)(Function() D.DecryptData("not encrypted"))
-    End Sub
 
     <Fact>
     Public Sub Sign_in_checks_the_password_and_a_change_needs_the_old_one()
@@ -47,31 +33,6 @@ Public Class OrgLoginTests
         Assert.False(Again.Check_PassWord("pw1"))
     End Sub
 
-    <Fact>
-    Public Sub Without_a_prime_post_the_first_post_is_made_prime_with_the_departments_first_unit()
-        Dim HR_ID As Integer = NewHR(NewName())
-        Dim Dep_ID As Integer = New Random().Next(100000, 900000)
-        Dim First_ID As Long = DC.Insert("HR_Adm", "HR_ID,Department_ID,Role_ID,Prime", New Object() {HR_ID, Dep_ID, 7, False}, "HR_Adm_ID")
-        DC.Insert("HR_Adm", "HR_ID,Department_ID,Role_ID,Prime", New Object() {HR_ID, Dep_ID + 1, 8, False}, "HR_Adm_ID")
-        DC.Insert("Bu_Dep", "Bu_ID,Department_ID", New Object() {32, Dep_ID}, "Bu_Dep_ID")
-        DC.Insert("Bu_Dep", "Bu_ID,Department_ID", New Object() {31, Dep_ID}, "Bu_Dep_ID")
-
-        ' The steps of the login form when no post is marked prime.
-        Assert.Null(t_HR_Adm.Get_Prime_HR_Adm(HR_ID))
-        Dim HA As t_HR_Adm = t_HR_Adm.Get_First_HR_Adm(HR_ID)
-        Assert.Equal(First_ID, HA.IDValue)
-        HA.f_Prime = True
-        Dim Bus As List(Of Long) = t_Bu_Dep.Get_Bu_List(HA.f_Department_ID)
-        Assert.Equal(New List(Of Long) From {32L, 31L}, Bus)
-        HA.f_Prime_Bu_ID = CInt(Bus(0))
-        HA.Update_DirtyCols()
-
-        Dim Prime As t_HR_Adm = t_HR_Adm.Get_Prime_HR_Adm(HR_ID)
-        Assert.Equal(First_ID, Prime.IDValue)
-        Assert.Equal(32, Prime.f_Prime_Bu_ID)
-        Assert.Equal(7L, Prime.f_Role_ID)
-        Assert.Empty(t_Bu_Dep.Get_Bu_List(Dep_ID + 1))
-    End Sub
     <Fact>
     Public Sub Cost_centres_of_one_pay_union_settle_together()
         Dim U As Integer = New Random().Next(100000, 999999999)

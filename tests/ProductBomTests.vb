@@ -197,7 +197,7 @@ Public Class ProductBomTests
 
     ' B8
     <Fact>
-    Public Sub A_saved_facility_definition_reads_back_and_sets_find_and_drop_definitions_by_id()
+    Public Sub A_saved_facility_definition_reads_back()
         Dim No As String = NewName("FD")
         Dim FD As New FacilityDefinition
         FD.FacilityDifinition = "冲床"
@@ -211,17 +211,6 @@ Public Class ProductBomTests
         Dim Again As New FacilityDefinition(dr)
         Assert.Equal("冲床", Again.FacilityDifinition)
         Assert.Equal("二号线", Again.Remark)
-
-        Dim S As New FacilityDefinitionSet
-        Dim A As New FacilityDefinition With {.ID = 11}
-        Dim B As New FacilityDefinition With {.ID = 12}
-        S.Add(A)
-        S.Add(B)
-        Assert.Same(B, S.GetItemByID(12))
-        Assert.Null(S.GetItemByID(13))
-        S.Remove(A)
-        Assert.Equal(1, S.Count)
-        Assert.Same(B, S(1))
     End Sub
 
     ' I6

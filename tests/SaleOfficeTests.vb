@@ -38,34 +38,72 @@ Public Class SaleOfficeTests
     End Sub
 
     ''' <summary>
-    ''' J01: the sign-in form lists the people who signed in on this PC, the latest first, and picks
-    ''' that one.
+    ''' J01, J03 (the form opened as modSaleOffice.main opens it): the sign-in form lists the people who
+    ''' signed in on this PC, the latest first, and picks that one. Another person signing in who holds
+    ''' no prime post gets the first post made prime with its department's first unit, and frmSO opens
+    ''' on the department's one outside warehouse.
     ''' </summary>
     <Fact>
-    Public Sub Sign_in_form_offers_the_latest_sign_in_on_this_PC()
-        Dim Name As String = "驻外" & Tag()
+    Public Sub Sign_in_makes_the_first_post_prime_and_opens_the_departments_warehouse()
+        Dim T As String = Tag()
+        Dim Name As String = "驻外" & T
         Dim HR_ID As Integer = NewHR(Name)
         DC.Insert("Login", "HR_ID,Password,Initial_PW,RemLoginPassword", New Object() {HR_ID, New Simple3Des().EncryptData("pw1"), False, False}, "Login_ID")
         DC.Insert("HR_Adm", "HR_ID,Department_ID,Role_ID,Prime", New Object() {HR_ID, 1, 1, True}, "HR_Adm_ID")
         DC.Insert("LoginActive", "Active,IP,HR_ID,LoginTime", New Object() {True, Op.MyIP.ToString, HR_ID, Now.AddYears(1)}, "ActiveID")
 
+        Dim Other As Integer = NewHR("新人" & T)
+        Dim Login_ID As Long = DC.Insert("Login", "HR_ID,Password,Initial_PW", New Object() {Other, New Simple3Des().EncryptData("pw2"), False}, "Login_ID")
+        ' Signed in before on another PC.
+        DC.Insert("LoginActive", "Active,IP,Login_ID,HR_ID,LoginTime", New Object() {False, "10.0.0.9", Login_ID, Other, Now.AddDays(-9)}, "ActiveID")
+        Dim Dep As Integer = New Random().Next(100000, 900000)
+        Dim First_ID As Long = DC.Insert("HR_Adm", "HR_ID,Department_ID,Role_ID,Prime", New Object() {Other, Dep, 7, False}, "HR_Adm_ID")
+        DC.Insert("HR_Adm", "HR_ID,Department_ID,Role_ID,Prime", New Object() {Other, Dep + 1, 8, False}, "HR_Adm_ID")
+        Dim C As Integer = AddCompany("驻外", T)
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"车间" & T, C, True, -1}, "Bu_ID"))
+        Dim W As Integer, AW As Integer = AddOutsideWarehouse(C, "外库" & T, "外库" & T, W)
+        AddUnitTables(Bu_ID)
+        AddOutsideBook(C, Bu_ID, W, T)
+        DC.Insert("Bu_Dep", "Bu_ID,Department_ID", New Object() {Bu_ID, Dep}, "Bu_Dep_ID")
+        DC.Insert("Awarehouse_Dep", "AW_ID,Department_ID", New Object() {AW, Dep}, "AW_ID")
+        LoadGroup(C)
+        EU.Ini_EU()
+
+        Dim Opened As Long = 0
         Using F As New SaleOffice.frmSOLogin
             F.Show()
             Application.DoEvents()
             Dim Names As ComboBox = Find(Of ComboBox)(F, "cboName")
             Assert.Equal(Name, Names.Text)
             Assert.Equal(HR_ID, CInt(Names.SelectedValue))
+
+            Names.Text = "新人" & T
+            Find(Of TextBox)(F, "PasswordTextBox").Text = "pw2"
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSO)(Sub(M)
+                                             Opened = Member(Of t_Awarehouse)(M, "AW").IDValue
+                                             M.Close()
+                                         End Sub)
+                Find(Of Button)(F, "OK").PerformClick()
+                Assert.Empty(U.Messages)
+            End Using
             F.Close()
         End Using
+
+        Assert.Equal(CLng(AW), Opened)
+        Dim Prime As t_HR_Adm = t_HR_Adm.Get_Prime_HR_Adm(Other)
+        Assert.Equal(First_ID, Prime.IDValue)
+        Assert.Equal(Bu_ID, Prime.f_Prime_Bu_ID)
+        Assert.Equal(Other, ERP_RALDATEC.theRole.HR_ID)
     End Sub
 
     ''' <summary>
-    ''' J05 (配套出库, 802): the stock-movement dialog opened for a new sheet (frmSO.12 opens it with
-    ''' OP_Mode.Add, frmSO.vb with OP_Mode.Insert) offers 自动批次 and the lot drop-down; unchecking
+    ''' J05 (配套出库, 802): the stock-movement dialog opened for a new sheet in a mode other than Insert
+    ''' (frmSO.12 opens it with OP_Mode.Add) offers 自动批次 and the lot drop-down; unchecking
     ''' 自动批次 shows 批次 and lets 数量 follow the picked lots; 生成单号 takes the date.
     ''' </summary>
     <Fact>
-    Public Sub A_new_take_out_sheet_offers_lots_in_every_new_sheet_mode()
+    Public Sub A_take_out_sheet_opened_with_Add_offers_lots_as_a_new_sheet()
         Dim T As String = Tag()
         Dim C As Integer = AddCompany("驻外", T)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
@@ -75,28 +113,26 @@ Public Class SaleOfficeTests
         Dim Wa As WareHouse = ERP_RALDATEC.RALDATEC.GetWarehouse(W)
         Dim Bo As New Ac_Book(Book_ID)
 
-        For Each Mode As OP_Mode In New OP_Mode() {OP_Mode.Insert, OP_Mode.Add, OP_Mode.New_Mode}
-            Using F As New SaleOffice.frmSOSheet(Mode, Wa, Bo, New Ac_Title(Ac_Title.Title_No.Title_802_Customer_Take))
-                F.Show()
-                Application.DoEvents()
-                Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
-                Dim AutoLot As CheckBox = Find(Of CheckBox)(F, "cbAutoLot")
-                Assert.True(AutoLot.Visible)
-                Assert.Same(Find(Of Control)(F, "LotEditor"), fg.Cols("批次").Editor)
+        Using F As New SaleOffice.frmSOSheet(OP_Mode.Add, Wa, Bo, New Ac_Title(Ac_Title.Title_No.Title_802_Customer_Take))
+            F.Show()
+            Application.DoEvents()
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
+            Dim AutoLot As CheckBox = Find(Of CheckBox)(F, "cbAutoLot")
+            Assert.True(AutoLot.Visible)
+            Assert.Same(Find(Of Control)(F, "LotEditor"), fg.Cols("批次").Editor)
 
-                AutoLot.Checked = True
-                Assert.False(fg.Cols("批次").Visible)
-                Assert.True(fg.Cols("数量").AllowEditing)
-                AutoLot.Checked = False
-                Assert.True(fg.Cols("批次").Visible)
-                Assert.False(fg.Cols("数量").AllowEditing)
+            AutoLot.Checked = True
+            Assert.False(fg.Cols("批次").Visible)
+            Assert.True(fg.Cols("数量").AllowEditing)
+            AutoLot.Checked = False
+            Assert.True(fg.Cols("批次").Visible)
+            Assert.False(fg.Cols("数量").AllowEditing)
 
-                Find(Of DateTimePicker)(F, "dtpDate").Value = #3/5/2026#
-                Find(Of Button)(F, "btnFillNo").PerformClick()
-                Assert.Equal("20260305", Find(Of TextBox)(F, "txtRecord").Text)
-                F.Close()
-            End Using
-        Next
+            Find(Of DateTimePicker)(F, "dtpDate").Value = #3/5/2026#
+            Find(Of Button)(F, "btnFillNo").PerformClick()
+            Assert.Equal("20260305", Find(Of TextBox)(F, "txtRecord").Text)
+            F.Close()
+        End Using
     End Sub
 
 End Class

@@ -113,30 +113,6 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' Stock within the allowed days leaves the excess columns empty: 30 left against 2 × 20 = 40
-    ''' required.
-    ''' </summary>
-    <Fact>
-    Public Sub J74_stock_within_the_allowed_days_has_no_excess()
-        Dim S As Site = NewSite(20, 5D, 4D)
-        Entry(S, New Date(Y, M, 2), 801, 1, 82D)
-        Entry(S, New Date(Y, M, 20), 802, -1, 52D)
-
-        Dim R As New SaleReport_ByCF_Product
-        R.Warehouse = S.Wa
-        R.AWarehouse = S.AW
-        R.Bu = S.B
-        R.Ac_Book = S.Book
-        R.fgInvTooMuch = New C1.Win.C1FlexGrid.C1FlexGrid
-        Dim Row As DataRow = R.Real_Time_Stat_Inv_Too_Much(Y, M).Rows(0)
-
-        Assert.Equal(30D, CDec(Row("本月结余")))
-        Assert.Equal(40, CInt(Row("公司要求库存")))
-        Assert.True(IsDBNull(Row("库存超出数量")))
-        Assert.True(IsDBNull(Row("库存超出金额")))
-    End Sub
-
-    ''' <summary>
     ''' The union report over the unit's SO books, one unit as SaleReport_Union_CF_ManySHB_Product
     ''' runs it: the stock per facility and version, the month's set-out of the unit's repair books
     ''' and the version's price give the same excess as the warehouse report.

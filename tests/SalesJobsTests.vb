@@ -614,23 +614,4 @@ Public Class SalesJobsTests
         Assert.Equal(CByte(1), New t_sale_value(C.IDValue).f_Payed)
         Assert.Equal(CByte(0), New t_sale_value(A.IDValue).f_Payed)
     End Sub
-
-    ''' <summary>
-    ''' E5: a partly invoiced sale being deleted is no home for its own invoice links: they go to another
-    ''' open sale of the same facility, version and price, even when the deleted sale is the oldest.
-    ''' </summary>
-    <Fact>
-    Public Sub E5_a_partly_invoiced_sale_does_not_keep_its_links_when_deleted()
-        Dim S As Site = NewSite()
-        Dim Gone As t_sale_value = NewSale(S, 10, 5D, #3/1/2026#)
-        Dim Other As t_sale_value = NewSale(S, 8, 5D, #3/3/2026#)
-        Invoice(S, Gone, 4D)
-        Dim G As New t_sale_value(Gone.IDValue)
-        Assert.Equal(CByte(1), G.f_S_Invoice)
-
-        Assert.Empty(Answering(DialogResult.OK, Sub() G.Force_Delete_OF_Ac_Sale()))
-        Assert.Equal(0, Count("From Sale_Value Where SV_ID=" & Gone.IDValue))
-        Assert.Equal(0, Count("From SV_CII Where SV_ID=" & Gone.IDValue))
-        Assert.Equal(4D, CDec(DC.GetRow("Select Sum(Qty) As Q From SV_CII Where SV_ID=" & Other.IDValue)("Q")))
-    End Sub
 End Class

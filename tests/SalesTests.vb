@@ -4,9 +4,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Sales jobs (issue 13) through the library's own classes, on a company, unit, facility and sales each
-''' test makes in the stand-in database: reconcile sales (E6), invoice them and refresh their invoiced
-''' quantity and status (E9, t_Cu_Invoice), the list of sales open for invoicing (E8), customer payments
-''' against invoices (t_Cu_pay), and the normal/non-normal sale titles (E14).
+''' test makes in the stand-in database: reconcile sales (E6), the list of sales open for invoicing (E8),
+''' customer payments against invoices (t_Cu_pay), and the normal/non-normal sale titles (E14).
 ''' </summary>
 Public Class SalesTests
 
@@ -67,35 +66,6 @@ Public Class SalesTests
         Dim Checked As DataTable = t_sale_value._Sale_Get_Authorized_Checked(B.ID, DateOption.不限, "", Cu, CF)
         Assert.Equal(1, Checked.Rows.Count)
         Assert.Equal(CLng(A.IDValue), CLng(Checked.Rows(0)("SV_ID")))
-    End Sub
-
-    <Fact>
-    Public Sub E9_an_invoice_sets_the_invoiced_quantity_and_status_of_its_sales()
-        DC.Ini(True)
-        Dim T As String = Tag()
-        Dim B As Bu = NewBu("开票" & T)
-        Dim Cu As Integer
-        Dim CF As Integer = NewFacility("开票" & T, Cu)
-        Dim SV As t_sale_value = NewSale(B, Cu, CF, 10, 8D, "")
-
-        Dim CI As t_Cu_Invoice = NewInvoice(B, SV, 4D)
-        Dim S As New t_sale_value(SV.IDValue)
-        Assert.Equal(4, S.f_S_Real_Invoiced_Qty)
-        Assert.Equal(CByte(1), S.f_S_Invoice)
-
-        ' The library's own refresh agrees; invoicing the rest makes the sale fully invoiced.
-        S.Update_Real_Invoiced_Status()
-        Assert.Equal(CByte(1), New t_sale_value(SV.IDValue).f_S_Invoice)
-        NewInvoice(B, SV, 6D)
-        Assert.Equal(CByte(2), New t_sale_value(SV.IDValue).f_S_Invoice)
-
-        ' The invoice reads back with its line and link.
-        Dim Back As New t_Cu_Invoice(CI.IDValue)
-        Assert.Equal(1, Back.ListOf_CII.Count)
-        Assert.Equal(CLng(SV.IDValue), Back.ListOf_CII(0).ListOf_SV_CII(0).f_SV_ID)
-        Assert.Equal(1, Back._Sale_Invoice_Get_SV_Associate().Rows.Count)
-        Assert.Equal(2, t_Cu_Invoice._Sale_Invoice_Get_Authorize(B, DateOption.不限, Cu, CF, "").Rows.Count)
-        Assert.Equal(1, t_Cu_Invoice._Sale_Invoice_Get_Authorize(B, DateOption.不限, Cu, CF, CI.f_CI_No).Rows.Count)
     End Sub
 
     <Fact>

@@ -258,7 +258,7 @@ Public Class Ac_Sheet
     ''' Reads the rows of this stored sheet into dtSheet.
     ''' </summary>
     Public Sub Load_dtSheet()
-        dtSheet = DC.GetTable(LoadSheetContent_SQL(), True)
+        dtSheet = PTable(Content_Select() & "Where A.SID=@p0 Order By A.Ac_ID", CLng(mSID))
     End Sub
 
 End Class
