@@ -81,7 +81,7 @@ Partial Public Class SaleReport_Union_CF
             Next
         Next
         If Result.Count = 0 Then Return Result
-        Dim Ordered As List(Of Long) = DC.Column_To_ListOfLong(Query_P("Select PS_Version.PS_ID From PS_Version " & _
+        Dim Ordered As List(Of Long) = DC.Column_To_ListOfLong(frmSOSheet.Query_P("Select PS_Version.PS_ID From PS_Version " & _
                        " Inner Join Product On PS_Version.Product_ID=Product.Product_ID " & _
                        " Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                        " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=@p0" & _
@@ -165,7 +165,7 @@ Partial Public Class SaleReport_Union_CF
 
         ' Part 1: open deliveries, shipped less received.
         Dim Part_Now As String
-        Dim Ac_Now As DataTable = Query_P("Select Distinct ADS.Ac_Book_ID, Bu_Ac.Ac_Table From Account_Delivery As AD " & _
+        Dim Ac_Now As DataTable = frmSOSheet.Query_P("Select Distinct ADS.Ac_Book_ID, Bu_Ac.Ac_Table From Account_Delivery As AD " & _
                                     " Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID " & _
                                     " Inner Join Bu_Ac On Bu_Ac.Ac_Book_ID=ADS.Ac_Book_ID " & _
                                     " Where Isnull(AD.Done,0)=0 And AD.Bu_ID=@p0", iBu.ID)
@@ -203,7 +203,7 @@ Partial Public Class SaleReport_Union_CF
 
         ' Part 2: shipments dated on or after the month end.
         Dim Part_Out_After As String = ""
-        Dim Ac_After As DataTable = Query_P("Select Distinct ADS.Ac_Book_ID, Bu_Ac.Ac_Table From Account_Delivery As AD " & _
+        Dim Ac_After As DataTable = frmSOSheet.Query_P("Select Distinct ADS.Ac_Book_ID, Bu_Ac.Ac_Table From Account_Delivery As AD " & _
                                     " Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID " & _
                                     " Inner Join Bu_Ac On Bu_Ac.Ac_Book_ID=ADS.Ac_Book_ID " & _
                                     " Where AD.Delivery_Date>=@p0 And ADS.Ac_Title_ID In (657,658) And AD.Bu_ID=@p1", D_ED, iBu.ID)
@@ -299,24 +299,5 @@ Partial Public Class SaleReport_Union_CF
             Value += DC.Isnull(R("BackOut"), 0) * Get_PS_Price_Back(dtPrice, dtOldPrice, CF_ID, PS_ID, Product_ID)
         Next
         Return Format(Value, "###,###,###,###,###,##0.##")
-    End Function
-
-    ''' <summary>
-    ''' Runs a query whose values are passed as @p0, @p1, ... parameters, on a connection of its own
-    ''' (as frmSOSheet.Query_P).
-    ''' </summary>
-    Private Function Query_P(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
-        Using Cn As New SqlClient.SqlConnection(DC.Get_Connection_DB_String(""))
-            Using Cmd As New SqlClient.SqlCommand(Sql, Cn)
-                For i As Integer = 0 To Values.Length - 1
-                    Cmd.Parameters.AddWithValue("@p" & i, Values(i))
-                Next
-                Dim Dt As New DataTable
-                Using Da As New SqlClient.SqlDataAdapter(Cmd)
-                    Da.Fill(Dt)
-                End Using
-                Return Dt
-            End Using
-        End Using
     End Function
 End Class

@@ -37,7 +37,7 @@ Partial Public Class frmSOSheet
     ''' <summary>
     ''' Runs a query whose values are passed as @p0, @p1, ... parameters, on a connection of its own.
     ''' </summary>
-    Private Function Query_P(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
+    Friend Shared Function Query_P(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
         Using Cn As New SqlClient.SqlConnection(DC.Get_Connection_DB_String(""))
             Using Cmd As New SqlClient.SqlCommand(Sql, Cn)
                 For i As Integer = 0 To Values.Length - 1
