@@ -347,4 +347,30 @@ Public Class ProductBomTests
         Assert.Equal("三号线", FD.Remark)
         Assert.Equal(CLng(DC.GetRow("Select ID From FacilityDefinition Where Facility_Definition='" & Name & "'")("ID")), FD.ID)
     End Sub
+
+    ' C12
+    <Fact>
+    Public Sub The_parts_stock_report_gives_each_versions_good_stock_and_the_parts_of_the_books_with_no_stock_left()
+        Dim T As String = Tag()
+        Dim C As Integer = AddCompany("", "零件库存" & T)
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
+        Dim Ac As String = "Ac_PartInv_" & T, Inv As String = "Inv_PartInv_" & T
+        DC.ExecuteNonQuery("Create Table [" & Ac & "] ([Ac_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL)")
+        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL, [IV_ID] int NULL, [Status_ID] smallint NULL, [Inv_Qty] decimal(24,4) NULL)")
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active", New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), Ac, Inv, True}, "Ac_Book_ID")
+        Dim A As Integer = NewPart("螺栓"), Z As Integer = NewPart("垫片")
+        Dim ItemOf = Function(IV As Integer) CInt(DC.GetRow("Select Item_ID From Item_Version Where IV_ID=" & IV)("Item_ID"))
+        ' A has 30 good and 7 held; Z went through the book and has none left.
+        For Each R As Object() In New Object()() {New Object() {101, 30D}, New Object() {102, 7D}}
+            DC.Insert(Inv, "Item_ID,IV_ID,Status_ID,Inv_Qty", New Object() {ItemOf(A), A, R(0), R(1)}, "Inv_ID")
+        Next
+        For Each IV As Integer In New Integer() {A, Z}
+            DC.Insert(Ac, "Item_ID", New Object() {ItemOf(IV)}, "Ac_ID")
+        Next
+
+        Dim dt As DataTable = Ac_Book.Get_Inv(LoadGroup(C).GetBu(CLng(Bu_ID)), Ac_Book_Type.零部件帐, New Windows.Forms.TextBox, 180)
+        Assert.Equal(2, dt.Rows.Count)
+        Assert.Equal(30D, CDec(dt.Select("IV_ID=" & A)(0)("数量")))
+        Assert.True(IsDBNull(dt.Select("IV_ID=" & Z)(0)("数量")))
+    End Sub
 End Class

@@ -15,7 +15,8 @@ Partial Public Class Translator
     ''' </summary>
     Private Function QuerySpec(Q As QuerySpecification, InSet As Boolean) As String
         Dim Sb As New StringBuilder("SELECT ")
-        If Q.UniqueRowFilter = UniqueRowFilter.Distinct Then Sb.Append("DISTINCT ")
+        Dim NullGroup As String = If(InSet, NullGroupBy(Q), Nothing)
+        If Q.UniqueRowFilter = UniqueRowFilter.Distinct AndAlso NullGroup Is Nothing Then Sb.Append("DISTINCT ")
         Dim Top As Boolean = TopLevel.Contains(Q)
         Dim Elements As New List(Of String)
         For Each E As SelectElement In Q.SelectElements
@@ -33,6 +34,7 @@ Partial Public Class Translator
         If Q.FromClause IsNot Nothing Then Sb.Append(" ").Append(Render(Q.FromClause))
         If Q.WhereClause IsNot Nothing Then Sb.Append(" ").Append(Render(Q.WhereClause))
         If Q.GroupByClause IsNot Nothing Then Sb.Append(" ").Append(Render(Q.GroupByClause))
+        If NullGroup IsNot Nothing Then Sb.Append(NullGroup)
         If Q.HavingClause IsNot Nothing Then Sb.Append(" ").Append(Render(Q.HavingClause))
         Dim Names As Dictionary(Of String, String) = If(Top, OutputNamesOf(Q), Nothing)
         Sb.Append(OrderAndLimit(Q.OrderByClause, Q.TopRowFilter, Names))
@@ -79,6 +81,20 @@ Partial Public Class Translator
     Private Function SetSide(Q As QueryExpression) As String
         If TypeOf Q Is QuerySpecification Then Return QuerySpec(CType(Q, QuerySpecification), True)
         Return Render(Q)
+    End Function
+
+    ''' <summary>
+    ''' PostgreSQL types a bare NULL of a DISTINCT select as text before a UNION meets the other side
+    ''' (SQL Server gives it the other side's type). Such a side groups by its other columns instead:
+    ''' the same rows, and the NULL stays untyped. Nothing where this does not apply.
+    ''' </summary>
+    Private Function NullGroupBy(Q As QuerySpecification) As String
+        If Q.UniqueRowFilter <> UniqueRowFilter.Distinct OrElse Q.GroupByClause IsNot Nothing OrElse Q Is IntoSpec Then Return Nothing
+        If Not Q.SelectElements.All(Function(e) TypeOf e Is SelectScalarExpression) Then Return Nothing
+        Dim Cols As List(Of Integer) = Enumerable.Range(1, Q.SelectElements.Count).Where(
+            Function(i) Not TypeOf CType(Q.SelectElements(i - 1), SelectScalarExpression).Expression Is NullLiteral).ToList()
+        If Cols.Count = 0 OrElse Cols.Count = Q.SelectElements.Count Then Return Nothing
+        Return " GROUP BY " & String.Join(", ", Cols)
     End Function
 
     ''' <summary>
