@@ -176,18 +176,11 @@ Public Class ErpCoreTests
         dt.Rows(1)("批次出库数") = 4
         Assert.Equal("A" & T & " 4", B.dtGet_SO_Inv_String(dt))
     End Sub
-    ''' <summary>A title of fixed number ID (the numbers the SQL and the enums use).</summary>
-    Private Shared Sub EnsureTitle(ByVal ID As Integer, ByVal Name As String, ByVal IO As Integer)
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO) Select " & ID & ", " & DC.Str_Y(Name) & ", " & IO &
-                           " Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & ID & "); SET IDENTITY_INSERT Ac_Title OFF")
-    End Sub
-
     <Fact>
     Public Sub C5_C6_parts_book_shows_its_recent_good_entries_and_finds_them_by_text_and_date()
         Dim T As String = Tag()
         Dim Bu_ID As Integer
         Dim C As Integer = NewCompany("零件帐测试" & T, Bu_ID)
-        EnsureTitle(CInt(Ac_Title.Title_No.出库), "出库", -1)
         Dim Ac As String = "Ac_Part_" & T
         DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ac))
         Dim Book_ID As Integer = CInt(DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,wujin,StartDate",

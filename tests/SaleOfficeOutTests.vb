@@ -22,12 +22,6 @@ Public Class SaleOfficeOutTests
         Public Program_ID As Long
     End Class
 
-    ''' <summary>The lot status of spare-part stock (成品备货), beside those of db/06_reference.sql.</summary>
-    Private Shared Sub EnsureSparePartStatus()
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT LotStatus ON; Insert Into LotStatus (LotStatus_ID, LotStatus, Outside) Select 120, N'成品备货'" &
-                           ", 1 Where Not Exists (Select 1 From LotStatus Where LotStatus_ID=120); SET IDENTITY_INSERT LotStatus OFF")
-    End Sub
-
     ''' <summary>
     ''' A company with one unit (the current company, the current user HR 1), the unit's sheet and lot
     ''' tables, an outside-warehouse book (Ac_Type 在外仓库帐) kept in a warehouse that is an outside
@@ -36,7 +30,6 @@ Public Class SaleOfficeOutTests
     ''' </summary>
     Private Shared Function NewSite() As Site
         DC.Ini(True)
-        EnsureSparePartStatus()
         Dim S As New Site With {.T = Tag()}
         Dim T As String = S.T
         S.C = AddCompany("外库出", T)
@@ -139,20 +132,6 @@ Public Class SaleOfficeOutTests
         fg(fg.Rows.Fixed, "数量") = Qty
         If Remark IsNot Nothing Then fg(fg.Rows.Fixed, "备注") = Remark
     End Sub
-
-    ''' <summary>
-    ''' The combination 简单装配 (Title_Combine.简单装配, 17) with its two sheets: the parts out under 807
-    ''' and the assembled product in under 808, the manufacturing titles the stock reports count as out
-    ''' (802,807,811) and in (800,801,804,808,809); rows the database already holds are kept. Returns
-    ''' the titles of the combination's two sheets.
-    ''' </summary>
-    Private Shared Function EnsureAssembly() As Integer()
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) Select 807, N'组装出库', -1, 1, 1 Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=807); " &
-                           "Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Entity, Real_IO) Select 808, N'组装入库', 1, 1, 1 Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=808); SET IDENTITY_INSERT Ac_Title OFF")
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title_Combine ON; Insert Into Ac_Title_Combine (ATC_ID, ATC_Name, Title_ID_0, Title_ID_1) Select 17, N'简单装配', 807, 808 Where Not Exists (Select 1 From Ac_Title_Combine Where ATC_ID=17); SET IDENTITY_INSERT Ac_Title_Combine OFF")
-        Dim R As DataRow = DC.GetRow("Select Title_ID_0, Title_ID_1 From Ac_Title_Combine Where ATC_ID=17", Nothing)
-        Return New Integer() {CInt(R(0)), CInt(R(1))}
-    End Function
 
     Private Shared Function Grid(ByVal F As Form) As C1.Win.C1FlexGrid.C1FlexGrid
         Return Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
@@ -482,7 +461,7 @@ Public Class SaleOfficeOutTests
     <Fact>
     Public Sub J76_simple_assembly_takes_the_parts_out_and_brings_the_set_in()
         Dim S As Site = NewSite()
-        Dim T() As Integer = EnsureAssembly()
+        Dim T() As Integer = {807, 808}
         Dim C_PS As Integer
         NewProduct(S, "电机", C_PS)
         DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")

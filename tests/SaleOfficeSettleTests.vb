@@ -550,9 +550,6 @@ Public Class SaleOfficeSettleTests
     <Fact>
     Public Sub J63_over_invoiced_quantity_moves_to_an_open_sale_of_the_same_price()
         Dim S As Site = NewSite()
-        ' The sales' title, by whose name (科目) the rule tells a sale from a customer return.
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO) Select " & CInt(Ac_Title_SV.主营业务收入) & ", N'主营业务收入', 1" &
-                           " Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=" & CInt(Ac_Title_SV.主营业务收入) & "); SET IDENTITY_INSERT Ac_Title OFF")
         Dim Over As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-3))
         Dim Open_SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
         t_sale_value.Check_Sale_Value(New List(Of Long) From {Over.IDValue, Open_SV.IDValue})

@@ -64,13 +64,6 @@ Public Class SalesJobsTests
         S.PS_ID = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active", New Object() {S.Product_ID, "A", "PS_" & S.Product_ID & "_A", #1/1/2025#, True}, "PS_ID"))
         DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {S.Program_ID, S.Product_ID, 1, True}, "PM_PD_ID")
         DC.Insert("Cu_Pm", "CF_PM_NO,CF_ID,Program_ID", New Object() {1, S.CF, S.Program_ID}, "Cu_PM_ID")
-        ' The sale title and the two currencies the lists join.
-        DC.ExecuteNonQuery("SET IDENTITY_INSERT Ac_Title ON; Insert Into Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO) Select 2302, N'销售', 1" &
-                           " Where Not Exists (Select 1 From Ac_Title Where Ac_Title_ID=2302); SET IDENTITY_INSERT Ac_Title OFF")
-        For Each C As Object() In New Object()() {New Object() {1, "人民币"}, New Object() {2, "欧元"}}
-            DC.ExecuteNonQuery("SET IDENTITY_INSERT Currency ON; Insert Into Currency (CID, Currency) Select " & C(0) & ", " & DC.Str_Y(CStr(C(1))) &
-                               " Where Not Exists (Select 1 From Currency Where CID=" & C(0) & "); SET IDENTITY_INSERT Currency OFF")
-        Next
         Return S
     End Function
 
@@ -391,13 +384,6 @@ Public Class SalesJobsTests
         Assert.Equal(CByte(1), New t_sale_value(Part.IDValue).f_S_Invoice)
     End Sub
 
-    ''' <summary>The payment states the payment lists join (0 unpaid, 1 partly paid, 2 paid).</summary>
-    Private Shared Sub PayStatuses()
-        For Each P As Object() In New Object()() {New Object() {0, "未付"}, New Object() {1, "部分支付"}, New Object() {2, "已付"}}
-            If Count("From Cu_Pay_Status Where cps_ID=" & P(0)) = 0 Then DC.ExecuteNonQuery("Insert Into Cu_Pay_Status (cps_ID,cp_status) Values (" & P(0) & ", " & DC.Str_Y(CStr(P(1))) & ")")
-        Next
-    End Sub
-
     ''' <summary>
     ''' E11: the sales of a facility open for payment in a currency show what is left to pay after the
     ''' payments linked to them; fully paid ones and other currencies are not listed.
@@ -405,7 +391,6 @@ Public Class SalesJobsTests
     <Fact>
     Public Sub E11_sales_open_for_payment_show_what_is_left_to_pay()
         Dim S As Site = NewSite()
-        PayStatuses()
         Dim A As t_sale_value = NewSale(S, 10, 5D)
         Dim Paid As t_sale_value = NewSale(S, 2, 5D)
         Dim Euro As t_sale_value = NewSale(S, 2, 5D)
@@ -548,7 +533,6 @@ Public Class SalesJobsTests
     <Fact>
     Public Sub I2_a_payment_is_linked_to_the_sales_the_user_ticks()
         Dim S As Site = NewSite()
-        PayStatuses()
         DC.Insert("Bu_Customer", "Bu_ID,Customer_ID", New Object() {S.B.ID, S.Cu}, "")
         Dim A As t_sale_value = NewSale(S, 10, 5D)
         Dim B2 As t_sale_value = NewSale(S, 6, 5D)

@@ -1,16 +1,17 @@
 ''' <summary>
 ''' Ac_Title_IDs of the parts and finished goods books that the slow-moving stock report (Ac_Book.18)
 ''' lists in its "Ac_Title_ID In (...)" filters: the first group are the titles that take material
-''' out of stock (the report's comment names them 1, 4, 13, 2, 8 and 11 among others), the second
-''' the titles that bring it in. Titles no literal shows get numbers of their own.
+''' out of stock, the second the titles that bring it in. Title 1 is the parts book's purchase receipt
+''' (采购零部件入库), which Ac_Book.17 counts among the receipts (1, 2, 4, 5, 8, 11, 13, 25, 27, 28) and a put-away
+''' books its entry under, so 采购收货 is 1. Titles no literal shows get numbers of their own.
 ''' </summary>
 Public Enum Para_IDs
-    材料领用 = 1
-    材料其他出库 = 2
-    材料换货出库 = 4
-    一般材收 = 8
-    进料退回 = 11
-    制令生产领料 = 13
+    材料领用 = 3
+    材料其他出库 = 6
+    材料换货出库 = 7
+    一般材收 = 9
+    进料退回 = 10
+    制令生产领料 = 12
     材料其他出库_记帐 = 14
     材料其它出库_直接送货 = 15
     材料换货出库_直接送货 = 16
@@ -22,9 +23,9 @@ Public Enum Para_IDs
     成品出库_销售 = 22
     成品出库_特殊 = 23
     成品出库_补偿贸易 = 24
-    成品其它出库_记帐 = 25
+    成品其它出库_记帐 = 29
     成品换货出库 = 26
-    采购收货 = 31
+    采购收货 = 1
     挂帐采购 = 32
     加工件入库 = 33
     进料非加工物料入库 = 34
