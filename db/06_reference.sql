@@ -84,6 +84,15 @@ GO
 INSERT INTO Invoice_Status (IS_ID, Is_status) VALUES (0, N'未开票'), (1, N'部分开票'), (2, N'已开票'), (3, N'过量开票');
 GO
 
+-- The functions a permit names (t_FM_Fun.en_Fun), which frmSO checks before the settlement, invoice and report jobs.
+SET IDENTITY_INSERT FM_Fun ON;
+GO
+INSERT INTO FM_Fun (Fun_ID, Fun_Name) VALUES (1, N'月报表'), (2, N'销售办公室'), (3, N'查看销售价格'), (4, N'产品核对'), (5, N'查看发票'),
+ (6, N'发票管理'), (7, N'发票标记');
+GO
+SET IDENTITY_INSERT FM_Fun OFF;
+GO
+
 -- The payment states of a sale (Sale_Value.Payed), which the sales open for payment and frmCU_SVP join.
 INSERT INTO Cu_Pay_Status (cps_ID, cp_status) VALUES (0, N'未付'), (1, N'部分支付'), (2, N'已付');
 GO

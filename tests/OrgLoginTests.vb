@@ -79,7 +79,6 @@ Public Class OrgLoginTests
         Dim HR_ID As Integer = NewHR(NewName())
         ERP_RALDATEC.theRole = New Role With {.HR_ID = HR_ID, .HR_Name = "员工"}
         Dim Fun As t_FM_Fun.en_Fun = t_FM_Fun.en_Fun.FUN_Prod_Check
-        Ensure_Fun(CInt(Fun))
         Dim Col As String = "Program_ID" & Tag()
         DC.Insert("FM_xScope", "Fun_ID,xIDCol,ExQueryIDCol,ExQueryString", New Object() {CInt(Fun), Col, "Program_ID",
                   "Select Count(*) As Match From Program Where Program_ID=@Program_ID And Manager=@HR_ID"}, "")

@@ -48,7 +48,6 @@ Public Class SaleOfficeSettleTests
         S.HR_ID = CInt(DC.Insert("HR", "HR_Name", New Object() {"结算员" & T}, "HR_ID"))
         ERP_RALDATEC.theRole = New Role With {.HR_ID = S.HR_ID, .HR_Name = "结算员" & T}
         For Each F As t_FM_Fun.en_Fun In New t_FM_Fun.en_Fun() {t_FM_Fun.en_Fun.查看销售价格, t_FM_Fun.en_Fun.FUN_Prod_Check, t_FM_Fun.en_Fun.SO_Invoice_View, t_FM_Fun.en_Fun.SO_Invoice_Query_Auto}
-            Ensure_Fun(CInt(F))
             DC.Insert("FM_Permit", "HR_ID,Fun_ID,FA_Scope_ID,Enabled,Permit", New Object() {S.HR_ID, CInt(F), 1, True, True}, "FP_ID")
         Next
 

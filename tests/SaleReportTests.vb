@@ -211,7 +211,6 @@ Public Class SaleReportTests
 
         Dim HR As Integer = CInt(DC.Insert("HR", "HR_Name", New Object() {"报表员" & T}, "HR_ID"))
         For Each F As t_FM_Fun.en_Fun In Permits
-            Ensure_Fun(CInt(F))
             DC.Insert("FM_Permit", "HR_ID,Fun_ID,FA_Scope_ID,Enabled,Permit", New Object() {HR, CInt(F), 1, True, True}, "FP_ID")
         Next
 

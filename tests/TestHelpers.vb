@@ -155,16 +155,6 @@ Friend Module TestHelpers
         Return CI
     End Function
 
-    ''' <summary>The function Fun_ID exists (FM_Fun), so that a permit can name it.</summary>
-    Sub Ensure_Fun(ByVal Fun_ID As Integer)
-        If DC.GetRow("Select Fun_ID From FM_Fun Where Fun_ID=" & Fun_ID) IsNot Nothing Then Return
-        Try
-            DC.ExecuteNonQuery("SET IDENTITY_INSERT FM_Fun ON; Insert Into FM_Fun (Fun_ID, Fun_Name) Values (" & Fun_ID & ", N'功能" & Fun_ID & "'); SET IDENTITY_INSERT FM_Fun OFF;")
-        Catch ex As Exception
-            ' Another test made it meanwhile.
-        End Try
-    End Sub
-
     ''' <summary>The control Name of F, found at any depth.</summary>
     Function Find(Of T As Control)(ByVal F As Control, ByVal Name As String) As T
         Return CType(F.Controls.Find(Name, True)(0), T)

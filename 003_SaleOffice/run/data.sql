@@ -505,14 +505,6 @@ GO
 
 -- The person's permits (FM_Permit, scope 1: everywhere) for the functions frmSO checks before the settlement, invoice and
 -- report jobs (t_FM_Fun.en_Fun: 月报表 1, 查看销售价格 3, FUN_Prod_Check 4, SO_Invoice_View 5, SO_Invoice_Query_Auto 6,
--- SO_Invoice_Mark_AsKT 7); the functions are named in FM_Fun when no other data has named them.
-SET IDENTITY_INSERT FM_Fun ON;
-GO
-INSERT INTO FM_Fun (Fun_ID, Fun_Name)
-SELECT V.Fun_ID, V.Fun_Name FROM (VALUES (1, N'月报表'), (3, N'查看销售价格'), (4, N'产品核对'), (5, N'查看发票'), (6, N'发票管理'), (7, N'发票标记')) AS V (Fun_ID, Fun_Name)
-WHERE NOT EXISTS (SELECT 1 FROM FM_Fun AS F WHERE F.Fun_ID = V.Fun_ID);
-GO
-SET IDENTITY_INSERT FM_Fun OFF;
-GO
+-- SO_Invoice_Mark_AsKT 7), which db/06_reference.sql names.
 INSERT INTO FM_Permit (HR_ID, Fun_ID, FA_Scope_ID, Enabled, Permit) VALUES (9001, 1, 1, 1, 1), (9001, 3, 1, 1, 1), (9001, 4, 1, 1, 1), (9001, 5, 1, 1, 1), (9001, 6, 1, 1, 1), (9001, 7, 1, 1, 1);
 GO
