@@ -115,9 +115,8 @@ Public Class WExe_SO
 
         ' The old row and its sale value are deleted before the row is re-inserted. The new row
         ' gets a new Ac_ID, and the sale value is re-linked to rti.Ac_ID. A reconciled sale value
-        ' throws and blocks the whole edit. Of the titles not listed (the outside warehouse's goods
-        ' titles) out rows are redone so, their sale dropped until 对帐 registers it again; their in
-        ' rows marked "Update" are left as they are.
+        ' throws and blocks the whole edit. The titles not listed (the outside warehouse's goods
+        ' titles) are redone so, their sale dropped until 对帐 registers it again.
         Select Case Acs.Ac_Title.ID_SO
             Case Ac_Title.Title_No_SaleOffice.出口退回, Ac_Title.Title_No_SaleOffice.出口自提, Ac_Title.Title_No_SaleOffice.采购退回入库, Ac_Title.Title_No_SaleOffice.其他往来入库, Ac_Title.Title_No_SaleOffice.采购收入, Ac_Title.Title_No_SaleOffice.费用收入, Ac_Title.Title_No_SaleOffice.客户收现金, Ac_Title.Title_No_SaleOffice.采购暂估
                 '先删除再添加
@@ -141,11 +140,10 @@ Public Class WExe_SO
                 Dim rti As Ac_Row = Acs.Ac_Title.Inv_Pro_SO_Insert_Row(mOP, Acs, Dr, Acs.Bu.ID, OtherCFID)
                 Insert_Associated_Sale_Value(mOP, Acs, rti.Ac_ID)
             Case Else
-                If Not Acs.Ac_Title.Is_Real_In Then
-                    Acs.Ac_Title.Inv_Out_Delete_Row(mOP, Acs, CLng(Dr("Ac_ID")))
-                    Delete_Associted_Sale_Value(mOP, Acs, CLng(Dr("Ac_ID")))
-                    Insert_Associated_Sale_Value(mOP, Acs, Acs.Ac_Title.Inv_Pro_SO_Insert_Row(mOP, Acs, Dr, Acs.Bu.ID, OtherCFID).Ac_ID)
-                End If
+                ' Only the ledger row goes (Inv_Out_Delete_Row): an in row is booked again on its own lot.
+                Acs.Ac_Title.Inv_Out_Delete_Row(mOP, Acs, CLng(Dr("Ac_ID")))
+                Delete_Associted_Sale_Value(mOP, Acs, CLng(Dr("Ac_ID")))
+                Insert_Associated_Sale_Value(mOP, Acs, Acs.Ac_Title.Inv_Pro_SO_Insert_Row(mOP, Acs, Dr, Acs.Bu.ID, OtherCFID).Ac_ID)
         End Select
 
     End Sub
