@@ -1016,8 +1016,9 @@ Public Class t_Account_Delivery
 
     ''' <summary>
     ''' Sets Done and Part_Done of this delivery from its sheets after a receipt (or its delete)
-    ''' in the sale office: Done when every sheet is done, Part_Done when only some are; a delivery
-    ''' that becomes done takes the receipt's date as its arrival date. Runs inside mop.
+    ''' in the sale office: Done when every sheet is done and the receiving book holds all they
+    ''' carry, Part_Done when only some is in; a delivery that becomes done takes the receipt's
+    ''' date as its arrival date. Runs inside mop.
     ''' </summary>
     Public Sub Update_Done_PartDone(ByVal Acs As Ac_Sheet, ByVal mop As Op)
         Dim Q As New t_Account_Delivery_Sheet(mop)
@@ -1026,8 +1027,8 @@ Public Class t_Account_Delivery
         For Each R As DataRow In DT.Rows
             If CBool(DC.Isnull(R("Done"), False)) Then NDone += 1
         Next
-        Dim Done As Boolean = N > 0 AndAlso NDone = N
-        Dim Part As Boolean = NDone > 0 AndAlso NDone < N
+        Dim Done As Boolean = N > 0 AndAlso NDone = N AndAlso Received_In_Full(DT, Acs.Ac_Book, mop)
+        Dim Part As Boolean = NDone > 0 AndAlso Not Done
         If Done Then
             mop.Update("Account_Delivery", "Done,Part_Done,Arrive_Date,Arrive_Ac_Book_ID,Arrive_Inventory_Type",
                        New Object() {True, False, Acs.Ac_Day, Acs.Ac_Book.ID, DC.Isnull(GetValue(c_Arrive_Inventory_Type), 1)}, "Delivery_ID", IDValue)
@@ -1038,6 +1039,24 @@ Public Class t_Account_Delivery
         SetValue(c_Done, Done)
         SetValue(c_Part_Done, Part)
     End Sub
+
+    ''' <summary>
+    ''' Whether book B holds, per product version, at least what the sheets (rows of
+    ''' Account_Delivery_Sheet) of this delivery carry.
+    ''' </summary>
+    Private Function Received_In_Full(ByVal Sheets As DataTable, ByVal B As Ac_Book, ByVal mop As Op) As Boolean
+        Dim L As New List(Of t_Account_Delivery_Sheet)
+        For Each R As DataRow In Sheets.Rows
+            L.Add(New t_Account_Delivery_Sheet(R))
+        Next
+        Dim Sql As String = Content_SQL(L, "Ac.PS_ID, Sum(Ac.Ac_Quantity) As Qty", "Ac.PS_ID")
+        If Sql = "" Then Return True
+        Dim Arrived As DataTable = Delivery_get_Content_Account_Arrived_Stat(B, mop)
+        For Each R As DataRow In mop.GetTable("Select PS_ID, Sum(Qty) As Qty From (" & Sql & ") As X Group By PS_ID").Rows
+            If CDec(DC.Isnull(R("Qty"), 0)) > CDec(DC.Isnull(Arrived.Compute("Sum(Q)", "PS_ID=" & CInt(R("PS_ID"))), 0)) Then Return False
+        Next
+        Return True
+    End Function
 
     ''' <summary>
     ''' Merges the deliveries into the first of the list: the sheets of the others move to it and
