@@ -295,8 +295,9 @@ Public Class Ac_Title
     ''' business unit's lot table, numbered by the row's 批次 or t_Lot.NewLotNo, held for the
     ''' counterparty and with the row's status (101 when none). A row that names its lot books
     ''' against it, with that lot's status; an outgoing row without a lot (money titles) books none. The counterparty is OtherCF_ID when the caller has one,
-    ''' else the sheet's. Ac_Left is the counterparty's stock of the product version in that status
-    ''' after the row (the stock table's triggers have applied it by then).
+    ''' else the sheet's. A row of a sheet without a delivery keeps Delivery_ID null. Ac_Left is the
+    ''' counterparty's stock of the product version in that status after the row (the stock table's
+    ''' triggers have applied it by then).
     ''' </summary>
     Public Function Inv_Pro_SO_Insert_Row(ByVal mop As Op, ByVal Sheet As Ac_Sheet, ByVal Dr As DataRow, ByVal Bu_ID As Integer, ByVal OtherCF_ID As Integer) As Ac_Row
         Dim Book As Ac_Book = Sheet.Ac_Book
@@ -338,7 +339,7 @@ Public Class Ac_Title
             "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,Ac_Entity_Name,LotID,Ac_RecordNo,Ac_Unit,Ac_Quantity,Ac_Remark,Item_ID,IV_ID,Product_ID,PS_ID,SID,Bu_ID,Status_ID,AcLotNo,Y,M,D,Sub_Entity_ID,Sub_Entity_Name,Delivery_ID",
             New Object() {Sheet.Ac_Day, mIO, mID, Entity, Sheet.EntityName, LotID, Sheet.Rno, Unit, Qty, Remark,
                           DC.Isnull(Row_Value(Dr, "Item_ID"), 0), IV_ID, DC.Isnull(Row_Value(Dr, "Product_ID"), 0), PS_ID, Sheet.SID, Bu_ID, Status, LotNo,
-                          Sheet.Ac_Day.Year, Sheet.Ac_Day.Month, Sheet.Ac_Day.Day, Sheet.Sub_Entity_ID, Sheet.Sub_Entity_Name, Sheet.Delivery_ID}, "Ac_ID", "")
+                          Sheet.Ac_Day.Year, Sheet.Ac_Day.Month, Sheet.Ac_Day.Day, Sheet.Sub_Entity_ID, Sheet.Sub_Entity_Name, If(Sheet.Delivery_ID > 0, CObj(Sheet.Delivery_ID), DBNull.Value)}, "Ac_ID", "")
 
         Update_Ac_Left(mop, Sheet, Ac_ID, Entity, PS_ID, Status)
         Return New Ac_Row(Ac_ID)
