@@ -61,9 +61,9 @@ Partial Public Class frmSO
 
     Private Sub rbMR_ByProduct_Click(sender As System.Object, e As System.EventArgs) Handles rbMR_ByProduct.Click
         If SHB.Check_Permit(t_FM_Fun.en_Fun.月报表, iBu) = False Then Exit Sub
-        If fgMR.Row <= fgMR.Rows.Fixed Then Exit Sub
+        If fgMR.Row < fgMR.Rows.Fixed Then Exit Sub
         If fgMR.Col <= 0 Then Exit Sub
-        If SaleReport = t_Sale_Report.SaleReportType.SR_ByCF_Spec Then
+        If SaleReport = t_Sale_Report.SaleReportType.Cal_ByCF Then
             Dim CF_ID As Integer = fgMR.Item(fgMR.Row, "CF_ID")
             Dim PS_ID As Integer = fgMR.Item(fgMR.Row, "PS_ID")
             Dim f As New frmSaleMR_Product(AW, iBook, CF_ID, PS_ID)
