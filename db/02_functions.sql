@@ -2,17 +2,19 @@
 -- working form: what each returns is read from the queries that call it (column aliases, joins).
 
 -- The products of the programs delivered to the customer facilities a warehouse serves
--- (CF_AW -> CF_Base -> CF_Base_Program -> Program -> Pm_PD), with the program's number of each.
+-- (CF_AW -> CF_Base -> CF_Base_Program -> Program -> Pm_PD), with the program's number of each
+-- and the facility's order of the program (Cu_Pm.CF_PM_NO, which 项目清单's 项目排序 writes).
 CREATE FUNCTION [dbo].[Get_Product_Program_By_AW](@AW_ID int)
 RETURNS TABLE
 AS
 RETURN (
-	SELECT CF_AW.CF_ID, Program.Program_ID, Program.Program_Name, Pm_PD.CF_PM_No, Pm_PD.No, Pm_PD.Product_ID, Pm_PD.Plan_Include
+	SELECT CF_AW.CF_ID, Program.Program_ID, Program.Program_Name, Cu_Pm.CF_PM_NO AS CF_PM_No, Pm_PD.No, Pm_PD.Product_ID, Pm_PD.Plan_Include
 	FROM CF_AW
 	INNER JOIN CF_Base ON CF_Base.CF_ID = CF_AW.CF_ID
 	INNER JOIN CF_Base_Program ON CF_Base_Program.CFB_ID = CF_Base.CFB_ID
 	INNER JOIN Program ON Program.Program_ID = CF_Base_Program.Program_ID
 	INNER JOIN Pm_PD ON Pm_PD.Program_ID = Program.Program_ID
+	LEFT JOIN Cu_Pm ON Cu_Pm.CF_ID = CF_AW.CF_ID AND Cu_Pm.Program_ID = Program.Program_ID
 	WHERE CF_AW.AW_ID = @AW_ID
 )
 GO
