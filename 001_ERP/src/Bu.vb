@@ -1014,8 +1014,8 @@ Public Class Bu
     ''' the ledgers of unit B's books of that warehouse open in the month (Bu_W_Ac) and of Book: one
     ''' row per product version with Program_ID, Product_ID, PS_ID, Item_ID, IV_ID, 项目代码, 客户零件号,
     ''' 名称, 版本 and the quantities 上月库存 / 上月不合格库存 (good / other-status stock before the
-    ''' month), 本月合格入库 (good stock replenished, title 805), 本月不合格入库 (received under another
-    ''' status), 其它入库 (other good receipts), 配套出库 (802), 备品出库 (811), 卖售后 (810), 退工程变更
+    ''' month), 本月合格入库 (good stock received from the factory, titles 801 and 804), 本月不合格入库
+    ''' (received under another status), 其它入库 (other good receipts), 配套出库 (802), 备品出库 (811), 卖售后 (810), 退工程变更
     ''' (830), 退零公里退货 (820), 退三包索赔 (817), 其它出库 (other good issues), 本月合格结余 and
     ''' 本月不合格结余 (stock at the month's end). Stock-taking rows (title 800) count as stock
     ''' brought in.
@@ -1037,12 +1037,13 @@ Public Class Bu
         Dim Init As Integer = CInt(Ac_Title.Title_No.Title_800_Stock_Init)
         Dim InM As String = " And L.Ac_Date>=@p0 And L.Ac_Date<@p1 And L.Ac_Title_ID<>" & Init
         Dim Named As String = String.Join(",", New Integer() {802, 811, 810, 830, 820, 817})
+        Dim Arrive As String = CInt(Ac_Title.Title_No.Title_801_Material_Arrive) & "," & CInt(Ac_Title.Title_No.Title_804_Material_Arrive_Manual)
         Dim Q As New List(Of String()) From {
             New String() {"上月库存", Ok & " And (L.Ac_Date<@p0 Or (L.Ac_Title_ID=" & Init & " And L.Ac_Date<@p1))", "L.Ac_IO*L.Ac_Quantity"},
             New String() {"上月不合格库存", "Not " & Ok & " And L.Ac_Date<@p0", "L.Ac_IO*L.Ac_Quantity"},
-            New String() {"本月合格入库", Ok & InM & " And L.Ac_IO=1 And L.Ac_Title_ID=" & CInt(Ac_Title.Title_No.Title_805_Replinish), "L.Ac_Quantity"},
+            New String() {"本月合格入库", Ok & InM & " And L.Ac_IO=1 And L.Ac_Title_ID In (" & Arrive & ")", "L.Ac_Quantity"},
             New String() {"本月不合格入库", "Not " & Ok & InM & " And L.Ac_IO=1", "L.Ac_Quantity"},
-            New String() {"其它入库", Ok & InM & " And L.Ac_IO=1 And L.Ac_Title_ID<>" & CInt(Ac_Title.Title_No.Title_805_Replinish), "L.Ac_Quantity"},
+            New String() {"其它入库", Ok & InM & " And L.Ac_IO=1 And L.Ac_Title_ID Not In (" & Arrive & ")", "L.Ac_Quantity"},
             New String() {"配套出库", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=802", "L.Ac_Quantity"},
             New String() {"备品出库", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=811", "L.Ac_Quantity"},
             New String() {"卖售后", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=810", "L.Ac_Quantity"},

@@ -343,12 +343,12 @@ Public Class t_WMR_SO
     End Function
 
     ''' <summary>
-    ''' The lines of this report with their products, in product order: 产品, 版本, then the
+    ''' The lines of this report with their products, in product order: 名称, 编码, 客户图号, 版本, then the
     ''' quantities under their report names (上月合格结余 ... 本月不合格结余, 本月结余 being both
     ''' closing balances together).
     ''' </summary>
     Public Function Load_MR_Item() As DataTable
-        Return PTable("Select I.Product_ID, I.PS_ID, Product.Abb As 产品, PS_Version.PS_Version As 版本, " &
+        Return PTable("Select I.Product_ID, I.PS_ID, Product.Product_Chinese_Name As 名称, Product.Abb As 编码, Product.Product_PartNo As 客户图号, PS_Version.PS_Version As 版本, " &
                       "I.Inv_LM As 上月合格结余, I.InvNG_LM As 上月不合格结余, I.In_Qty As 本月合格入库, I.InNG_Qty As 本月不合格入库, " &
                       "I.OtherIn_Qty As 其它入库, I.Customer_Take_Qty As 配套, I.Customer_Backup_Qty As 备品, I.AfterMarket_Qty As 售后, " &
                       "I.ECR_Back_Qty As 退工程变更, I.Zero_Back_Qty As 退零公里退货, I.Warranty_Back_Qty As 退三包索赔, I.OtherOut_Qty As 其它出库, " &
