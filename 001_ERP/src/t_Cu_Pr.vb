@@ -69,10 +69,12 @@ Public Class t_Cu_Pr
 
     ''' <summary>
     ''' The unit price without tax the contract gives: Price (divided by 1+TaxRate when it includes tax), else
-    ''' PricePlusTax, else BackupPlusTax, without tax.
+    ''' PricePlusTax, else BackupPlusTax, without tax. For a spare-part sale (Spare) the spare price BackupPlusTax
+    ''' comes first, when it is set.
     ''' </summary>
-    Public Function Price_Without_Tax() As Decimal
+    Public Function Price_Without_Tax(Optional ByVal Spare As Boolean = False) As Decimal
         Dim R As Decimal = DC.Isnull(GetValue(c_TaxRate), 0D)
+        If Spare AndAlso DC.Isnull(GetValue(c_BackupPlusTax), 0D) > 0 Then Return DC.Isnull(GetValue(c_BackupPlusTax), 0D) / (1 + R)
         Dim P As Decimal = DC.Isnull(GetValue(c_Price), 0D)
         If P > 0 Then
             If CInt(DC.Isnull(GetValue(c_ContractPriceIncludeTax), 0)) = 1 Then Return P / (1 + R)

@@ -19,14 +19,15 @@ Partial Public Class t_sale_value
 
     ''' <summary>
     ''' Prices the sale from the contract in force for its facility and version on its date (t_Cu_Pr): price
-    ''' without tax, tax rate, currency (when the contract names one) and program (when the sale has none), then
-    ''' the derived tax and amounts from the quantity. A sale without a contract keeps its price. Nothing is saved.
+    ''' without tax (the spare price for a spare-part sale, title 2306, where the contract sets one), tax rate,
+    ''' currency (when the contract names one) and program (when the sale has none), then the derived tax and
+    ''' amounts from the quantity. A sale without a contract keeps its price. Nothing is saved.
     ''' </summary>
     Public Sub Update_Price_Value_By_Contract()
         Dim PR As t_Cu_Pr = t_Cu_Pr.Try_To_Get_Price_For_Sale(Me)
         If PR Is Nothing Then Exit Sub
         f_S_TaxRate = DC.Isnull(PR.GetValue(t_Cu_Pr.c_TaxRate), 0D)
-        f_S_Price = PR.Price_Without_Tax()
+        f_S_Price = PR.Price_Without_Tax(f_Ac_Title_ID = 2306)
         Dim C As Integer = CInt(DC.Isnull(PR.GetValue(t_Cu_Pr.c_Currency), 0))
         If C > 0 Then f_Currency = C
         If f_Program_ID <= 0 Then f_Program_ID = CInt(DC.Isnull(PR.GetValue(t_Cu_Pr.c_Program_ID), 0))
