@@ -697,4 +697,21 @@ Public Class SaleOfficeSettleTests
         Assert.Equal(3, CInt(DC.GetRow("Select Count(*) As N From Cu_Invoice Where CF_ID=" & S.CF_ID)("N")))
         Assert.Equal(6D, CDec(New t_sale_value(SV.IDValue).f_S_Real_Invoiced_Qty))
     End Sub
+
+    ''' <summary>
+    ''' J50 按合同结算 of a spare-part sale (title 2306): it takes the contract's spare price (22.6 with tax, 20
+    ''' without), not the mass price.
+    ''' </summary>
+    <Fact>
+    Public Sub J50_a_spare_part_sale_is_priced_at_the_contracts_spare_price()
+        Dim S As Site = NewSite()
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,Price,BackupPlusTax,TaxRate,ContractPriceIncludeTax,EffectiveDate,ExpireDate",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 11.3D, 22.6D, 0.13D, 1, #1/1/2025#, #1/1/2030#}, "CPR_ID")
+        Dim SV As t_sale_value = NewSale(S, 4, 0D, Today, 2306)
+        Using F As SaleOffice.frmSO = Open(S)
+            Query_Sales(F)
+            Assert.Contains("更新 1 条", Assert.Single(Click(F, "rbInputPriceByContract", Answer:=DialogResult.OK)))
+        End Using
+        Assert.Equal(20D, Math.Round(New t_sale_value(SV.IDValue).f_S_Price, 4))
+    End Sub
 End Class

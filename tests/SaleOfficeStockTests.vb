@@ -816,7 +816,7 @@ Public Class SaleOfficeStockTests
             Find(Of Button)(SO, "btnLoadAcx").PerformClick()
             Find(Of Button)(SO, "btnCheckAcx").PerformClick()
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Grid(SO, "fgCheckSumSHB")
-            Dim Red = Function(r As Integer) fg.Rows(r).Style IsNot Nothing AndAlso fg.Rows(r).Style.Name = "Red"
+            Dim Red = Function(r As Integer) fg.Rows(r).Style IsNot Nothing AndAlso fg.Rows(r).Style.BackColor.ToArgb = Drawing.Color.Red.ToArgb
             Assert.Equal(2, fg.Rows.Count - fg.Rows.Fixed)
             For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
                 Assert.Equal(CDec(fg(r, "数量")) = 25D, Red(r))
@@ -1232,5 +1232,88 @@ Public Class SaleOfficeStockTests
         End Using
         Assert.Equal(10D, CDec(Good))
         Assert.Equal(7D, CDec(NG))
+    End Sub
+
+    ''' <summary>
+    ''' J27 修改单据 on an in-sheet: the 其它入库 of 20 raised to 25 in the sheet opened from the journal row is
+    ''' saved on the row's own lot; 25 are in stock.
+    ''' </summary>
+    <Fact>
+    Public Sub J27_an_other_receipt_raised_in_its_sheet_is_saved_on_its_lot()
+        Dim S As Site = NewSite()
+        Dim A1 As DataRow = Entry(S, Today, 809, 1, 20D, 101)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Tab(SO, "tpAc")
+            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A1("Ac_ID"))
+            Dim Msgs As List(Of String) = Nothing
+            Using M As New Dialogs
+                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
+                                                   Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
+                                                   fg(fg.Rows.Fixed, "数量") = 25D
+                                                   Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
+                                                   Msgs = PressOK(F)
+                                                   If F.DialogResult = DialogResult.None Then F.DialogResult = DialogResult.Cancel
+                                               End Sub)
+                Press(SO, "rb_Modify_Sheet")
+            End Using
+            Assert.Empty(Msgs)
+        End Using
+        Dim L As DataRow = Ledger(S, "SID=" & CLng(A1("SID"))).Rows(0)
+        Assert.Equal(25D, CDec(L("Ac_Quantity")))
+        Assert.Equal(CLng(A1("LotID")), CLng(L("LotID")))
+        Assert.Equal(25D, Stock(S))
+    End Sub
+
+    ''' <summary>
+    ''' J17 接收工厂到货(按发货) of 25 of a shipment of 40: the shipment is marked received in part, not 完全交付,
+    ''' so that the rest can still be received.
+    ''' </summary>
+    <Fact>
+    Public Sub J17_a_shipment_received_in_part_stays_open()
+        Dim S As Site = NewSite()
+        Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Dim Msgs As List(Of String) = Nothing
+            Using M As New Dialogs
+                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
+                                                   Using M2 As New Dialogs
+                                                       M2.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
+                                                                                                  Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
+                                                                                                  G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("Delivery_ID").Value) = D).Cells("目的地")
+                                                                                                  CType(Member(P, "btnOK"), Button).PerformClick()
+                                                                                              End Sub)
+                                                       Find(Of Button)(F, "btnEntity").PerformClick()
+                                                   End Using
+                                                   Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
+                                                   fg(fg.Rows.Fixed, "数量") = 25D
+                                                   Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
+                                                   Find(Of TextBox)(F, "txtRecord").Text = "ARR" & S.T
+                                                   Msgs = PressOK(F)
+                                                   If F.DialogResult = DialogResult.None Then F.DialogResult = DialogResult.Cancel
+                                               End Sub)
+                Press(SO, "rb_Arrive_801")
+            End Using
+            Assert.Empty(Msgs)
+        End Using
+        Assert.Equal(25D, CDec(Ledger(S).Rows(0)("Ac_Quantity")))
+        Dim AD As DataRow = DC.GetRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=" & D)
+        Assert.False(CBool(AD("Done")))
+        Assert.True(CBool(AD("Part_Done")))
+    End Sub
+
+    ''' <summary>
+    ''' J42 凭空收货: a 其它入库 booked through its sheet names no shipment (Delivery_ID stays empty), so it is not
+    ''' listed as a receipt without one.
+    ''' </summary>
+    <Fact>
+    Public Sub J42_a_sheet_without_a_shipment_is_not_listed_as_a_receipt_without_one()
+        Dim S As Site = NewSite()
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Assert.Empty(Book(SO, S, "rb_OtherIn_809", #3/2/2026#, "IN" & S.T, 40D))
+            CheckPage(SO, "tpNullDelivery")
+            Find(Of Button)(SO, "btnAcIn_Without_Real_Delivery").PerformClick()
+            Assert.Empty(CType(CType(Member(SO, "dgvNullDelivery"), DataGridView).DataSource, DataTable).Rows)
+        End Using
+        Assert.True(IsDBNull(Ledger(S).Rows(0)("Delivery_ID")))
     End Sub
 End Class

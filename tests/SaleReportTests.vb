@@ -775,4 +775,73 @@ Public Class SaleReportTests
             Main.Close()
         End Using
     End Sub
+
+    ''' <summary>
+    ''' J69 按产品统计: on March's 统计报表客户公司 the cursor on the version's row (the first) opens frmSaleMR_Product
+    ''' for that facility and version.
+    ''' </summary>
+    <Fact>
+    Public Sub J69_product_report_opens_for_the_row_of_the_monthly_report()
+        Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.月报表)
+        Feb_And_March(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Open_Tab(Main, "tpReport")
+            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            Press(Main, "rbStat")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
+            fg.Select(Report_Row(fg, "PS_ID", S.PS_ID), fg.Cols("PS_ID").Index)
+            Press(Main, "rbMR_ByProduct")
+            Using P As frmSaleMR_Product = Opened_Last(Of frmSaleMR_Product)()
+                Assert.Equal(S.CF_ID, CInt(Member(P, "CF_ID")))
+                Assert.Equal(S.PS_ID, CInt(Member(P, "PS_ID")))
+                P.Close()
+            End Using
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J78 项目清单 › 项目排序: 5 typed for the facility's program is stored (Cu_Pm) and the reloaded list shows it.
+    ''' </summary>
+    <Fact>
+    Public Sub J78_program_order_typed_in_the_project_list_is_shown_again()
+        Dim S As MainSite = NewMainSite()
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Open_Tab(Main, "tpPro")
+            Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
+            Edit(Main, "fgPros", fg.Rows.Fixed, "项目排序", 5)
+            Assert.Equal(5, CInt(fg(fg.Rows.Fixed, "项目排序")))
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' 生成外库月报 for March counts the 100 received from the factory as 本月合格入库 and saves the report;
+    ''' 加载外库月报 then shows it in the report grid with the version's 名称, 编码 and 客户图号.
+    ''' </summary>
+    <Fact>
+    Public Sub Outside_warehouse_monthly_report_is_made_saved_and_loaded_from_the_ribbon()
+        Dim S As MainSite = NewMainSite()
+        Feb_And_March(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Open_Tab(Main, "tpReport")
+            Dim Msgs As List(Of String) = Answering(System.Windows.Forms.DialogResult.Yes, Sub() Press(Main, "rbGenerateSOMR"),
+                Sub(F)
+                    Member(Of System.Windows.Forms.DateTimePicker)(F, "dtpMonth").Value = #3/15/2026#
+                    Member(Of System.Windows.Forms.Button)(F, "btnGet").PerformClick()
+                    Dim Dt As DataTable = CType(Member(Of System.Windows.Forms.DataGridView)(F, "dgvMR").DataSource, DataTable)
+                    Assert.Equal(100D, CDec(Dt.Select("PS_ID=" & S.PS_ID)(0)("本月合格入库")))
+                    Member(Of System.Windows.Forms.Button)(F, "btnSave").PerformClick()
+                    F.Close()
+                End Sub)
+            Assert.Equal(New String() {"已保存."}, Msgs.ToArray)
+            Press(Main, "rbLoad_InvMR")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
+            Dim R As Integer = Report_Row(fg, "PS_ID", S.PS_ID)
+            Assert.Equal("PN" & S.T, CStr(fg(R, "客户图号")))
+            Assert.Equal(100D, CDec(fg(R, "本月合格入库")))
+            Main.Close()
+        End Using
+    End Sub
 End Class
