@@ -1236,7 +1236,7 @@ Public Class SaleOfficeStockTests
 
     ''' <summary>
     ''' J27 修改单据 on an in-sheet: the 其它入库 of 20 raised to 25 in the sheet opened from the journal row is
-    ''' saved on the row's own lot; 25 are in stock.
+    ''' saved on the row's own lot, which now holds 25; 25 are in stock.
     ''' </summary>
     <Fact>
     Public Sub J27_an_other_receipt_raised_in_its_sheet_is_saved_on_its_lot()
@@ -1261,6 +1261,7 @@ Public Class SaleOfficeStockTests
         Dim L As DataRow = Ledger(S, "SID=" & CLng(A1("SID"))).Rows(0)
         Assert.Equal(25D, CDec(L("Ac_Quantity")))
         Assert.Equal(CLng(A1("LotID")), CLng(L("LotID")))
+        Assert.Equal(25D, CDec(DC.GetRow("Select LotQty From " & S.B.Lot_Table & " Where LotID=" & CLng(A1("LotID")))("LotQty")))
         Assert.Equal(25D, Stock(S))
     End Sub
 

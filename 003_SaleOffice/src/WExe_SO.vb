@@ -140,8 +140,10 @@ Public Class WExe_SO
                 Dim rti As Ac_Row = Acs.Ac_Title.Inv_Pro_SO_Insert_Row(mOP, Acs, Dr, Acs.Bu.ID, OtherCFID)
                 Insert_Associated_Sale_Value(mOP, Acs, rti.Ac_ID)
             Case Else
-                ' Only the ledger row goes (Inv_Out_Delete_Row): an in row is booked again on its own lot.
+                ' Only the ledger row goes (Inv_Out_Delete_Row): an in row is booked again on its own lot,
+                ' which takes the row's new quantity.
                 Acs.Ac_Title.Inv_Out_Delete_Row(mOP, Acs, CLng(Dr("Ac_ID")))
+                If Acs.Ac_Title.Is_Real_In Then mOP.Update(Acs.Bu.Lot_Table, "LotQty", Dr("数量"), "LotID", Dr("LotID"))
                 Delete_Associted_Sale_Value(mOP, Acs, CLng(Dr("Ac_ID")))
                 Insert_Associated_Sale_Value(mOP, Acs, Acs.Ac_Title.Inv_Pro_SO_Insert_Row(mOP, Acs, Dr, Acs.Bu.ID, OtherCFID).Ac_ID)
         End Select
