@@ -1557,15 +1557,19 @@ Public Partial Class t_DS_Item_Income
                 Dim Fields As String = "SMT_ID,SMM_ID,SMLI_ID,LotID,Item_ID,IV_ID,Box_Name,No,ManuLot,Box_Qty,Left_Qty,Ist_ID,Sub_Ist_ID,Freezed,Empty"
                 Dim Values As Object() = {T, M, L, LotID, r("Item_ID"), r("IV_ID"), r("Box_Name"), r("No"), r("ManuLot"), Q, Q, Ist_ID, Sub_Ist_ID, False, False}
                 Dim IO_Values As Object() = {L, M, T, LotID, Ac_ID, 1, Q}
+                ' The supplier's box record takes the lot too: the issue screens read it from there.
                 If L > 0 Then
                     mop.Insert(Def.f_Bu_Part_Box_Basic, Fields, Values, "")
                     mop.Insert(Def.f_Bu_Part_Box_Basic_IO, "SMLI_ID,SMM_ID,SMT_ID,LotID,Ac_ID,Ac_IO,Qty", IO_Values, "IO_ID")
+                    mop.Update("Supplier_Manu_Lot_Item", "LotID", New Object() {LotID}, "SMLI_ID", L)
                 ElseIf M > 0 Then
                     mop.Insert(Def.f_Bu_Part_Box_Middle, Fields.Replace("SMLI_ID,", ""), Values.Where(Function(v, i) i <> 2).ToArray, "")
                     mop.Insert(Def.f_Bu_Part_Box_Middle_IO, "SMLI_ID,SMM_ID,SMT_ID,LotID,Ac_ID,Ac_IO,Qty", IO_Values, "IO_ID")
+                    mop.Update("Supplier_Manu_Middle_Box", "LotID", New Object() {LotID}, "SMM_ID", M)
                 ElseIf T > 0 Then
                     mop.Insert(Def.f_Bu_Part_Box_Top, Fields.Replace("SMM_ID,SMLI_ID,", ""), Values.Where(Function(v, i) i <> 1 AndAlso i <> 2).ToArray, "")
                     mop.Insert(Def.f_Bu_Part_Box_Top_IO, "SMLI_ID,SMM_ID,SMT_ID,LotID,Ac_ID,Ac_IO,Qty", IO_Values, "IO_ID")
+                    mop.Update("Supplier_Manu_Top_Box", "LotID", New Object() {LotID}, "SMT_ID", T)
                 End If
                 Dim Line As New t_DS_Item_Income_Item(mop, CLng(r("DIII_ID")))
                 Line.f_WarehouseIn = True
