@@ -5,7 +5,7 @@
 Partial Public Class t_DS_Item_Income
     ''' <summary>
     ''' Hands the delivery to incoming inspection: the logistics acceptance is recorded (by the
-    ''' signed-in user, now) and the status becomes 待检验.
+    ''' signed-in user, now) and the status becomes 待检验; a record already accepted keeps its status.
     ''' </summary>
     Public Sub Commit_To_Check()
         If Not f_DII_Logis_Accept Then
@@ -15,8 +15,8 @@ Partial Public Class t_DS_Item_Income
             Dim N As Date = DC.Get_Db_Now()
             f_DII_Logis_Accept_Date = N.Date
             f_DII_Logis_Accept_Time = N
+            DII_Status = t_DS_Item_Income_Status.enDII_Status.待检验
         End If
-        DII_Status = t_DS_Item_Income_Status.enDII_Status.待检验
         Update_DirtyCols()
     End Sub
     ''' <summary>Marks the record deleted by the signed-in user, now (the caller saves it).</summary>
