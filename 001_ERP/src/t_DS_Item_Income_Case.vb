@@ -12,7 +12,7 @@ Public Class t_DS_Item_Income_Case
         供应商 = 1
         Inner = 2
         自制车间 = 2
-        Outer = 3
+        Outer = 7
         外部物品进货到库 = 3
         供应商直接送货到车间配件站 = 4
         供应商未发货至接货处 = 5
