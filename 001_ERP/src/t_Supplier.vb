@@ -1,5 +1,5 @@
 ''' <summary>Table: Supplier (t_Supplier)
-''' A supplier. DeputyService names the supplier that serves in its place (0 for none).
+''' A supplier. DeputyService marks a supplier logistics runs the proxy service for (代理供应商).
 ''' </summary>
 Public Class t_Supplier
     Inherits BaseTable
@@ -162,11 +162,11 @@ Public Class t_Supplier
             NewDirtyCol(c_BriefName)
         End Set
     End Property
-    Public Property f_DeputyService() As Integer
+    Public Property f_DeputyService() As Boolean
         Get
             Return MyBase.GetValue(c_DeputyService)
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As Boolean)
             MyBase.SetValue(c_DeputyService, Value)
             NewDirtyCol(c_DeputyService)
         End Set
