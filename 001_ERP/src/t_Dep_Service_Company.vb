@@ -133,10 +133,11 @@ Public Class t_Dep_Service_Company
 #End Region
 
     ''' <summary>
-    ''' Companies (Company_ID) the department serves.
+    ''' Companies (Company_ID, Company_Chinese_Name) the department serves.
     ''' </summary>
     Public Shared Function dtGetServiceCompany(ByVal Department_ID As Integer) As DataTable
-        Return PTable("Select Company_ID From Dep_Service_Company Where Department_ID=@p0 Order By DSC_ID", Department_ID)
+        Return PTable("Select D.Company_ID, C.Company_Chinese_Name From Dep_Service_Company As D Left Join Company As C On C.Company_ID=D.Company_ID " &
+                      "Where D.Department_ID=@p0 Order By D.DSC_ID", Department_ID)
     End Function
     ''' <summary>
     ''' Companies (Company_ID) of the departments where the signed-in person holds a post.

@@ -33,3 +33,7 @@ GO
 IF NOT EXISTS (SELECT 1 FROM SPW)
     INSERT INTO SPW (ID, SPW) VALUES (1, N'4y4XlyqG8mx5umbUfda7TRMqS8sEbzGn')
 GO
+-- Department 45 serves company 1 (frmReworkItem lists the department's service companies).
+IF NOT EXISTS (SELECT 1 FROM Dep_Service_Company WHERE Department_ID = 45)
+    INSERT INTO Dep_Service_Company (Department_ID, Company_ID) VALUES (45, 1)
+GO
