@@ -45,7 +45,7 @@ Public Enum Ac_Book_Type
     Inventory = 26
     Inv = 26
     Stock = 26
-    Inv_Good_Item_Lot = 27
+    Inv_Good_Item_Lot = 1
     InvestAndAsset = 28
     Out = 29
     Sale_Out = 30
