@@ -290,9 +290,15 @@ Public Class t_Bu_Part_Box_Definition
     Public Function dtLoad_Inv_IV(IV_ID As Integer) As DataTable
         Return ERP_Sql.PTable(Sql_Inv() & " And B.IV_ID=@p0 Order By B.LotID, B.No", IV_ID)
     End Function
-    ''' <summary>All packages of this unit still in stock.</summary>
+    ''' <summary>
+    ''' The packages of this unit still in stock, summed by storage place and item version: Ist_ID,
+    ''' Sub_Ist_ID, IV_ID, Item_ID and 盒装库存 (their left quantity), as Bu.Get_Part_Inv_Old_New
+    ''' gives 新包装库存 by place.
+    ''' </summary>
     Public Function dtLoad_Inv_All() As DataTable
-        Return ERP_Sql.PTable(Sql_Inv() & " Order By B.IV_ID, B.LotID, B.No")
+        Return ERP_Sql.PTable("Select IsNull(B.Ist_ID,0) As Ist_ID, IsNull(B.Sub_Ist_ID,0) As Sub_Ist_ID, B.IV_ID, B.Item_ID, Sum(B.Left_Qty) As 盒装库存 " &
+                              "From [" & f_Bu_Part_Box_Basic & "] As B Where B.Left_Qty>0 " &
+                              "Group By IsNull(B.Ist_ID,0), IsNull(B.Sub_Ist_ID,0), B.IV_ID, B.Item_ID Order By B.IV_ID")
     End Function
     Private Function Sql_Inv() As String
         Return "Select B.SMLI_ID, B.SMM_ID, B.SMT_ID, B.LotID, B.Item_ID, B.IV_ID, B.Box_Name As 包装, B.No As 序号, B.ManuLot As 生产批号, " &
