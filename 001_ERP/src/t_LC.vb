@@ -12,13 +12,15 @@ Public Class t_LC
     Public Enum en_LC
         e_LC_ID
         e_LC_Name
+        e_EasyTracking
+        e_EasyTracking_Url
     End Enum
 
     Public Const c_LC_ID As String = "LC_ID"
     Public Const c_LC_Name As String = "LC_Name"
 
-    Public Const cl_Field As String = "LC_ID,LC_Name"
-    Public Const cl_Field_C As String = "LC_ID,LC_Name"
+    Public Const cl_Field As String = "LC_ID,LC_Name,EasyTracking,EasyTracking_Url"
+    Public Const cl_Field_C As String = "LC_ID,LC_Name,EasyTracking,EasyTracking_Url"
 
     Dim mDefault_ConnectionString As String
     Dim mDefault_DataBase As String
@@ -26,7 +28,7 @@ Public Class t_LC
 
     Private Shared ReadOnly mIDCol As String = c_LC_ID
     Private Shared ReadOnly mCols As New List(Of String)(New String() {
-        "lc_id", "lc_name"
+        "lc_id", "lc_name", "easytracking", "easytracking_url"
         })
 
 #Region "3.Field lists"
@@ -72,12 +74,12 @@ Public Class t_LC
     End Property
     Public Overrides ReadOnly Property s_F As String
         Get
-            Return "LC_ID,LC_Name"
+            Return cl_Field
         End Get
     End Property
     Public Overrides ReadOnly Property s_F_C As String
         Get
-            Return "LC_ID,LC_Name"
+            Return cl_Field_C
         End Get
     End Property
 #End Region
