@@ -12,9 +12,8 @@ Public Class frmTouchSelectDepartment
         gpDepartments.Visible = False
 
         gpCompanys.Tiles.Clear()
-        ' Index 0 is skipped, so the first entry of Companys never gets a tile; disabled companies
-        ' are skipped too.
-        For i As Integer = 1 To ERP.ERP_SHB.SHBGroup.Companys.Count - 1
+        ' Companys is 1-based; disabled companies get no tile.
+        For i As Integer = 1 To ERP.ERP_SHB.SHBGroup.Companys.Count
             Dim Company As ERP.Company = ERP.ERP_SHB.SHBGroup.Companys(i)
             If Company.Company_Enabled = False Then Continue For
             Dim Tile As New C1.Win.C1Tile.Tile
