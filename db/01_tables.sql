@@ -2366,7 +2366,7 @@ CREATE TABLE [dbo].[Supplier](
 	[Supplier_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Name] [nvarchar](200) NULL,
 	[BriefName] [nvarchar](200) NULL,
-	[DeputyService] [int] NULL,
+	[DeputyService] [bit] NULL,
 	[Hide] [bit] NULL,
 	[Si_Type] [int] NULL,
 	CONSTRAINT [PK_Supplier] PRIMARY KEY CLUSTERED ([Supplier_ID] ASC)
