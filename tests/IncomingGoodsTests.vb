@@ -394,7 +394,7 @@ Public Class IncomingGoodsTests
                      Return D.IDValue
                  End Function
         Dim Bought = Mk(Cs.Supplier, St.待入库, False)
-        Dim Partly = Mk(Cs.Outer, St.部分入库, False)
+        Dim Partly = Mk(Cs.外部物品进货到库, St.部分入库, False)
         Dim Made = Mk(Cs.Inner, St.待入库, False)
         Dim Back = Mk(Cs.生产线退回, St.待入库, False)
         Dim Fixed = Mk(Cs.ReworkedDone, St.待入库, False)
@@ -684,6 +684,55 @@ Public Class IncomingGoodsTests
             Assert.Equal(1, dt.Rows.Count)
             Assert.Equal(7D, CDec(dt.Rows(0)("入库")))
             Assert.Equal(Place.Get_Full_Name, CStr(dt.Rows(0)("区域")))
+        End Using
+    End Sub
+
+    ''' <summary>领料 by plan (frmRealIssuanceV2): a package scanned for a plan's line queues under the lot it was put away with.</summary>
+    <Fact>
+    Public Sub F2_a_package_scanned_for_a_plan_queues_under_its_stored_lot()
+        Dim U = NewUnit()
+        Dim D = Stocked(U, 10D)
+        Dim MW = NewPlan(U)
+        MW.objItem_ID = New t_Item(CLng(U.Item))
+        MW.objPShift_ID = New t_PShift With {.f_Shift_Name = "白班"}
+        ERP_RALDATEC.theBu = BuOf(U)
+        Using F As New Logistics.frmRealIssuanceV2
+            Dim Page = F.GetType().GetMethod("Append_New_MW", Flags).Invoke(F, New Object() {MW})
+            CType(Ctl(F, "cdtMPIWC"), C1.Win.C1Command.C1DockingTab).SelectedTab = Page
+            Raise(F, "cdtMPIWC_SelectedTabChanged")
+            Scan(F, "frmRealIssuanceV2_KeyPress", Pkg(D.Pk(0)).f_Code)
+            Dim Queued As List(Of DataRow) = F.GetType().GetField("NewIssList", Flags).GetValue(F)
+            Assert.Equal(U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_LotID, CLng(Queued.Single()("LotID")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The stock window (frmRealIssuanceV2 检索库存): a row's lots come from the parts book's stock table, which the book's
+    ''' triggers (laid by Ac_Book.Update_WuJin_Trigger) keep from its ledger.
+    ''' </summary>
+    <Fact>
+    Public Sub G1_the_stock_window_lists_the_lots_the_parts_books_triggers_keep()
+        Dim U = NewUnit(WithBook:=False)
+        ' The unit as a 五金 Bu row of its own, whose books the triggers are laid for.
+        Dim Real As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,Is_Wujin", New Object() {"车间", 1, True, True}, "Bu_ID"))
+        For Each T As String In {"Bu_Part_Box_Definition", "Account_Storage_Part2_Definition", "Item_Storage", "Item_Storage_Sub"}
+            DC.ExecuteNonQuery("Update " & T & " Set Bu_ID=" & Real & " Where Bu_ID=" & U.Bu)
+        Next
+        U.Bu = Real
+        U.Def = New t_Bu_Part_Box_Definition(CLng(Real))
+        AddBook(U)
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Inv_Table().Replace("#InvName", "Inv_" & U.Ledger))
+        DC.Update("Bu_Ac", "Inv_Table", New Object() {"Inv_" & U.Ledger}, "Ac_Table", U.Ledger)
+        Ac_Book.Update_WuJin_Trigger()
+        Dim D = Stocked(U, 10D, 20D)
+        ERP_RALDATEC.theBu = BuOf(U)
+        Using F As New Logistics.frmRealIssuanceV2
+            Raise(F, "rbQueryInv_Click")
+            CType(Ctl(F, "fgInv"), C1.Win.C1FlexGrid.C1FlexGrid).Row = 1
+            Raise(F, "fgInv_EnterCell")
+            Dim Lots As DataTable = CType(Ctl(F, "fgInvBasic"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource
+            Assert.Equal(U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_LotID, CLng(Lots.Rows.Cast(Of DataRow).Single()("LotID")))
+            Assert.Equal(30D, CDec(Lots.Rows(0)("库存")))
         End Using
     End Sub
 End Class

@@ -135,4 +135,92 @@ Public Class LogisticsTests
             Assert.DoesNotContain(Inner.IDValue, Shown)
         End Using
     End Sub
+
+    ''' <summary>Printing a delivery's label (frmPrintDII) hands one not yet accepted to inspection; an accepted one keeps its step.</summary>
+    <Fact>
+    Public Sub Printing_a_label_sends_only_a_delivery_not_yet_accepted_to_inspection()
+        Dim B As Bu = NewSession()
+        Dim Item_ID As Long = DC.Insert("Item", "Item,Item_Name,Item_Unit", New Object() {NewName(), "零件", "个"}, "Item_ID")
+        Dim IV As Long = DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {Item_ID, "A"}, "IV_ID")
+        Dim OnWay As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.waitIncomeN, False)
+        Dim Stored As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.部分入库, True)
+        For Each D As t_DS_Item_Income In {OnWay, Stored}
+            DC.Update("DS_Item_Income", "Item_ID,IV_ID", New Object() {Item_ID, IV}, "DII_ID", D.IDValue)
+            Using F As New frmPrintDII(New t_DS_Item_Income(D.IDValue))
+            End Using
+        Next
+        Assert.Equal(t_DS_Item_Income_Status.enDII_Status.待检验, New t_DS_Item_Income(OnWay.IDValue).DII_Status)
+        Assert.Equal(t_DS_Item_Income_Status.enDII_Status.部分入库, New t_DS_Item_Income(Stored.IDValue).DII_Status)
+    End Sub
+
+    ''' <summary>The 外加工 tab lists its own records (not supplier deliveries) and deletes one its registrar picks.</summary>
+    <Fact>
+    Public Sub The_outsourcing_tab_deletes_its_own_record()
+        Dim B As Bu = NewSession()
+        Dim Outer As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.waitIncomeN, False, 0, CInt(t_DS_Item_Income_Case.enWSS_Case.Outer))
+        Dim Supplied As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.waitIncomeN, False, 0, CInt(t_DS_Item_Income_Case.enWSS_Case.外部物品进货到库))
+        DC.Update("DS_Item_Income", "DII_Commited_By_Who", New Object() {ERP_RALDATEC.theRole.HR_ID}, "DII_ID", Outer.IDValue)
+        Using F As New frmLogisIncomeManage(B, t_DS_Item_Income.Logis_Role.Logistics)
+            CType(Member(F, "cbbItemIncome"), C1.Win.C1Ribbon.C1Ribbon).SelectedTab = Member(F, "rtOuterJob")
+            Dim Shown As List(Of Long) = IDs_In(Member(F, "fgII_Outer"))
+            Assert.DoesNotContain(Supplied.IDValue, Shown)
+            CType(Member(F, "fgII_Outer"), C1.Win.C1FlexGrid.C1FlexGrid).Row = Shown.IndexOf(Outer.IDValue) + 1
+            Assert.Single(Answering(DialogResult.Yes, Sub() Run(F, "rbItemIncomeDelete_Outer_Click", F, EventArgs.Empty)))
+        End Using
+        Assert.True(New t_DS_Item_Income(Outer.IDValue).f_Deleted)
+    End Sub
+
+    ''' <summary>增加供应商 of the proxy service flags the supplier named, and the list shows it.</summary>
+    <Fact>
+    Public Sub A_supplier_added_to_the_proxy_service_is_listed()
+        Dim B As Bu = NewSession()
+        Dim Name As String = NewName()
+        Dim S As Long = DC.Insert("Supplier", "Name,BriefName,Hide", New Object() {Name, "代", False}, "Supplier_ID")
+        Using F As New frmLogisIncomeManage(B, t_DS_Item_Income.Logis_Role.Logistics)
+            Answering(DialogResult.OK, Sub() Run(F, "rbDeputySupplierNew_Click", F, EventArgs.Empty),
+                      Sub(Box As Form)
+                          Box.Controls.OfType(Of TextBox).First.Text = Name
+                          Box.DialogResult = DialogResult.OK
+                      End Sub)
+            Dim dt As DataTable = CType(Member(F, "fgDeputySupplier"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource
+            Assert.Single(dt.Select("Supplier_ID=" & S))
+        End Using
+    End Sub
+
+    ''' <summary>frmReworkItem shows the company the user's department serves, by name.</summary>
+    <Fact>
+    Public Sub The_rework_item_dialog_shows_the_company_the_department_serves()
+        Dim B As Bu = NewSession()
+        LoadGroup(CInt(B.Company.ID))
+        DC.Insert("Dep_Service_Company", "Department_ID,Company_ID", New Object() {ERP_RALDATEC.theRole.Department_ID, B.Company.ID}, "DSC_ID")
+        Using F As New frmReworkItem
+            Assert.Equal(B.Company.ChineseName, CType(Member(F, "cboCompany"), ComboBox).Text)
+        End Using
+    End Sub
+
+    ''' <summary>部门领料's company picker (frmTouchSelectDepartment) has a tile for the group's last company too.</summary>
+    <Fact>
+    Public Sub The_department_picker_has_a_tile_for_the_last_company()
+        NewSession()
+        LoadGroup(AddCompany("公司", NewName()))
+        Dim Last As Company = ERP_RALDATEC.SHBGroup.Companys(ERP_RALDATEC.SHBGroup.Companys.Count)
+        Using F As New frmTouchSelectDepartment
+            Dim G As C1.Win.C1Tile.Group = Member(F, "gpCompanys")
+            Assert.Contains(Last.ID, G.Tiles.Cast(Of C1.Win.C1Tile.Tile).Select(Function(t) CType(t.Tag, Company).ID))
+        End Using
+    End Sub
+
+    ''' <summary>Carrier tracking (frmLogis_Main) is not refused for a delivery whose carrier has tracking on.</summary>
+    <Fact>
+    Public Sub Tracking_a_delivery_of_a_carrier_with_tracking_is_not_refused()
+        Dim B As Bu = NewSession()
+        LoadGroup(CInt(B.Company.ID))
+        Dim LC As Long = DC.Insert("LC", "LC_Name,EasyTracking,EasyTracking_Url", New Object() {NewName(), True, ""}, "LC_ID")
+        DC.Insert("Account_Delivery", "TrackNo,Delivery_Date,Company_ID,Bu_ID,Done,Part_Done,Mass,Abroad,LC_ID",
+                  New Object() {NewName(), Today, B.Company.ID, B.ID, False, False, True, False, LC}, "Delivery_ID")
+        Using F As New frmLogis_Main
+            F.Bind_C1FlexGrid(Member(F, "cfgDelivery"), CInt(B.Company.ID), DateOption.所有, "")
+            Assert.Empty(Answering(DialogResult.OK, Sub() Run(F, "btnQueryStatus_Click", F, EventArgs.Empty)))
+        End Using
+    End Sub
 End Class

@@ -1743,7 +1743,7 @@ Public Partial Class t_DS_Item_Income
     Private Shared ReadOnly Cases_Income() As t_DS_Item_Income_Case.enWSS_Case = {
         t_DS_Item_Income_Case.enWSS_Case.Supplier, t_DS_Item_Income_Case.enWSS_Case.供应商直接送货到车间配件站,
         t_DS_Item_Income_Case.enWSS_Case.供应商未发货至接货处, t_DS_Item_Income_Case.enWSS_Case.维修配件自行采购入库,
-        t_DS_Item_Income_Case.enWSS_Case.采购_非订单物料_, t_DS_Item_Income_Case.enWSS_Case.Outer,
+        t_DS_Item_Income_Case.enWSS_Case.采购_非订单物料_, t_DS_Item_Income_Case.enWSS_Case.外部物品进货到库,
         t_DS_Item_Income_Case.enWSS_Case.物流其他来料, t_DS_Item_Income_Case.enWSS_Case.员工工装物品}
     Private Shared ReadOnly Cases_Return() As t_DS_Item_Income_Case.enWSS_Case = {
         t_DS_Item_Income_Case.enWSS_Case.生产线退回, t_DS_Item_Income_Case.enWSS_Case.装配线返回未用完数量,
@@ -1831,11 +1831,11 @@ Public Partial Class t_DS_Item_Income
         Return Q.Add("IsNull(D.DII_Reworked,0)=1").Add(Recent("D.DII_Reworked_Done_Time")).List
     End Function
 
-    ''' <summary>Goods bought from outside (外部物品进货到库) not yet done.</summary>
+    ''' <summary>Goods sent out for processing (外加工, case Outer) not yet done.</summary>
     Public Shared Function dtGetProcessingDII_Outer() As DataTable
         Return Q.Cases({t_DS_Item_Income_Case.enWSS_Case.Outer}).Add("IsNull(D.Outer_Done,0)=0").List
     End Function
-    ''' <summary>Goods bought from outside done in the last three months.</summary>
+    ''' <summary>Goods sent out for processing done in the last three months.</summary>
     Public Shared Function dtGetProcessingDII_Outer_Done() As DataTable
         Return Q.Cases({t_DS_Item_Income_Case.enWSS_Case.Outer}).Add("IsNull(D.Outer_Done,0)=1").Add(Recent("D.Outer_Done_Time")).List
     End Function
