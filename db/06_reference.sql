@@ -49,3 +49,12 @@ INSERT INTO Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Real_IO) VALUES
 GO
 SET IDENTITY_INSERT Ac_Title OFF;
 GO
+
+-- The parts-book titles an issue books its outgoing entry under (t_PartScanOut: 54 to a production line, 56 to a
+-- department); the issue's result screen (frmShowToWarehouseResult, Ac_Book.Get_Box_Iss) lists them joined with Ac_Title.
+SET IDENTITY_INSERT Ac_Title ON;
+GO
+INSERT INTO Ac_Title (Ac_Title_ID, Ac_Title, Ac_IO, Real_IO) VALUES (54, N'生产线领料', -1, 1), (56, N'部门领料', -1, 1);
+GO
+SET IDENTITY_INSERT Ac_Title OFF;
+GO
