@@ -6,7 +6,8 @@
 ''' of a Bu (GetiBookSale asks for Get_Active_Book(5)). Several names are kept for one kind where
 ''' the code of one part calls a kind by another name (SO, OS and 在外仓库帐 are the same book; the
 ''' sale-office program's WExe_SO names it 进销存管理 and 销售管理; the logistics put-away result screen
-''' reads back as 原材料与成品 the parts book that t_DS_Item_Income's put-away books into).
+''' reads back as 原材料与成品 the parts book that t_DS_Item_Income's put-away books into; the stock window asks for
+''' Inv_Good_Item_Lot, which Ac_Book.DB_Get_Inv_Good_Item_Lot serves from the parts book).
 ''' Kinds no literal shows get numbers of their own from 6 up.
 ''' </summary>
 Public Enum Ac_Book_Type
