@@ -2376,7 +2376,7 @@ CREATE TABLE [dbo].[Supplier](
 	[Supplier_ID] [int] IDENTITY(1,1) NOT NULL,
 	[Name] [nvarchar](200) NULL,
 	[BriefName] [nvarchar](200) NULL,
-	[DeputyService] [int] NULL,
+	[DeputyService] [bit] NULL,
 	[Hide] [bit] NULL,
 	[Si_Type] [int] NULL,
 	CONSTRAINT [PK_Supplier] PRIMARY KEY CLUSTERED ([Supplier_ID] ASC)
@@ -2652,6 +2652,7 @@ CREATE TABLE [dbo].[WMR_Item](
 	[Y_Out_V] [decimal](19, 4) NULL,
 	[Ave_Use] [decimal](19, 4) NULL,
 	[Remark] [ntext] NULL,
+	[Ave_Use] [decimal](19, 4) NULL,
 	CONSTRAINT [PK_WMR_Item] PRIMARY KEY CLUSTERED ([WRI_ID] ASC)
 ) ON [PRIMARY]
 GO

@@ -1557,15 +1557,19 @@ Public Partial Class t_DS_Item_Income
                 Dim Fields As String = "SMT_ID,SMM_ID,SMLI_ID,LotID,Item_ID,IV_ID,Box_Name,No,ManuLot,Box_Qty,Left_Qty,Ist_ID,Sub_Ist_ID,Freezed,Empty"
                 Dim Values As Object() = {T, M, L, LotID, r("Item_ID"), r("IV_ID"), r("Box_Name"), r("No"), r("ManuLot"), Q, Q, Ist_ID, Sub_Ist_ID, False, False}
                 Dim IO_Values As Object() = {L, M, T, LotID, Ac_ID, 1, Q}
+                ' The supplier's box record takes the lot too: the issue screens read it from there.
                 If L > 0 Then
                     mop.Insert(Def.f_Bu_Part_Box_Basic, Fields, Values, "")
                     mop.Insert(Def.f_Bu_Part_Box_Basic_IO, "SMLI_ID,SMM_ID,SMT_ID,LotID,Ac_ID,Ac_IO,Qty", IO_Values, "IO_ID")
+                    mop.Update("Supplier_Manu_Lot_Item", "LotID", New Object() {LotID}, "SMLI_ID", L)
                 ElseIf M > 0 Then
                     mop.Insert(Def.f_Bu_Part_Box_Middle, Fields.Replace("SMLI_ID,", ""), Values.Where(Function(v, i) i <> 2).ToArray, "")
                     mop.Insert(Def.f_Bu_Part_Box_Middle_IO, "SMLI_ID,SMM_ID,SMT_ID,LotID,Ac_ID,Ac_IO,Qty", IO_Values, "IO_ID")
+                    mop.Update("Supplier_Manu_Middle_Box", "LotID", New Object() {LotID}, "SMM_ID", M)
                 ElseIf T > 0 Then
                     mop.Insert(Def.f_Bu_Part_Box_Top, Fields.Replace("SMM_ID,SMLI_ID,", ""), Values.Where(Function(v, i) i <> 1 AndAlso i <> 2).ToArray, "")
                     mop.Insert(Def.f_Bu_Part_Box_Top_IO, "SMLI_ID,SMM_ID,SMT_ID,LotID,Ac_ID,Ac_IO,Qty", IO_Values, "IO_ID")
+                    mop.Update("Supplier_Manu_Top_Box", "LotID", New Object() {LotID}, "SMT_ID", T)
                 End If
                 Dim Line As New t_DS_Item_Income_Item(mop, CLng(r("DIII_ID")))
                 Line.f_WarehouseIn = True
@@ -1739,7 +1743,7 @@ Public Partial Class t_DS_Item_Income
     Private Shared ReadOnly Cases_Income() As t_DS_Item_Income_Case.enWSS_Case = {
         t_DS_Item_Income_Case.enWSS_Case.Supplier, t_DS_Item_Income_Case.enWSS_Case.供应商直接送货到车间配件站,
         t_DS_Item_Income_Case.enWSS_Case.供应商未发货至接货处, t_DS_Item_Income_Case.enWSS_Case.维修配件自行采购入库,
-        t_DS_Item_Income_Case.enWSS_Case.采购_非订单物料_, t_DS_Item_Income_Case.enWSS_Case.Outer,
+        t_DS_Item_Income_Case.enWSS_Case.采购_非订单物料_, t_DS_Item_Income_Case.enWSS_Case.外部物品进货到库,
         t_DS_Item_Income_Case.enWSS_Case.物流其他来料, t_DS_Item_Income_Case.enWSS_Case.员工工装物品}
     Private Shared ReadOnly Cases_Return() As t_DS_Item_Income_Case.enWSS_Case = {
         t_DS_Item_Income_Case.enWSS_Case.生产线退回, t_DS_Item_Income_Case.enWSS_Case.装配线返回未用完数量,
@@ -1827,11 +1831,11 @@ Public Partial Class t_DS_Item_Income
         Return Q.Add("IsNull(D.DII_Reworked,0)=1").Add(Recent("D.DII_Reworked_Done_Time")).List
     End Function
 
-    ''' <summary>Goods bought from outside (外部物品进货到库) not yet done.</summary>
+    ''' <summary>Goods sent out for processing (外加工, case Outer) not yet done.</summary>
     Public Shared Function dtGetProcessingDII_Outer() As DataTable
         Return Q.Cases({t_DS_Item_Income_Case.enWSS_Case.Outer}).Add("IsNull(D.Outer_Done,0)=0").List
     End Function
-    ''' <summary>Goods bought from outside done in the last three months.</summary>
+    ''' <summary>Goods sent out for processing done in the last three months.</summary>
     Public Shared Function dtGetProcessingDII_Outer_Done() As DataTable
         Return Q.Cases({t_DS_Item_Income_Case.enWSS_Case.Outer}).Add("IsNull(D.Outer_Done,0)=1").Add(Recent("D.Outer_Done_Time")).List
     End Function
