@@ -2652,7 +2652,6 @@ CREATE TABLE [dbo].[WMR_Item](
 	[Y_Out_V] [decimal](19, 4) NULL,
 	[Ave_Use] [decimal](19, 4) NULL,
 	[Remark] [ntext] NULL,
-	[Ave_Use] [decimal](19, 4) NULL,
 	CONSTRAINT [PK_WMR_Item] PRIMARY KEY CLUSTERED ([WRI_ID] ASC)
 ) ON [PRIMARY]
 GO
