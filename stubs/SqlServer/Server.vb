@@ -19,7 +19,7 @@ Public Module Program
 
     Public Sub Main(args As String())
         Dim port = 1433
-        Dim pg = "Host=127.0.0.1;Port=54329;Username=postgres;Database=RALDATEC"
+        Dim pg = "Host=127.0.0.1;Port=15432;Username=postgres;Database=RALDATEC"
         For i = 0 To args.Length - 2
             Select Case args(i)
                 Case "--port" : port = CInt(args(i + 1))
