@@ -292,7 +292,8 @@ Partial Public Class Translator
             End While
             Pattern = "'" & Sb.ToString().Replace("'", "''") & "'"
         End If
-        Dim S As String = Render(L.FirstExpression) & If(L.NotDefined, " NOT LIKE ", " LIKE ") & Pattern
+        ' SQL Server converts the operand to text (Item_ID LIKE '%12%' on an int column): citext keeps text case-insensitive.
+        Dim S As String = "CAST(" & Render(L.FirstExpression) & " AS citext)" & If(L.NotDefined, " NOT LIKE ", " LIKE ") & Pattern
         If L.EscapeExpression IsNot Nothing Then S &= " ESCAPE " & Render(L.EscapeExpression)
         Return S
     End Function
