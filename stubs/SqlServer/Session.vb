@@ -227,6 +227,25 @@ Public Class Session
         Return """" & name.Replace("""", """""") & """"
     End Function
 
+    ''' <summary>The primary key columns of table T (a name as PostgreSQL takes it), in key order, as this session sees it.</summary>
+    Private Function KeyOf(t As String) As String()
+        Dim keys As New List(Of String)
+        Try
+            Using cmd As New NpgsqlCommand("SELECT quote_ident(a.attname) FROM pg_index i JOIN pg_attribute a ON a.attrelid = i.indrelid AND a.attnum = ANY (i.indkey) " &
+                                           "WHERE i.indrelid = to_regclass(@t) AND i.indisprimary ORDER BY array_position(i.indkey::int2[], a.attnum)", mBackend)
+                cmd.Parameters.AddWithValue("t", t)
+                Using rdr = cmd.ExecuteReader()
+                    While rdr.Read()
+                        keys.Add(rdr.GetString(0))
+                    End While
+                End Using
+            End Using
+        Catch ex As PostgresException
+            ' An aborted transaction: the batch fails there itself.
+        End Try
+        Return keys.ToArray()
+    End Function
+
     Private Sub Exec(sql As String)
         Using cmd As New NpgsqlCommand(sql, mBackend)
             cmd.ExecuteNonQuery()
@@ -289,7 +308,7 @@ Public Class Session
         Dim pgsql As String
         Dim written As New HashSet(Of String)
         Try
-            pgsql = Translator.Translate(tsql, written)
+            pgsql = Translator.Translate(tsql, written, AddressOf KeyOf)
             ' A result column the batch's SELECT names keeps the case written there.
             For Each n In written
                 words(n.ToLowerInvariant()) = n

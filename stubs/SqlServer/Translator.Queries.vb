@@ -35,9 +35,27 @@ Partial Public Class Translator
         If Q.GroupByClause IsNot Nothing Then Sb.Append(" ").Append(Render(Q.GroupByClause))
         If Q.HavingClause IsNot Nothing Then Sb.Append(" ").Append(Render(Q.HavingClause))
         Dim Names As Dictionary(Of String, String) = If(Top, OutputNamesOf(Q), Nothing)
+        If Top AndAlso Not InSet Then Sb.Append(KeyOrder(Q))
         Sb.Append(OrderAndLimit(Q.OrderByClause, Q.TopRowFilter, Names))
         If Q.TopRowFilter IsNot Nothing AndAlso InSet Then Return "(" & Sb.ToString() & ")"
         Return Sb.ToString()
+    End Function
+
+    ''' <summary>
+    ''' SQL Server reads a plain single table (columns only, no ORDER BY, GROUP BY or DISTINCT) in the order
+    ''' of its clustered key, the primary key; PostgreSQL in no set order: such a read is ordered by the key.
+    ''' </summary>
+    Private Function KeyOrder(Q As QuerySpecification) As String
+        If KeyOf Is Nothing OrElse Q.OrderByClause IsNot Nothing OrElse Q.GroupByClause IsNot Nothing OrElse Q.HavingClause IsNot Nothing OrElse
+           Q.UniqueRowFilter = UniqueRowFilter.Distinct OrElse Q.FromClause Is Nothing OrElse Q.FromClause.TableReferences.Count <> 1 Then Return ""
+        Dim T As NamedTableReference = TryCast(Q.FromClause.TableReferences(0), NamedTableReference)
+        If T Is Nothing OrElse T.SchemaObject.BaseIdentifier.Value.StartsWith("#") Then Return ""
+        If Not Q.SelectElements.All(Function(e) TypeOf e Is SelectStarExpression OrElse
+               (TypeOf e Is SelectScalarExpression AndAlso TypeOf CType(e, SelectScalarExpression).Expression Is ColumnReferenceExpression)) Then Return ""
+        Dim Keys As String() = KeyOf(ObjectName(T.SchemaObject))
+        If Keys Is Nothing OrElse Keys.Length = 0 Then Return ""
+        Dim Exposed As String = Name(If(T.Alias Is Nothing, T.SchemaObject.BaseIdentifier.Value, T.Alias.Value))
+        Return " ORDER BY " & String.Join(", ", Keys.Select(Function(k) Exposed & "." & k))
     End Function
 
     Private Function OrderAndLimit(O As OrderByClause, Top As TopRowFilter, Optional Names As Dictionary(Of String, String) = Nothing) As String

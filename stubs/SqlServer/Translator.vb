@@ -49,6 +49,9 @@ Public Class Translator
     ''' <summary>The query of a SELECT ... INTO (not a UNION), whose bare NULL columns get a type.</summary>
     Private IntoSpec As QuerySpecification
 
+    ''' <summary>The primary key columns of a table (as PostgreSQL names it), in key order; none or Nothing where it has none.</summary>
+    Private KeyOf As Func(Of String, String())
+
     ''' <summary>The output names of the query being rendered, for its ORDER BY.</summary>
     Private OutputNames As Dictionary(Of String, String)
 
@@ -63,9 +66,10 @@ Public Class Translator
 
     ''' <summary>
     ''' Translates a batch and adds to Written the result column names its own SELECTs write (alias or
-    ''' column), in the case they are written, so that the session names those columns so.
+    ''' column), in the case they are written, so that the session names those columns so. KeyOf gives the
+    ''' primary key of a table, by which a plain read of it is ordered.
     ''' </summary>
-    Public Shared Function Translate(tsql As String, Written As HashSet(Of String)) As String
+    Public Shared Function Translate(tsql As String, Written As HashSet(Of String), Optional KeyOf As Func(Of String, String()) = Nothing) As String
         If String.IsNullOrWhiteSpace(tsql) Then Return ""
         Dim Parser As New TSql160Parser(True)
         Dim Errors As IList(Of ParseError) = Nothing
@@ -76,7 +80,7 @@ Public Class Translator
             Dim Fallback As New Translator(Parser.GetTokenStream(New IO.StringReader(tsql), TokenErrors))
             Return Fallback.RenderTokens(0, Fallback.Tokens.Count - 1)
         End If
-        Dim T As New Translator(Script.ScriptTokenStream)
+        Dim T As New Translator(Script.ScriptTokenStream) With {.KeyOf = KeyOf}
         T.Index(Script)
         Dim Out As New List(Of String)
         For Each Batch As TSqlBatch In CType(Script, TSqlScript).Batches
