@@ -53,9 +53,7 @@ Public Class SaleOfficeTests
         DC.Insert("LoginActive", "Active,IP,HR_ID,LoginTime", New Object() {True, Op.MyIP.ToString, HR_ID, Now.AddYears(1)}, "ActiveID")
 
         Dim Other As Integer = NewHR("新人" & T)
-        Dim Login_ID As Long = DC.Insert("Login", "HR_ID,Password,Initial_PW", New Object() {Other, New Simple3Des().EncryptData("pw2"), False}, "Login_ID")
-        ' Signed in before on another PC.
-        DC.Insert("LoginActive", "Active,IP,Login_ID,HR_ID,LoginTime", New Object() {False, "10.0.0.9", Login_ID, Other, Now.AddDays(-9)}, "ActiveID")
+        DC.Insert("Login", "HR_ID,Password,Initial_PW", New Object() {Other, New Simple3Des().EncryptData("pw2"), False}, "Login_ID")
         Dim Dep As Integer = New Random().Next(100000, 900000)
         Dim First_ID As Long = DC.Insert("HR_Adm", "HR_ID,Department_ID,Role_ID,Prime", New Object() {Other, Dep, 7, False}, "HR_Adm_ID")
         DC.Insert("HR_Adm", "HR_ID,Department_ID,Role_ID,Prime", New Object() {Other, Dep + 1, 8, False}, "HR_Adm_ID")

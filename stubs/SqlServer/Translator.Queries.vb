@@ -60,13 +60,17 @@ Partial Public Class Translator
         Return " ORDER BY " & String.Join(", ", Keys.Select(Function(k) Exposed & "." & k))
     End Function
 
+    ''' <summary>
+    ''' ORDER BY and TOP. SQL Server sorts NULL below every value (first ascending, last descending), PostgreSQL
+    ''' above: each key says where its NULLs go.
+    ''' </summary>
     Private Function OrderAndLimit(O As OrderByClause, Top As TopRowFilter, Optional Names As Dictionary(Of String, String) = Nothing) As String
         Dim S As String = ""
         If O IsNot Nothing Then
             Dim Saved As Dictionary(Of String, String) = OutputNames
             OutputNames = Names
             S &= " ORDER BY " & String.Join(", ", O.OrderByElements.Select(
-                Function(e) Render(e.Expression) & If(e.SortOrder = SortOrder.Descending, " DESC", If(e.SortOrder = SortOrder.Ascending, " ASC", ""))))
+                Function(e) Render(e.Expression) & If(e.SortOrder = SortOrder.Descending, " DESC NULLS LAST", If(e.SortOrder = SortOrder.Ascending, " ASC", "") & " NULLS FIRST")))
             OutputNames = Saved
         End If
         If Top IsNot Nothing Then
