@@ -415,11 +415,8 @@ Public Class ErpCoreTests
     <Fact>
     Public Sub Part_stock_of_the_company_gives_each_versions_daily_use_from_its_latest_month_report_and_days_of_cover()
         Dim T As String = Tag()
-        Dim Bu_ID As Integer
-        Dim C As Integer = NewCompany("日均测试" & T, Bu_ID)
         Dim Inv As String = "Inv_PartDU_" & T
-        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL, [IV_ID] int NULL, [LotID] bigint NULL, [Status_ID] smallint NULL, [Inv_Qty] decimal(24,4) NULL)")
-        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active", New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), "Ac_PartDU_" & T, Inv, True}, "Ac_Book_ID")
+        Dim B As Bu = PartsBook(T, "Ac_PartDU_" & T, Inv)
         Dim It As Integer = CInt(DC.Insert("Item", "Item,Item_Name", New Object() {"DU" & T, "零件" & T}, "Item_ID"))
         Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {It, "A"}, "IV_ID"))
         Dim Good As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"G" & T, 101, IV}, "LotID")
@@ -428,11 +425,11 @@ Public Class ErpCoreTests
             DC.Insert(Inv, "Item_ID,IV_ID,LotID,Status_ID,Inv_Qty", New Object() {It, IV, R(0), 101, R(1)}, "Inv_ID")
         Next
         For Each Use As Decimal In New Decimal() {1D, 3D}
-            Dim WR As Long = DC.Insert("WMR", "Bu_ID,Year,Month", New Object() {Bu_ID, 2026, CInt(Use)}, "WR_ID")
+            Dim WR As Long = DC.Insert("WMR", "Bu_ID,Year,Month", New Object() {B.ID, 2026, CInt(Use)}, "WR_ID")
             DC.Insert("WMR_Item", "WR_ID,Item_ID,IV_ID,Ave_Use", New Object() {WR, It, IV, Use}, "WRI_ID")
         Next
 
-        Dim R0 As DataRow = LoadGroup(C).db_Get_Part_Inventory("DU" & T).Rows.Cast(Of DataRow).Single
+        Dim R0 As DataRow = B.Company.db_Get_Part_Inventory("DU" & T).Rows.Cast(Of DataRow).Single
         Assert.Equal(New Single() {30, 3, 10}, New String() {"库存", "日均用量", "库存可用天数"}.Select(Function(x) CSng(R0(x))).ToArray)
         Assert.Equal(IV, CInt(R0("IV_ID")))
     End Sub

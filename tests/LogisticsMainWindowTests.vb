@@ -51,8 +51,7 @@ Public Class LogisticsMainWindowTests
     ''' </summary>
     <Fact>
     Public Sub The_delivery_list_shows_the_pallets_of_the_delivery_it_enters_and_stores_its_freight()
-        Dim B As Bu = NewSession()
-        LoadGroup(CInt(B.Company.ID))
+        Dim B As Bu = NewSession(True)
         Dim Track As String = NewName()
         Dim DID As Long = DC.Insert("Account_Delivery", "TrackNo,Delivery_Date,Company_ID,Bu_ID,Done,Part_Done,Mass,Abroad",
                                     New Object() {Track, Today, B.Company.ID, B.ID, False, False, True, False}, "Delivery_ID")

@@ -12,8 +12,11 @@ Imports Xunit
 ''' </summary>
 Public Class LogisticsTests
 
-    ''' <summary>A company with one business unit, and a signed-in user of it (theRole).</summary>
-    Friend Shared Function NewSession() As Bu
+    ''' <summary>
+    ''' A company with one business unit, and a signed-in user of it (theRole); with Group, the group loaded
+    ''' with that company current.
+    ''' </summary>
+    Friend Shared Function NewSession(Optional ByVal Group As Boolean = False) As Bu
         DC.Ini(True)
         Dim CID As Long = DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Company_Address,Company_Enabled",
                                     New Object() {NewName(), "Test", "本地", True}, "Company_ID")
@@ -27,6 +30,7 @@ Public Class LogisticsTests
         ERP_RALDATEC.SHB = C
         ERP_RALDATEC.theBu = C.GetBu(CInt(BID))
         ERP_RALDATEC.theRole = New Role(RID, HR)
+        If Group Then LoadGroup(CInt(CID))
         Return ERP_RALDATEC.theBu
     End Function
 
@@ -190,8 +194,7 @@ Public Class LogisticsTests
     ''' <summary>frmReworkItem shows the company the user's department serves, by name.</summary>
     <Fact>
     Public Sub The_rework_item_dialog_shows_the_company_the_department_serves()
-        Dim B As Bu = NewSession()
-        LoadGroup(CInt(B.Company.ID))
+        Dim B As Bu = NewSession(True)
         DC.Insert("Dep_Service_Company", "Department_ID,Company_ID", New Object() {ERP_RALDATEC.theRole.Department_ID, B.Company.ID}, "DSC_ID")
         Using F As New frmReworkItem
             Assert.Equal(B.Company.ChineseName, CType(Member(F, "cboCompany"), ComboBox).Text)
@@ -213,8 +216,7 @@ Public Class LogisticsTests
     ''' <summary>Carrier tracking (frmLogis_Main) is not refused for a delivery whose carrier has tracking on.</summary>
     <Fact>
     Public Sub Tracking_a_delivery_of_a_carrier_with_tracking_is_not_refused()
-        Dim B As Bu = NewSession()
-        LoadGroup(CInt(B.Company.ID))
+        Dim B As Bu = NewSession(True)
         Dim LC As Long = DC.Insert("LC", "LC_Name,EasyTracking,EasyTracking_Url", New Object() {NewName(), True, ""}, "LC_ID")
         DC.Insert("Account_Delivery", "TrackNo,Delivery_Date,Company_ID,Bu_ID,Done,Part_Done,Mass,Abroad,LC_ID",
                   New Object() {NewName(), Today, B.Company.ID, B.ID, False, False, True, False, LC}, "Delivery_ID")

@@ -298,11 +298,8 @@ Public Class ProductBomTests
     <Fact>
     Public Sub The_stock_of_a_products_BOM_parts_gives_good_and_overdue_stock_of_the_parts_book()
         Dim T As String = Tag()
-        Dim C As Integer = AddCompany("", "BOM库存" & T)
-        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
         Dim Inv As String = "Inv_PartBom_" & T
-        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL, [IV_ID] int NULL, [LotID] bigint NULL, [Status_ID] smallint NULL, [Inv_Qty] decimal(24,4) NULL)")
-        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active", New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), "Ac_PartBom_" & T, Inv, True}, "Ac_Book_ID")
+        Dim Unit As Bu = PartsBook(T, "Ac_PartBom_" & T, Inv)
         Dim P As Product = NewProduct()
         Dim A As Integer = NewPart("螺栓"), B As Integer = NewPart("垫片")
         Dim Abv As Integer = CInt(DC.Insert("Abomv", "Active,IV_ID", New Object() {True, P.CurrentVersion.IV_ID}, "Abv_ID"))
@@ -315,7 +312,7 @@ Public Class ProductBomTests
             DC.Insert(Inv, "Item_ID,IV_ID,LotID,Status_ID,Inv_Qty", New Object() {DC.GetRow("Select Item_ID From Item_Version Where IV_ID=" & R(0))("Item_ID"), R(0), Lot, R(2), R(3)}, "Inv_ID")
         Next
 
-        Dim dt As DataTable = Ac_Book.Get_Inv_By_Product_Bom(LoadGroup(C).GetBu(CLng(Bu_ID)), P, 180)
+        Dim dt As DataTable = Ac_Book.Get_Inv_By_Product_Bom(Unit, P, 180)
         Assert.Equal(2, dt.Rows.Count)
         Dim RA As DataRow = dt.Select("IV_ID=" & A)(0), RB As DataRow = dt.Select("IV_ID=" & B)(0)
         Assert.Equal(New Decimal() {30D, 8D, 8D}, New Decimal() {CDec(RA("数量")), CDec(RB("数量")), CDec(RB("过期库存"))})
@@ -341,12 +338,8 @@ Public Class ProductBomTests
     <Fact>
     Public Sub The_parts_stock_report_gives_each_versions_good_stock_and_the_parts_of_the_books_with_no_stock_left()
         Dim T As String = Tag()
-        Dim C As Integer = AddCompany("", "零件库存" & T)
-        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
         Dim Ac As String = "Ac_PartInv_" & T, Inv As String = "Inv_PartInv_" & T
-        DC.ExecuteNonQuery("Create Table [" & Ac & "] ([Ac_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL)")
-        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL, [IV_ID] int NULL, [Status_ID] smallint NULL, [Inv_Qty] decimal(24,4) NULL)")
-        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active", New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), Ac, Inv, True}, "Ac_Book_ID")
+        Dim Unit As Bu = PartsBook(T, Ac, Inv)
         Dim A As Integer = NewPart("螺栓"), Z As Integer = NewPart("垫片")
         Dim ItemOf = Function(IV As Integer) CInt(DC.GetRow("Select Item_ID From Item_Version Where IV_ID=" & IV)("Item_ID"))
         ' A has 30 good and 7 held; Z went through the book and has none left.
@@ -357,7 +350,7 @@ Public Class ProductBomTests
             DC.Insert(Ac, "Item_ID", New Object() {ItemOf(IV)}, "Ac_ID")
         Next
 
-        Dim dt As DataTable = Ac_Book.Get_Inv(LoadGroup(C).GetBu(CLng(Bu_ID)), Ac_Book_Type.零部件帐, New Windows.Forms.TextBox, 180)
+        Dim dt As DataTable = Ac_Book.Get_Inv(Unit, Ac_Book_Type.零部件帐, New Windows.Forms.TextBox, 180)
         Assert.Equal(2, dt.Rows.Count)
         Assert.Equal(30D, CDec(dt.Select("IV_ID=" & A)(0)("数量")))
         Assert.True(IsDBNull(dt.Select("IV_ID=" & Z)(0)("数量")))

@@ -171,6 +171,63 @@ Public Class SaleOfficeStockTests
         End Using
     End Function
 
+    ''' <summary>The quantity of the sheet's first row typed as Qty.</summary>
+    Private Shared Sub SetQty(ByVal F As Form, ByVal Qty As Decimal)
+        Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
+        fg(fg.Rows.Fixed, "数量") = Qty
+        Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
+    End Sub
+
+    ''' <summary>The sheet's 选择 answered in frmSelectDelivery: shipment D's row taken, OK.</summary>
+    Private Shared Sub PickShipment(ByVal F As SaleOffice.frmSOSheet, ByVal D As Long)
+        Using M As New Dialogs
+            M.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
+                                                      Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
+                                                      G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("Delivery_ID").Value) = D).Cells("目的地")
+                                                      CType(Member(P, "btnOK"), Button).PerformClick()
+                                                  End Sub)
+            Find(Of Button)(F, "btnEntity").PerformClick()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J17 接收工厂到货(按发货) of shipment D: the sheet for title 801, the shipment picked, Edit done on the
+    ''' sheet, record no. ARR and the site's tag, OK; the messages OK showed.
+    ''' </summary>
+    Private Shared Function Receive(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal D As Long, ByVal Edit As Action(Of SaleOffice.frmSOSheet)) As List(Of String)
+        Dim Msgs As List(Of String) = Nothing
+        Using M As New Dialogs
+            M.On(Of SaleOffice.frmSOSheet)(Sub(F)
+                                               PickShipment(F, D)
+                                               Edit(F)
+                                               Find(Of TextBox)(F, "txtRecord").Text = "ARR" & S.T
+                                               Msgs = PressOK(F)
+                                               If F.DialogResult = DialogResult.None Then F.DialogResult = DialogResult.Cancel
+                                           End Sub)
+            Press(SO, "rb_Arrive_801")
+        End Using
+        Return Msgs
+    End Function
+
+    ''' <summary>
+    ''' J27 修改单据 on the good journal's row of ledger row A: the stored sheet opened, Edit done on it, OK;
+    ''' the messages OK showed.
+    ''' </summary>
+    Private Shared Function Modify(ByVal SO As SaleOffice.frmSO, ByVal A As DataRow, ByVal Edit As Action(Of SaleOffice.frmSOSheet)) As List(Of String)
+        Tab(SO, "tpAc")
+        GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A("Ac_ID"))
+        Dim Msgs As List(Of String) = Nothing
+        Using M As New Dialogs
+            M.On(Of SaleOffice.frmSOSheet)(Sub(F)
+                                               Edit(F)
+                                               Msgs = PressOK(F)
+                                               If F.DialogResult = DialogResult.None Then F.DialogResult = DialogResult.Cancel
+                                           End Sub)
+            Press(SO, "rb_Modify_Sheet")
+        End Using
+        Return Msgs
+    End Function
+
     ''' <summary>Ledger rows of the site's book, oldest first.</summary>
     Private Shared Function Ledger(ByVal S As Site, Optional ByVal Where As String = "1=1") As DataTable
         Return DC.GetTable("Select * From " & S.Book.Ac_Table & " Where " & Where & " Order By Ac_ID", True)
@@ -288,25 +345,8 @@ Public Class SaleOfficeStockTests
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Dim Msgs As List(Of String) = Nothing
             Dim Day As Date
-            Using M As New Dialogs
-                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                                   Using M2 As New Dialogs
-                                                       M2.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
-                                                                                                  Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
-                                                                                                  G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("Delivery_ID").Value) = D).Cells("目的地")
-                                                                                                  CType(Member(P, "btnOK"), Button).PerformClick()
-                                                                                              End Sub)
-                                                       Find(Of Button)(F, "btnEntity").PerformClick()
-                                                   End Using
-                                                   Day = Find(Of DateTimePicker)(F, "dtpDate").Value.Date
-                                                   Find(Of TextBox)(F, "txtRecord").Text = "ARR" & S.T
-                                                   Msgs = PressOK(F)
-                                               End Sub)
-                Press(SO, "rb_Arrive_801")
-            End Using
-            Assert.Empty(Msgs)
+            Assert.Empty(Receive(SO, S, D, Sub(F) Day = Find(Of DateTimePicker)(F, "dtpDate").Value.Date))
             Assert.Equal(#3/5/2026#, Day)
             Dim L As DataTable = Ledger(S)
             Assert.Equal(1, L.Rows.Count)
@@ -556,19 +596,11 @@ Public Class SaleOfficeStockTests
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A1("Ac_ID"))
-            Dim Msgs As List(Of String) = Nothing
-            Using M As New Dialogs
-                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                                   Find(Of DateTimePicker)(F, "dtpDate").Value = Today.AddDays(-1)
-                                                   Find(Of TextBox)(F, "txtRecord").Text = "MOD" & S.T
-                                                   Find(Of TextBox)(F, "txtRemark").Text = "改"
-                                                   Msgs = PressOK(F)
-                                               End Sub)
-                Press(SO, "rb_Modify_Sheet")
-            End Using
-            Assert.Empty(Msgs)
+            Assert.Empty(Modify(SO, A1, Sub(F)
+                                            Find(Of DateTimePicker)(F, "dtpDate").Value = Today.AddDays(-1)
+                                            Find(Of TextBox)(F, "txtRecord").Text = "MOD" & S.T
+                                            Find(Of TextBox)(F, "txtRemark").Text = "改"
+                                        End Sub))
             Dim Sh As DataRow = DC.GetRow("Select * From " & S.B.Account_Sheet_Table & " Where SID=" & CLng(A1("SID")))
             Assert.Equal("MOD" & S.T, CStr(Sh("RNo")))
             Assert.Equal(Today.AddDays(-1), CDate(Sh("Date")))
@@ -622,21 +654,7 @@ Public Class SaleOfficeStockTests
         Dim A2 As DataRow = Entry(S, Today, 802, -1, 20D, 101, CLng(A1("LotID")))
         Assert.Equal(30D, Stock(S))
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
-            Dim Msgs As List(Of String) = Nothing
-            Using M As New Dialogs
-                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                                   Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
-                                                   Dim R As Integer = fg.Rows.Fixed
-                                                   fg(R, "数量") = 15D
-                                                   Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, fg.Cols("数量").Index))
-                                                   Msgs = PressOK(F)
-                                                   If F.DialogResult = DialogResult.None Then F.DialogResult = DialogResult.Cancel
-                                               End Sub)
-                Press(SO, "rb_Modify_Sheet")
-            End Using
-            Assert.Empty(Msgs)
+            Assert.Empty(Modify(SO, A2, Sub(F) SetQty(F, 15D)))
             Assert.Equal(15D, CDec(Ledger(S, "SID=" & CLng(A2("SID"))).Rows(0)("Ac_Quantity")))
             Assert.Equal(35D, Stock(S))
         End Using
@@ -1062,14 +1080,7 @@ Public Class SaleOfficeStockTests
             Dim Offered As Decimal = -1
             Using M As New Dialogs
                 M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                                   Using M2 As New Dialogs
-                                                       M2.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
-                                                                                                  Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
-                                                                                                  G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("Delivery_ID").Value) = D).Cells("目的地")
-                                                                                                  CType(Member(P, "btnOK"), Button).PerformClick()
-                                                                                              End Sub)
-                                                       Find(Of Button)(F, "btnEntity").PerformClick()
-                                                   End Using
+                                                   PickShipment(F, D)
                                                    Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
                                                    Offered = CDec(fg(fg.Rows.Fixed, "数量"))
                                                    F.DialogResult = DialogResult.Cancel
@@ -1243,20 +1254,7 @@ Public Class SaleOfficeStockTests
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 20D, 101)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A1("Ac_ID"))
-            Dim Msgs As List(Of String) = Nothing
-            Using M As New Dialogs
-                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                                   Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
-                                                   fg(fg.Rows.Fixed, "数量") = 25D
-                                                   Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
-                                                   Msgs = PressOK(F)
-                                                   If F.DialogResult = DialogResult.None Then F.DialogResult = DialogResult.Cancel
-                                               End Sub)
-                Press(SO, "rb_Modify_Sheet")
-            End Using
-            Assert.Empty(Msgs)
+            Assert.Empty(Modify(SO, A1, Sub(F) SetQty(F, 25D)))
         End Using
         Dim L As DataRow = Ledger(S, "SID=" & CLng(A1("SID"))).Rows(0)
         Assert.Equal(25D, CDec(L("Ac_Quantity")))
@@ -1274,27 +1272,7 @@ Public Class SaleOfficeStockTests
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Dim Msgs As List(Of String) = Nothing
-            Using M As New Dialogs
-                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                                   Using M2 As New Dialogs
-                                                       M2.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
-                                                                                                  Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
-                                                                                                  G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("Delivery_ID").Value) = D).Cells("目的地")
-                                                                                                  CType(Member(P, "btnOK"), Button).PerformClick()
-                                                                                              End Sub)
-                                                       Find(Of Button)(F, "btnEntity").PerformClick()
-                                                   End Using
-                                                   Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
-                                                   fg(fg.Rows.Fixed, "数量") = 25D
-                                                   Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
-                                                   Find(Of TextBox)(F, "txtRecord").Text = "ARR" & S.T
-                                                   Msgs = PressOK(F)
-                                                   If F.DialogResult = DialogResult.None Then F.DialogResult = DialogResult.Cancel
-                                               End Sub)
-                Press(SO, "rb_Arrive_801")
-            End Using
-            Assert.Empty(Msgs)
+            Assert.Empty(Receive(SO, S, D, Sub(F) SetQty(F, 25D)))
         End Using
         Assert.Equal(25D, CDec(Ledger(S).Rows(0)("Ac_Quantity")))
         Dim AD As DataRow = DC.GetRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=" & D)

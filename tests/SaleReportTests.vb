@@ -240,6 +240,13 @@ Public Class SaleReportTests
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
+    ''' <summary>J78 项目清单: its page opened and 检索 pressed; the list's grid.</summary>
+    Private Shared Function Project_List(ByVal Main As SaleOffice.frmSO) As C1.Win.C1FlexGrid.C1FlexGrid
+        Open_Tab(Main, "tpPro")
+        Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
+        Return Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
+    End Function
+
     ''' <summary>Puts V into a cell of a grid as the user's edit does, then runs the form's AfterEdit handler of the grid.</summary>
     Private Shared Sub Edit(ByVal F As Object, ByVal Grid As String, ByVal Row As Integer, ByVal Col As String, ByVal V As Object)
         Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, Grid)
@@ -366,9 +373,7 @@ Public Class SaleReportTests
     Public Sub J78_project_list_shows_the_programs_products_and_stores_their_order_and_plan_flag()
         Dim S As MainSite = NewMainSite()
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpPro")
-            Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
-            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Project_List(Main)
             Assert.Equal(1, fg.Rows.Count - fg.Rows.Fixed)
             Dim R As Integer = fg.Rows.Fixed
             Assert.Equal(S.PS_ID, CInt(fg(R, "PS_ID")))
@@ -394,9 +399,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Dim Q As String = "Select * From AW_Product_Format Where AW_ID=" & S.AW.IDValue & " And Product_ID=" & S.Product_ID
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpPro")
-            Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
-            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Project_List(Main)
             fg.Row = fg.Rows.Fixed
             Member(Of System.Windows.Forms.CheckBox)(Main, "cbFormat_Bold").Checked = True
             Member(Of System.Windows.Forms.Button)(Main, "btnFormat_Apply").PerformClick()
@@ -782,9 +785,7 @@ Public Class SaleReportTests
     Public Sub J78_program_order_typed_in_the_project_list_is_shown_again()
         Dim S As MainSite = NewMainSite()
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpPro")
-            Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
-            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Project_List(Main)
             Edit(Main, "fgPros", fg.Rows.Fixed, "项目排序", 5)
             Assert.Equal(5, CInt(fg(fg.Rows.Fixed, "项目排序")))
             Main.Close()

@@ -86,6 +86,19 @@ Friend Module TestHelpers
     End Function
 
     ''' <summary>
+    ''' A company with one unit whose active parts book (零部件帐) has its ledger Ac (the item only) and its stock
+    ''' table Inv (item, version, lot, status, quantity); returns the unit, the group loaded with the company current.
+    ''' </summary>
+    Function PartsBook(ByVal T As String, ByVal Ac As String, ByVal Inv As String) As Bu
+        Dim C As Integer = AddCompany("", "零件帐" & T)
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
+        DC.ExecuteNonQuery("Create Table [" & Ac & "] ([Ac_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL)")
+        DC.ExecuteNonQuery("Create Table [" & Inv & "] ([Inv_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [Item_ID] int NULL, [IV_ID] int NULL, [LotID] bigint NULL, [Status_ID] smallint NULL, [Inv_Qty] decimal(24,4) NULL)")
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active", New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), Ac, Inv, True}, "Ac_Book_ID")
+        Return LoadGroup(C).GetBu(CLng(Bu_ID))
+    End Function
+
+    ''' <summary>
     ''' A customer 客户T of company C and unit Bu_ID with its facility 工厂T (Days days of stock allowed) served by
     ''' outside warehouse AW_ID; returns CF_ID, the customer in Cu.
     ''' </summary>
