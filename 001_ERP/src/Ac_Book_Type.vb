@@ -7,7 +7,8 @@
 ''' the code of one part calls a kind by another name (SO, OS and 在外仓库帐 are the same book; the
 ''' sale-office program's WExe_SO names it 进销存管理 and 销售管理; the logistics put-away result screen
 ''' reads back as 原材料与成品 the parts book that t_DS_Item_Income's put-away books into; the stock window asks for
-''' Inv_Good_Item_Lot, which Ac_Book.DB_Get_Inv_Good_Item_Lot serves from the parts book).
+''' Inv_Good_Item_Lot, which Ac_Book.DB_Get_Inv_Good_Item_Lot serves from the parts book; the put-away's suggested
+''' place looks in the 主帐, the parts book it books into).
 ''' Kinds no literal shows get numbers of their own from 6 up.
 ''' </summary>
 Public Enum Ac_Book_Type
@@ -35,7 +36,7 @@ Public Enum Ac_Book_Type
     业务出库帐 = 13
     销售部业务帐 = 14
     出货确认单 = 15
-    主帐 = 19
+    主帐 = 1
     General_Book_Of_Account = 20
     ZhangWuBook = 21
     Local = 22
