@@ -1,7 +1,3 @@
-Imports System.Data
-Imports DataControl
-Imports Xunit
-
 ''' <summary>
 ''' DataControl: the lookups the reports rely on, and reads/writes through DC and Op against the
 ''' SQL Server stand-in (connection string RALDATEC in Tests.dll.config). Each database test makes

@@ -1,7 +1,3 @@
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' The ERP library's core jobs once organisation, accounting and warehouses build together (issues
 ''' 8, 9, 12): load the company group (A2), sign in and register the user (A5, A6), open an account

@@ -1,11 +1,6 @@
-Imports System.Data
 Imports System.Drawing
 Imports System.IO
 Imports System.Runtime.CompilerServices
-Imports System.Windows.Forms
-Imports DataControl
-Imports ERP
-Imports Xunit
 
 ''' <summary>
 ''' The ERP file library (issue 14): file hosts and libraries loaded at start (G1), entries opened and

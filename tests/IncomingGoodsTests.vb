@@ -1,7 +1,3 @@
-Imports System.Data
-Imports DataControl
-Imports ERP
-Imports Xunit
 Imports Cs = ERP.t_DS_Item_Income_Case.enWSS_Case
 Imports St = ERP.t_DS_Item_Income_Status.enDII_Status
 Imports LE = ERP.t_Bu_Part_Box_Definition.Label_Err

@@ -1,8 +1,4 @@
-Imports System.Windows.Forms
-Imports DataControl
-Imports ERP
 Imports Logistics
-Imports Xunit
 Imports Tests.LogisticsTests
 
 ''' <summary>

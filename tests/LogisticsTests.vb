@@ -1,8 +1,4 @@
-Imports System.Windows.Forms
-Imports DataControl
-Imports ERP
 Imports Logistics
-Imports Xunit
 
 ''' <summary>
 ''' Logistics (issue 15): the incoming-goods jobs of the dialogs the program's main window opens,

@@ -1,7 +1,3 @@
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' Organisation and sign-in (issue 8): the password check and change the sale office's login form
 ''' rests on, cost centres and replaced units, on people and posts each test makes in the stand-in database.

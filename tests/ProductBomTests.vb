@@ -1,8 +1,3 @@
-Imports System.Data
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' Items, products, versions, programs and BOM (issue 10): the jobs of Company, Product and the
 ''' product picker, on programs, warehouses, items and products each test makes in the stand-in

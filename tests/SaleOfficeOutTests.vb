@@ -1,8 +1,3 @@
-Imports System.Windows.Forms
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' SaleOffice (issue 16): the customer take-out, return, template and assembly jobs as the user runs
 ''' them: frmSO opened as frmSOLogin.Start_Specific_Program opens it, its ribbon button pressed, the

@@ -1,8 +1,4 @@
-Imports System.Windows.Forms
 Imports C1.Win.C1FlexGrid
-Imports DataControl
-Imports ERP
-Imports Xunit
 
 ''' <summary>
 ''' SaleOffice customer settlement, invoices and payments (jobs J47–J63) through frmSO as the user runs

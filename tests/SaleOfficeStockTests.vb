@@ -1,9 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' SaleOffice (issue 16), deliveries and warehouse jobs J16-J46: each test opens frmSO the way
 ''' frmSOLogin.Start_Specific_Program opens it (an outside warehouse and its Warehouse), presses the

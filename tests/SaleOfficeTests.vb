@@ -1,8 +1,3 @@
-Imports System.Windows.Forms
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' SaleOffice (issue 16): the sign-in jobs of the program's own forms (frmSOLogin, frmHR_Password), on
 ''' people each test makes in the stand-in database.

@@ -1,7 +1,4 @@
-Imports DataControl
-Imports ERP
 Imports SaleOffice
-Imports Xunit
 
 ''' <summary>
 ''' SaleOffice (issue 16): the report jobs (J64-J74) and the project, product-format and requirement-plan jobs

@@ -1,8 +1,3 @@
-Imports System.Windows.Forms
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' The library's sales jobs of issue 13 that SalesTests does not take: a new customer with its logo (B1),
 ''' sales made from ledger entries of outside warehouses, shipments, transfers and consignment and their

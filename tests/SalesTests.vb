@@ -1,7 +1,3 @@
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' Sales jobs (issue 13) through the library's own classes, on a company, unit, facility and sales each
 ''' test makes in the stand-in database: reconcile sales (E6), the list of sales open for invoicing (E8),

@@ -1,8 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-Imports DataControl
-Imports ERP
-
 ''' <summary>
 ''' What the test classes share: unique names; the rows and tables a test's company, unit, outside
 ''' warehouse, book, facility, sales and invoices start from; members and methods of a form by name, its

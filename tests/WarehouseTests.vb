@@ -1,7 +1,3 @@
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' Outside warehouses (issue 12): how the sale office's start finds the warehouses a department
 ''' manages, and which customer facilities an outside warehouse serves, on warehouses, departments
