@@ -83,7 +83,6 @@ Public Class DataControlTests
         Assert.Equal("1,2", DC.LinkUpString(New List(Of Long) From {1, 2}))
     End Sub
 
-    ''' <summary>A table description only (name, ID column, columns), for building queries.</summary>
     Private Class t_Shape
         Inherits BaseTable
         Private ReadOnly mTable As String
@@ -135,7 +134,6 @@ Public Class DataControlTests
 
 #Region "Database (SQL Server stand-in)"
 
-    ''' <summary>Creates a table of its own for one test; the caller drops it.</summary>
     Private Shared Function NewTable() As String
         DC.Ini(True)
         Dim name As String = "T_DC_" & Guid.NewGuid().ToString("N").Substring(0, 12)
@@ -206,7 +204,6 @@ Public Class DataControlTests
         End Try
     End Sub
 
-    ''' <summary>A record of a test table, written the way the t_* classes of ERP are.</summary>
     Private Class t_DC_Test
         Inherits BaseTable
         Public Const c_ID As String = "ID"

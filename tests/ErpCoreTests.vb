@@ -7,7 +7,6 @@
 ''' </summary>
 Public Class ErpCoreTests
 
-    ''' <summary>A company with every column the Company constructor reads, and one unit of it.</summary>
     Private Shared Function NewCompany(ByVal Name As String, ByRef Bu_ID As Integer) As Integer
         Dim C As Integer = AddCompany("", Name)
         Bu_ID = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & Name, C, True}, "Bu_ID"))
@@ -41,10 +40,6 @@ Public Class ErpCoreTests
         Assert.Null(Co.WareHouses.ItemByID(W + 1))
     End Sub
 
-    ''' <summary>
-    ''' A department of company C, a role in it, a person and the person's account with password PW
-    ''' (stored encrypted, as the programs store it).
-    ''' </summary>
     Private Shared Sub NewAccount(ByVal C As Integer, ByVal PW As String, ByRef Dep As Integer, ByRef Role_ID As Integer, ByRef HR_ID As Integer, ByRef Login_ID As Integer)
         Dim T As String = Tag()
         Dep = CInt(DC.Insert("Department", "Department_Name,Company_ID", New Object() {"部门" & T, C}, "Department_ID"))
@@ -105,10 +100,6 @@ Public Class ErpCoreTests
         Assert.Equal(New Integer() {1, 0, 1}, Log.Rows.Cast(Of DataRow).Select(Function(x) CInt(x("IO"))).ToArray)
     End Sub
 
-    ''' <summary>
-    ''' An outside-warehouse book (Bu_Ac, Ac_Type 4) of unit Bu_ID with its ledger (made by the book's own
-    ''' script), its stock table and the unit's lot table Lot_&lt;Bu_ID&gt;.
-    ''' </summary>
     Private Shared Function NewOutsideBook(ByVal C As Integer, ByVal Bu_ID As Integer, ByVal T As String) As Integer
         Dim Ac As String = "Ac_SO_" & T, Inv As String = "Inv_SO_" & T
         DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))

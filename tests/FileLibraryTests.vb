@@ -12,14 +12,10 @@ Imports System.Runtime.CompilerServices
 ''' </summary>
 Public Class FileLibraryTests
 
-    ''' <summary>The path of db/05_filelib.sql, found from this source file's own place in the tree.</summary>
     Private Shared Function LibScript(<CallerFilePath> Optional Here As String = "") As String
         Return Path.Combine(Path.GetDirectoryName(Here), "..", "db", "05_filelib.sql")
     End Function
 
-    ''' <summary>
-    ''' A new file-library database: the script of db/05_filelib.sql run under the name FL_&lt;tag&gt;.
-    ''' </summary>
     Private Shared Function NewLibDb() As String
         Dim Db As String = "FL_" & Tag()
         Dim Text As String = File.ReadAllText(LibScript()).Replace("RALDATEC_File", Db)
@@ -35,15 +31,10 @@ Public Class FileLibraryTests
         Return Db
     End Function
 
-    ''' <summary>The signed-in person, as the programs set ERP_RALDATEC.theRole, on this machine's address.</summary>
     Private Shared Sub SignIn(HR_ID As Integer)
         ERP_RALDATEC.theRole = New Role With {.HR_ID = HR_ID, .HR_Name = "员工" & HR_ID, .IP = "127.0.0.1", .Mac = "02-00-00-00-00-01"}
     End Sub
 
-    ''' <summary>
-    ''' A library of the given kind and owner in database Db, with its root folder (NodeID '/'); the
-    ''' shared list of libraries is loaded the way the programs start (Ini_File_System).
-    ''' </summary>
     Private Shared Function NewLib(Db As String, Type As t_File_Lib_Type.File_Lib_Type, Owner As Integer, Optional Deleted As Boolean = False) As t_File_Lib
         Dim Name As String = "库" & Tag()
         Dim ID As Integer = CInt(DC.Insert("File_Lib", "Db_Name,File_Lib_Type_ID,Owner_ID,Lib_Name,Deleted", New Object() {Db, CInt(Type), Owner, Name, Deleted}, "File_Lib_ID"))
@@ -52,7 +43,6 @@ Public Class FileLibraryTests
         Return t_File_Lib.Get_Lib(ID)
     End Function
 
-    ''' <summary>An entry (folder when FF) written straight into the library's PFT table; its FI_ID.</summary>
     Private Shared Function Entry(Db As String, Lib_ID As Integer, Folder As Long, Node As String, Name As String, FF As Boolean, Creater As Integer,
                                   Optional Limited As Boolean = False, Optional Real_Deleted As Boolean = False) As Long
         Dim Ext As String = If(FF OrElse Not Name.Contains("."), "", Name.Substring(Name.LastIndexOf(".") + 1))
@@ -60,7 +50,6 @@ Public Class FileLibraryTests
                          New Object() {Lib_ID, Folder, FF, False, Name, Ext, 0, Creater, Now, Real_Deleted, Real_Deleted, False, False, False, Limited, Node}, "FI_ID")
     End Function
 
-    ''' <summary>A version of a file, written straight into FV and made the active one; its FV_ID.</summary>
     Private Shared Function Version(Db As String, Lib_ID As Integer, FI_ID As Long, No As Integer, Length As Long, Optional Abstract As String = "") As Long
         Dim ID As Long = DC.Insert("[" & Db & "].dbo.FV", "FI_ID,FV,Length,File_Lib_ID,UpdateTime,OriModifyTime,Abstract,Small",
                                    New Object() {FI_ID, No, Length, Lib_ID, Now, Now, Abstract, True}, "FV_ID")
@@ -195,7 +184,6 @@ Public Class FileLibraryTests
         Return CLng(DC.GetRow("Select Root_FI_ID From File_Lib Where File_Lib_ID=" & FL.IDValue)("Root_FI_ID"))
     End Function
 
-    ''' <summary>The stored bytes of a version, as text.</summary>
     Private Shared Function Stored(Db As String, FV_ID As Long) As String
         Return System.Text.Encoding.UTF8.GetString(CType(DC.GetRow("Select Data From [" & Db & "].dbo.FileData Where FV_ID=" & FV_ID)("Data"), Byte()))
     End Function
@@ -427,7 +415,6 @@ Public Class FileLibraryTests
         Assert.Equal("a.txt", CStr(DT.Rows(0)("Name")))
     End Sub
 
-    ''' <summary>A 16x16 icon of one colour: the .ico file's bytes (32-bit pixels and the mask).</summary>
     Private Shared Function Ico(C As Color) As Byte()
         Using M As New MemoryStream, W As New BinaryWriter(M)
             W.Write(0S) : W.Write(1S) : W.Write(1S)

@@ -19,7 +19,6 @@ Public Class IncomingGoodsTests
         Public A As t_Item_Storage, A1 As t_Item_Storage_Sub, B As t_Item_Storage
     End Class
 
-    ''' <summary>A unit with its box and storage definitions, an item, places A (with sub-place A1) and B, and a signed-in user.</summary>
     Private Shared Function NewUnit(Optional ByVal WithBook As Boolean = True) As Unit
         DC.Ini(True)
         Dim U As New Unit With {.Bu = Rnd.Next(1000000, 2000000000)}
@@ -42,14 +41,12 @@ Public Class IncomingGoodsTests
         Return U
     End Function
 
-    ''' <summary>The unit's parts book: a ledger table made by Ac_Book's script, registered in Bu_Ac.</summary>
     Private Shared Sub AddBook(ByVal U As Unit)
         U.Ledger = "Ac_Part_T" & U.Bu
         DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", U.Ledger))
         DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Active", New Object() {U.Bu, 1, "零部件", CInt(Ac_Book_Type.零部件帐), U.Ledger, True}, "Ac_Book_ID")
     End Sub
 
-    ''' <summary>A lot with one package per quantity (op_Insert_Supplier_Manu_Lot); its packages' IDs in label order.</summary>
     Private Shared Function NewLot(ByVal U As Unit, ByVal Way As Cs, ByVal WC As t_P_WC, ByVal ParamArray Qtys() As Decimal) As List(Of Long)
         Dim P As New List(Of Tuple(Of Integer, Decimal))
         For Each q In Qtys
@@ -68,7 +65,6 @@ Public Class IncomingGoodsTests
         End Function
     End Class
 
-    ''' <summary>A supplier delivery (op_Insert_Supplier_Income_Box) of packages Qtys, the first InPallet on one pallet.</summary>
     Private Shared Function NewDelivery(ByVal U As Unit, ByVal InPallet As Integer, ByVal ParamArray Qtys() As Decimal) As Delivery
         Dim D As New Delivery With {.Pk = NewLot(U, Cs.Supplier, Nothing, Qtys)}
         Dim Tops As New List(Of Long)
@@ -88,7 +84,6 @@ Public Class IncomingGoodsTests
         Return D
     End Function
 
-    ''' <summary>A delivery whose pallet (all its packages) is put into stock at A / A1, as frmToWarehouse books a located row.</summary>
     Private Shared Function Stocked(ByVal U As Unit, ByVal ParamArray Qtys() As Decimal) As Delivery
         Dim D = NewDelivery(U, Qtys.Length, Qtys)
         Assert.NotNull(Inc.op_Logis_Send_To_Warehouse(Nothing, D.Line("SMLI_ID", 0), CInt(U.A.IDValue), CInt(U.A1.IDValue)))
@@ -99,7 +94,6 @@ Public Class IncomingGoodsTests
         Return New t_Supplier_Manu_Lot_Item(ID)
     End Function
 
-    ''' <summary>The unit's storage-area stock of the item's lot at a place.</summary>
     Private Shared Function Stock(ByVal U As Unit, ByVal Ist As Long, ByVal SubIst As Long, ByVal LotID As Long) As Decimal
         Dim P As New t_Account_Storage_Part2_Inv With {.f_IST_ID = CInt(Ist), .f_Sub_IST_ID = CInt(SubIst), .f_IV_ID = U.IV, .f_LotID = LotID}
         Return t_Account_Storage_Part2_Inv.Get_Ist_Lot_Inv(U.S2, P)
@@ -109,7 +103,6 @@ Public Class IncomingGoodsTests
         Return CInt(DC.GetRow("Select Count(*) As N From " & Sql)("N"))
     End Function
 
-    ''' <summary>The unit as the program holds it (Bu with its definitions, from the definitions' own loaders).</summary>
     Private Shared Function BuOf(ByVal U As Unit) As Bu
         Dim dt As New DataTable
         dt.Columns.Add("Bu_ID", GetType(Integer))
@@ -124,12 +117,10 @@ Public Class IncomingGoodsTests
         Return F.GetType().GetProperty(Name, Flags).GetValue(F)
     End Function
 
-    ''' <summary>Runs the form's handler Name as its control would.</summary>
     Private Shared Sub Raise(ByVal F As Object, ByVal Name As String, Optional ByVal E As EventArgs = Nothing)
         F.GetType().GetMethod(Name, Flags).Invoke(F, New Object() {F, If(E, EventArgs.Empty)})
     End Sub
 
-    ''' <summary>A scanner's keystrokes (the text, then Enter) into the form's KeyPress handler Name.</summary>
     Private Shared Sub Scan(ByVal F As Object, ByVal Name As String, ByVal Text As String)
         For Each c As Char In Text & ChrW(13)
             Raise(F, Name, New Windows.Forms.KeyPressEventArgs(c))
@@ -189,7 +180,6 @@ Public Class IncomingGoodsTests
 
 #Region "Delivery lists and steps (A2, A7, A8, A12)"
 
-    ''' <summary>A supplier delivery sent Days ago with a shipping note of the carrier.</summary>
     Private Shared Function Sent(ByVal U As Unit, ByVal Days As Integer) As t_DS_Item_Income
         Dim M As New t_DS_Item_Income_Manifest With {.f_DSIM_No = "SN" & U.Bu, .f_Logis_Company = "快运" & U.Bu, .f_Logis_Hours = 48, .f_Logis_Send_Time = Now.AddDays(-Days)}
         M.Insert()
@@ -258,14 +248,12 @@ Public Class IncomingGoodsTests
 
 #Region "Inspection and NG review (C1, C2)"
 
-    ''' <summary>A supplier delivery handed to inspection.</summary>
     Private Shared Function ToInspect(ByVal U As Unit) As t_DS_Item_Income
         Dim D = Sent(U, 1)
         Inc.op_Commit_To_Change_Next_ToDo(New List(Of Long) From {D.IDValue}, St.待检验)
         Return New t_DS_Item_Income(D.IDValue)
     End Function
 
-    ''' <summary>frmII_IQC's OK with the sample quantity and verdict given.</summary>
     Private Shared Sub Inspect(ByVal D As t_DS_Item_Income, ByVal Pass As Boolean)
         Using F As New Logistics.frmII_IQC(D)
             Ctl(F, "txtSampleQty").Text = "5"
@@ -478,7 +466,6 @@ Public Class IncomingGoodsTests
 
 #Region "Issue to production (F1, F2)"
 
-    ''' <summary>A plan of the unit's line for 5 products whose bill of materials takes 2 of the unit's item.</summary>
     Private Shared Function NewPlan(ByVal U As Unit) As t_MPI_WC
         Dim WC As New t_P_WC With {.f_WC_Name = "线" & U.Bu, .f_Bu_ID = U.Bu}
         WC.Insert()

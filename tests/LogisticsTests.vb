@@ -8,10 +8,6 @@ Imports Logistics
 ''' </summary>
 Public Class LogisticsTests
 
-    ''' <summary>
-    ''' A company with one business unit, and a signed-in user of it (theRole); with Group, the group loaded
-    ''' with that company current.
-    ''' </summary>
     Friend Shared Function NewSession(Optional ByVal Group As Boolean = False) As Bu
         DC.Ini(True)
         Dim CID As Long = DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Company_Address,Company_Enabled",
@@ -30,7 +26,6 @@ Public Class LogisticsTests
         Return ERP_RALDATEC.theBu
     End Function
 
-    ''' <summary>A delivery of the business unit B at status St (accepted by logistics when Accepted).</summary>
     Friend Shared Function NewDII(ByVal B As Bu, ByVal St As t_DS_Item_Income_Status.enDII_Status, ByVal Accepted As Boolean,
                                    Optional ByVal DSIM_ID As Long = 0, Optional ByVal WSS As Integer = 1) As t_DS_Item_Income
         Dim D As New t_DS_Item_Income
@@ -54,7 +49,6 @@ Public Class LogisticsTests
         Return D
     End Function
 
-    ''' <summary>Runs the form's event handler Name as its control would.</summary>
     Friend Shared Function IDs_In(ByVal Grid As Object) As List(Of Long)
         Dim L As New List(Of Long)
         Dim dt As DataTable = TryCast(CType(Grid, C1.Win.C1FlexGrid.C1FlexGrid).DataSource, DataTable)

@@ -20,10 +20,6 @@ Public Class ProductBomTests
         Return New WareHouse(Nothing, DC.GetRow("Select * From Warehouse Where Warehouse_ID=" & ID))
     End Function
 
-    ''' <summary>
-    ''' Saves a new product of a new program in version A, with its material, through
-    ''' Company.Product_New.
-    ''' </summary>
     Private Shared Function NewProduct_ByCompany() As Product
         Dim P As New Product
         P.Program = NewProgram()
@@ -47,11 +43,6 @@ Public Class ProductBomTests
         Return P
     End Function
 
-    ''' <summary>
-    ''' A product of a new program in version A as the database holds one (Item, Item_Version,
-    ''' Product with Current_PS, PS_Version), loaded through Product, whose parts-list table
-    ''' Product.CreatePS_Table makes.
-    ''' </summary>
     Private Shared Function NewProduct() As Product
         Dim Name As String = NewName("支架")
         Dim Item_ID As Long = DC.Insert("Item", "Item,Item_Name,Item_Spec2,Item_Unit,Item_Type_ID,Company_ID",
@@ -75,9 +66,6 @@ Public Class ProductBomTests
         Return P
     End Function
 
-    ''' <summary>
-    ''' A material of its own (item and current version), for BOM lines.
-    ''' </summary>
     Private Shared Function NewPart(ByVal Name As String) As Integer
         Dim Item_ID As Long = DC.Insert("Item", "Item,Item_Name,Item_Spec2,Item_Unit,Item_Type_ID,Company_ID",
                                         New Object() {NewName("20-"), Name, "M6", "pc", CInt(Item_Type.生产物料), 1}, "Item_ID")

@@ -10,19 +10,12 @@ Public Class SaleOfficeOutTests
 
 #Region " Site "
 
-    ''' <summary>What one test made.</summary>
     Private Class Site
         Inherits SaleSite
         Public CF_Name As String
         Public Program_ID As Long
     End Class
 
-    ''' <summary>
-    ''' A company with one unit (the current company, the current user HR 1), the unit's sheet and lot
-    ''' tables, an outside-warehouse book (Ac_Type 在外仓库帐) kept in a warehouse that is an outside
-    ''' warehouse (Awarehouse), a customer facility of the unit served by it, and one product version of
-    ''' the facility's program.
-    ''' </summary>
     Private Shared Function NewSite() As Site
         DC.Ini(True)
         Dim S As New Site With {.T = Tag()}
@@ -51,7 +44,6 @@ Public Class SaleOfficeOutTests
         Return S
     End Function
 
-    ''' <summary>A product of the site's program with its one version (A); returns Product_ID.</summary>
     Private Shared Function NewProduct(ByVal S As Site, ByVal Name As String, ByRef PS_ID As Integer) As Integer
         Dim Unit As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_Unit", New Object() {"I" & S.T & Name, Name & S.T, "PCS"}, "Item_ID"))
         Dim P As Integer = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb,Item_ID",
@@ -63,9 +55,6 @@ Public Class SaleOfficeOutTests
         Return P
     End Function
 
-    ''' <summary>
-    ''' A lot of the site's unit held for the facility, with its stock in the book's stock table.
-    ''' </summary>
     Private Shared Function NewLot(ByVal S As Site, ByVal PS_ID As Integer, ByVal No As String, ByVal D As Date, ByVal Status As Integer, ByVal Qty As Decimal) As Long
         Dim LotID As Long = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {No & S.T, D, Status, Qty, S.CF_ID}, "LotID")
         Dim Pr As DataRow = DC.GetRow("Select PS_Version.Product_ID, Product.Item_ID, PS_Version.IV_ID From PS_Version Inner Join Product On Product.Product_ID=PS_Version.Product_ID Where PS_ID=" & PS_ID, Nothing)
@@ -77,7 +66,6 @@ Public Class SaleOfficeOutTests
 
 #Region " The user "
 
-    ''' <summary>Picks in a pick list the row whose column Col holds V and confirms it.</summary>
     Private Shared Sub Pick(ByVal F As frmSelectAnything, ByVal Col As String, ByVal V As Object)
         For Each R As DataGridViewRow In F.Dgv.Rows
             If CStr(R.Cells(Col).Value) = CStr(V) Then
@@ -89,7 +77,6 @@ Public Class SaleOfficeOutTests
         Throw New Exception("No row with " & Col & "=" & CStr(V))
     End Sub
 
-    ''' <summary>Ticks the version in the product list of the facility's program and confirms.</summary>
     Private Shared Sub Tick(ByVal F As SaleOffice.frmSelectProgram, ByVal PS_ID As Integer)
         Dim P As DataGridView = Find(Of DataGridView)(F, "dgvProducts")
         ' The user clicks the facility's program, which lists its products.
@@ -108,7 +95,6 @@ Public Class SaleOfficeOutTests
         Find(Of Button)(F, "btnOK").PerformClick()
     End Sub
 
-    ''' <summary>Picks the version in the product list and confirms.</summary>
     Private Shared Sub Choose(ByVal F As frmSelectProduct, ByVal PS_ID As Integer)
         For Each R As DataGridViewRow In F.dgv.Rows
             If CInt(R.Cells("PS_ID").Value) = PS_ID Then
@@ -120,7 +106,6 @@ Public Class SaleOfficeOutTests
         Throw New Exception("No product version " & PS_ID)
     End Sub
 
-    ''' <summary>Types the quantity (and the remark) into the first row of the sheet.</summary>
     Private Shared Sub Type_Row(ByVal F As Form, ByVal Qty As Decimal, Optional ByVal Remark As String = Nothing)
         Dim fg = Grid(F)
         If fg.Rows.Count <= fg.Rows.Fixed Then Throw New Exception("The sheet has no row.")
@@ -132,12 +117,10 @@ Public Class SaleOfficeOutTests
         Return Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
     End Function
 
-    ''' <summary>The sheet headers of the site's unit for a title.</summary>
     Private Shared Function Sheets(ByVal S As Site, ByVal Title As Integer) As DataTable
         Return DC.GetTable("Select * From " & S.B.Account_Sheet_Table & " Where Title=" & Title & " Order By SID", True)
     End Function
 
-    ''' <summary>The ledger rows of the site's book for a title, in order of entry.</summary>
     Private Shared Function Ledger(ByVal S As Site, ByVal Title As Integer) As DataTable
         Return DC.GetTable("Select * From " & S.Book.Ac_Table & " Where Ac_Title_ID=" & Title & " Order By Ac_ID", True)
     End Function

@@ -10,7 +10,6 @@ Imports C1.Win.C1FlexGrid
 ''' </summary>
 Public Class SaleOfficeSettleTests
 
-    ''' <summary>What one test made.</summary>
     Private Class Site
         Inherits SaleSite
         Public Cu As Integer
@@ -18,11 +17,6 @@ Public Class SaleOfficeSettleTests
         Public CC_ID As Integer
     End Class
 
-    ''' <summary>
-    ''' A company with one unit (the current company), a signed-in person allowed the settlement and
-    ''' invoice functions, an outside warehouse keeping the unit's SO book, a customer facility served
-    ''' from the warehouse and one product version.
-    ''' </summary>
     Private Shared Function NewSite() As Site
         DC.Ini(True)
         Dim S As New Site
@@ -64,30 +58,23 @@ Public Class SaleOfficeSettleTests
         Return S
     End Function
 
-    ''' <summary>frmSO opened on the site's outside warehouse and shown, as Start_Specific_Program opens it.</summary>
     Private Shared Function Open(ByVal S As Site) As SaleOffice.frmSO
         Dim F As SaleOffice.frmSO = Nothing
         Assert.Empty(Answering(DialogResult.Yes, Sub() F = Open_Main(S.AW)))
         Return F
     End Function
 
-    ''' <summary>Brings up tab 客户结算 and its inner page Name (tpSalePrice, tpSale, tpCheck, tpInvoice).</summary>
     Private Shared Sub Page(ByVal F As Form, ByVal Name As String)
         Member(Of TabControl)(F, "cdtSO").SelectedTab = Member(Of TabPage)(F, "tpCheckCustomer")
         Member(Of TabControl)(F, "tcCustomer").SelectedTab = Member(Of TabPage)(F, Name)
         Application.DoEvents()
     End Sub
 
-    ''' <summary>
-    ''' Clicks a button or ribbon button of the form; a message box it shows is answered with Answer and its
-    ''' text returned, another dialog is handed to Fill (see Answering).
-    ''' </summary>
     Private Shared Function Click(ByVal F As Object, ByVal Name As String, Optional ByVal Fill As Action(Of Form) = Nothing,
                                   Optional ByVal Answer As DialogResult = DialogResult.Yes) As List(Of String)
         Return Answering(Answer, Sub() Press(F, Name), Fill)
     End Function
 
-    ''' <summary>Types Text into cell (Row, Col) of the grid as the user does: opens the editor, types, and commits.</summary>
     Private Shared Sub Type_In(ByVal fg As C1FlexGrid, ByVal Row As Integer, ByVal Col As String, ByVal Text As String)
         Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
         fg.Select(Row, fg.Cols(Col).Index)
@@ -98,7 +85,6 @@ Public Class SaleOfficeSettleTests
         Application.DoEvents()
     End Sub
 
-    ''' <summary>The grid row whose column Col holds ID (-1 when none).</summary>
     Private Shared Function Row_Of(ByVal fg As C1FlexGrid, ByVal Col As String, ByVal ID As Long) As Integer
         For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
             If Not IsDBNull(fg(r, Col)) AndAlso fg(r, Col) IsNot Nothing AndAlso CLng(fg(r, Col)) = ID Then Return r
@@ -106,13 +92,11 @@ Public Class SaleOfficeSettleTests
         Return -1
     End Function
 
-    ''' <summary>Makes row r of the grid the current and selected row, as a click on it does.</summary>
     Private Shared Sub Pick(ByVal fg As C1FlexGrid, ByVal r As Integer)
         fg.Select(r, fg.Cols.Fixed)
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Lists the facility's sales on page 销售款发生项 with no date limit (查询).</summary>
     Private Shared Function Query_Sales(ByVal F As Form) As C1FlexGrid
         Page(F, "tpSale")
         Member(Of ComboBox)(F, "cboQuery_Sale_Date").SelectedItem = "不限"
@@ -120,7 +104,6 @@ Public Class SaleOfficeSettleTests
         Return Member(Of C1FlexGrid)(F, "cfgSale")
     End Function
 
-    ''' <summary>Lists the facility's invoices on page 发票 with no date limit (查询).</summary>
     Private Shared Function Query_Invoices(ByVal F As Form) As C1FlexGrid
         Page(F, "tpInvoice")
         Member(Of ComboBox)(F, "cboInvoiceDate").SelectedItem = "不限"
@@ -128,7 +111,6 @@ Public Class SaleOfficeSettleTests
         Return Member(Of C1FlexGrid)(F, "cfgInvoice")
     End Function
 
-    ''' <summary>A stored sale of Qty at Price (tax 0.13) of the site's version to its facility, dated D.</summary>
     Private Shared Function NewSale(ByVal S As Site, ByVal Qty As Integer, ByVal Price As Decimal, ByVal D As Date, Optional ByVal Title As Integer = Ac_Title_SV.主营业务收入) As t_sale_value
         Dim SV As t_sale_value = SaleOf(S.B, S.Cu, S.CF_ID, Title, D, Qty, Price)
         SV.f_Product_ID = S.Product_ID
@@ -139,10 +121,6 @@ Public Class SaleOfficeSettleTests
         Return SV
     End Function
 
-    ''' <summary>
-    ''' An invoice of the site's unit, entered by the signed-in person and dated D (expected to be paid by
-    ''' PayBy), with one line invoicing Qty of sale SV.
-    ''' </summary>
     Private Shared Function NewInvoice(ByVal S As Site, ByVal SV As t_sale_value, ByVal Qty As Decimal, ByVal D As Date, ByVal PayBy As Date) As t_Cu_Invoice
         Dim CI As t_Cu_Invoice = InvoiceOf(S.B, SV, Qty, D)
         CI.f_Expect_Pay_Date = PayBy
@@ -369,7 +347,6 @@ Public Class SaleOfficeSettleTests
         End Using
     End Sub
 
-    ''' <summary>Picks the invoice's row on page 发票 (after 查询).</summary>
     Private Shared Sub Pick_Invoice(ByVal F As Form, ByVal CI As t_Cu_Invoice)
         Dim fg As C1FlexGrid = Query_Invoices(F)
         Dim r As Integer = Row_Of(fg, "CI_ID", CI.IDValue)

@@ -9,7 +9,6 @@ Public Class SaleOfficeStockTests
 
 #Region " Site "
 
-    ''' <summary>What one test made.</summary>
     Private Class Site
         Inherits SaleSite
         Public CF_Name As String
@@ -19,18 +18,11 @@ Public Class SaleOfficeStockTests
         Public Book_ID As Integer
     End Class
 
-    ''' <summary>Runs a private routine of the program's module (its own table scripts).</summary>
     Private Shared Sub ModSub(ByVal Name As String, ByVal Arg As Object)
         Dim M As Type = GetType(SaleOffice.frmSO).Assembly.GetType("SaleOffice.modSaleOffice")
         M.GetMethod(Name, BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, New Type() {Arg.GetType}, Nothing).Invoke(Nothing, New Object() {Arg})
     End Sub
 
-    ''' <summary>
-    ''' A company with one unit (the unit's sheet and lot tables made by the program's own scripts),
-    ''' an outside warehouse with an outside-warehouse book (ledger by Ac_Book's script, its stock
-    ''' table kept by triggers on the ledger), a customer facility the warehouse serves and one
-    ''' product version; a signed-in role.
-    ''' </summary>
     Private Shared Function NewSite() As Site
         DC.Ini(True)
         Dim S As New Site
@@ -92,10 +84,6 @@ Public Class SaleOfficeStockTests
         Return S
     End Function
 
-    ''' <summary>
-    ''' Loads the group as modSaleOffice.main does (again, after a test added books), with the site's
-    ''' company current and a signed-in role.
-    ''' </summary>
     Private Shared Sub Load(ByVal S As Site)
         LoadGroup(S.C)
         ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "驻外测试"}
@@ -111,10 +99,6 @@ Public Class SaleOfficeStockTests
 #Region " Driving the forms "
 
 
-    ''' <summary>
-    ''' The sheet's 选择 answered with facility CF_ID: the picker frmSelectAnything lists the
-    ''' customers, the user picks the row and presses OK.
-    ''' </summary>
     Private Shared Sub PickRow(ByVal F As Form, ByVal Col As String, ByVal Value As Object)
         Dim G As DataGridView = CType(Member(F, "dgvItem"), DataGridView)
         For Each R As DataGridViewRow In G.Rows
@@ -127,11 +111,6 @@ Public Class SaleOfficeStockTests
         Throw New Exception("No row " & Col & "=" & CStr(Value) & " in " & F.Text)
     End Sub
 
-    ''' <summary>
-    ''' Fills an open stock sheet as the user does: date, record no., 选择 for the facility, the
-    ''' facility's product through 新增多行 (the program picker, version ticked, OK) and its
-    ''' quantity.
-    ''' </summary>
     Private Shared Sub FillSheet(ByVal F As SaleOffice.frmSOSheet, ByVal S As Site, ByVal D As Date, ByVal No As String, ByVal Qty As Decimal)
         Find(Of DateTimePicker)(F, "dtpDate").Value = D
         Find(Of TextBox)(F, "txtRecord").Text = No
@@ -149,7 +128,6 @@ Public Class SaleOfficeStockTests
         Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, fg.Cols("数量").Index))
     End Sub
 
-    ''' <summary>frmSelectProgram answered: the program's row entered, the version ticked, OK.</summary>
     Private Shared Sub TickVersion(ByVal P As SaleOffice.frmSelectProgram, ByVal PS_ID As Integer)
         Dim G As DataGridView = CType(Member(P, "dgvProducts"), DataGridView)
         Dim Dt As DataTable = CType(G.DataSource, DataTable)
@@ -157,7 +135,6 @@ Public Class SaleOfficeStockTests
         CType(Member(P, "btnOK"), Button).PerformClick()
     End Sub
 
-    ''' <summary>The sheet's OK, with the messages it shows.</summary>
     Private Shared Function PressOK(ByVal F As Form) As List(Of String)
         Using M As New Dialogs
             Find(Of Button)(F, "btnOK").PerformClick()
@@ -165,14 +142,12 @@ Public Class SaleOfficeStockTests
         End Using
     End Function
 
-    ''' <summary>The quantity of the sheet's first row typed as Qty.</summary>
     Private Shared Sub SetQty(ByVal F As Form, ByVal Qty As Decimal)
         Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
         fg(fg.Rows.Fixed, "数量") = Qty
         Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
     End Sub
 
-    ''' <summary>The sheet's 选择 answered in frmSelectDelivery: shipment D's row taken, OK.</summary>
     Private Shared Sub PickShipment(ByVal F As SaleOffice.frmSOSheet, ByVal D As Long)
         Using M As New Dialogs
             M.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
@@ -184,10 +159,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' J17 接收工厂到货(按发货) of shipment D: the sheet for title 801, the shipment picked, Edit done on the
-    ''' sheet, record no. ARR and the site's tag, OK; the messages OK showed.
-    ''' </summary>
     Private Shared Function Receive(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal D As Long, ByVal Edit As Action(Of SaleOffice.frmSOSheet)) As List(Of String)
         Dim Msgs As List(Of String) = Nothing
         Using M As New Dialogs
@@ -203,10 +174,6 @@ Public Class SaleOfficeStockTests
         Return Msgs
     End Function
 
-    ''' <summary>
-    ''' J27 修改单据 on the good journal's row of ledger row A: the stored sheet opened, Edit done on it, OK;
-    ''' the messages OK showed.
-    ''' </summary>
     Private Shared Function Modify(ByVal SO As SaleOffice.frmSO, ByVal A As DataRow, ByVal Edit As Action(Of SaleOffice.frmSOSheet)) As List(Of String)
         Tab(SO, "tpAc")
         GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A("Ac_ID"))
@@ -222,12 +189,10 @@ Public Class SaleOfficeStockTests
         Return Msgs
     End Function
 
-    ''' <summary>Ledger rows of the site's book, oldest first.</summary>
     Private Shared Function Ledger(ByVal S As Site, Optional ByVal Where As String = "1=1") As DataTable
         Return DC.GetTable("Select * From " & S.Book.Ac_Table & " Where " & Where & " Order By Ac_ID", True)
     End Function
 
-    ''' <summary>Stock of the site's version held for its facility.</summary>
     Private Shared Function Stock(ByVal S As Site) As Decimal
         Return CDec(DC.GetRow("Select Isnull(Sum(Inv_Qty),0) As Q From " & S.Book.Inv_Table & " As I Inner Join " & S.B.Lot_Table & " As L On L.LotID=I.LotID Where I.PS_ID=" & S.PS_ID & " And L.Des_ID=" & S.CF_ID)("Q"))
     End Function
@@ -271,11 +236,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' A shipment of the factory to the site's facility: the factory's product book (成品帐) sends
-    ''' Qty of the site's version on an out sheet (title 657) on ShipDay; the delivery (ETA 3 days,
-    ''' carrier and way) carries that sheet for the facility. Returns the delivery's ID.
-    ''' </summary>
     Private Shared Function NewShipment(ByVal S As Site, ByVal ShipDay As Date, ByVal Qty As Decimal) As Long
         Dim T As String = Tag()
         Dim Ac As String = "Ac_Pro_" & T
@@ -296,16 +256,11 @@ Public Class SaleOfficeStockTests
         Return D
     End Function
 
-    ''' <summary>The factory lot shipment D took (its out entry's lot).</summary>
     Private Shared Function ShipLot(ByVal D As Long) As Long
         Dim ADS As DataRow = DC.GetRow("Select ADS.SID, Bu_Ac.Ac_Table From Account_Delivery_Sheet As ADS Inner Join Bu_Ac On Bu_Ac.Ac_Book_ID=ADS.Ac_Book_ID Where ADS.Delivery_ID=" & D)
         Return CLng(DC.GetRow("Select LotID From [" & CStr(ADS("Ac_Table")) & "] Where SID=" & CLng(ADS("SID")))("LotID"))
     End Function
 
-    ''' <summary>
-    ''' Books Qty of the site's version for its facility through frmSO's ribbon button Button (an
-    ''' in-title), with lot status Status (its 状态 chosen in the grid) and remark Remark.
-    ''' </summary>
     Private Shared Function Book(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal Button As String, ByVal D As Date, ByVal No As String, ByVal Qty As Decimal,
                                  Optional ByVal Status As Integer = 0, Optional ByVal Remark As String = "", Optional ByVal AutoLot As Boolean = False) As List(Of String)
         Dim Msgs As List(Of String) = Nothing
@@ -453,12 +408,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' A stored sheet of the site's book with one ledger row, as the sheet dialog writes it: the
-    ''' header in Account_Sheet_&lt;Bu&gt;, a lot held for the facility when LotID is 0 (else the
-    ''' row uses that lot), the ledger row of Qty (Ac_IO × Ac_Quantity moves the stock). Returns the
-    ''' ledger row.
-    ''' </summary>
     Private Shared Function Entry(ByVal S As Site, ByVal Day As Date, ByVal Title As Integer, ByVal IO As Integer, ByVal Qty As Decimal, ByVal Status As Integer,
                                   Optional ByVal LotID As Long = 0, Optional ByVal No As String = "", Optional ByVal Delivery_ID As Long = 0) As DataRow
         If No = "" Then No = "R" & Tag()
@@ -476,7 +425,6 @@ Public Class SaleOfficeStockTests
         Return DC.GetRow("Select * From " & S.Book.Ac_Table & " Where Ac_ID=" & Ac_ID)
     End Function
 
-    ''' <summary>Opens a page of frmSO's main tab control, as the user clicks its tab.</summary>
     Private Shared Sub Tab(ByVal SO As SaleOffice.frmSO, ByVal Page As String)
         Dim T As TabControl = CType(Member(SO, "cdtSO"), TabControl)
         T.SelectedTab = CType(Member(SO, Page), TabPage)
@@ -487,7 +435,6 @@ Public Class SaleOfficeStockTests
         Return CType(Member(F, Name), C1.Win.C1FlexGrid.C1FlexGrid)
     End Function
 
-    ''' <summary>The Ac_IDs a journal grid shows, top down.</summary>
     Private Shared Function Ids(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid) As List(Of Long)
         Dim L As New List(Of Long)
         For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
@@ -496,7 +443,6 @@ Public Class SaleOfficeStockTests
         Return L
     End Function
 
-    ''' <summary>Puts the grid's cursor on the row of column Col = Value.</summary>
     Private Shared Sub GoTo_Row(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal Col As String, ByVal Value As Object)
         For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
             Dim Drv As DataRowView = TryCast(fg.Rows(r).DataSource, DataRowView)
@@ -799,7 +745,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>Opens page Inner of the 与工厂对账 page.</summary>
     Private Shared Sub CheckPage(ByVal SO As SaleOffice.frmSO, ByVal Inner As String)
         Tab(SO, "tpCheckSHB")
         Dim T As C1.Win.C1Command.C1DockingTab = CType(Member(SO, "cdCheckSHB"), C1.Win.C1Command.C1DockingTab)
@@ -938,7 +883,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>A save dialog answered: the file name typed, then its Save button.</summary>
     Private Shared Sub SaveAs(ByVal F As Form, ByVal File As String)
         Dim All As New List(Of Control)
         Dim Walk As Action(Of Control) = Sub(c)
@@ -955,7 +899,6 @@ Public Class SaleOfficeStockTests
         Btn.PerformClick()
     End Sub
 
-    ''' <summary>The open form of type T (one the code showed without waiting).</summary>
     Private Shared Function Opened(Of T As Form)() As T
         Application.DoEvents()
         Return Application.OpenForms.OfType(Of T).Single

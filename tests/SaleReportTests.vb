@@ -12,17 +12,11 @@ Public Class SaleReportTests
     Private Const Y As Integer = 2026
     Private Const M As Integer = 3
 
-    ''' <summary>What one test made.</summary>
     Private Class Site
         Inherits SaleSite
         Public LotID As Long
     End Class
 
-    ''' <summary>
-    ''' A company with one unit (the current company), the unit's lot table, an SO book with its
-    ''' ledger table, an outside warehouse serving a new facility (OutInvDays days of stock allowed),
-    ''' and a product version priced at Price (spare part BackPrice) for the facility.
-    ''' </summary>
     Private Shared Function NewSite(ByVal OutInvDays As Integer, ByVal Price As Decimal, ByVal BackPrice As Decimal) As Site
         DC.Ini(True)
         Dim T As String = Tag()
@@ -68,7 +62,6 @@ Public Class SaleReportTests
         Return S
     End Function
 
-    ''' <summary>A ledger entry of the site's SO book on the site's lot, facility and version (good stock, status 101).</summary>
     Private Shared Sub Entry(ByVal S As Site, ByVal D As Date, ByVal Title As Integer, ByVal IO As Integer, ByVal Qty As Decimal)
         DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Product_ID,PS_ID,Status_ID",
                   New Object() {D, IO, Title, Qty, S.LotID, S.CF_ID, S.Product_ID, S.PS_ID, 101}, "Ac_ID")
@@ -172,17 +165,11 @@ Public Class SaleReportTests
 
 #Region " The main window "
 
-    ''' <summary>What a main-window test made: an outside warehouse of a unit with its book, a facility it serves, a product of the facility's program.</summary>
     Private Class MainSite
         Inherits SaleSite
         Public Program_ID As Integer
     End Class
 
-    ''' <summary>
-    ''' A company with one sale-office unit (the current company; the current user a new person holding Permits), the unit's sheet and lot
-    ''' tables, an outside warehouse with its book (Ac_Type 在外仓库帐, stock table by version), a customer
-    ''' facility it serves whose program (Cu_PM, CF_Base_Program) holds one product as item 1 (PM_PD).
-    ''' </summary>
     Private Shared Function NewMainSite(ByVal ParamArray Permits() As t_FM_Fun.en_Fun) As MainSite
         DC.Ini(True)
         Dim S As New MainSite With {.T = Tag()}
@@ -219,32 +206,27 @@ Public Class SaleReportTests
         Return S
     End Function
 
-    ''' <summary>Good stock of the site's product held for its facility: a lot and its stock row.</summary>
     Private Shared Sub Stock(ByVal S As MainSite, ByVal Qty As Decimal)
         Dim LotID As Long = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {"L" & S.T, #1/5/2026#, 101, Qty, S.CF_ID}, "LotID")
         DC.Insert(S.Book.Inv_Table, "LotID,Product_ID,PS_ID,Status_ID,Inv_Qty", New Object() {LotID, S.Product_ID, S.PS_ID, 101, Qty}, "Inv_ID")
     End Sub
 
-    ''' <summary>A sale of the site's product to its facility (Ac_IO 1) on day D.</summary>
     Private Shared Sub Sale(ByVal S As MainSite, ByVal D As Date, ByVal Qty As Integer)
         DC.Insert("Sale_Value", "S_Date,CF_ID,PS_ID,Product_ID,Program_ID,Ac_Title_ID,Ac_IO,S_Qty,Bu_ID,Ac_Book_ID,Company_ID",
                   New Object() {D, S.CF_ID, S.PS_ID, S.Product_ID, S.Program_ID, 802, 1, Qty, S.B.ID, S.Book.ID, S.C}, "SV_ID")
     End Sub
 
-    ''' <summary>Opens a page of the main window's tab control, as the user clicks its tab.</summary>
     Private Shared Sub Open_Tab(ByVal F As Object, ByVal Page As String)
         Member(Of System.Windows.Forms.TabControl)(F, "cdtSO").SelectedTab = Member(Of System.Windows.Forms.TabPage)(F, Page)
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
-    ''' <summary>J78 项目清单: its page opened and 检索 pressed; the list's grid.</summary>
     Private Shared Function Project_List(ByVal Main As SaleOffice.frmSO) As C1.Win.C1FlexGrid.C1FlexGrid
         Open_Tab(Main, "tpPro")
         Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
         Return Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
     End Function
 
-    ''' <summary>Puts V into a cell of a grid as the user's edit does, then runs the form's AfterEdit handler of the grid.</summary>
     Private Shared Sub Edit(ByVal F As Object, ByVal Grid As String, ByVal Row As Integer, ByVal Col As String, ByVal V As Object)
         Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, Grid)
         fg(Row, Col) = V
@@ -252,7 +234,6 @@ Public Class SaleReportTests
             .Invoke(F, New Object() {fg, New C1.Win.C1FlexGrid.RowColEventArgs(Row, fg.Cols(Col).Index)})
     End Sub
 
-    ''' <summary>A good-stock entry of the site's book on a lot of its facility (the lot is made for a receipt, LotID 0).</summary>
     Private Shared Function Entry(ByVal S As MainSite, ByVal D As Date, ByVal Title As Integer, ByVal IO As Integer, ByVal Qty As Decimal, ByVal LotID As Long) As Long
         If LotID = 0 Then LotID = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {"L" & S.T, D, 101, Qty, S.CF_ID}, "LotID")
         DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Product_ID,PS_ID,Status_ID,Y,M,D",
@@ -553,13 +534,11 @@ Public Class SaleReportTests
             Main.Close()
         End Using
     End Sub
-    ''' <summary>The version's contract price 5 with tax (backup 4), in currency Currency.</summary>
     Private Shared Sub Price(ByVal S As MainSite, Optional ByVal Currency As Integer = 1)
         DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
                   New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, Currency}, "CPR_ID")
     End Sub
 
-    ''' <summary>The reports' months on one lot: 30 received in February; 100 received and 52 taken out in March. Returns the lot.</summary>
     Private Shared Function Feb_And_March(ByVal S As MainSite) As Long
         Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
         Entry(S, #3/2/2026#, 801, 1, 100D, L)
@@ -567,7 +546,6 @@ Public Class SaleReportTests
         Return L
     End Function
 
-    ''' <summary>frmSR as the main window's ribbon button Button opens it, with 统计报表 queried for March.</summary>
     Private Shared Function March_Report(ByVal Main As SaleOffice.frmSO, ByVal Button As String) As SaleOffice.frmSR
         Press(Main, Button)
         Dim R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
@@ -576,17 +554,14 @@ Public Class SaleReportTests
         Return R
     End Function
 
-    ''' <summary>Picks the currency named Name in the report's 币种 list.</summary>
     Private Shared Sub Pick_Currency(ByVal R As SaleOffice.frmSR, ByVal Name As String)
         Member(Of C1.Win.C1Ribbon.RibbonComboBox)(R, "cboMoneyKind").Items.Cast(Of C1.Win.C1Ribbon.RibbonButton)().First(Function(b) b.Text = Name).PerformClick()
     End Sub
 
-    ''' <summary>The open window of type F last opened.</summary>
     Private Shared Function Opened_Last(Of F As System.Windows.Forms.Form)() As F
         Return System.Windows.Forms.Application.OpenForms.OfType(Of F).Last
     End Function
 
-    ''' <summary>The data row of a report grid whose column Col holds V.</summary>
     Private Shared Function Report_Row(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal Col As String, ByVal V As Integer) As Integer
         Dim R As Integer = fg.FindRow(V, fg.Rows.Fixed, fg.Cols(Col).Index, False)
         Assert.True(R >= fg.Rows.Fixed, Col & " " & V & " not in the report")

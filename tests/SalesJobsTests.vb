@@ -8,8 +8,6 @@
 ''' </summary>
 Public Class SalesJobsTests
 
-    ''' <summary>What one test made: the unit (current company), a facility of a new customer that takes the
-    ''' program, the program's product with its item, item version and PS version, and a lot.</summary>
     Private Class Site
         Public T As String
         Public B As Bu
@@ -24,11 +22,6 @@ Public Class SalesJobsTests
         Public Books As New Dictionary(Of Ac_Book_Type, Ac_Book)
     End Class
 
-    ''' <summary>
-    ''' A company with one unit and, for each type in Types, a book of the unit with its own ledger table;
-    ''' a customer facility that takes a program (Cu_PM) whose product (item, version) is item 1 of it.
-    ''' The company is loaded as the current one after the books exist, so the unit knows them.
-    ''' </summary>
     Private Shared Function NewSite(ByVal ParamArray Types() As Ac_Book_Type) As Site
         DC.Ini(True)
         Dim S As New Site With {.T = Tag()}
@@ -62,18 +55,15 @@ Public Class SalesJobsTests
         Return S
     End Function
 
-    ''' <summary>A ledger entry of book Bo on the site's facility and product; returns its Ac_ID.</summary>
     Private Shared Function Entry(ByVal S As Site, ByVal Bo As Ac_Book, ByVal D As Date, ByVal Title As Integer, ByVal IO As Integer, ByVal Qty As Decimal, Optional ByVal SID As Long = 0) As Long
         Return DC.Insert(Bo.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Ac_Entity_Name,Product_ID,PS_ID,Item_ID,IV_ID,SID,Status_ID,Bu_ID",
                          New Object() {D, IO, Title, Qty, 1, S.CF, "工厂" & S.T, S.Product_ID, S.PS_ID, S.Item_ID, S.IV_ID, SID, 101, S.B.ID}, "Ac_ID")
     End Function
 
-    ''' <summary>The SV_ID written back on ledger row Ac_ID of book Bo (0 when none).</summary>
     Private Shared Function LinkOf(ByVal Bo As Ac_Book, ByVal Ac_ID As Long) As Long
         Return CLng(DC.Isnull(DC.GetRow("Select SV_ID From " & Bo.Ac_Table & " Where Ac_ID=" & Ac_ID)("SV_ID"), 0))
     End Function
 
-    ''' <summary>A row as the ledger lists hand them to the batch jobs (Ac_Book_ID, Ac_ID).</summary>
     Private Shared Function Rows(ByVal Bo As Ac_Book, ByVal ParamArray Ac_IDs() As Long) As ArrayList
         Dim DT As New DataTable
         DT.Columns.Add("Ac_Book_ID", GetType(Long))
@@ -125,7 +115,6 @@ Public Class SalesJobsTests
         Assert.Equal(Again, LinkOf(Bo, A))
     End Sub
 
-    ''' <summary>A stored sale of the site, Qty at Price (tax 0.13), title 2302, not reconciled, not invoiced.</summary>
     Private Shared Function NewSale(ByVal S As Site, ByVal Qty As Integer, ByVal Price As Decimal, Optional ByVal D As Date = #3/5/2026#) As t_sale_value
         Dim SV As t_sale_value = SaleOf(S.B, S.Cu, S.CF, 2302, D, Qty, Price)
         SV.f_Program_ID = S.Program_ID
@@ -139,7 +128,6 @@ Public Class SalesJobsTests
         Return SV
     End Function
 
-    ''' <summary>An invoice of the site's unit with one line invoicing Qty of sale SV.</summary>
     Private Shared Sub Invoice(ByVal S As Site, ByVal SV As t_sale_value, ByVal Qty As Decimal)
         Dim CI As New t_Cu_Invoice
         CI.f_Bu_ID = S.B.ID

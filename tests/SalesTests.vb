@@ -5,7 +5,6 @@
 ''' </summary>
 Public Class SalesTests
 
-    ''' <summary>A company with one unit, loaded as the current company, and a signed-in role.</summary>
     Private Shared Function NewBu(ByVal Name As String) As Bu
         Dim C As Integer = AddCompany("", Name)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & Name, C, True}, "Bu_ID"))
@@ -14,7 +13,6 @@ Public Class SalesTests
         Return ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
     End Function
 
-    ''' <summary>A customer with one facility; returns the facility's CF_ID.</summary>
     Private Shared Function NewFacility(ByVal Name As String, ByRef Customer_ID As Integer) As Integer
         Customer_ID = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name", New Object() {"客户" & Name, "Cu " & Name}, "Customer_ID"))
         Dim CF_ID As Integer = CInt(DC.Isnull(DC.GetRow("Select Max(CF_ID) As M From Customer_Facility")("M"), 0)) + 1000
@@ -22,7 +20,6 @@ Public Class SalesTests
         Return CF_ID
     End Function
 
-    ''' <summary>A stored sale of Qty at Price (tax 0.13) from unit B to facility CF_ID.</summary>
     Private Shared Function NewSale(ByVal B As Bu, ByVal Customer_ID As Integer, ByVal CF_ID As Integer, ByVal Qty As Integer, ByVal Price As Decimal, ByVal Remark As String) As t_sale_value
         Dim SV As t_sale_value = SaleOf(B, Customer_ID, CF_ID, Ac_Title_SV.主营业务收入, Today, Qty, Price)
         SV.f_SV_Remark = Remark
@@ -30,7 +27,6 @@ Public Class SalesTests
         Return SV
     End Function
 
-    ''' <summary>An invoice of unit B to the facility with one line invoicing Qty of sale SV.</summary>
     Private Shared Function NewInvoice(ByVal B As Bu, ByVal SV As t_sale_value, ByVal Qty As Decimal) As t_Cu_Invoice
         Dim CI As t_Cu_Invoice = InvoiceOf(B, SV, Qty, Today)
         Assert.NotNull(CI.op_Customer_Invoice_Insert())

@@ -8,41 +8,29 @@ Friend Module TestHelpers
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
 
-    ''' <summary>A short unique tag for the names of what a test makes.</summary>
     Function Tag() As String
         Return Guid.NewGuid.ToString("N").Substring(0, 8)
     End Function
 
-    ''' <summary>A unique name: 测试 and ten characters.</summary>
     Function NewName() As String
         Return "测试" & Guid.NewGuid.ToString("N").Substring(0, 10)
     End Function
 
-    ''' <summary>A person (HR) of that name; returns HR_ID.</summary>
     Function NewHR(ByVal Name As String) As Integer
         Return CInt(DC.Insert("HR", "HR_Name", New Object() {Name}, "HR_ID"))
     End Function
 
-    ''' <summary>
-    ''' A company with every column the Company constructor reads, named Name &amp; T (English name "Co T",
-    ''' brief "BT"); returns Company_ID.
-    ''' </summary>
     Function AddCompany(ByVal Name As String, ByVal T As String) As Integer
         Return CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
                               New Object() {Name & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
     End Function
 
-    ''' <summary>Loads the group as modSaleOffice.main does and makes company C the current one.</summary>
     Function LoadGroup(ByVal C As Integer) As Company
         ERP_RALDATEC.RALDATECGroup = New Group(True)
         ERP_RALDATEC.RALDATEC = ERP_RALDATEC.RALDATECGroup.Get_Company(CShort(C))
         Return ERP_RALDATEC.RALDATEC
     End Function
 
-    ''' <summary>
-    ''' A warehouse WName of company C that is an outside warehouse (Awarehouse) AWName; returns AW_ID, the
-    ''' warehouse in W.
-    ''' </summary>
     Function AddOutsideWarehouse(ByVal C As Integer, ByVal WName As String, ByVal AWName As String, ByRef W As Integer) As Integer
         W = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {C, WName, 0}, "Warehouse_ID"))
         Dim AW_ID As Integer = CInt(DC.Insert("Awarehouse", "Warehouse_ID,Company_ID,AW_Name", New Object() {W, C, AWName}, "AW_ID"))
@@ -50,7 +38,6 @@ Friend Module TestHelpers
         Return AW_ID
     End Function
 
-    ''' <summary>The unit's sheet and lot tables, as 003_SaleOffice/run/data.sql makes them for its unit.</summary>
     Sub AddUnitTables(ByVal Bu_ID As Integer)
         DC.ExecuteNonQuery("CREATE TABLE [dbo].[Account_Sheet_" & Bu_ID & "] ([SID] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY, [IO] [int] NULL, [Date] [datetime] NULL, " &
                            "[Entity] [int] NULL, [Entity_Name] [nvarchar](200) NULL, [Title] [int] NULL, [RNo] [nvarchar](50) NULL, [Warehouse] [int] NULL, [Doer] [int] NULL, " &
@@ -65,10 +52,6 @@ Friend Module TestHelpers
                            "[LotAc_Book_ID] [int] NULL, [LotSID] [bigint] NULL, [Source_ID] [bigint] NULL, [Des_ID] [bigint] NULL, [LotDescription] nvarchar(1000) NULL)")
     End Sub
 
-    ''' <summary>
-    ''' An outside-warehouse book (Ac_Type 在外仓库帐) of unit Bu_ID kept in warehouse W, with its ledger
-    ''' Ac_SO_T (Ac_Book's own script) and its stock table Inv_SO_T; returns Ac_Book_ID.
-    ''' </summary>
     Function AddOutsideBook(ByVal C As Integer, ByVal Bu_ID As Integer, ByVal W As Integer, ByVal T As String) As Long
         Dim Ac As String = "Ac_SO_" & T, Inv As String = "Inv_SO_" & T
         DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))
@@ -80,10 +63,6 @@ Friend Module TestHelpers
         Return Book_ID
     End Function
 
-    ''' <summary>
-    ''' A company with one unit whose active parts book (零部件帐) has its ledger Ac (the item only) and its stock
-    ''' table Inv (item, version, lot, status, quantity); returns the unit, the group loaded with the company current.
-    ''' </summary>
     Function PartsBook(ByVal T As String, ByVal Ac As String, ByVal Inv As String) As Bu
         Dim C As Integer = AddCompany("", "零件帐" & T)
         Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
@@ -93,10 +72,6 @@ Friend Module TestHelpers
         Return LoadGroup(C).GetBu(CLng(Bu_ID))
     End Function
 
-    ''' <summary>
-    ''' A customer 客户T of company C and unit Bu_ID with its facility 工厂T (Days days of stock allowed) served by
-    ''' outside warehouse AW_ID; returns CF_ID, the customer in Cu.
-    ''' </summary>
     Function AddFacility(ByVal C As Integer, ByVal Bu_ID As Integer, ByVal AW_ID As Integer, ByVal T As String, ByVal Days As Integer, Optional ByRef Cu As Integer = 0) As Integer
         Cu = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name,Company_ID", New Object() {"客户" & T, "Cu " & T, C}, "Customer_ID"))
         Dim CF_ID As Integer = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name,OutInvDays", New Object() {Cu, "工厂" & T, Days}, "CF_ID"))
@@ -105,10 +80,6 @@ Friend Module TestHelpers
         Return CF_ID
     End Function
 
-    ''' <summary>
-    ''' A sale of unit B to facility CF_ID of customer Cu under Title on day D: Qty at Price (tax 0.13),
-    ''' not reconciled, not invoiced; not stored yet.
-    ''' </summary>
     Function SaleOf(ByVal B As Bu, ByVal Cu As Integer, ByVal CF_ID As Integer, ByVal Title As Integer, ByVal D As Date, ByVal Qty As Integer, ByVal Price As Decimal) As t_sale_value
         Dim SV As New t_sale_value
         SV.f_Bu_ID = B.ID
@@ -128,10 +99,6 @@ Friend Module TestHelpers
         Return SV
     End Function
 
-    ''' <summary>
-    ''' An invoice of unit B dated D to the customer and facility of sale SV, with one line invoicing Qty of
-    ''' SV at its price (tax 0.13); not stored yet.
-    ''' </summary>
     Function InvoiceOf(ByVal B As Bu, ByVal SV As t_sale_value, ByVal Qty As Decimal, ByVal D As Date) As t_Cu_Invoice
         Dim CI As New t_Cu_Invoice
         CI.f_Bu_ID = B.ID
@@ -163,12 +130,10 @@ Friend Module TestHelpers
         Return CI
     End Function
 
-    ''' <summary>The control Name of F, found at any depth.</summary>
     Function Find(Of T As Control)(ByVal F As Control, ByVal Name As String) As T
         Return CType(F.Controls.Find(Name, True)(0), T)
     End Function
 
-    ''' <summary>A member (control, ribbon item, WithEvents field, property) of a form by name, also one a base class declares.</summary>
     Function Member(ByVal O As Object, ByVal Name As String) As Object
         Dim Ty As Type = O.GetType
         Do While Ty IsNot Nothing
@@ -181,24 +146,20 @@ Friend Module TestHelpers
         Throw New MissingMemberException(O.GetType.Name, Name)
     End Function
 
-    ''' <summary>The member Name of a form, as T.</summary>
     Function Member(Of T)(ByVal O As Object, ByVal Name As String) As T
         Return CType(Member(O, Name), T)
     End Function
 
-    ''' <summary>Runs a method (a handler, a routine) of an object by name, as its caller or the event it handles does.</summary>
     Function Run(ByVal O As Object, ByVal Name As String, ByVal ParamArray Args() As Object) As Object
         Return O.GetType.GetMethods(Flags).First(Function(m) m.Name = Name AndAlso m.GetParameters.Length = Args.Length).Invoke(O, Args)
     End Function
 
-    ''' <summary>Presses a button or ribbon button of a form by name.</summary>
     Sub Press(ByVal F As Object, ByVal Name As String)
         Dim B As Object = Member(F, Name)
         B.GetType.GetMethod("PerformClick", Type.EmptyTypes).Invoke(B, Nothing)
         Application.DoEvents()
     End Sub
 
-    ''' <summary>frmSO on outside warehouse AW as frmSOLogin.Start_Specific_Program opens it, shown.</summary>
     Function Open_Main(ByVal AW As t_Awarehouse) As SaleOffice.frmSO
         Dim F As New SaleOffice.frmSO(AW, ERP_RALDATEC.RALDATEC.GetWarehouse(AW.f_Warehouse_ID))
         F.Show()
