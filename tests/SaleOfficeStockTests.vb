@@ -175,8 +175,7 @@ Public Class SaleOfficeStockTests
     End Function
 
     Private Shared Function Modify(ByVal SO As SaleOffice.frmSO, ByVal A As DataRow, ByVal Edit As Action(Of SaleOffice.frmSOSheet)) As List(Of String)
-        Tab(SO, "tpAc")
-        GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A("Ac_ID"))
+        AcRow(SO, A)
         Dim Msgs As List(Of String) = Nothing
         Using M As New Dialogs
             M.On(Of SaleOffice.frmSOSheet)(Sub(F)
@@ -187,6 +186,29 @@ Public Class SaleOfficeStockTests
             Press(SO, "rb_Modify_Sheet")
         End Using
         Return Msgs
+    End Function
+
+    Private Shared Sub AcRow(ByVal SO As SaleOffice.frmSO, ByVal A As DataRow)
+        Tab(SO, "tpAc")
+        GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A("Ac_ID"))
+    End Sub
+
+    Private Shared Function DeleteSheet(ByVal SO As SaleOffice.frmSO, ByVal A As DataRow, ByVal Reply As DialogResult) As List(Of String)
+        AcRow(SO, A)
+        Using M As New Dialogs
+            M.Reply = Reply
+            Press(SO, "rb_Delete_Sheet")
+            Return M.Messages
+        End Using
+    End Function
+
+    Private Shared Function OnWay(ByVal SO As SaleOffice.frmSO, ByVal S As Site) As C1.Win.C1FlexGrid.C1FlexGrid
+        Tab(SO, "tpOnWay")
+        Find(Of ComboBox)(SO, "cboOnWayDesCF").SelectedValue = S.CF_ID
+        Find(Of DateTimePicker)(SO, "dtpOnWaySD").Value = #3/1/2026#
+        Find(Of DateTimePicker)(SO, "dtpOnWayED").Value = #3/31/2026#
+        Find(Of Button)(SO, "btnOnWayQuery").PerformClick()
+        Return Grid(SO, "fgOnWay")
     End Function
 
     Private Shared Function Ledger(ByVal S As Site, Optional ByVal Where As String = "1=1") As DataTable
@@ -324,12 +346,7 @@ Public Class SaleOfficeStockTests
         Load(S)
         Entry(S, #3/5/2026#, 801, 1, 30D, 101, Delivery_ID:=D)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpOnWay")
-            Find(Of ComboBox)(SO, "cboOnWayDesCF").SelectedValue = S.CF_ID
-            Find(Of DateTimePicker)(SO, "dtpOnWaySD").Value = #3/1/2026#
-            Find(Of DateTimePicker)(SO, "dtpOnWayED").Value = #3/31/2026#
-            Find(Of Button)(SO, "btnOnWayQuery").PerformClick()
-            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Grid(SO, "fgOnWay")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = OnWay(SO, S)
             Assert.Equal(CType(fg.DataSource, DataTable).Rows.Count, fg.Rows.Count - fg.Rows.Fixed)
             Dim R As Integer = Enumerable.Range(fg.Rows.Fixed, fg.Rows.Count - fg.Rows.Fixed).Single(Function(i) Convert.ToString(fg(i, "PS_ID")) = CStr(S.PS_ID))
             fg.Row = R
@@ -565,15 +582,7 @@ Public Class SaleOfficeStockTests
         Dim A2 As DataRow = Entry(S, Today, 825, -1, 8D, 101, CLng(A1("LotID")))
         Assert.Equal(42D, Stock(S))
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
-            Dim Msgs As List(Of String)
-            Using M As New Dialogs
-                M.Reply = DialogResult.Yes
-                Press(SO, "rb_Delete_Sheet")
-                Msgs = M.Messages
-            End Using
-            Assert.Single(Msgs)
+            Assert.Single(DeleteSheet(SO, A2, DialogResult.Yes))
             Assert.Empty(Ledger(S, "SID=" & CLng(A2("SID"))).Rows)
             Assert.Equal(50D, Stock(S))
             Dim Sh As DataRow = DC.GetRow("Select * From " & S.B.Account_Sheet_Table & " Where SID=" & CLng(A2("SID")))
@@ -613,12 +622,7 @@ Public Class SaleOfficeStockTests
         Dim SaleOf As String = "Select Count(*) As N From Sale_Value Where Ac_Book_ID=" & S.Book.ID & " And Ac_ID=" & CLng(A2("Ac_ID"))
         Assert.Equal(1, CInt(DC.GetRow(SaleOf)("N")))
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
-            Using M As New Dialogs
-                M.Reply = DialogResult.Yes
-                Press(SO, "rb_Delete_Sheet")
-            End Using
+            DeleteSheet(SO, A2, DialogResult.Yes)
         End Using
         Assert.Empty(Ledger(S, "SID=" & CLng(A2("SID"))).Rows)
         Assert.Equal(0, CInt(DC.GetRow(SaleOf)("N")))
@@ -1060,12 +1064,7 @@ Public Class SaleOfficeStockTests
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A1("Ac_ID"))
-            Using M As New Dialogs
-                M.Reply = DialogResult.No
-                Press(SO, "rb_Delete_Sheet")
-            End Using
+            DeleteSheet(SO, A1, DialogResult.No)
         End Using
         Assert.Equal(1, Ledger(S).Rows.Count)
         Assert.False(CBool(DC.Isnull(DC.GetRow("Select Deleted From " & S.B.Account_Sheet_Table & " Where SID=" & CLng(A1("SID")))("Deleted"), False)))
@@ -1100,12 +1099,7 @@ Public Class SaleOfficeStockTests
         Load(S)
         Entry(S, #3/5/2026#, 801, 1, 30D, 101, Delivery_ID:=D1)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpOnWay")
-            Find(Of ComboBox)(SO, "cboOnWayDesCF").SelectedValue = S.CF_ID
-            Find(Of DateTimePicker)(SO, "dtpOnWaySD").Value = #3/1/2026#
-            Find(Of DateTimePicker)(SO, "dtpOnWayED").Value = #3/31/2026#
-            Find(Of Button)(SO, "btnOnWayQuery").PerformClick()
-            Dim T As DataTable = CType(Grid(SO, "fgOnWay").DataSource, DataTable)
+            Dim T As DataTable = CType(OnWay(SO, S).DataSource, DataTable)
             Dim P As DataRow = T.Select("PS_ID=" & S.PS_ID)(0)
             Assert.Equal(New Object() {40, 30, 10, 25, DBNull.Value, 25, 65, 30, 35},
                          New String() {"发货0", "入库0", "在途0", "发货1", "入库1", "在途1", "发货", "入库", "在途"}.Select(Function(c) P(c)).ToArray)

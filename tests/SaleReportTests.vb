@@ -146,8 +146,7 @@ Public Class SaleReportTests
         Entry(S, New Date(Y, M, 20), 802, -1, 52D, L)
         Entry(S, New Date(Y, M, 21), 811, -1, 5D, L)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = New Date(Y, M, 15)
+            March(Main)
             Press(Main, "rbStat")
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
             Dim Rows() As DataRow = CType(fg.DataSource, DataTable).Select("CF_ID=" & S.CF_ID & " And PS_ID=" & S.PS_ID)
@@ -221,6 +220,17 @@ Public Class SaleReportTests
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
+    Private Shared Sub March(ByVal Main As SaleOffice.frmSO)
+        Open_Tab(Main, "tpReport")
+        Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+    End Sub
+
+    Private Shared Sub June_Plan(ByVal Main As SaleOffice.frmSO)
+        Open_Tab(Main, "tpSOPlan")
+        Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
+        Press(Main, "rbSOPlan_NewMonth")
+    End Sub
+
     Private Shared Function Project_List(ByVal Main As SaleOffice.frmSO) As C1.Win.C1FlexGrid.C1FlexGrid
         Open_Tab(Main, "tpPro")
         Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
@@ -260,8 +270,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            March(Main)
             Using A As New Dialogs
                 Press(Main, "rbMergeManySHB")
             End Using
@@ -288,8 +297,7 @@ Public Class SaleReportTests
         Dim L As Long = Entry(S, #3/2/2026#, 801, 1, 100D, 0)
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            March(Main)
             Using A As New Dialogs
                 Press(Main, "rbMergeManySHB")
                 Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
@@ -318,8 +326,7 @@ Public Class SaleReportTests
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
         Dim Since As Date = Now.AddSeconds(-1)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            March(Main)
             Using A As New Dialogs
                 Press(Main, "rbMergeManySHB")
             End Using
@@ -404,9 +411,7 @@ Public Class SaleReportTests
         Sale(S, #5/10/2026#, 40)
         Sale(S, #5/25/2026#, 7)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Press(Main, "rbSOPlan_NewMonth")
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
             Assert.Equal(1, fg.Rows.Count - fg.Rows.Fixed)
@@ -435,9 +440,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
             Dim R As Integer = fg.Rows.Fixed
             Edit(Main, "fgSOPlan", R, "21-30日预估提去", 25D)
@@ -465,9 +468,7 @@ Public Class SaleReportTests
         Stock(S, 30D)
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Stock(S, 20D)
             Sale(S, #5/20/2026#, 15)
             Press(Main, "rbSOPlan_Recal")
@@ -490,9 +491,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Using A As New Dialogs
                 Press(Main, "rbSOPlan_Release")
                 Assert.False(Member(Of C1.Win.C1Ribbon.RibbonButton)(Main, "rbSOPlan_ToDelete").Enabled)
@@ -517,9 +516,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Press(Main, "rbSOPlan_Release")
             Assert.True(CBool(Plans(S).Rows(0)("Released")))
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
@@ -735,8 +732,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.月报表)
         Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            March(Main)
             Press(Main, "rbStat")
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
             fg.Select(Report_Row(fg, "PS_ID", S.PS_ID), fg.Cols("PS_ID").Index)
