@@ -125,6 +125,28 @@ Public Class SaleOfficeOutTests
         Return DC.GetTable("Select * From " & S.Book.Ac_Table & " Where Ac_Title_ID=" & Title & " Order By Ac_ID", True)
     End Function
 
+    Private Shared Function By_Program(ByVal S As Site, ByVal Button As String, ByVal Qty As Decimal, ByVal AutoLot As Boolean?, Optional ByVal Remark As String = Nothing) As List(Of String)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
+                        If AutoLot.HasValue Then Find(Of CheckBox)(F, "cbAutoLot").Checked = AutoLot.Value
+                        Type_Row(F, Qty, Remark)
+                        Find(Of TextBox)(F, "txtRecord").Text = "X" & S.T
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                        If F.DialogResult = DialogResult.None Then Find(Of Button)(F, "btnCancel").PerformClick()
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
+                Press(Main, Button)
+                Assert.Empty(U.Errors)
+                Main.Close()
+                Return U.Messages
+            End Using
+        End Using
+    End Function
+
 #End Region
 
     ''' <summary>
@@ -218,25 +240,7 @@ Public Class SaleOfficeOutTests
     Public Sub J07_J08_aftermarket_sale_and_replenishment_take_from_the_good_lot(ByVal Title As Integer, ByVal Button As String)
         Dim S As Site = NewSite()
         Dim L As Long = NewLot(S, S.PS_ID, "G", #3/1/2026#, 101, 50D)
-
-        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Using U As New Dialogs
-                U.On(Of SaleOffice.frmSOSheet)(
-                    Sub(F)
-                        Find(Of Button)(F, "btnEntity").PerformClick()
-                        Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
-                        Find(Of CheckBox)(F, "cbAutoLot").Checked = True
-                        Type_Row(F, 12D)
-                        Find(Of TextBox)(F, "txtRecord").Text = "AM" & S.T
-                        Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
-                Press(Main, Button)
-                Assert.Empty(U.Errors)
-                Assert.Empty(U.Messages)
-            End Using
-            Main.Close()
-        End Using
+        Assert.Empty(By_Program(S, Button, 12D, True))
 
         Dim H As DataTable = Sheets(S, Title)
         Assert.Equal(1, H.Rows.Count)
@@ -259,24 +263,7 @@ Public Class SaleOfficeOutTests
     <InlineData(821, "rbCustomerReturnGoodStatus", 101)>
     Public Sub J13_J14_J15_customer_returns_come_in_on_a_new_lot_of_the_facility(ByVal Title As Integer, ByVal Button As String, ByVal Status As Integer)
         Dim S As Site = NewSite()
-
-        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Using U As New Dialogs
-                U.On(Of SaleOffice.frmSOSheet)(
-                    Sub(F)
-                        Find(Of Button)(F, "btnEntity").PerformClick()
-                        Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
-                        Type_Row(F, 3D, "外壳开裂")
-                        Find(Of TextBox)(F, "txtRecord").Text = "TH" & S.T
-                        Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
-                Press(Main, Button)
-                Assert.Empty(U.Errors)
-                Assert.Empty(U.Messages)
-            End Using
-            Main.Close()
-        End Using
+        Assert.Empty(By_Program(S, Button, 3D, Nothing, "外壳开裂"))
 
         Assert.Equal(1, Sheets(S, Title).Rows.Count)
         Dim R As DataTable = Ledger(S, Title)
@@ -303,27 +290,7 @@ Public Class SaleOfficeOutTests
         Dim S As Site = NewSite()
         NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
         NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
-
-        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Using U As New Dialogs
-                U.On(Of SaleOffice.frmSOSheet)(
-                    Sub(F)
-                        Find(Of Button)(F, "btnEntity").PerformClick()
-                        Find(Of Button)(F, "btnAddRow_ByProgram").PerformClick()
-                        Find(Of CheckBox)(F, "cbAutoLot").Checked = AutoLot
-                        Type_Row(F, CDec(Qty))
-                        Find(Of TextBox)(F, "txtRecord").Text = "X" & S.T
-                        Find(Of Button)(F, "btnOK").PerformClick()
-                        Find(Of Button)(F, "btnCancel").PerformClick()
-                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .On(Of SaleOffice.frmSelectProgram)(Sub(F) Tick(F, S.PS_ID))
-                Press(Main, "rb_Customer_Take_802")
-                Assert.Empty(U.Errors)
-                Assert.Single(U.Messages)
-                Assert.EndsWith(Message, U.Messages(0))
-            End Using
-            Main.Close()
-        End Using
+        Assert.EndsWith(Message, Assert.Single(By_Program(S, "rb_Customer_Take_802", CDec(Qty), AutoLot)))
 
         Assert.Equal(0, Sheets(S, 802).Rows.Count)
         Assert.Equal(0, Ledger(S, 802).Rows.Count)
