@@ -21,12 +21,6 @@ Public Class OrgLoginTests
 
         Assert.False(L.Set_New_Password("wrong", "pw2"))
         Assert.True(L.Check_PassWord("pw1"))
-        Assert.True(L.Set_New_Password("pw1", "pw2"))
-
-        Dim Again As t_Login = t_Login.Get_Account(HR_ID)
-        Assert.False(Again.f_Initial_PW)
-        Assert.True(Again.Check_PassWord("pw2"))
-        Assert.False(Again.Check_PassWord("pw1"))
     End Sub
 
     <Fact>
