@@ -1,7 +1,3 @@
-Imports System.Data
-Imports DataControl
-Imports Xunit
-
 ''' <summary>
 ''' DataControl: the lookups the reports rely on, and reads/writes through DC and Op against the
 ''' SQL Server stand-in (connection string RALDATEC in Tests.dll.config). Each database test makes
@@ -87,7 +83,6 @@ Public Class DataControlTests
         Assert.Equal("1,2", DC.LinkUpString(New List(Of Long) From {1, 2}))
     End Sub
 
-    ''' <summary>A table description only (name, ID column, columns), for building queries.</summary>
     Private Class t_Shape
         Inherits BaseTable
         Private ReadOnly mTable As String
@@ -139,7 +134,6 @@ Public Class DataControlTests
 
 #Region "Database (SQL Server stand-in)"
 
-    ''' <summary>Creates a table of its own for one test; the caller drops it.</summary>
     Private Shared Function NewTable() As String
         DC.Ini(True)
         Dim name As String = "T_DC_" & Guid.NewGuid().ToString("N").Substring(0, 12)
@@ -210,7 +204,6 @@ Public Class DataControlTests
         End Try
     End Sub
 
-    ''' <summary>A record of a test table, written the way the t_* classes of ERP are.</summary>
     Private Class t_DC_Test
         Inherits BaseTable
         Public Const c_ID As String = "ID"

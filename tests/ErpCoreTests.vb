@@ -1,7 +1,3 @@
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' The ERP library's core jobs once organisation, accounting and warehouses build together (issues
 ''' 8, 9, 12): load the company group (A2), sign in and register the user (A5, A6), open an account
@@ -11,7 +7,6 @@ Imports Xunit
 ''' </summary>
 Public Class ErpCoreTests
 
-    ''' <summary>A company with every column the Company constructor reads, and one unit of it.</summary>
     Private Shared Function NewCompany(ByVal Name As String, ByRef Bu_ID As Integer) As Integer
         Dim C As Integer = AddCompany("", Name)
         Bu_ID = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & Name, C, True}, "Bu_ID"))
@@ -45,10 +40,6 @@ Public Class ErpCoreTests
         Assert.Null(Co.WareHouses.ItemByID(W + 1))
     End Sub
 
-    ''' <summary>
-    ''' A department of company C, a role in it, a person and the person's account with password PW
-    ''' (stored encrypted, as the programs store it).
-    ''' </summary>
     Private Shared Sub NewAccount(ByVal C As Integer, ByVal PW As String, ByRef Dep As Integer, ByRef Role_ID As Integer, ByRef HR_ID As Integer, ByRef Login_ID As Integer)
         Dim T As String = Tag()
         Dep = CInt(DC.Insert("Department", "Department_Name,Company_ID", New Object() {"部门" & T, C}, "Department_ID"))
@@ -109,10 +100,6 @@ Public Class ErpCoreTests
         Assert.Equal(New Integer() {1, 0, 1}, Log.Rows.Cast(Of DataRow).Select(Function(x) CInt(x("IO"))).ToArray)
     End Sub
 
-    ''' <summary>
-    ''' An outside-warehouse book (Bu_Ac, Ac_Type 4) of unit Bu_ID with its ledger (made by the book's own
-    ''' script), its stock table and the unit's lot table Lot_&lt;Bu_ID&gt;.
-    ''' </summary>
     Private Shared Function NewOutsideBook(ByVal C As Integer, ByVal Bu_ID As Integer, ByVal T As String) As Integer
         Dim Ac As String = "Ac_SO_" & T, Inv As String = "Inv_SO_" & T
         DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac))

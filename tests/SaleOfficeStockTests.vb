@@ -1,9 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-Imports DataControl
-Imports ERP
-Imports Xunit
-
 ''' <summary>
 ''' SaleOffice (issue 16), deliveries and warehouse jobs J16-J46: each test opens frmSO the way
 ''' frmSOLogin.Start_Specific_Program opens it (an outside warehouse and its Warehouse), presses the
@@ -15,7 +9,6 @@ Public Class SaleOfficeStockTests
 
 #Region " Site "
 
-    ''' <summary>What one test made.</summary>
     Private Class Site
         Inherits SaleSite
         Public CF_Name As String
@@ -25,18 +18,11 @@ Public Class SaleOfficeStockTests
         Public Book_ID As Integer
     End Class
 
-    ''' <summary>Runs a private routine of the program's module (its own table scripts).</summary>
     Private Shared Sub ModSub(ByVal Name As String, ByVal Arg As Object)
         Dim M As Type = GetType(SaleOffice.frmSO).Assembly.GetType("SaleOffice.modSaleOffice")
         M.GetMethod(Name, BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, New Type() {Arg.GetType}, Nothing).Invoke(Nothing, New Object() {Arg})
     End Sub
 
-    ''' <summary>
-    ''' A company with one unit (the unit's sheet and lot tables made by the program's own scripts),
-    ''' an outside warehouse with an outside-warehouse book (ledger by Ac_Book's script, its stock
-    ''' table kept by triggers on the ledger), a customer facility the warehouse serves and one
-    ''' product version; a signed-in role.
-    ''' </summary>
     Private Shared Function NewSite() As Site
         DC.Ini(True)
         Dim S As New Site
@@ -98,10 +84,6 @@ Public Class SaleOfficeStockTests
         Return S
     End Function
 
-    ''' <summary>
-    ''' Loads the group as modSaleOffice.main does (again, after a test added books), with the site's
-    ''' company current and a signed-in role.
-    ''' </summary>
     Private Shared Sub Load(ByVal S As Site)
         LoadGroup(S.C)
         ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "驻外测试"}
@@ -117,10 +99,6 @@ Public Class SaleOfficeStockTests
 #Region " Driving the forms "
 
 
-    ''' <summary>
-    ''' The sheet's 选择 answered with facility CF_ID: the picker frmSelectAnything lists the
-    ''' customers, the user picks the row and presses OK.
-    ''' </summary>
     Private Shared Sub PickRow(ByVal F As Form, ByVal Col As String, ByVal Value As Object)
         Dim G As DataGridView = CType(Member(F, "dgvItem"), DataGridView)
         For Each R As DataGridViewRow In G.Rows
@@ -133,11 +111,6 @@ Public Class SaleOfficeStockTests
         Throw New Exception("No row " & Col & "=" & CStr(Value) & " in " & F.Text)
     End Sub
 
-    ''' <summary>
-    ''' Fills an open stock sheet as the user does: date, record no., 选择 for the facility, the
-    ''' facility's product through 新增多行 (the program picker, version ticked, OK) and its
-    ''' quantity.
-    ''' </summary>
     Private Shared Sub FillSheet(ByVal F As SaleOffice.frmSOSheet, ByVal S As Site, ByVal D As Date, ByVal No As String, ByVal Qty As Decimal)
         Find(Of DateTimePicker)(F, "dtpDate").Value = D
         Find(Of TextBox)(F, "txtRecord").Text = No
@@ -155,7 +128,6 @@ Public Class SaleOfficeStockTests
         Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, fg.Cols("数量").Index))
     End Sub
 
-    ''' <summary>frmSelectProgram answered: the program's row entered, the version ticked, OK.</summary>
     Private Shared Sub TickVersion(ByVal P As SaleOffice.frmSelectProgram, ByVal PS_ID As Integer)
         Dim G As DataGridView = CType(Member(P, "dgvProducts"), DataGridView)
         Dim Dt As DataTable = CType(G.DataSource, DataTable)
@@ -163,7 +135,6 @@ Public Class SaleOfficeStockTests
         CType(Member(P, "btnOK"), Button).PerformClick()
     End Sub
 
-    ''' <summary>The sheet's OK, with the messages it shows.</summary>
     Private Shared Function PressOK(ByVal F As Form) As List(Of String)
         Using M As New Dialogs
             Find(Of Button)(F, "btnOK").PerformClick()
@@ -171,14 +142,12 @@ Public Class SaleOfficeStockTests
         End Using
     End Function
 
-    ''' <summary>The quantity of the sheet's first row typed as Qty.</summary>
     Private Shared Sub SetQty(ByVal F As Form, ByVal Qty As Decimal)
         Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, "fg")
         fg(fg.Rows.Fixed, "数量") = Qty
         Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
     End Sub
 
-    ''' <summary>The sheet's 选择 answered in frmSelectDelivery: shipment D's row taken, OK.</summary>
     Private Shared Sub PickShipment(ByVal F As SaleOffice.frmSOSheet, ByVal D As Long)
         Using M As New Dialogs
             M.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
@@ -190,10 +159,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' J17 接收工厂到货(按发货) of shipment D: the sheet for title 801, the shipment picked, Edit done on the
-    ''' sheet, record no. ARR and the site's tag, OK; the messages OK showed.
-    ''' </summary>
     Private Shared Function Receive(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal D As Long, ByVal Edit As Action(Of SaleOffice.frmSOSheet)) As List(Of String)
         Dim Msgs As List(Of String) = Nothing
         Using M As New Dialogs
@@ -209,13 +174,8 @@ Public Class SaleOfficeStockTests
         Return Msgs
     End Function
 
-    ''' <summary>
-    ''' J27 修改单据 on the good journal's row of ledger row A: the stored sheet opened, Edit done on it, OK;
-    ''' the messages OK showed.
-    ''' </summary>
     Private Shared Function Modify(ByVal SO As SaleOffice.frmSO, ByVal A As DataRow, ByVal Edit As Action(Of SaleOffice.frmSOSheet)) As List(Of String)
-        Tab(SO, "tpAc")
-        GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A("Ac_ID"))
+        AcRow(SO, A)
         Dim Msgs As List(Of String) = Nothing
         Using M As New Dialogs
             M.On(Of SaleOffice.frmSOSheet)(Sub(F)
@@ -228,12 +188,33 @@ Public Class SaleOfficeStockTests
         Return Msgs
     End Function
 
-    ''' <summary>Ledger rows of the site's book, oldest first.</summary>
+    Private Shared Sub AcRow(ByVal SO As SaleOffice.frmSO, ByVal A As DataRow)
+        Tab(SO, "tpAc")
+        GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A("Ac_ID"))
+    End Sub
+
+    Private Shared Function DeleteSheet(ByVal SO As SaleOffice.frmSO, ByVal A As DataRow, ByVal Reply As DialogResult) As List(Of String)
+        AcRow(SO, A)
+        Using M As New Dialogs
+            M.Reply = Reply
+            Press(SO, "rb_Delete_Sheet")
+            Return M.Messages
+        End Using
+    End Function
+
+    Private Shared Function OnWay(ByVal SO As SaleOffice.frmSO, ByVal S As Site) As C1.Win.C1FlexGrid.C1FlexGrid
+        Tab(SO, "tpOnWay")
+        Find(Of ComboBox)(SO, "cboOnWayDesCF").SelectedValue = S.CF_ID
+        Find(Of DateTimePicker)(SO, "dtpOnWaySD").Value = #3/1/2026#
+        Find(Of DateTimePicker)(SO, "dtpOnWayED").Value = #3/31/2026#
+        Find(Of Button)(SO, "btnOnWayQuery").PerformClick()
+        Return Grid(SO, "fgOnWay")
+    End Function
+
     Private Shared Function Ledger(ByVal S As Site, Optional ByVal Where As String = "1=1") As DataTable
         Return DC.GetTable("Select * From " & S.Book.Ac_Table & " Where " & Where & " Order By Ac_ID", True)
     End Function
 
-    ''' <summary>Stock of the site's version held for its facility.</summary>
     Private Shared Function Stock(ByVal S As Site) As Decimal
         Return CDec(DC.GetRow("Select Isnull(Sum(Inv_Qty),0) As Q From " & S.Book.Inv_Table & " As I Inner Join " & S.B.Lot_Table & " As L On L.LotID=I.LotID Where I.PS_ID=" & S.PS_ID & " And L.Des_ID=" & S.CF_ID)("Q"))
     End Function
@@ -277,11 +258,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' A shipment of the factory to the site's facility: the factory's product book (成品帐) sends
-    ''' Qty of the site's version on an out sheet (title 657) on ShipDay; the delivery (ETA 3 days,
-    ''' carrier and way) carries that sheet for the facility. Returns the delivery's ID.
-    ''' </summary>
     Private Shared Function NewShipment(ByVal S As Site, ByVal ShipDay As Date, ByVal Qty As Decimal) As Long
         Dim T As String = Tag()
         Dim Ac As String = "Ac_Pro_" & T
@@ -302,16 +278,11 @@ Public Class SaleOfficeStockTests
         Return D
     End Function
 
-    ''' <summary>The factory lot shipment D took (its out entry's lot).</summary>
     Private Shared Function ShipLot(ByVal D As Long) As Long
         Dim ADS As DataRow = DC.GetRow("Select ADS.SID, Bu_Ac.Ac_Table From Account_Delivery_Sheet As ADS Inner Join Bu_Ac On Bu_Ac.Ac_Book_ID=ADS.Ac_Book_ID Where ADS.Delivery_ID=" & D)
         Return CLng(DC.GetRow("Select LotID From [" & CStr(ADS("Ac_Table")) & "] Where SID=" & CLng(ADS("SID")))("LotID"))
     End Function
 
-    ''' <summary>
-    ''' Books Qty of the site's version for its facility through frmSO's ribbon button Button (an
-    ''' in-title), with lot status Status (its 状态 chosen in the grid) and remark Remark.
-    ''' </summary>
     Private Shared Function Book(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal Button As String, ByVal D As Date, ByVal No As String, ByVal Qty As Decimal,
                                  Optional ByVal Status As Integer = 0, Optional ByVal Remark As String = "", Optional ByVal AutoLot As Boolean = False) As List(Of String)
         Dim Msgs As List(Of String) = Nothing
@@ -375,12 +346,7 @@ Public Class SaleOfficeStockTests
         Load(S)
         Entry(S, #3/5/2026#, 801, 1, 30D, 101, Delivery_ID:=D)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpOnWay")
-            Find(Of ComboBox)(SO, "cboOnWayDesCF").SelectedValue = S.CF_ID
-            Find(Of DateTimePicker)(SO, "dtpOnWaySD").Value = #3/1/2026#
-            Find(Of DateTimePicker)(SO, "dtpOnWayED").Value = #3/31/2026#
-            Find(Of Button)(SO, "btnOnWayQuery").PerformClick()
-            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Grid(SO, "fgOnWay")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = OnWay(SO, S)
             Assert.Equal(CType(fg.DataSource, DataTable).Rows.Count, fg.Rows.Count - fg.Rows.Fixed)
             Dim R As Integer = Enumerable.Range(fg.Rows.Fixed, fg.Rows.Count - fg.Rows.Fixed).Single(Function(i) Convert.ToString(fg(i, "PS_ID")) = CStr(S.PS_ID))
             fg.Row = R
@@ -459,12 +425,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' A stored sheet of the site's book with one ledger row, as the sheet dialog writes it: the
-    ''' header in Account_Sheet_&lt;Bu&gt;, a lot held for the facility when LotID is 0 (else the
-    ''' row uses that lot), the ledger row of Qty (Ac_IO × Ac_Quantity moves the stock). Returns the
-    ''' ledger row.
-    ''' </summary>
     Private Shared Function Entry(ByVal S As Site, ByVal Day As Date, ByVal Title As Integer, ByVal IO As Integer, ByVal Qty As Decimal, ByVal Status As Integer,
                                   Optional ByVal LotID As Long = 0, Optional ByVal No As String = "", Optional ByVal Delivery_ID As Long = 0) As DataRow
         If No = "" Then No = "R" & Tag()
@@ -482,7 +442,6 @@ Public Class SaleOfficeStockTests
         Return DC.GetRow("Select * From " & S.Book.Ac_Table & " Where Ac_ID=" & Ac_ID)
     End Function
 
-    ''' <summary>Opens a page of frmSO's main tab control, as the user clicks its tab.</summary>
     Private Shared Sub Tab(ByVal SO As SaleOffice.frmSO, ByVal Page As String)
         Dim T As TabControl = CType(Member(SO, "cdtSO"), TabControl)
         T.SelectedTab = CType(Member(SO, Page), TabPage)
@@ -493,7 +452,6 @@ Public Class SaleOfficeStockTests
         Return CType(Member(F, Name), C1.Win.C1FlexGrid.C1FlexGrid)
     End Function
 
-    ''' <summary>The Ac_IDs a journal grid shows, top down.</summary>
     Private Shared Function Ids(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid) As List(Of Long)
         Dim L As New List(Of Long)
         For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
@@ -502,7 +460,6 @@ Public Class SaleOfficeStockTests
         Return L
     End Function
 
-    ''' <summary>Puts the grid's cursor on the row of column Col = Value.</summary>
     Private Shared Sub GoTo_Row(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal Col As String, ByVal Value As Object)
         For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
             Dim Drv As DataRowView = TryCast(fg.Rows(r).DataSource, DataRowView)
@@ -625,15 +582,7 @@ Public Class SaleOfficeStockTests
         Dim A2 As DataRow = Entry(S, Today, 825, -1, 8D, 101, CLng(A1("LotID")))
         Assert.Equal(42D, Stock(S))
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
-            Dim Msgs As List(Of String)
-            Using M As New Dialogs
-                M.Reply = DialogResult.Yes
-                Press(SO, "rb_Delete_Sheet")
-                Msgs = M.Messages
-            End Using
-            Assert.Single(Msgs)
+            Assert.Single(DeleteSheet(SO, A2, DialogResult.Yes))
             Assert.Empty(Ledger(S, "SID=" & CLng(A2("SID"))).Rows)
             Assert.Equal(50D, Stock(S))
             Dim Sh As DataRow = DC.GetRow("Select * From " & S.B.Account_Sheet_Table & " Where SID=" & CLng(A2("SID")))
@@ -673,12 +622,7 @@ Public Class SaleOfficeStockTests
         Dim SaleOf As String = "Select Count(*) As N From Sale_Value Where Ac_Book_ID=" & S.Book.ID & " And Ac_ID=" & CLng(A2("Ac_ID"))
         Assert.Equal(1, CInt(DC.GetRow(SaleOf)("N")))
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A2("Ac_ID"))
-            Using M As New Dialogs
-                M.Reply = DialogResult.Yes
-                Press(SO, "rb_Delete_Sheet")
-            End Using
+            DeleteSheet(SO, A2, DialogResult.Yes)
         End Using
         Assert.Empty(Ledger(S, "SID=" & CLng(A2("SID"))).Rows)
         Assert.Equal(0, CInt(DC.GetRow(SaleOf)("N")))
@@ -805,7 +749,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>Opens page Inner of the 与工厂对账 page.</summary>
     Private Shared Sub CheckPage(ByVal SO As SaleOffice.frmSO, ByVal Inner As String)
         Tab(SO, "tpCheckSHB")
         Dim T As C1.Win.C1Command.C1DockingTab = CType(Member(SO, "cdCheckSHB"), C1.Win.C1Command.C1DockingTab)
@@ -944,7 +887,6 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
-    ''' <summary>A save dialog answered: the file name typed, then its Save button.</summary>
     Private Shared Sub SaveAs(ByVal F As Form, ByVal File As String)
         Dim All As New List(Of Control)
         Dim Walk As Action(Of Control) = Sub(c)
@@ -961,7 +903,6 @@ Public Class SaleOfficeStockTests
         Btn.PerformClick()
     End Sub
 
-    ''' <summary>The open form of type T (one the code showed without waiting).</summary>
     Private Shared Function Opened(Of T As Form)() As T
         Application.DoEvents()
         Return Application.OpenForms.OfType(Of T).Single
@@ -1123,12 +1064,7 @@ Public Class SaleOfficeStockTests
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpAc")
-            GoTo_Row(Grid(SO, "fgAc"), "Ac_ID", A1("Ac_ID"))
-            Using M As New Dialogs
-                M.Reply = DialogResult.No
-                Press(SO, "rb_Delete_Sheet")
-            End Using
+            DeleteSheet(SO, A1, DialogResult.No)
         End Using
         Assert.Equal(1, Ledger(S).Rows.Count)
         Assert.False(CBool(DC.Isnull(DC.GetRow("Select Deleted From " & S.B.Account_Sheet_Table & " Where SID=" & CLng(A1("SID")))("Deleted"), False)))
@@ -1163,12 +1099,7 @@ Public Class SaleOfficeStockTests
         Load(S)
         Entry(S, #3/5/2026#, 801, 1, 30D, 101, Delivery_ID:=D1)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Tab(SO, "tpOnWay")
-            Find(Of ComboBox)(SO, "cboOnWayDesCF").SelectedValue = S.CF_ID
-            Find(Of DateTimePicker)(SO, "dtpOnWaySD").Value = #3/1/2026#
-            Find(Of DateTimePicker)(SO, "dtpOnWayED").Value = #3/31/2026#
-            Find(Of Button)(SO, "btnOnWayQuery").PerformClick()
-            Dim T As DataTable = CType(Grid(SO, "fgOnWay").DataSource, DataTable)
+            Dim T As DataTable = CType(OnWay(SO, S).DataSource, DataTable)
             Dim P As DataRow = T.Select("PS_ID=" & S.PS_ID)(0)
             Assert.Equal(New Object() {40, 30, 10, 25, DBNull.Value, 25, 65, 30, 35},
                          New String() {"发货0", "入库0", "在途0", "发货1", "入库1", "在途1", "发货", "入库", "在途"}.Select(Function(c) P(c)).ToArray)

@@ -1,7 +1,4 @@
-Imports DataControl
-Imports ERP
 Imports SaleOffice
-Imports Xunit
 
 ''' <summary>
 ''' SaleOffice (issue 16): the report jobs (J64-J74) and the project, product-format and requirement-plan jobs
@@ -15,17 +12,11 @@ Public Class SaleReportTests
     Private Const Y As Integer = 2026
     Private Const M As Integer = 3
 
-    ''' <summary>What one test made.</summary>
     Private Class Site
         Inherits SaleSite
         Public LotID As Long
     End Class
 
-    ''' <summary>
-    ''' A company with one unit (the current company), the unit's lot table, an SO book with its
-    ''' ledger table, an outside warehouse serving a new facility (OutInvDays days of stock allowed),
-    ''' and a product version priced at Price (spare part BackPrice) for the facility.
-    ''' </summary>
     Private Shared Function NewSite(ByVal OutInvDays As Integer, ByVal Price As Decimal, ByVal BackPrice As Decimal) As Site
         DC.Ini(True)
         Dim T As String = Tag()
@@ -71,7 +62,6 @@ Public Class SaleReportTests
         Return S
     End Function
 
-    ''' <summary>A ledger entry of the site's SO book on the site's lot, facility and version (good stock, status 101).</summary>
     Private Shared Sub Entry(ByVal S As Site, ByVal D As Date, ByVal Title As Integer, ByVal IO As Integer, ByVal Qty As Decimal)
         DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Product_ID,PS_ID,Status_ID",
                   New Object() {D, IO, Title, Qty, S.LotID, S.CF_ID, S.Product_ID, S.PS_ID, 101}, "Ac_ID")
@@ -156,8 +146,7 @@ Public Class SaleReportTests
         Entry(S, New Date(Y, M, 20), 802, -1, 52D, L)
         Entry(S, New Date(Y, M, 21), 811, -1, 5D, L)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = New Date(Y, M, 15)
+            March(Main)
             Press(Main, "rbStat")
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
             Dim Rows() As DataRow = CType(fg.DataSource, DataTable).Select("CF_ID=" & S.CF_ID & " And PS_ID=" & S.PS_ID)
@@ -175,17 +164,11 @@ Public Class SaleReportTests
 
 #Region " The main window "
 
-    ''' <summary>What a main-window test made: an outside warehouse of a unit with its book, a facility it serves, a product of the facility's program.</summary>
     Private Class MainSite
         Inherits SaleSite
         Public Program_ID As Integer
     End Class
 
-    ''' <summary>
-    ''' A company with one sale-office unit (the current company; the current user a new person holding Permits), the unit's sheet and lot
-    ''' tables, an outside warehouse with its book (Ac_Type 在外仓库帐, stock table by version), a customer
-    ''' facility it serves whose program (Cu_PM, CF_Base_Program) holds one product as item 1 (PM_PD).
-    ''' </summary>
     Private Shared Function NewMainSite(ByVal ParamArray Permits() As t_FM_Fun.en_Fun) As MainSite
         DC.Ini(True)
         Dim S As New MainSite With {.T = Tag()}
@@ -222,32 +205,38 @@ Public Class SaleReportTests
         Return S
     End Function
 
-    ''' <summary>Good stock of the site's product held for its facility: a lot and its stock row.</summary>
     Private Shared Sub Stock(ByVal S As MainSite, ByVal Qty As Decimal)
         Dim LotID As Long = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {"L" & S.T, #1/5/2026#, 101, Qty, S.CF_ID}, "LotID")
         DC.Insert(S.Book.Inv_Table, "LotID,Product_ID,PS_ID,Status_ID,Inv_Qty", New Object() {LotID, S.Product_ID, S.PS_ID, 101, Qty}, "Inv_ID")
     End Sub
 
-    ''' <summary>A sale of the site's product to its facility (Ac_IO 1) on day D.</summary>
     Private Shared Sub Sale(ByVal S As MainSite, ByVal D As Date, ByVal Qty As Integer)
         DC.Insert("Sale_Value", "S_Date,CF_ID,PS_ID,Product_ID,Program_ID,Ac_Title_ID,Ac_IO,S_Qty,Bu_ID,Ac_Book_ID,Company_ID",
                   New Object() {D, S.CF_ID, S.PS_ID, S.Product_ID, S.Program_ID, 802, 1, Qty, S.B.ID, S.Book.ID, S.C}, "SV_ID")
     End Sub
 
-    ''' <summary>Opens a page of the main window's tab control, as the user clicks its tab.</summary>
     Private Shared Sub Open_Tab(ByVal F As Object, ByVal Page As String)
         Member(Of System.Windows.Forms.TabControl)(F, "cdtSO").SelectedTab = Member(Of System.Windows.Forms.TabPage)(F, Page)
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
-    ''' <summary>J78 项目清单: its page opened and 检索 pressed; the list's grid.</summary>
+    Private Shared Sub March(ByVal Main As SaleOffice.frmSO)
+        Open_Tab(Main, "tpReport")
+        Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+    End Sub
+
+    Private Shared Sub June_Plan(ByVal Main As SaleOffice.frmSO)
+        Open_Tab(Main, "tpSOPlan")
+        Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
+        Press(Main, "rbSOPlan_NewMonth")
+    End Sub
+
     Private Shared Function Project_List(ByVal Main As SaleOffice.frmSO) As C1.Win.C1FlexGrid.C1FlexGrid
         Open_Tab(Main, "tpPro")
         Member(Of System.Windows.Forms.Button)(Main, "btnLoadMyPros").PerformClick()
         Return Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgPros")
     End Function
 
-    ''' <summary>Puts V into a cell of a grid as the user's edit does, then runs the form's AfterEdit handler of the grid.</summary>
     Private Shared Sub Edit(ByVal F As Object, ByVal Grid As String, ByVal Row As Integer, ByVal Col As String, ByVal V As Object)
         Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(F, Grid)
         fg(Row, Col) = V
@@ -255,7 +244,6 @@ Public Class SaleReportTests
             .Invoke(F, New Object() {fg, New C1.Win.C1FlexGrid.RowColEventArgs(Row, fg.Cols(Col).Index)})
     End Sub
 
-    ''' <summary>A good-stock entry of the site's book on a lot of its facility (the lot is made for a receipt, LotID 0).</summary>
     Private Shared Function Entry(ByVal S As MainSite, ByVal D As Date, ByVal Title As Integer, ByVal IO As Integer, ByVal Qty As Decimal, ByVal LotID As Long) As Long
         If LotID = 0 Then LotID = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {"L" & S.T, D, 101, Qty, S.CF_ID}, "LotID")
         DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Product_ID,PS_ID,Status_ID,Y,M,D",
@@ -282,8 +270,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            March(Main)
             Using A As New Dialogs
                 Press(Main, "rbMergeManySHB")
             End Using
@@ -310,8 +297,7 @@ Public Class SaleReportTests
         Dim L As Long = Entry(S, #3/2/2026#, 801, 1, 100D, 0)
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            March(Main)
             Using A As New Dialogs
                 Press(Main, "rbMergeManySHB")
                 Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
@@ -340,8 +326,7 @@ Public Class SaleReportTests
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
         Dim Since As Date = Now.AddSeconds(-1)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            March(Main)
             Using A As New Dialogs
                 Press(Main, "rbMergeManySHB")
             End Using
@@ -426,9 +411,7 @@ Public Class SaleReportTests
         Sale(S, #5/10/2026#, 40)
         Sale(S, #5/25/2026#, 7)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Press(Main, "rbSOPlan_NewMonth")
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
             Assert.Equal(1, fg.Rows.Count - fg.Rows.Fixed)
@@ -457,9 +440,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
             Dim R As Integer = fg.Rows.Fixed
             Edit(Main, "fgSOPlan", R, "21-30日预估提去", 25D)
@@ -487,9 +468,7 @@ Public Class SaleReportTests
         Stock(S, 30D)
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Stock(S, 20D)
             Sale(S, #5/20/2026#, 15)
             Press(Main, "rbSOPlan_Recal")
@@ -512,9 +491,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Using A As New Dialogs
                 Press(Main, "rbSOPlan_Release")
                 Assert.False(Member(Of C1.Win.C1Ribbon.RibbonButton)(Main, "rbSOPlan_ToDelete").Enabled)
@@ -539,9 +516,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpSOPlan")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpSOPlan_Month").Value = #6/1/2026#
-            Press(Main, "rbSOPlan_NewMonth")
+            June_Plan(Main)
             Press(Main, "rbSOPlan_Release")
             Assert.True(CBool(Plans(S).Rows(0)("Released")))
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgSOPlan")
@@ -556,13 +531,11 @@ Public Class SaleReportTests
             Main.Close()
         End Using
     End Sub
-    ''' <summary>The version's contract price 5 with tax (backup 4), in currency Currency.</summary>
     Private Shared Sub Price(ByVal S As MainSite, Optional ByVal Currency As Integer = 1)
         DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
                   New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 5D, 4D, #1/1/2025#, #1/1/2028#, Currency}, "CPR_ID")
     End Sub
 
-    ''' <summary>The reports' months on one lot: 30 received in February; 100 received and 52 taken out in March. Returns the lot.</summary>
     Private Shared Function Feb_And_March(ByVal S As MainSite) As Long
         Dim L As Long = Entry(S, #2/10/2026#, 801, 1, 30D, 0)
         Entry(S, #3/2/2026#, 801, 1, 100D, L)
@@ -570,7 +543,6 @@ Public Class SaleReportTests
         Return L
     End Function
 
-    ''' <summary>frmSR as the main window's ribbon button Button opens it, with 统计报表 queried for March.</summary>
     Private Shared Function March_Report(ByVal Main As SaleOffice.frmSO, ByVal Button As String) As SaleOffice.frmSR
         Press(Main, Button)
         Dim R As SaleOffice.frmSR = Opened_Last(Of SaleOffice.frmSR)()
@@ -579,17 +551,14 @@ Public Class SaleReportTests
         Return R
     End Function
 
-    ''' <summary>Picks the currency named Name in the report's 币种 list.</summary>
     Private Shared Sub Pick_Currency(ByVal R As SaleOffice.frmSR, ByVal Name As String)
         Member(Of C1.Win.C1Ribbon.RibbonComboBox)(R, "cboMoneyKind").Items.Cast(Of C1.Win.C1Ribbon.RibbonButton)().First(Function(b) b.Text = Name).PerformClick()
     End Sub
 
-    ''' <summary>The open window of type F last opened.</summary>
     Private Shared Function Opened_Last(Of F As System.Windows.Forms.Form)() As F
         Return System.Windows.Forms.Application.OpenForms.OfType(Of F).Last
     End Function
 
-    ''' <summary>The data row of a report grid whose column Col holds V.</summary>
     Private Shared Function Report_Row(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal Col As String, ByVal V As Integer) As Integer
         Dim R As Integer = fg.FindRow(V, fg.Rows.Fixed, fg.Cols(Col).Index, False)
         Assert.True(R >= fg.Rows.Fixed, Col & " " & V & " not in the report")
@@ -763,8 +732,7 @@ Public Class SaleReportTests
         Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.月报表)
         Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Open_Tab(Main, "tpReport")
-            Member(Of C1.Win.C1Ribbon.RibbonDatePicker)(Main, "dpReport").Value = #3/15/2026#
+            March(Main)
             Press(Main, "rbStat")
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR")
             fg.Select(Report_Row(fg, "PS_ID", S.PS_ID), fg.Cols("PS_ID").Index)
