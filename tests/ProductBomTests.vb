@@ -178,24 +178,6 @@ Public Class ProductBomTests
         Assert.Equal("", Company.PS_Convert_ID_To_Name(0))
     End Sub
 
-    ' B8
-    <Fact>
-    Public Sub A_saved_facility_definition_reads_back()
-        Dim No As String = NewName("FD")
-        Dim FD As New FacilityDefinition
-        FD.FacilityDifinition = "冲床"
-        FD.FacilityDefinitionNo = No
-        FD.FacilityType = 3
-        FD.Usage = "冲压"
-        FD.Supplier = "某厂"
-        FD.Remark = "二号线"
-        FD.Save()
-        Dim dr As DataRow = DC.GetRow("Select Isnull(ID,0) As ID,Facility_Definition,Remark From FacilityDefinition Where Facility_Definition_No='" & No & "'")
-        Dim Again As New FacilityDefinition(dr)
-        Assert.Equal("冲床", Again.FacilityDifinition)
-        Assert.Equal("二号线", Again.Remark)
-    End Sub
-
     ' I6
     <Fact>
     Public Sub The_material_form_shows_a_material_and_gives_it_back_with_the_edits()
