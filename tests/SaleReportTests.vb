@@ -352,7 +352,8 @@ Public Class SaleReportTests
 
     ''' <summary>
     ''' J78 项目清单: 检索 lists the product of the facility's program with its number in the program; typing
-    ''' 3 into No stores it (PM_PD.No) and unticking 计划 takes the product out of the plan (Plan_Include).
+    ''' 3 into No stores it (PM_PD.No), 5 typed into 项目排序 is stored for the program (Cu_Pm) and the reloaded
+    ''' list shows it, and unticking 计划 takes the product out of the plan (Plan_Include).
     ''' </summary>
     <Fact>
     Public Sub J78_project_list_shows_the_programs_products_and_stores_their_order_and_plan_flag()
@@ -367,6 +368,8 @@ Public Class SaleReportTests
 
             Edit(Main, "fgPros", R, "No", 3)
             Assert.Equal(3, CInt(fg(fg.Rows.Fixed, "No")))
+            Edit(Main, "fgPros", fg.Rows.Fixed, "项目排序", 5)
+            Assert.Equal(5, CInt(fg(fg.Rows.Fixed, "项目排序")))
             Edit(Main, "fgPros", fg.Rows.Fixed, "计划", False)
             Main.Close()
         End Using
@@ -742,20 +745,6 @@ Public Class SaleReportTests
                 Assert.Equal(S.PS_ID, CInt(Member(P, "PS_ID")))
                 P.Close()
             End Using
-            Main.Close()
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' J78 项目清单 › 项目排序: 5 typed for the facility's program is stored (Cu_Pm) and the reloaded list shows it.
-    ''' </summary>
-    <Fact>
-    Public Sub J78_program_order_typed_in_the_project_list_is_shown_again()
-        Dim S As MainSite = NewMainSite()
-        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Project_List(Main)
-            Edit(Main, "fgPros", fg.Rows.Fixed, "项目排序", 5)
-            Assert.Equal(5, CInt(fg(fg.Rows.Fixed, "项目排序")))
             Main.Close()
         End Using
     End Sub
