@@ -208,10 +208,12 @@ Public Class LogisticsTests
     Public Sub Tracking_a_delivery_of_a_carrier_with_tracking_is_not_refused()
         Dim B As Bu = NewSession(True)
         Dim LC As Long = DC.Insert("LC", "LC_Name,EasyTracking,EasyTracking_Url", New Object() {NewName(), True, ""}, "LC_ID")
-        DC.Insert("Account_Delivery", "TrackNo,Delivery_Date,Company_ID,Bu_ID,Done,Part_Done,Mass,Abroad,LC_ID",
-                  New Object() {NewName(), Today, B.Company.ID, B.ID, False, False, True, False, LC}, "Delivery_ID")
+        Dim DID As Long = DC.Insert("Account_Delivery", "TrackNo,Delivery_Date,Company_ID,Bu_ID,Done,Part_Done,Mass,Abroad,LC_ID",
+                                    New Object() {NewName(), Today, B.Company.ID, B.ID, False, False, True, False, LC}, "Delivery_ID")
         Using F As New frmLogis_Main
-            F.Bind_C1FlexGrid(Member(F, "cfgDelivery"), CInt(B.Company.ID), DateOption.所有, "")
+            Dim G As C1.Win.C1FlexGrid.C1FlexGrid = Member(F, "cfgDelivery")
+            F.Bind_C1FlexGrid(G, CInt(B.Company.ID), DateOption.所有, "")
+            Assert.Equal(DID, CLng(G(G.Row, "Delivery_ID")))
             Assert.Empty(Answering(DialogResult.OK, Sub() Run(F, "btnQueryStatus_Click", F, EventArgs.Empty)))
         End Using
     End Sub
