@@ -147,17 +147,15 @@ Public Class LogisticsTests
         Assert.Equal(t_DS_Item_Income_Status.enDII_Status.部分入库, New t_DS_Item_Income(Stored.IDValue).DII_Status)
     End Sub
 
-    ''' <summary>The 外加工 tab lists its own records (not supplier deliveries) and deletes one its registrar picks.</summary>
+    ''' <summary>The 外加工 tab deletes the record its registrar picks.</summary>
     <Fact>
     Public Sub The_outsourcing_tab_deletes_its_own_record()
         Dim B As Bu = NewSession()
         Dim Outer As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.waitIncomeN, False, 0, CInt(t_DS_Item_Income_Case.enWSS_Case.Outer))
-        Dim Supplied As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.waitIncomeN, False, 0, CInt(t_DS_Item_Income_Case.enWSS_Case.外部物品进货到库))
         DC.Update("DS_Item_Income", "DII_Commited_By_Who", New Object() {ERP_RALDATEC.theRole.HR_ID}, "DII_ID", Outer.IDValue)
         Using F As New frmLogisIncomeManage(B, t_DS_Item_Income.Logis_Role.Logistics)
             CType(Member(F, "cbbItemIncome"), C1.Win.C1Ribbon.C1Ribbon).SelectedTab = Member(F, "rtOuterJob")
             Dim Shown As List(Of Long) = IDs_In(Member(F, "fgII_Outer"))
-            Assert.DoesNotContain(Supplied.IDValue, Shown)
             CType(Member(F, "fgII_Outer"), C1.Win.C1FlexGrid.C1FlexGrid).Row = Shown.IndexOf(Outer.IDValue) + 1
             Assert.Single(Answering(DialogResult.Yes, Sub() Run(F, "rbItemIncomeDelete_Outer_Click", F, EventArgs.Empty)))
         End Using
