@@ -790,7 +790,7 @@ Public Class SaleOfficeStockTests
 
     ''' <summary>
     ''' J42 凭空收货 and J43 收货日期早于发货日期: a receipt naming no existing shipment is listed by the
-    ''' first; a receipt booked the month before its shipment by the second.
+    ''' first, one naming no shipment at all is not; a receipt booked the month before its shipment by the second.
     ''' </summary>
     <Fact>
     Public Sub J42_J43_receipts_without_a_shipment_or_dated_before_it_are_listed()
@@ -799,6 +799,7 @@ Public Class SaleOfficeStockTests
         Load(S)
         Dim Ghost As DataRow = Entry(S, #3/5/2026#, 801, 1, 10D, 101, Delivery_ID:=D + 100000)
         Dim Early As DataRow = Entry(S, #3/20/2026#, 801, 1, 40D, 101, Delivery_ID:=D)
+        Entry(S, #3/2/2026#, 809, 1, 40D, 101)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             CheckPage(SO, "tpNullDelivery")
             Find(Of Button)(SO, "btnAcIn_Without_Real_Delivery").PerformClick()
@@ -1212,17 +1213,14 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J42 凭空收货: a 其它入库 booked through its sheet names no shipment (Delivery_ID stays empty), so it is not
-    ''' listed as a receipt without one.
+    ''' J42 凭空收货: a 其它入库 booked through its sheet names no shipment (Delivery_ID stays empty), so the list
+    ''' of receipts without one (J42_J43) leaves it out.
     ''' </summary>
     <Fact>
-    Public Sub J42_a_sheet_without_a_shipment_is_not_listed_as_a_receipt_without_one()
+    Public Sub J42_an_other_receipt_booked_through_its_sheet_names_no_shipment()
         Dim S As Site = NewSite()
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Assert.Empty(Book(SO, S, "rb_OtherIn_809", #3/2/2026#, "IN" & S.T, 40D))
-            CheckPage(SO, "tpNullDelivery")
-            Find(Of Button)(SO, "btnAcIn_Without_Real_Delivery").PerformClick()
-            Assert.Empty(CType(CType(Member(SO, "dgvNullDelivery"), DataGridView).DataSource, DataTable).Rows)
         End Using
         Assert.True(IsDBNull(Ledger(S).Rows(0)("Delivery_ID")))
     End Sub
