@@ -661,7 +661,7 @@ Public Class IncomingGoodsTests
         ' The unit as a 五金 Bu row of its own, whose books the triggers are laid for.
         Dim Real As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,Is_Wujin", New Object() {"车间", 1, True, True}, "Bu_ID"))
         For Each T As String In {"Bu_Part_Box_Definition", "Account_Storage_Part2_Definition", "Item_Storage", "Item_Storage_Sub"}
-            DC.ExecuteNonQuery("Update " & T & " Set Bu_ID=" & Real & " Where Bu_ID=" & U.Bu)
+            DC.Update(T, "Bu_ID", New Object() {Real}, "Bu_ID", U.Bu)
         Next
         U.Bu = Real
         U.Def = New t_Bu_Part_Box_Definition(CLng(Real))

@@ -85,8 +85,8 @@ Public Class LogisticsMainWindowTests
                 Run(F, "btnLogisFee_Detail_Click", Nothing, EventArgs.Empty)
                 Assert.Empty(U.Messages)
             End Using
-            Assert.Equal(37.5D, CDec(DC.GetRow("Select Item_Value From Logistics_Sheet_Item Where Qty=3 And CLOD_ID=" & L)("Item_Value")))
-            Assert.Equal(37.5D, CDec(DC.GetRow("Select Fee From Account_Delivery Where Delivery_ID=" & DID)("Fee")))
+            Assert.Equal(37.5D, CDec(PRow("Select Item_Value From Logistics_Sheet_Item Where Qty=3 And CLOD_ID=@p0", L)("Item_Value")))
+            Assert.Equal(37.5D, CDec(PRow("Select Fee From Account_Delivery Where Delivery_ID=@p0", DID)("Fee")))
         End Using
     End Sub
 End Class

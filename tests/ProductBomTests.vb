@@ -296,7 +296,7 @@ Public Class ProductBomTests
         Dim S As FacilityDefinitionSet = Member(Co, "mFacilityDefinitions")
         Dim FD As FacilityDefinition = Enumerable.Range(1, S.Count).Select(Function(i) S(i)).Single(Function(x) x.FacilityDifinition = Name)
         Assert.Equal("三号线", FD.Remark)
-        Assert.Equal(CLng(DC.GetRow("Select ID From FacilityDefinition Where Facility_Definition='" & Name & "'")("ID")), FD.ID)
+        Assert.Equal(CLng(PRow("Select ID From FacilityDefinition Where Facility_Definition=@p0", Name)("ID")), FD.ID)
     End Sub
 
     ' C12

@@ -1191,7 +1191,7 @@ Public Class SaleOfficeStockTests
         Dim L As DataRow = Ledger(S, "SID=" & CLng(A1("SID"))).Rows(0)
         Assert.Equal(25D, CDec(L("Ac_Quantity")))
         Assert.Equal(CLng(A1("LotID")), CLng(L("LotID")))
-        Assert.Equal(25D, CDec(DC.GetRow("Select LotQty From " & S.B.Lot_Table & " Where LotID=" & CLng(A1("LotID")))("LotQty")))
+        Assert.Equal(25D, CDec(PRow("Select LotQty From " & S.B.Lot_Table & " Where LotID=@p0", CLng(A1("LotID")))("LotQty")))
         Assert.Equal(25D, Stock(S))
     End Sub
 
@@ -1207,7 +1207,7 @@ Public Class SaleOfficeStockTests
             Assert.Empty(Receive(SO, S, D, Sub(F) SetQty(F, 25D)))
         End Using
         Assert.Equal(25D, CDec(Ledger(S).Rows(0)("Ac_Quantity")))
-        Dim AD As DataRow = DC.GetRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=" & D)
+        Dim AD As DataRow = PRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=@p0", D)
         Assert.False(CBool(AD("Done")))
         Assert.True(CBool(AD("Part_Done")))
     End Sub

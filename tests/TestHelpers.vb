@@ -20,6 +20,20 @@ Friend Module TestHelpers
         Return CInt(DC.Insert("HR", "HR_Name", New Object() {Name}, "HR_ID"))
     End Function
 
+    ''' <summary>The first row of Sql run with Values as @p0, @p1, ... (as the library's ERP_Sql.PRow), or Nothing.</summary>
+    Function PRow(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataRow
+        Dim dt As New DataTable
+        Using Cn As New SqlClient.SqlConnection(DC.Get_Connection_DB_String("")), Cmd As New SqlClient.SqlCommand(Sql, Cn)
+            For i As Integer = 0 To Values.Length - 1
+                Cmd.Parameters.AddWithValue("@p" & i, Values(i))
+            Next
+            Using Da As New SqlClient.SqlDataAdapter(Cmd)
+                Da.Fill(dt)
+            End Using
+        End Using
+        Return If(dt.Rows.Count = 0, Nothing, dt.Rows(0))
+    End Function
+
     Function AddCompany(ByVal Name As String, ByVal T As String) As Integer
         Return CInt(DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Brief,Company_Enabled,Company_Address,Company_Fax,Company_PostNo,Company_Telephone,FileDB,Share_Company",
                               New Object() {Name & T, "Co " & T, "B" & T, True, "地址", "", "", "", "", 0}, "Company_ID"))
