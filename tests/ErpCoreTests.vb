@@ -1,9 +1,9 @@
 ''' <summary>
-''' The ERP library's core jobs once organisation, accounting and warehouses build together (issues
-''' 8, 9, 12): load the company group (A2), sign in and register the user (A5, A6), open an account
-''' book and query its ledger (C1, C5, C6), stock and lots of a product at a customer in an outside
-''' warehouse (D1, D2). Each test makes its own company, unit, people and ledger tables in the
-''' stand-in database and loads the group the way the programs do (RALDATECGroup.Load_V2).
+''' The ERP library's core jobs of organisation, accounting and warehouses: load the company group
+''' (A2), sign in and register the user (A5, A6), open an account book and query its ledger (C1, C5,
+''' C6), stock and lots of a product at a customer in an outside warehouse (D1, D2). Each test makes its
+''' own company, unit, people and ledger tables in the stand-in database and loads the group the way the
+''' programs do (RALDATECGroup.Load_V2).
 ''' </summary>
 Public Class ErpCoreTests
 

@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Runtime.CompilerServices
 
 ''' <summary>
-''' The ERP file library (issue 14): file hosts and libraries loaded at start (G1), entries opened and
+''' The ERP file library: file hosts and libraries loaded at start (G1), entries opened and
 ''' browsed (G2), access decided (G3), uploads and synchronising (G4), renaming, properties, versions and
 ''' deletion (G5), search (G6), thumbnails and image scaling (G7), new file versions (G8), the generic
 ''' table helpers (G9) and the two image tools (I7, I8). Each test makes a library database of its own in

@@ -4,7 +4,7 @@ Imports LE = ERP.t_Bu_Part_Box_Definition.Label_Err
 Imports Inc = ERP.t_DS_Item_Income
 
 ''' <summary>
-''' Incoming goods (issue 11): lots, deliveries, inspection, put-away, holds, moves, adjustments and
+''' Incoming goods: lots, deliveries, inspection, put-away, holds, moves, adjustments and
 ''' issues, through the Logistics forms where they build and otherwise through the ERP classes as the
 ''' forms call them, on a unit, item, places and boxes each test makes in the stand-in database.
 ''' </summary>

@@ -2,7 +2,7 @@ Imports Logistics
 Imports Tests.LogisticsTests
 
 ''' <summary>
-''' Logistics (issue 15): the jobs of the program's main window frmLogisIncomeManage (the list of
+''' Logistics: the jobs of the program's main window frmLogisIncomeManage (the list of
 ''' incoming goods per role, the lists of its tabs), on data each test makes (see LogisticsTests).
 ''' </summary>
 Public Class LogisticsMainWindowTests

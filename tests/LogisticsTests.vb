@@ -1,7 +1,7 @@
 Imports Logistics
 
 ''' <summary>
-''' Logistics (issue 15): the incoming-goods jobs of the dialogs the program's main window opens,
+''' Logistics: the incoming-goods jobs of the dialogs the program's main window opens,
 ''' through the program's own forms, on a company, business unit, user and deliveries each
 ''' test makes in the stand-in database. The session (ERP_RALDATEC.SHB, theBu, theRole) is set the
 ''' way Module1.Main sets it.

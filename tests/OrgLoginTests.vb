@@ -1,5 +1,5 @@
 ''' <summary>
-''' Organisation and sign-in (issue 8): the password check and change the sale office's login form
+''' Organisation and sign-in: the password check and change the sale office's login form
 ''' rests on, cost centres and replaced units, on people and posts each test makes in the stand-in database.
 ''' </summary>
 Public Class OrgLoginTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Items, products, versions, programs and BOM (issue 10): the jobs of Company, Product and the
+''' Items, products, versions, programs and BOM: the jobs of Company, Product and the
 ''' product picker, on programs, warehouses, items and products each test makes in the stand-in
 ''' database.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' SaleOffice (issue 16): the customer take-out, return, template and assembly jobs as the user runs
+''' SaleOffice: the customer take-out, return, template and assembly jobs as the user runs
 ''' them: frmSO opened as frmSOLogin.Start_Specific_Program opens it, its ribbon button pressed, the
 ''' dialog the button opens (frmSOSheet, frmSOSheet_ProductCombine ...) filled and confirmed by a
 ''' "user" that works the open windows from a timer while ShowDialog waits, then the sheet header in

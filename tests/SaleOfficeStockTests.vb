@@ -1,5 +1,5 @@
 ''' <summary>
-''' SaleOffice (issue 16), deliveries and warehouse jobs J16-J46: each test opens frmSO the way
+''' SaleOffice's delivery and warehouse jobs J16-J46: each test opens frmSO the way
 ''' frmSOLogin.Start_Specific_Program opens it (an outside warehouse and its Warehouse), presses the
 ''' ribbon button or tab button of the job, answers the dialogs the job opens as a user would (the
 ''' stock sheet, pickers, messages) and reads what the database or the grid holds afterwards. Each

@@ -1,5 +1,5 @@
 ''' <summary>
-''' SaleOffice (issue 16): the sign-in jobs of the program's own forms (frmSOLogin, frmHR_Password), on
+''' SaleOffice: the sign-in jobs of the program's own forms (frmSOLogin, frmHR_Password), on
 ''' people each test makes in the stand-in database.
 ''' </summary>
 Public Class SaleOfficeTests

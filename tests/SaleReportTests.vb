@@ -1,7 +1,7 @@
 Imports SaleOffice
 
 ''' <summary>
-''' SaleOffice (issue 16): the report jobs (J64-J74) and the project, product-format and requirement-plan jobs
+''' SaleOffice: the report jobs (J64-J74) and the project, product-format and requirement-plan jobs
 ''' (J78-J83) as the user runs them: frmSO opened as frmSOLogin.Start_Specific_Program opens it, its tab opened,
 ''' its button pressed (message boxes answered from a timer), then the grid and the database read back; and
 ''' the rules under the over-stock report through the report classes. Each test makes its own company, unit,

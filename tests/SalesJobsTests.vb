@@ -1,5 +1,5 @@
 ''' <summary>
-''' The library's sales jobs of issue 13 that SalesTests does not take: a new customer with its logo (B1),
+''' The library's sales jobs that SalesTests does not take: a new customer with its logo (B1),
 ''' sales made from ledger entries of outside warehouses, shipments, transfers and consignment and their
 ''' undoing and deletion (E2-E5), the settlement list (E7), old sales marked invoiced (E10), sales open for
 ''' payment (E11), the yearly summaries (E12), sales whose ledger row has gone (E13), the sales need plan

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Sales jobs (issue 13) through the library's own classes, on a company, unit, facility and sales each
+''' Sales jobs through the library's own classes, on a company, unit, facility and sales each
 ''' test makes in the stand-in database: reconcile sales (E6), the list of sales open for invoicing (E8),
 ''' customer payments against invoices (t_Cu_pay), and the normal/non-normal sale titles (E14).
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Outside warehouses (issue 12): how the sale office's start finds the warehouses a department
+''' Outside warehouses: how the sale office's start finds the warehouses a department
 ''' manages, and which customer facilities an outside warehouse serves, on warehouses, departments
 ''' and facilities each test makes in the stand-in database.
 ''' </summary>
