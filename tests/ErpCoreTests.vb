@@ -398,7 +398,6 @@ Public Class ErpCoreTests
         Assert.Equal(0, B.Get_Part_Inv_MPIWC(MW).Rows.Count)
     End Sub
 
-    ' B10
     <Fact>
     Public Sub Part_stock_of_the_company_gives_each_versions_daily_use_from_its_latest_month_report_and_days_of_cover()
         Dim T As String = Tag()
@@ -421,7 +420,6 @@ Public Class ErpCoreTests
         Assert.Equal(IV, CInt(R0("IV_ID")))
     End Sub
 
-    ' I3
     <Fact>
     Public Sub The_stock_count_window_lists_the_warehouses_counts_of_the_last_three_months()
         Dim T As String = Tag()

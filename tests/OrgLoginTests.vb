@@ -45,7 +45,6 @@ Public Class OrgLoginTests
         Assert.Null(t_Bu.GetBu_BySupplier_ID(-1))
     End Sub
 
-    ' A9
     <Fact>
     Public Sub My_programs_are_those_I_manage_or_am_on_the_team_of()
         Dim HR_ID As Integer = NewHR(NewName())
@@ -63,7 +62,6 @@ Public Class OrgLoginTests
         Assert.Equal("轿车", CStr(dt.Select("Program_ID=" & Mine)(0)("CarType")))
     End Sub
 
-    ' A12
     <Fact>
     Public Sub Without_a_permit_the_functions_own_query_decides_for_the_user_and_the_record()
         Dim HR_ID As Integer = NewHR(NewName())
@@ -81,7 +79,6 @@ Public Class OrgLoginTests
         Assert.False(Co.Check_Permit(Fun, "Program_ID" & Tag(), 0, Mine, True))
     End Sub
 
-    ' A13
     <Fact>
     Public Sub A_refusal_names_whom_to_contact_in_the_post()
         Dim T As String = Tag()

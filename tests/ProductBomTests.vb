@@ -78,7 +78,6 @@ Public Class ProductBomTests
         Return DC.Insert("[" & PS_Table & "]", "ParentRowID,PIV_ID,CIV_ID,Quantity,OrderID", New Object() {ParentRowID, PIV_ID, CIV_ID, Qty, OrderID}, "ID")
     End Function
 
-    ' B2
     <Fact>
     Public Sub Program_Update_writes_the_program_and_the_object()
         Dim ComID As Long = DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Company_Address", New Object() {NewName("公司"), "Co", "Addr"}, "Company_ID")
@@ -94,7 +93,6 @@ Public Class ProductBomTests
         Assert.Equal("备注", Again.Remark)
     End Sub
 
-    ' B3
     <Fact>
     Public Sub Product_New_saves_product_item_and_version_and_makes_its_parts_list_table()
         Dim P As Product = NewProduct_ByCompany()
@@ -124,7 +122,6 @@ Public Class ProductBomTests
         Assert.True(CBool(DC.GetRow("Select Dirty From PS_Version Where PS_ID=" & V.ID)("Dirty")))
     End Sub
 
-    ' B4, B6
     <Fact>
     Public Sub A_loaded_product_has_its_versions_material_and_BOM_tree()
         Dim P As Product = NewProduct()
@@ -146,7 +143,6 @@ Public Class ProductBomTests
         Assert.Equal("螺母", L.GetMaterial(CLng(Nut)).Name)
     End Sub
 
-    ' B5
     <Fact>
     Public Sub UpdateVersion_makes_a_new_version_with_a_copy_of_the_BOM()
         Dim P As Product = NewProduct()
@@ -167,7 +163,6 @@ Public Class ProductBomTests
         Assert.Equal(CLng(Bolt), CLng(Lines.Rows(0)("CIV_ID")))
     End Sub
 
-    ' B7
     <Fact>
     Public Sub Ids_convert_to_items_and_names()
         Dim P As Product = NewProduct()
@@ -178,7 +173,6 @@ Public Class ProductBomTests
         Assert.Equal("", Company.PS_Convert_ID_To_Name(0))
     End Sub
 
-    ' I6
     <Fact>
     Public Sub The_material_form_shows_a_material_and_gives_it_back_with_the_edits()
         Dim Com_ID As Long = DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Company_Address", New Object() {NewName("公司"), "Co", "Addr"}, "Company_ID")
@@ -220,7 +214,6 @@ Public Class ProductBomTests
         End Try
     End Sub
 
-    ' B9
     <Fact>
     Public Sub A_workshops_equipment_prototypes_are_listed_with_workshop_and_type()
         Dim Bu_ID As Long = DC.Insert("Bu", "Bu_Name,Company_ID", New Object() {NewName("车间"), 1}, "Bu_ID")
@@ -237,7 +230,6 @@ Public Class ProductBomTests
         Assert.Equal(B.Name, CStr(dt.Rows(0)("车间")))
     End Sub
 
-    ' I1
     <Fact>
     Public Sub The_picker_lists_the_current_versions_of_a_customers_programs_and_filters_them()
         Dim CF_ID As Long = DC.Insert("Customer_Facility", "CF_Chinese_Name", New Object() {NewName("客户")}, "CF_ID")
@@ -259,7 +251,6 @@ Public Class ProductBomTests
         End Try
     End Sub
 
-    ' C12
     <Fact>
     Public Sub The_stock_of_a_products_BOM_parts_gives_good_and_overdue_stock_of_the_parts_book()
         Dim T As String = Tag()
@@ -284,7 +275,6 @@ Public Class ProductBomTests
         Assert.True(IsDBNull(RA("过期库存")))
     End Sub
 
-    ' B8
     <Fact>
     Public Sub The_company_loads_the_saved_facility_definitions()
         Dim Name As String = NewName("冲床")
@@ -299,7 +289,6 @@ Public Class ProductBomTests
         Assert.Equal(CLng(PRow("Select ID From FacilityDefinition Where Facility_Definition=@p0", Name)("ID")), FD.ID)
     End Sub
 
-    ' C12
     <Fact>
     Public Sub The_parts_stock_report_gives_each_versions_good_stock_and_the_parts_of_the_books_with_no_stock_left()
         Dim T As String = Tag()
