@@ -1812,9 +1812,31 @@ CREATE TABLE [dbo].[P_WC](
 GO
 
 CREATE TABLE [dbo].[P_WC_Ac](
-	[WC_ID] [int] IDENTITY(1,1) NOT NULL,
+	[WC_ID] [int] NOT NULL,
 	[Ac_Table] [nvarchar](200) NULL,
 	CONSTRAINT [PK_P_WC_Ac] PRIMARY KEY CLUSTERED ([WC_ID] ASC)
+) ON [PRIMARY]
+GO
+
+-- The production lines' ledger a line's P_WC_Ac row names (Ac_Table): frmRealIssuanceV2.Save_Iss books each issue into it.
+CREATE TABLE [dbo].[Ac_WC](
+	[Ac_ID] [bigint] IDENTITY(1,1) NOT NULL,
+	[Ac_Date] [datetime] NULL,
+	[Ac_IO] [int] NULL,
+	[Ac_Title_ID] [int] NULL,
+	[Ac_Quantity] [decimal](19, 4) NULL,
+	[Item_ID] [int] NULL,
+	[IV_ID] [int] NULL,
+	[LotID] [bigint] NULL,
+	[ACLotNo] [nvarchar](200) NULL,
+	[Ac_Entity] [bigint] NULL,
+	[Ac_Entity_Name] [nvarchar](200) NULL,
+	[Ac_Unit] [nvarchar](200) NULL,
+	[Recorder] [int] NULL,
+	[Description] [nvarchar](max) NULL,
+	[MPIWC_ID] [bigint] NULL,
+	[WC_ID] [int] NULL,
+	CONSTRAINT [PK_Ac_WC] PRIMARY KEY CLUSTERED ([Ac_ID] ASC)
 ) ON [PRIMARY]
 GO
 

@@ -19,9 +19,9 @@ Public Class IncomingGoodsTests
         Public A As t_Item_Storage, A1 As t_Item_Storage_Sub, B As t_Item_Storage
     End Class
 
-    Private Shared Function NewUnit(Optional ByVal WithBook As Boolean = True) As Unit
+    Private Shared Function NewUnit(Optional ByVal WithBook As Boolean = True, Optional ByVal Bu As Integer = 0) As Unit
         DC.Ini(True)
-        Dim U As New Unit With {.Bu = Rnd.Next(1000000, 2000000000)}
+        Dim U As New Unit With {.Bu = If(Bu > 0, Bu, Rnd.Next(1000000, 2000000000))}
         ERP_RALDATEC.theRole = New Role With {.HR_ID = Rnd.Next(100000, 900000), .HR_Name = "测试" & U.Bu}
         ' The unit's definitions name the plain stock tables (columns and tables share their names).
         Dim Boxes As String = "Bu_Part_Box_Basic,Bu_Part_Box_Middle,Bu_Part_Box_Top,Bu_Part_Box_Basic_IO,Bu_Part_Box_Middle_IO,Bu_Part_Box_Top_IO"
@@ -586,6 +586,64 @@ Public Class IncomingGoodsTests
         Assert.Equal(0D, Stock(U, U.A.IDValue, 0, Lot))
         Assert.Equal(1, Count(U.Ledger & " Where Ac_IO=-1 And Ac_Title_ID=56 And Ac_Entity=" & Dep & " And LotID=" & Lot))
         Assert.Equal(1, Count("PartScanOut Where Ac_Title_ID=56 And Entity_ID=" & Dep & " And LotID=" & Lot))
+    End Sub
+
+    ''' <summary>
+    ''' 投料出库 (frmRealIssuanceV2): two packages scanned into a plan's page, 发到生产线 books them into the line's ledger
+    ''' (the table its P_WC_Ac row names, db/'s Ac_WC); in frmPartScanOut the line's label signs them, 确定出库 books them out
+    ''' of the parts book and frmShowToWarehouseResult lists the two lines.
+    ''' </summary>
+    <Fact>
+    Public Sub F1_issuing_a_plans_packages_books_the_line_ledger_and_the_parts_book_and_lists_the_lines()
+        DC.Ini(True)
+        ' The unit as a Bu of a company of its own: 确定出库 finds it there (RALDATEC.GetBu).
+        Dim CID As Long = DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Company_Address,Company_Enabled", New Object() {NewName(), "Test", "本地", True}, "Company_ID")
+        Dim U = NewUnit(Bu:=CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {NewName(), CID, True}, "Bu_ID")))
+        Dim D = Stocked(U, 10D, 20D)
+        Dim Lot As Long = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_LotID
+        Dim MW = NewPlan(U)
+        DC.Insert("P_WC_Ac", "WC_ID,Ac_Table", New Object() {MW.f_WC_ID, "Ac_WC"}, "")
+        MW.objItem_ID = New t_Item(CLng(U.Item))
+        MW.objPShift_ID = New t_PShift With {.f_Shift_Name = "白班"}
+        DC.Update("Bu_Ac", "Inv_Table", New Object() {"Inv_" & U.Ledger}, "Ac_Table", U.Ledger)
+        ' The result screen lists the book's rows with their item's type.
+        DC.Update("Item", "Item_Type_ID", New Object() {DC.Insert("Item_Type", "Item_Type_Name,Is_Equip_Type,Is_WuJin_Type", New Object() {NewName(), False, False}, "Item_Type_ID")}, "Item_ID", U.Item)
+        ERP_RALDATEC.RALDATEC = New Company(New t_Company().SmartQuery("*", "Company_ID", CID).Rows(0))
+        ERP_RALDATEC.theBu = ERP_RALDATEC.RALDATEC.GetBu(U.Bu)
+        ' A scanner types into the page's box (or frmPartScanOut's) and ends with Enter.
+        Dim Enter = Sub(O As Object, Handler As String, Text As String)
+                        CType(Ctl(O, "txtBox"), Windows.Forms.TextBox).Text = Text
+                        Raise(O, Handler, New Windows.Forms.KeyPressEventArgs(ChrW(13)))
+                    End Sub
+        Dim Listed As DataTable = Nothing
+        Using F As New Logistics.frmRealIssuanceV2
+            Dim Page As Windows.Forms.Control = F.GetType().GetMethod("Append_New_MW", Flags).Invoke(F, New Object() {MW})
+            CType(Ctl(F, "cdtMPIWC"), C1.Win.C1Command.C1DockingTab).SelectedTab = Page
+            Raise(F, "cdtMPIWC_SelectedTabChanged")
+            For Each P In D.Pk
+                Enter(Page.Controls(0), "txtScan_KeyPress", Pkg(P).f_Code)
+            Next
+            Using Dl As New Dialogs
+                Dl.On(Of Logistics.frmPartScanOut)(
+                    Sub(S)
+                        ' At the line: a package, then the line's own label; 确定出库.
+                        Enter(S, "txtBox_KeyPress", Pkg(D.Pk(1)).f_Code)
+                        Enter(S, "txtBox_KeyPress", "PWC-" & MW.f_WC_ID)
+                        Raise(S, "btnOK_Click")
+                    End Sub).On(Of Logistics.frmShowToWarehouseResult)(
+                    Sub(R)
+                        Listed = CType(Member(R, "fgAc"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource
+                        Press(R, "btnOK")
+                    End Sub)
+                Raise(F, "rbNewIss_Click")
+                Assert.Empty(Dl.Messages)
+            End Using
+        End Using
+        Assert.Equal(2, Count("Ac_WC Where Ac_IO=1 And Ac_Title_ID=3606 And MPIWC_ID=" & MW.IDValue & " And LotID=" & Lot))
+        Assert.Equal(2, Count(U.Ledger & " Where Ac_IO=-1 And Ac_Title_ID=54 And MPIWC_ID=" & MW.IDValue & " And LotID=" & Lot))
+        Assert.Equal(2, Count("MPIWC_ISS Where Accepted=1 And MPIWC_ID=" & MW.IDValue & " And LotID=" & Lot))
+        Assert.Equal(0D, Stock(U, U.A.IDValue, U.A1.IDValue, Lot))
+        Assert.Equal({10D, 20D}, Listed.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("出库"))).OrderBy(Function(q) q))
     End Sub
 #End Region
 
