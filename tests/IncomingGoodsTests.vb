@@ -19,9 +19,9 @@ Public Class IncomingGoodsTests
         Public A As t_Item_Storage, A1 As t_Item_Storage_Sub, B As t_Item_Storage
     End Class
 
-    Private Shared Function NewUnit(Optional ByVal WithBook As Boolean = True) As Unit
+    Private Shared Function NewUnit(Optional ByVal WithBook As Boolean = True, Optional ByVal Bu As Integer = 0) As Unit
         DC.Ini(True)
-        Dim U As New Unit With {.Bu = Rnd.Next(1000000, 2000000000)}
+        Dim U As New Unit With {.Bu = If(Bu > 0, Bu, Rnd.Next(1000000, 2000000000))}
         ERP_RALDATEC.theRole = New Role With {.HR_ID = Rnd.Next(100000, 900000), .HR_Name = "测试" & U.Bu}
         ' The unit's definitions name the plain stock tables (columns and tables share their names).
         Dim Boxes As String = "Bu_Part_Box_Basic,Bu_Part_Box_Middle,Bu_Part_Box_Top,Bu_Part_Box_Basic_IO,Bu_Part_Box_Middle_IO,Bu_Part_Box_Top_IO"
@@ -103,12 +103,12 @@ Public Class IncomingGoodsTests
         Return CInt(DC.GetRow("Select Count(*) As N From " & Sql)("N"))
     End Function
 
-    Private Shared Function BuOf(ByVal U As Unit) As Bu
+    Private Shared Function BuOf(ByVal U As Unit, Optional ByVal C As Company = Nothing) As Bu
         Dim dt As New DataTable
         dt.Columns.Add("Bu_ID", GetType(Integer))
         dt.Columns.Add("Bu_Name", GetType(String))
         dt.Rows.Add(U.Bu, "车间" & U.Bu)
-        Return New Bu(Nothing, dt.Rows(0), Nothing, t_Account_Storage_Part2_Definition.LoadAll(), t_Bu_Part_Box_Definition.LoadAll())
+        Return New Bu(C, dt.Rows(0), t_Account_Storage_Part_Definition.LoadAll(), t_Account_Storage_Part2_Definition.LoadAll(), t_Bu_Part_Box_Definition.LoadAll())
     End Function
 
     Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
@@ -392,6 +392,32 @@ Public Class IncomingGoodsTests
         D.Adjust_POI()
         Assert.Equal(New Decimal() {18D, 12D, 0D}, {First, Later, Last}.Select(Function(x) New t_DS_Item_Income_POI(x).f_Link_Qty).ToArray)
         Assert.Equal(30D, New t_DS_Item_Income_POI(Last).f_DII_Qty)
+    End Sub
+
+    ''' <summary>
+    ''' 建议仓库位置: a package scanned onto a run (frmToWarehouse), and the run opened again, show the places of the 主帐
+    ''' that already hold its item.
+    ''' </summary>
+    <Fact>
+    Public Sub E4_a_package_on_a_run_is_offered_the_places_that_hold_its_item()
+        Dim U = NewUnit(Bu:=CInt(LogisticsTests.NewSession().ID))
+        ' A second version: the places are found by the item, whose ID is not this version's. The place is numbered after the
+        ' item, so that no other unit's place reads the same.
+        U.IV = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {U.Item, "B"}, "IV_ID"))
+        DC.Update("Item_Storage", "Ist_No", New Object() {"P" & U.Item}, "Ist_ID", U.A.IDValue)
+        Stocked(U, 10D)
+        Dim D = NewDelivery(U, 0, 5D)
+        Inc.op_Commit_To_Change_Next_ToDo(New List(Of Long) From {D.DII}, St.待入库)
+        Using F As New Logistics.frmToWarehouse
+            Ctl(F, "txtBox").Text = Pkg(D.Pk(0)).f_Code
+            Raise(F, "txtBox_KeyPress", New Windows.Forms.KeyPressEventArgs(ChrW(13)))
+            Dim G As DataTable = Ctl(F, "fgBOX").DataSource
+            Assert.Equal("P" & U.Item & " A区.1层 10.0000", CStr(G.Rows.Cast(Of DataRow).Single()("建议仓库位置")))
+            Raise(F, "btnFinishLoad_Click")
+            Using R As New Logistics.frmToWarehouse(CType(Member(F, "Send"), t_DS_Item_Income_Send))
+                Assert.Equal("P" & U.Item & " A区.1层 10.0000", CStr(CType(Ctl(R, "fgBOX").DataSource, DataTable).Rows(0)("建议仓库位置")))
+            End Using
+        End Using
     End Sub
 #End Region
 
@@ -679,5 +705,70 @@ Public Class IncomingGoodsTests
             Assert.Equal(U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_LotID, CLng(Lots.Rows.Cast(Of DataRow).Single()("LotID")))
             Assert.Equal(30D, CDec(Lots.Rows(0)("库存")))
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' A unit the stock window (frmRealIssuanceV2) opens on, as ERP_RALDATEC.theBu: a unit of a company, its parts book with
+    ''' a stock table, and its older storage-area stock (Storage_Part_Definition) in a table of its own as the run's data lays it.
+    ''' </summary>
+    Private Shared Function StockWindowUnit() As Unit
+        Dim B As Bu = LogisticsTests.NewSession()
+        Dim U = NewUnit(Bu:=CInt(B.ID))
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Inv_Table().Replace("#InvName", "Inv_" & U.Ledger))
+        DC.Update("Bu_Ac", "Inv_Table", New Object() {"Inv_" & U.Ledger}, "Ac_Table", U.Ledger)
+        Dim T As String = "Account_Storage_Part_Inv_" & U.Bu
+        DC.ExecuteNonQuery("Create Table [" & T & "] ([ASI_ID] bigint IDENTITY(1,1) NOT NULL PRIMARY KEY, [IST_ID] int NULL, [Item_ID] int NULL, " &
+                           "[IV_ID] int NULL, [LotID] bigint NULL, [Qty] decimal(19,4) NULL)")
+        DC.Insert("Account_Storage_Part_Definition", "Bu_ID,Table_Storage_Inv,Table_Storage_Account", New Object() {U.Bu, T, "Account_Storage_Part_IO"}, "")
+        ERP_RALDATEC.theBu = BuOf(U, B.Company)
+        Return U
+    End Function
+
+    ''' <summary>
+    ''' 检索库存数据有误 (frmRealIssuanceV2) lists the versions whose box, place and older storage-area stock disagree, and
+    ''' not one whose three agree.
+    ''' </summary>
+    <Fact>
+    Public Sub G1_the_stock_check_lists_a_version_whose_boxes_lie_elsewhere_than_its_stock()
+        Dim U = StockWindowUnit()
+        Dim Old As String = ERP_RALDATEC.theBu.Storage_Part_Definition.f_Table_Storage_Inv
+        Dim Good = Stocked(U, 10D)
+        U.IV = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {U.Item, "B"}, "IV_ID"))
+        Dim Moved = Stocked(U, 5D)
+        For Each D In {Good, Moved}
+            Dim P = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0)))
+            DC.Insert(Old, "IST_ID,Item_ID,IV_ID,LotID,Qty", New Object() {P.f_Ist_ID, P.f_Item_ID, P.f_IV_ID, P.f_LotID, P.f_Left_Qty}, "ASI_ID")
+        Next
+        ' The second version's package recorded in place B, as 设置托盘新位置 moves it: its stock stays in A.
+        DC.Update("Bu_Part_Box_Basic", "Ist_ID", New Object() {U.B.IDValue}, "SMLI_ID", Moved.Pk(0))
+        Using F As New Logistics.frmRealIssuanceV2
+            Raise(F, "rbErrItem_Click")
+            Dim Found = DC.Column_To_ListOfLong(CType(Ctl(F, "fgInv"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource, "IV_ID")
+            Assert.Contains(CLng(U.IV), Found)
+            Assert.DoesNotContain(CLng(Pkg(Good.Pk(0)).f_IV_ID), Found)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' 输入批次明细数量 (frmRealIssuanceV2, HR 249): the figure entered for a lot row becomes the place's stock of that lot.
+    ''' </summary>
+    <Fact>
+    Public Sub G1_a_lot_rows_stock_is_set_to_the_figure_entered()
+        Dim U = StockWindowUnit()
+        Dim D = Stocked(U, 10D, 20D)
+        Dim Lot As Long = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_LotID
+        ERP_RALDATEC.theRole.HR_ID = 249
+        Using F As New Logistics.frmRealIssuanceV2
+            ' The version as 检索库存数据有误 lists it (the older storage-area stock lacks it), then its lot row.
+            Raise(F, "rbErrItem_Click")
+            Assert.True(C1_Common.CCommon.cfg_Locate_Row(Ctl(F, "fgInv"), "IV_ID", U.IV))
+            Assert.True(C1_Common.CCommon.cfg_Locate_Row(Ctl(F, "fgInvLot"), "LotID", Lot))
+            Answering(Windows.Forms.DialogResult.OK, Sub() Raise(F, "RibbonButton4_Click"),
+                      Sub(W)
+                          W.Controls.OfType(Of Windows.Forms.TextBox).Single().Text = "25"
+                          W.AcceptButton.PerformClick()
+                      End Sub)
+        End Using
+        Assert.Equal(25D, Stock(U, U.A.IDValue, U.A1.IDValue, Lot))
     End Sub
 End Class
