@@ -147,6 +147,32 @@ Public Class SaleOfficeOutTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' 简单组装 as the user runs it: the facility and the assembled product picked, the quantity typed,
+    ''' 计算构成物料, the lot number filled in and the sheet confirmed. Returns that lot number.
+    ''' </summary>
+    Private Shared Function Assemble(ByVal Main As SaleOffice.frmSO, ByVal S As Site, ByVal Qty As String) As String
+        Dim LotNo As String = Nothing
+        Using U As New Dialogs
+            U.On(Of SaleOffice.frmSOSheet_ProductCombine)(
+                Sub(F)
+                    Find(Of Button)(F, "btnEntity").PerformClick()
+                    Find(Of Button)(F, "btnSelectCombined").PerformClick()
+                    Find(Of TextBox)(F, "txtQty").Text = Qty
+                    Find(Of Button)(F, "btnCalItems").PerformClick()
+                    Find(Of Button)(F, "btnFillLotno").PerformClick()
+                    LotNo = Find(Of TextBox)(F, "txtLotNo").Text
+                    Find(Of TextBox)(F, "txtRecord").Text = "ZZ" & S.T
+                    Find(Of Button)(F, "btnOK").PerformClick()
+                End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                      .On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+            Press(Main, "rb_Assemble")
+            Assert.Empty(U.Errors)
+            Assert.Empty(U.Messages)
+        End Using
+        Return LotNo
+    End Function
+
 #End Region
 
     ''' <summary>
@@ -412,26 +438,10 @@ Public Class SaleOfficeOutTests
         DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")
         Dim L1 As Long = NewLot(S, C_PS, "C1", #3/1/2026#, 101, 4D)
         Dim L2 As Long = NewLot(S, C_PS, "C2", #3/2/2026#, 101, 10D)
-        Dim LotNo As String = Nothing
+        Dim LotNo As String
 
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Using U As New Dialogs
-                U.On(Of SaleOffice.frmSOSheet_ProductCombine)(
-                    Sub(F)
-                        Find(Of Button)(F, "btnEntity").PerformClick()
-                        Find(Of Button)(F, "btnSelectCombined").PerformClick()
-                        Find(Of TextBox)(F, "txtQty").Text = "3"
-                        Find(Of Button)(F, "btnCalItems").PerformClick()
-                        Find(Of Button)(F, "btnFillLotno").PerformClick()
-                        LotNo = Find(Of TextBox)(F, "txtLotNo").Text
-                        Find(Of TextBox)(F, "txtRecord").Text = "ZZ" & S.T
-                        Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
-                Press(Main, "rb_Assemble")
-                Assert.Empty(U.Errors)
-                Assert.Empty(U.Messages)
-            End Using
+            LotNo = Assemble(Main, S, "3")
             Main.Close()
         End Using
 
@@ -535,6 +545,93 @@ Public Class SaleOfficeOutTests
             Assert.Equal("INI" & S.T, CStr(fgAc(fgAc.Rows.Fixed, "单据号")))
             Main.Close()
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' 分拆: the warehouse's BOM says a set takes 2 of a part; the user picks the facility, the set and
+    ''' its lot, types 2, 计算分解物料 and confirms. The set sheet (840) takes 2 out of the set's lot,
+    ''' the parts sheet (841) brings 4 in on a new lot of the facility.
+    ''' </summary>
+    <Fact>
+    Public Sub Disassembly_takes_the_set_out_and_brings_its_parts_in()
+        Dim S As Site = NewSite()
+        Dim C_PS As Integer
+        NewProduct(S, "电机", C_PS)
+        DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")
+        Dim K As Long = NewLot(S, S.PS_ID, "Z", #3/1/2026#, 101, 3D)
+
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet_ProductDesembly)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnSelectCombined").PerformClick()
+                        Find(Of ComboBox)(F, "cboLot").SelectedValue = K
+                        Find(Of TextBox)(F, "txtQty").Text = "2"
+                        Find(Of Button)(F, "btnCalItems").PerformClick()
+                        Find(Of TextBox)(F, "txtRecord").Text = "FC" & S.T
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+                Press(Main, "rb_Deassemble")
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Dim Out As DataRow = Ledger(S, 840).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(K, CLng(Out("LotID")))
+        Assert.Equal(2D, CDec(Out("Ac_Quantity")))
+        Assert.Equal(-1, CInt(Out("Ac_IO")))
+        Dim [In] As DataRow = Ledger(S, 841).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(C_PS, CInt([In]("PS_ID")))
+        Assert.Equal(4D, CDec([In]("Ac_Quantity")))
+        Assert.Equal(1, CInt([In]("Ac_IO")))
+        Assert.Equal(S.CF_ID, CInt(DC.GetRow("Select Des_ID From " & S.B.Lot_Table & " Where LotID=" & CLng([In]("LotID")), Nothing)(0)))
+    End Sub
+
+    ''' <summary>
+    ''' 修改单据 on an assembly: the journal's row of 3 sets made of 6 parts opens the assembly form with
+    ''' the set and its quantity; 2 sets of 4 parts typed in are saved on both sheets.
+    ''' </summary>
+    <Fact>
+    Public Sub Modifying_an_assembly_shows_its_set_and_saves_a_new_quantity()
+        Dim S As Site = NewSite()
+        Dim C_PS As Integer
+        NewProduct(S, "电机", C_PS)
+        DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")
+        Dim L As Long = NewLot(S, C_PS, "C", #3/1/2026#, 101, 10D)
+        Dim Shown As String = Nothing, Qty As String = Nothing
+
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Assemble(Main, S, "3")
+            Dim fgAc As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgAc")
+            fgAc.Select(fgAc.Rows.Fixed, fgAc.Cols("单据号").Index)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet_ProductCombine)(
+                    Sub(F)
+                        Shown = Find(Of TextBox)(F, "txtNewProduct").Text
+                        Qty = Find(Of TextBox)(F, "txtQty").Text
+                        Dim fg = Grid(F)
+                        fg(fg.Rows.Fixed, "数量") = 4D
+                        Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
+                        Find(Of TextBox)(F, "txtQty").Text = "2"
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub)
+                Press(Main, "rb_Modify_Sheet")
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Assert.Equal(New t_Ps_Version(S.PS_ID).Show_Name, Shown)
+        Assert.Equal(3D, CDec(Qty))
+        Dim Out As DataRow = Ledger(S, 807).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(L, CLng(Out("LotID")))
+        Assert.Equal(4D, CDec(Out("Ac_Quantity")))
+        Assert.Equal(2D, CDec(Ledger(S, 808).Rows.Cast(Of DataRow).Single()("Ac_Quantity")))
     End Sub
 
 End Class

@@ -65,7 +65,9 @@ Public Class Ac_Title
     ''' Ac_Title_IDs of the titles a sale-office sheet (Account_Sheet_&lt;Bu_ID&gt;.Title) is written
     ''' under. _811_客户退货入 and _830_领用入 carry their numbers in their names; the members that
     ''' Title_No also has keep its numbers, since the sheet code compares the same title with both
-    ''' enums (Ac_Title.ID against Title_No, Ac_Title.ID_SO against this one).
+    ''' enums (Ac_Title.ID against Title_No, Ac_Title.ID_SO against this one). 销售产品出库 and 分解零件入库
+    ''' are the out and in titles of 分拆 (840, 841), and 产成品入库 the title of the assembly's sheet
+    ''' its form works on, the parts out (807).
     ''' </summary>
     Public Enum Title_No_SaleOffice
         _811_客户退货入 = 811
@@ -110,10 +112,10 @@ Public Class Ac_Title
         计提折扣发票 = 1048
         红冲计提发票 = 1049
         红冲计提折扣发票 = 1050
-        销售产品出库 = 1051
+        销售产品出库 = 840
         销售领用单 = 1052
-        产成品入库 = 1053
-        分解零件入库 = 1054
+        产成品入库 = 807
+        分解零件入库 = 841
         代加工收货 = 1055
         代加工退货 = 1056
         代工入库 = 1057
