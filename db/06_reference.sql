@@ -46,7 +46,7 @@ GO
 SET IDENTITY_INSERT Ac_Title OFF;
 GO
 
--- Lot statuses the journals and the stock list name (good, held, customer stock, zero-kilometre and warranty
+-- Lot statuses the journals and the stock list name (good, held, customer and spare stock, zero-kilometre and warranty
 -- returns). Outside=1 marks those an outside warehouse keeps: the 状态 list of 初始化库存/其它入库/零公里退件
 -- (frmSOSheet.Setup_Sheet_For_Insert) offers only these, with 正常使用 as the default, the stock lists of 810/830
 -- read 101 and 102 lots, and the sale reports count the outside stock by them.
@@ -59,13 +59,13 @@ SET IDENTITY_INSERT LotStatus OFF;
 GO
 
 -- The other statuses LotStatus names. Outside=1 for those the sale-office sheets take stock from (810/811/812/830 and
--- the external take-out, 120 成品备货 the spare stock 备品出库 takes by default, 122 the outside book's good stock), so
--- 初始化库存/其它入库 can put stock in under them; the rest are statuses of the parts books.
+-- the external take-out, 122 the outside book's good stock), so 初始化库存/其它入库 can put stock in under them; the
+-- rest are statuses of the parts books.
 SET IDENTITY_INSERT LotStatus ON;
 GO
 INSERT INTO LotStatus (LotStatus_ID, LotStatus, Outside) VALUES
  (109, N'新进暂收', 1), (110, N'良品入库放行', 1), (111, N'暂停使用', 0), (112, N'待返修', 0), (113, N'待报废', 0), (114, N'待退货', 0),
- (116, N'整车正品', 1), (117, N'整车残次', 1), (118, N'NG沙拉', 1), (119, N'备品备件', 0), (120, N'成品备货', 1), (121, N'含税抄本', 0),
+ (116, N'整车正品', 1), (117, N'整车残次', 1), (118, N'NG沙拉', 1), (119, N'备品备件', 0), (121, N'含税抄本', 0),
  (122, N'在外仓库存', 1);
 GO
 SET IDENTITY_INSERT LotStatus OFF;

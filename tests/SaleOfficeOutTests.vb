@@ -227,7 +227,7 @@ Public Class SaleOfficeOutTests
     Public Sub J06_spare_part_issue_takes_from_the_spare_part_lots()
         Dim S As Site = NewSite()
         NewLot(S, S.PS_ID, "G", #3/1/2026#, 101, 50D)
-        Dim Bak As Long = NewLot(S, S.PS_ID, "K", #3/2/2026#, 120, 8D)
+        Dim Bak As Long = NewLot(S, S.PS_ID, "K", #3/2/2026#, 106, 8D)
 
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Using U As New Dialogs
@@ -253,7 +253,7 @@ Public Class SaleOfficeOutTests
         Assert.Equal(1, R.Rows.Count)
         Assert.Equal(Bak, CLng(R.Rows(0)("LotID")))
         Assert.Equal(5D, CDec(R.Rows(0)("Ac_Quantity")))
-        Assert.Equal(120, CInt(R.Rows(0)("Status_ID")))
+        Assert.Equal(106, CInt(R.Rows(0)("Status_ID")))
     End Sub
 
     ''' <summary>
@@ -472,11 +472,11 @@ Public Class SaleOfficeOutTests
         Dim S As Site = NewSite()
         Dim L1 As Long = NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
         Dim L2 As Long = NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
-        Dim K As Long = NewLot(S, S.PS_ID, "K", #2/1/2026#, 120, 50D)
+        Dim K As Long = NewLot(S, S.PS_ID, "K", #2/1/2026#, 106, 50D)
         Dim D As Date = #3/10/2026#
         ' The lots came in as opening stock, which the tab's opening balance reads from the ledger.
         Dim PS As New t_Ps_Version(S.PS_ID)
-        For Each Lot As Object() In New Object()() {New Object() {L1, 10D, 101}, New Object() {L2, 20D, 101}, New Object() {K, 50D, 120}}
+        For Each Lot As Object() In New Object()() {New Object() {L1, 10D, 101}, New Object() {L2, 20D, 101}, New Object() {K, 50D, 106}}
             DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,LotID,Ac_RecordNo,Ac_Quantity,Item_ID,IV_ID,Product_ID,PS_ID,Status_ID,Ac_Left",
                       New Object() {#3/3/2026#, 1, 800, S.CF_ID, Lot(0), "INI" & S.T, Lot(1), PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, Lot(2), Lot(1)}, "Ac_ID")
         Next
@@ -632,6 +632,53 @@ Public Class SaleOfficeOutTests
         Assert.Equal(L, CLng(Out("LotID")))
         Assert.Equal(4D, CDec(Out("Ac_Quantity")))
         Assert.Equal(2D, CDec(Ledger(S, 808).Rows.Cast(Of DataRow).Single()("Ac_Quantity")))
+    End Sub
+
+    ''' <summary>
+    ''' Spare stock (成品备货): 11 received as spare stock are listed under 备品库存 on the 库存 tab, and on
+    ''' the fast take-out tab 3 typed into a day's 备品出库 (811) are taken from that lot.
+    ''' </summary>
+    <Fact>
+    Public Sub Spare_stock_is_listed_as_such_and_the_fast_take_out_of_811_takes_it()
+        Dim S As Site = NewSite()
+        Dim K As Long = NewLot(S, S.PS_ID, "K", #3/3/2026#, LotStatus.成品备货, 11D)
+        Dim PS As New t_Ps_Version(S.PS_ID)
+        DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,LotID,Ac_RecordNo,Ac_Quantity,Item_ID,IV_ID,Product_ID,PS_ID,Status_ID,Ac_Left",
+                  New Object() {#3/3/2026#, 1, 809, S.CF_ID, K, "IN" & S.T, 11D, PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, CInt(LotStatus.成品备货), 11D}, "Ac_ID")
+        Dim D As Date = #3/10/2026#
+
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                Dim Tabs As TabControl = Member(Of TabControl)(Main, "cdtSO")
+                Tabs.SelectedTab = Member(Of TabPage)(Main, "tpInv")
+                Application.DoEvents()
+                Find(Of Button)(Main, "btnInv_Filter").PerformClick()
+                Dim fgInv As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgInv")
+                Assert.Equal(11D, CDec(fgInv(fgInv.Rows.Fixed, "备品库存")))
+
+                Tabs.SelectedTab = Member(Of TabPage)(Main, "tpFastOut")
+                Application.DoEvents()
+                Find(Of ComboBox)(Main, "cboOutCF").SelectedValue = S.CF_ID
+                Find(Of ComboBox)(Main, "cboOutTitle").SelectedValue = 811
+                Find(Of DateTimePicker)(Main, "dtpOutSD").Value = D
+                Find(Of DateTimePicker)(Main, "dtpOutED").Value = D.AddDays(1)
+                Find(Of Button)(Main, "btnQueryOut").PerformClick()
+                Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgFastOut")
+                Dim R As Integer = Enumerable.Range(fg.Rows.Fixed, fg.Rows.Count - fg.Rows.Fixed).Single(Function(x) CInt(fg(x, "Product_ID")) = S.Product_ID)
+                Dim C As Integer = fg.Cols("出库" & D.ToShortDateString).Index
+                Run(Main, "fgFastOut_StartEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
+                fg(R, C) = 3
+                Run(Main, "fgFastOut_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Dim Out As DataRow = Ledger(S, 811).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(K, CLng(Out("LotID")))
+        Assert.Equal(3D, CDec(Out("Ac_Quantity")))
+        Assert.Equal(106, CInt(Out("Status_ID")))
     End Sub
 
 End Class

@@ -6,7 +6,8 @@
 ''' (an external warehouse book shows Status_ID 101 or 106 as good), 107 and 108 are the two kinds of
 ''' returns the member names carry. The fast take-out reads the stock of 802 and 811 under 101 and
 ''' 106 (frmSO.Sub_FastOut_Ex), so the members its other two forms name for them (良品在库/不良在库,
-''' OutSource_In/Machining_In) are those. Statuses no literal shows get numbers of their own from 109 up.
+''' OutSource_In/Machining_In) are those; 106 is the spare stock too (成品备货), which 备品出库 811 takes
+''' and the 库存 tab lists as 备品库存. Statuses no literal shows get numbers of their own from 109 up.
 ''' </summary>
 Public Enum LotStatus
     正常使用 = 101
@@ -34,7 +35,7 @@ Public Enum LotStatus
     整车残次 = 117
     NG沙拉 = 118
     备品备件 = 119
-    成品备货 = 120
+    成品备货 = 106
     含税抄本 = 121
     在外仓库存 = 122
     Machining_In = 106
