@@ -147,6 +147,32 @@ Public Class SaleOfficeOutTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' 简单组装 as the user runs it: the facility and the assembled product picked, the quantity typed,
+    ''' 计算构成物料, the lot number filled in and the sheet confirmed. Returns that lot number.
+    ''' </summary>
+    Private Shared Function Assemble(ByVal Main As SaleOffice.frmSO, ByVal S As Site, ByVal Qty As String) As String
+        Dim LotNo As String = Nothing
+        Using U As New Dialogs
+            U.On(Of SaleOffice.frmSOSheet_ProductCombine)(
+                Sub(F)
+                    Find(Of Button)(F, "btnEntity").PerformClick()
+                    Find(Of Button)(F, "btnSelectCombined").PerformClick()
+                    Find(Of TextBox)(F, "txtQty").Text = Qty
+                    Find(Of Button)(F, "btnCalItems").PerformClick()
+                    Find(Of Button)(F, "btnFillLotno").PerformClick()
+                    LotNo = Find(Of TextBox)(F, "txtLotNo").Text
+                    Find(Of TextBox)(F, "txtRecord").Text = "ZZ" & S.T
+                    Find(Of Button)(F, "btnOK").PerformClick()
+                End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                      .On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+            Press(Main, "rb_Assemble")
+            Assert.Empty(U.Errors)
+            Assert.Empty(U.Messages)
+        End Using
+        Return LotNo
+    End Function
+
 #End Region
 
     ''' <summary>
@@ -201,7 +227,7 @@ Public Class SaleOfficeOutTests
     Public Sub J06_spare_part_issue_takes_from_the_spare_part_lots()
         Dim S As Site = NewSite()
         NewLot(S, S.PS_ID, "G", #3/1/2026#, 101, 50D)
-        Dim Bak As Long = NewLot(S, S.PS_ID, "K", #3/2/2026#, 120, 8D)
+        Dim Bak As Long = NewLot(S, S.PS_ID, "K", #3/2/2026#, 106, 8D)
 
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Using U As New Dialogs
@@ -227,7 +253,7 @@ Public Class SaleOfficeOutTests
         Assert.Equal(1, R.Rows.Count)
         Assert.Equal(Bak, CLng(R.Rows(0)("LotID")))
         Assert.Equal(5D, CDec(R.Rows(0)("Ac_Quantity")))
-        Assert.Equal(120, CInt(R.Rows(0)("Status_ID")))
+        Assert.Equal(106, CInt(R.Rows(0)("Status_ID")))
     End Sub
 
     ''' <summary>
@@ -412,26 +438,10 @@ Public Class SaleOfficeOutTests
         DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")
         Dim L1 As Long = NewLot(S, C_PS, "C1", #3/1/2026#, 101, 4D)
         Dim L2 As Long = NewLot(S, C_PS, "C2", #3/2/2026#, 101, 10D)
-        Dim LotNo As String = Nothing
+        Dim LotNo As String
 
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
-            Using U As New Dialogs
-                U.On(Of SaleOffice.frmSOSheet_ProductCombine)(
-                    Sub(F)
-                        Find(Of Button)(F, "btnEntity").PerformClick()
-                        Find(Of Button)(F, "btnSelectCombined").PerformClick()
-                        Find(Of TextBox)(F, "txtQty").Text = "3"
-                        Find(Of Button)(F, "btnCalItems").PerformClick()
-                        Find(Of Button)(F, "btnFillLotno").PerformClick()
-                        LotNo = Find(Of TextBox)(F, "txtLotNo").Text
-                        Find(Of TextBox)(F, "txtRecord").Text = "ZZ" & S.T
-                        Find(Of Button)(F, "btnOK").PerformClick()
-                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
-                          .On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
-                Press(Main, "rb_Assemble")
-                Assert.Empty(U.Errors)
-                Assert.Empty(U.Messages)
-            End Using
+            LotNo = Assemble(Main, S, "3")
             Main.Close()
         End Using
 
@@ -462,11 +472,11 @@ Public Class SaleOfficeOutTests
         Dim S As Site = NewSite()
         Dim L1 As Long = NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
         Dim L2 As Long = NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
-        Dim K As Long = NewLot(S, S.PS_ID, "K", #2/1/2026#, 120, 50D)
+        Dim K As Long = NewLot(S, S.PS_ID, "K", #2/1/2026#, 106, 50D)
         Dim D As Date = #3/10/2026#
         ' The lots came in as opening stock, which the tab's opening balance reads from the ledger.
         Dim PS As New t_Ps_Version(S.PS_ID)
-        For Each Lot As Object() In New Object()() {New Object() {L1, 10D, 101}, New Object() {L2, 20D, 101}, New Object() {K, 50D, 120}}
+        For Each Lot As Object() In New Object()() {New Object() {L1, 10D, 101}, New Object() {L2, 20D, 101}, New Object() {K, 50D, 106}}
             DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,LotID,Ac_RecordNo,Ac_Quantity,Item_ID,IV_ID,Product_ID,PS_ID,Status_ID,Ac_Left",
                       New Object() {#3/3/2026#, 1, 800, S.CF_ID, Lot(0), "INI" & S.T, Lot(1), PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, Lot(2), Lot(1)}, "Ac_ID")
         Next
@@ -535,6 +545,140 @@ Public Class SaleOfficeOutTests
             Assert.Equal("INI" & S.T, CStr(fgAc(fgAc.Rows.Fixed, "单据号")))
             Main.Close()
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' 分拆: the warehouse's BOM says a set takes 2 of a part; the user picks the facility, the set and
+    ''' its lot, types 2, 计算分解物料 and confirms. The set sheet (840) takes 2 out of the set's lot,
+    ''' the parts sheet (841) brings 4 in on a new lot of the facility.
+    ''' </summary>
+    <Fact>
+    Public Sub Disassembly_takes_the_set_out_and_brings_its_parts_in()
+        Dim S As Site = NewSite()
+        Dim C_PS As Integer
+        NewProduct(S, "电机", C_PS)
+        DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")
+        Dim K As Long = NewLot(S, S.PS_ID, "Z", #3/1/2026#, 101, 3D)
+
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet_ProductDesembly)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnSelectCombined").PerformClick()
+                        Find(Of ComboBox)(F, "cboLot").SelectedValue = K
+                        Find(Of TextBox)(F, "txtQty").Text = "2"
+                        Find(Of Button)(F, "btnCalItems").PerformClick()
+                        Find(Of TextBox)(F, "txtRecord").Text = "FC" & S.T
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+                Press(Main, "rb_Deassemble")
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Dim Out As DataRow = Ledger(S, 840).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(K, CLng(Out("LotID")))
+        Assert.Equal(2D, CDec(Out("Ac_Quantity")))
+        Assert.Equal(-1, CInt(Out("Ac_IO")))
+        Dim [In] As DataRow = Ledger(S, 841).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(C_PS, CInt([In]("PS_ID")))
+        Assert.Equal(4D, CDec([In]("Ac_Quantity")))
+        Assert.Equal(1, CInt([In]("Ac_IO")))
+        Assert.Equal(S.CF_ID, CInt(DC.GetRow("Select Des_ID From " & S.B.Lot_Table & " Where LotID=" & CLng([In]("LotID")), Nothing)(0)))
+    End Sub
+
+    ''' <summary>
+    ''' 修改单据 on an assembly: the journal's row of 3 sets made of 6 parts opens the assembly form with
+    ''' the set and its quantity; 2 sets of 4 parts typed in are saved on both sheets.
+    ''' </summary>
+    <Fact>
+    Public Sub Modifying_an_assembly_shows_its_set_and_saves_a_new_quantity()
+        Dim S As Site = NewSite()
+        Dim C_PS As Integer
+        NewProduct(S, "电机", C_PS)
+        DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")
+        Dim L As Long = NewLot(S, C_PS, "C", #3/1/2026#, 101, 10D)
+        Dim Shown As String = Nothing, Qty As String = Nothing
+
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Assemble(Main, S, "3")
+            Dim fgAc As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgAc")
+            fgAc.Select(fgAc.Rows.Fixed, fgAc.Cols("单据号").Index)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet_ProductCombine)(
+                    Sub(F)
+                        Shown = Find(Of TextBox)(F, "txtNewProduct").Text
+                        Qty = Find(Of TextBox)(F, "txtQty").Text
+                        Dim fg = Grid(F)
+                        fg(fg.Rows.Fixed, "数量") = 4D
+                        Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
+                        Find(Of TextBox)(F, "txtQty").Text = "2"
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub)
+                Press(Main, "rb_Modify_Sheet")
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Assert.Equal(New t_Ps_Version(S.PS_ID).Show_Name, Shown)
+        Assert.Equal(3D, CDec(Qty))
+        Dim Out As DataRow = Ledger(S, 807).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(L, CLng(Out("LotID")))
+        Assert.Equal(4D, CDec(Out("Ac_Quantity")))
+        Assert.Equal(2D, CDec(Ledger(S, 808).Rows.Cast(Of DataRow).Single()("Ac_Quantity")))
+    End Sub
+
+    ''' <summary>
+    ''' Spare stock (成品备货): 11 received as spare stock are listed under 备品库存 on the 库存 tab, and on
+    ''' the fast take-out tab 3 typed into a day's 备品出库 (811) are taken from that lot.
+    ''' </summary>
+    <Fact>
+    Public Sub Spare_stock_is_listed_as_such_and_the_fast_take_out_of_811_takes_it()
+        Dim S As Site = NewSite()
+        Dim K As Long = NewLot(S, S.PS_ID, "K", #3/3/2026#, LotStatus.成品备货, 11D)
+        Dim PS As New t_Ps_Version(S.PS_ID)
+        DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,LotID,Ac_RecordNo,Ac_Quantity,Item_ID,IV_ID,Product_ID,PS_ID,Status_ID,Ac_Left",
+                  New Object() {#3/3/2026#, 1, 809, S.CF_ID, K, "IN" & S.T, 11D, PS.Product.f_Item_ID, PS.f_IV_ID, S.Product_ID, S.PS_ID, CInt(LotStatus.成品备货), 11D}, "Ac_ID")
+        Dim D As Date = #3/10/2026#
+
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                Dim Tabs As TabControl = Member(Of TabControl)(Main, "cdtSO")
+                Tabs.SelectedTab = Member(Of TabPage)(Main, "tpInv")
+                Application.DoEvents()
+                Find(Of Button)(Main, "btnInv_Filter").PerformClick()
+                Dim fgInv As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgInv")
+                Assert.Equal(11D, CDec(fgInv(fgInv.Rows.Fixed, "备品库存")))
+
+                Tabs.SelectedTab = Member(Of TabPage)(Main, "tpFastOut")
+                Application.DoEvents()
+                Find(Of ComboBox)(Main, "cboOutCF").SelectedValue = S.CF_ID
+                Find(Of ComboBox)(Main, "cboOutTitle").SelectedValue = 811
+                Find(Of DateTimePicker)(Main, "dtpOutSD").Value = D
+                Find(Of DateTimePicker)(Main, "dtpOutED").Value = D.AddDays(1)
+                Find(Of Button)(Main, "btnQueryOut").PerformClick()
+                Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgFastOut")
+                Dim R As Integer = Enumerable.Range(fg.Rows.Fixed, fg.Rows.Count - fg.Rows.Fixed).Single(Function(x) CInt(fg(x, "Product_ID")) = S.Product_ID)
+                Dim C As Integer = fg.Cols("出库" & D.ToShortDateString).Index
+                Run(Main, "fgFastOut_StartEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
+                fg(R, C) = 3
+                Run(Main, "fgFastOut_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(R, C))
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+
+        Dim Out As DataRow = Ledger(S, 811).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(K, CLng(Out("LotID")))
+        Assert.Equal(3D, CDec(Out("Ac_Quantity")))
+        Assert.Equal(106, CInt(Out("Status_ID")))
     End Sub
 
 End Class
