@@ -46,8 +46,8 @@ Partial Public Class SaleReport_Union_CF
             Next
         Next
         If Result.Count = 0 Then Return Result
-        Return DC.Column_To_ListOfLong(DC.GetTable("Select CF_ID From Customer_Facility Where CF_ID In " & _
-                                                   DC.SQL_Get_List_For_In(Result) & " Order By Customer_ID,CF_ID ", True), "CF_ID")
+        Return DC.Column_To_ListOfLong(frmSOSheet.Query_P("Select CF_ID From Customer_Facility Where CF_ID In (" & _
+                                                          String.Join(",", Result.Select(Function(x, i) "@p" & i)) & ") Order By Customer_ID,CF_ID ", Result.Cast(Of Object).ToArray), "CF_ID")
     End Function
 
     ''' <summary>
