@@ -328,7 +328,7 @@ Public Class ErpCoreTests
         Row(#2/3/2026#, 1, 809, PS, 4D, 101)      ' other receipt
         Row(#2/5/2026#, -1, 802, PS, 30D, 101)    ' taken by the customer
         Row(#2/6/2026#, -1, 811, PS, 2D, 101)     ' spare parts
-        Row(#2/7/2026#, -1, 817, PS, 1D, 102)     ' sent back under warranty
+        Row(#2/7/2026#, 1, 817, PS, 1D, 102)      ' a warranty return, held as not good
         Row(#3/2/2026#, 1, 805, PS, 100D, 101)    ' next month
         Row(#4/2/2026#, 1, 805, PS + 10, 9D, 101) ' a version with nothing before April
         Dim B As Bu = LoadGroup(C).GetBu(CLng(Bu_ID))
@@ -339,7 +339,7 @@ Public Class ErpCoreTests
         Assert.Equal(New Integer() {PS + 1, PS, PS + 2, PS + 3}, New String() {"Product_ID", "PS_ID", "Item_ID", "IV_ID"}.Select(Function(x) CInt(R(x))).ToArray)
         Dim Names() As String = {"上月库存", "上月不合格库存", "本月合格入库", "本月不合格入库", "其它入库", "配套出库", "备品出库", "卖售后",
                                  "退工程变更", "退零公里退货", "退三包索赔", "其它出库", "本月合格结余", "本月不合格结余"}
-        Assert.Equal(New Decimal() {50D, 5D, 20D, 0D, 4D, 30D, 2D, 0D, 0D, 0D, 1D, 0D, 42D, 4D}, Names.Select(Function(x) CDec(R(x))).ToArray)
+        Assert.Equal(New Decimal() {50D, 5D, 20D, 1D, 4D, 30D, 2D, 0D, 0D, 0D, 1D, 0D, 42D, 6D}, Names.Select(Function(x) CDec(R(x))).ToArray)
         ' The saved report takes the version's keys from the row (frmGenerateSOMR.btnSave_Click).
         Dim Item As New t_WMR_SO_Item
         Item.FillObject_ByDataRow(R)

@@ -761,13 +761,16 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' 生成外库月报 for March counts the 100 received from the factory as 本月合格入库 and saves the report;
+    ''' 生成外库月报 for March counts the 100 received from the factory as 本月合格入库, the 3 received as
+    ''' 客户零公里退件 (820) as 退零公里退货 and the 2 as 三包退货 (817) as 退三包索赔, and saves the report;
     ''' 加载外库月报 then shows it in the report grid with the version's 名称, 编码 and 客户图号.
     ''' </summary>
     <Fact>
     Public Sub Outside_warehouse_monthly_report_is_made_saved_and_loaded_from_the_ribbon()
         Dim S As MainSite = NewMainSite()
         Feb_And_March(S)
+        Entry(S, #3/5/2026#, 820, 1, 3D, 0)
+        Entry(S, #3/6/2026#, 817, 1, 2D, 0)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Open_Tab(Main, "tpReport")
             Dim Msgs As List(Of String) = Answering(System.Windows.Forms.DialogResult.Yes, Sub() Press(Main, "rbGenerateSOMR"),
@@ -775,7 +778,8 @@ Public Class SaleReportTests
                     Member(Of System.Windows.Forms.DateTimePicker)(F, "dtpMonth").Value = #3/15/2026#
                     Member(Of System.Windows.Forms.Button)(F, "btnGet").PerformClick()
                     Dim Dt As DataTable = CType(Member(Of System.Windows.Forms.DataGridView)(F, "dgvMR").DataSource, DataTable)
-                    Assert.Equal(100D, CDec(Dt.Select("PS_ID=" & S.PS_ID)(0)("本月合格入库")))
+                    Dim Row As DataRow = Dt.Select("PS_ID=" & S.PS_ID)(0)
+                    Assert.Equal(New Decimal() {100D, 3D, 2D}, New String() {"本月合格入库", "退零公里退货", "退三包索赔"}.Select(Function(x) CDec(Row(x))).ToArray)
                     Member(Of System.Windows.Forms.Button)(F, "btnSave").PerformClick()
                     F.Close()
                 End Sub)

@@ -1016,7 +1016,7 @@ Public Class Bu
     ''' 名称, 版本 and the quantities 上月库存 / 上月不合格库存 (good / other-status stock before the
     ''' month), 本月合格入库 (good stock received from the factory, titles 801 and 804), 本月不合格入库
     ''' (received under another status), 其它入库 (other good receipts), 配套出库 (802), 备品出库 (811), 卖售后 (810), 退工程变更
-    ''' (830), 退零公里退货 (820), 退三包索赔 (817), 其它出库 (other good issues), 本月合格结余 and
+    ''' (830), 退零公里退货 (820) and 退三包索赔 (817) received, 其它出库 (other good issues), 本月合格结余 and
     ''' 本月不合格结余 (stock at the month's end). Stock-taking rows (title 800) count as stock
     ''' brought in.
     ''' </summary>
@@ -1048,8 +1048,8 @@ Public Class Bu
             New String() {"备品出库", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=811", "L.Ac_Quantity"},
             New String() {"卖售后", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=810", "L.Ac_Quantity"},
             New String() {"退工程变更", "1=1" & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=830", "L.Ac_Quantity"},
-            New String() {"退零公里退货", "1=1" & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=820", "L.Ac_Quantity"},
-            New String() {"退三包索赔", "1=1" & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID=817", "L.Ac_Quantity"},
+            New String() {"退零公里退货", "1=1" & InM & " And L.Ac_IO=1 And L.Ac_Title_ID=820", "L.Ac_Quantity"},
+            New String() {"退三包索赔", "1=1" & InM & " And L.Ac_IO=1 And L.Ac_Title_ID=817", "L.Ac_Quantity"},
             New String() {"其它出库", Ok & InM & " And L.Ac_IO=-1 And L.Ac_Title_ID Not In (" & Named & ")", "L.Ac_Quantity"},
             New String() {"本月合格结余", Ok & " And L.Ac_Date<@p1", "L.Ac_IO*L.Ac_Quantity"},
             New String() {"本月不合格结余", "Not " & Ok & " And L.Ac_Date<@p1", "L.Ac_IO*L.Ac_Quantity"}}
