@@ -81,7 +81,7 @@ Public Class Op
     End Property
 
     ''' <summary>The transaction of this Op.</summary>
-    Friend ReadOnly Property Transaction As SqlTransaction
+    Public ReadOnly Property Transaction As SqlTransaction
         Get
             If mFinished Then Throw New InvalidOperationException("Operation """ & mOpName & """ is already finished.")
             Return mTransaction

@@ -148,22 +148,27 @@ Public Class SaleOfficeStockTests
         Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
     End Sub
 
-    Private Shared Sub PickShipment(ByVal F As SaleOffice.frmSOSheet, ByVal D As Long)
+    Private Shared Sub PickShipment(ByVal F As SaleOffice.frmSOSheet, ByVal D As Long, Optional ByVal SID As Long = 0)
         Using M As New Dialogs
             M.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
                                                       Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
                                                       G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("Delivery_ID").Value) = D).Cells("目的地")
+                                                      ' Only the sheet SID ticked, when given.
+                                                      For Each R As DataRow In If(SID = 0, New DataRow() {}, CType(Grid(P, "cfgSheet").DataSource, DataTable).Select())
+                                                          R("选择") = CLng(R("SID")) = SID
+                                                      Next
                                                       CType(Member(P, "btnOK"), Button).PerformClick()
                                                   End Sub)
             Find(Of Button)(F, "btnEntity").PerformClick()
         End Using
     End Sub
 
-    Private Shared Function Receive(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal D As Long, ByVal Edit As Action(Of SaleOffice.frmSOSheet)) As List(Of String)
+    Private Shared Function Receive(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal D As Long, ByVal Edit As Action(Of SaleOffice.frmSOSheet),
+                                    Optional ByVal SID As Long = 0) As List(Of String)
         Dim Msgs As List(Of String) = Nothing
         Using M As New Dialogs
             M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                               PickShipment(F, D)
+                                               PickShipment(F, D, SID)
                                                Edit(F)
                                                Find(Of TextBox)(F, "txtRecord").Text = "ARR" & S.T
                                                Msgs = PressOK(F)
@@ -1225,5 +1230,32 @@ Public Class SaleOfficeStockTests
             Assert.Empty(CType(CType(Member(SO, "dgvNullDelivery"), DataGridView).DataSource, DataTable).Rows)
         End Using
         Assert.True(IsDBNull(Ledger(S).Rows(0)("Delivery_ID")))
+    End Sub
+
+    ''' <summary>
+    ''' J17 接收工厂到货(按发货) of a shipment of two sheets (40 and 30 of one version), the first sheet received into
+    ''' the warehouse's book 二号帐, the second into its other book: with the second the shipment is 完全交付, what
+    ''' arrived in both books counted.
+    ''' </summary>
+    <Fact>
+    Public Sub J17_a_shipment_received_into_two_books_is_received_in_full()
+        Dim S As Site = NewSite()
+        Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
+        Dim SID As Long = CLng(DC.GetRow("Select SID From Account_Delivery_Sheet Where Delivery_ID=" & D)("SID"))
+        DC.ExecuteNonQuery("Update Account_Delivery_Sheet Set Delivery_ID=" & D & " Where Delivery_ID=" & NewShipment(S, #3/2/2026#, 30D))
+        Dim Ac2 As String = "Ac_SO2_" & S.T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac2))
+        Dim Book2 As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                      New Object() {S.B.ID, S.C, "二号帐" & S.T, CInt(Ac_Book_Type.在外仓库帐), Ac2, S.Book.Inv_Table, True, #1/1/2026#}, "Ac_Book_ID")
+        DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book2, S.Wa.ID}, "")
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            ' The main window opens on the last book, 二号帐.
+            Assert.Empty(Receive(SO, S, D, Sub(F) Return, SID))
+            Assert.False(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
+            CType(Member(SO, "cboAcBook"), C1.Win.C1Ribbon.RibbonComboBox).MenuItems.OfType(Of C1.Win.C1Ribbon.RibbonButton).First(Function(x) x.Text = "外库帐" & S.T).PerformClick()
+            Assert.Empty(Receive(SO, S, D, Sub(F) Return))
+        End Using
+        Assert.Equal(30D, CDec(Ledger(S).Rows(0)("Ac_Quantity")))
+        Assert.True(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
     End Sub
 End Class

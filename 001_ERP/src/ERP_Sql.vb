@@ -52,15 +52,23 @@ Friend Module ERP_Sql
     ''' The same inside the caller's transaction T (on its connection); without T as PRow above.
     ''' </summary>
     Public Function PRow(ByVal T As SqlTransaction, ByVal Sql As String, ByVal ParamArray Values() As Object) As DataRow
-        If T Is Nothing Then Return PRow(Sql, Values)
+        Dim dt As DataTable = PTable(T, Sql, Values)
+        If dt.Rows.Count = 0 Then Return Nothing
+        Return dt.Rows(0)
+    End Function
+
+    ''' <summary>
+    ''' The result set of Sql inside the caller's transaction T (on its connection); without T as PTable above.
+    ''' </summary>
+    Public Function PTable(ByVal T As SqlTransaction, ByVal Sql As String, ByVal ParamArray Values() As Object) As DataTable
+        If T Is Nothing Then Return PTable(Sql, Values)
         Using cmd As SqlCommand = NewCommand(T.Connection, Sql, Values)
             cmd.Transaction = T
             Dim dt As New DataTable
             Using da As New SqlDataAdapter(cmd)
                 da.Fill(dt)
             End Using
-            If dt.Rows.Count = 0 Then Return Nothing
-            Return dt.Rows(0)
+            Return dt
         End Using
     End Function
 

@@ -751,9 +751,9 @@ Public Class t_Account_Delivery
     ''' The ledger lines of a list of sheets: for each sending book the lines whose SID is one of
     ''' its sheets, read from the book's ledger table (Bu_Ac.Ac_Table), whose lines carry their lot
     ''' status (Status_ID). Select is the column list (the ledger is "Ac", the sheet "ADS"); Group,
-    ''' when not "", groups every book's part.
+    ''' when not "", groups every book's part. The values it names (@p0, ...) are added to Values.
     ''' </summary>
-    Private Shared Function Content_SQL(ByVal Sheets As List(Of t_Account_Delivery_Sheet), ByVal [Select] As String, ByVal Group As String) As String
+    Private Shared Function Content_SQL(ByVal Sheets As List(Of t_Account_Delivery_Sheet), ByVal [Select] As String, ByVal Group As String, ByVal Values As List(Of Object)) As String
         Dim ByBook As New SortedDictionary(Of Integer, List(Of Long))
         For Each S As t_Account_Delivery_Sheet In Sheets
             If Not ByBook.ContainsKey(S.f_Ac_Book_ID) Then ByBook.Add(S.f_Ac_Book_ID, New List(Of Long))
@@ -764,13 +764,15 @@ Public Class t_Account_Delivery
             Dim R As DataRow = PRow("Select Ac_Table From Bu_Ac Where Ac_Book_ID=@p0", Book_ID)
             If R Is Nothing OrElse IsDBNull(R("Ac_Table")) Then Continue For
             Dim Tb As String = "[" & Replace(CStr(R("Ac_Table")), "]", "]]") & "]"
+            Dim N As Integer = Values.Count
+            Values.Add(Book_ID) : Values.AddRange(ByBook(Book_ID).Cast(Of Object))
             Parts.Add("Select " & [Select] & " From Account_Delivery_Sheet As ADS " &
                       "Inner Join " & Tb & " As Ac On Ac.SID=ADS.SID " &
                       "Inner Join Bu_Ac On Bu_Ac.Ac_Book_ID=ADS.Ac_Book_ID " &
                       "Left Join Bu On Bu.Bu_ID=Bu_Ac.Bu_ID " &
                       "Left Join PS_Version On PS_Version.PS_ID=Ac.PS_ID " &
                       "Left Join Product On Product.Product_ID=PS_Version.Product_ID " &
-                      "Where ADS.Ac_Book_ID=" & Book_ID & " And ADS.ADS_ID In " & DC.SQL_Get_List_For_In(ByBook(Book_ID)) &
+                      "Where ADS.Ac_Book_ID=@p" & N & " And ADS.ADS_ID In (" & String.Join(",", ByBook(Book_ID).Select(Function(x, i) "@p" & (N + 1 + i))) & ")" &
                       If(Group = "", "", " Group By " & Group))
         Next
         Return String.Join(vbCrLf & " Union All " & vbCrLf, Parts)
@@ -785,12 +787,13 @@ Public Class t_Account_Delivery
     Public Shared Function Delivery_get_Content_Account_Details(ByVal Sheets As List(Of t_Account_Delivery_Sheet)) As DataTable
         Const Cols As String = "ADS.ADS_ID, ADS.SID, ADS.Ac_Title_ID As 科目, Bu.Bu_Name As 发货车间, Ac.Ac_Date As 出库日期, " &
                                "Ac.Ac_RecordNo As 出库单, Ac.PS_ID, Product.Abb As 产品, PS_Version.PS_Version As 版本, Ac.Ac_Quantity As 数量"
-        Dim Sql As String = If(Sheets Is Nothing, "", Content_SQL(Sheets, Cols, ""))
+        Dim V As New List(Of Object)
+        Dim Sql As String = If(Sheets Is Nothing, "", Content_SQL(Sheets, Cols, "", V))
         If Sql = "" Then
             Return PTable("Select Top 0 0 As ADS_ID, 0 As SID, 0 As 科目, '' As 发货车间, GetDate() As 出库日期, '' As 出库单, 0 As PS_ID, " &
                           "'' As 产品, '' As 版本, 0.0 As 数量")
         End If
-        Return PTable("Select * From (" & Sql & ") As X Order By 发货车间, 出库日期, SID, PS_ID")
+        Return PTable("Select * From (" & Sql & ") As X Order By 发货车间, 出库日期, SID, PS_ID", V.ToArray)
     End Function
 
     ''' <summary>
@@ -811,9 +814,10 @@ Public Class t_Account_Delivery
                 If S.f_CF_ID = CF_ID Then Mine.Add(S)
             Next
         End If
-        Dim Sql As String = Content_SQL(Mine, "Ac.PS_ID, Ac.Status_ID, Sum(Ac.Ac_Quantity) As Qty", "Ac.PS_ID, Ac.Status_ID")
+        Dim V As New List(Of Object)
+        Dim Sql As String = Content_SQL(Mine, "Ac.PS_ID, Ac.Status_ID, Sum(Ac.Ac_Quantity) As Qty", "Ac.PS_ID, Ac.Status_ID", V)
         If Sql = "" Then Return PTable("Select Top 0 0 As PS_ID, 0 As Status_ID, 0.0 As Qty")
-        Return PTable("Select PS_ID, Status_ID, Sum(Qty) As Qty From (" & Sql & ") As X Group By PS_ID, Status_ID Order By PS_ID, Status_ID")
+        Return PTable("Select PS_ID, Status_ID, Sum(Qty) As Qty From (" & Sql & ") As X Group By PS_ID, Status_ID Order By PS_ID, Status_ID", V.ToArray)
     End Function
 
     ''' <summary>
@@ -825,8 +829,7 @@ Public Class t_Account_Delivery
         Dim Tb As String = "[" & Replace(B.Ac_Table, "]", "]]") & "]"
         Dim Sql As String = "Select Ac.PS_ID, Ac.Status_ID, Sum(Ac.Ac_Quantity) As Q From " & Tb & " As Ac " &
                             "Where Ac.Delivery_ID=@p0 Group By Ac.PS_ID, Ac.Status_ID"
-        If mop Is Nothing Then Return PTable(Sql, IDValue)
-        Return mop.GetTable(Replace(Sql, "@p0", CStr(CLng(IDValue))))
+        Return PTable(If(mop Is Nothing, Nothing, mop.Transaction), Sql, IDValue)
     End Function
 
     ''' <summary>
@@ -841,14 +844,15 @@ Public Class t_Account_Delivery
         For Each S As t_Account_Delivery_Sheet In GetListOfAccount_Delivery_Sheet()
             If CFs.Contains(S.f_CF_ID) Then Sheets.Add(S)
         Next
-        Dim Sql As String = Content_SQL(Sheets, "ADS.CF_ID, Ac.PS_ID, Sum(Ac.Ac_Quantity) As Qty", "ADS.CF_ID, Ac.PS_ID")
+        Dim V As New List(Of Object)
+        Dim Sql As String = Content_SQL(Sheets, "ADS.CF_ID, Ac.PS_ID, Sum(Ac.Ac_Quantity) As Qty", "ADS.CF_ID, Ac.PS_ID", V)
         If Sql = "" Then Sql = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0.0 As Qty"
         Return PTable("Select CF.CF_ID, CF.CF_Chinese_Name As 客户, X.PS_ID, Product.Item_ID, Product.Product_PartNo As 客户零件号, " &
                       "Product.Product_Chinese_Name As 名称, Product.Abb As 产品通称, PS_Version.PS_Version As 版本, Sum(X.Qty) As 数量 " &
                       "From (" & Sql & ") As X Inner Join Customer_Facility As CF On CF.CF_ID=X.CF_ID " &
                       "Inner Join PS_Version On PS_Version.PS_ID=X.PS_ID Inner Join Product On Product.Product_ID=PS_Version.Product_ID " &
                       "Group By CF.CF_ID, CF.CF_Chinese_Name, X.PS_ID, Product.Item_ID, Product.Product_PartNo, Product.Product_Chinese_Name, Product.Abb, PS_Version.PS_Version " &
-                      "Order By CF.CF_ID, X.PS_ID")
+                      "Order By CF.CF_ID, X.PS_ID", V.ToArray)
     End Function
 
     ''' <summary>
@@ -1016,7 +1020,7 @@ Public Class t_Account_Delivery
 
     ''' <summary>
     ''' Sets Done and Part_Done of this delivery from its sheets after a receipt (or its delete)
-    ''' in the sale office: Done when every sheet is done and the receiving book holds all they
+    ''' in the sale office: Done when every sheet is done and their receiving books hold all they
     ''' carry, Part_Done when only some is in; a delivery that becomes done takes the receipt's
     ''' date as its arrival date. Runs inside mop.
     ''' </summary>
@@ -1027,7 +1031,7 @@ Public Class t_Account_Delivery
         For Each R As DataRow In DT.Rows
             If CBool(DC.Isnull(R("Done"), False)) Then NDone += 1
         Next
-        Dim Done As Boolean = N > 0 AndAlso NDone = N AndAlso Received_In_Full(DT, Acs.Ac_Book, mop)
+        Dim Done As Boolean = N > 0 AndAlso NDone = N AndAlso Received_In_Full(DT.Rows.Cast(Of DataRow).Select(Function(R) New t_Account_Delivery_Sheet(R)).ToList, mop)
         Dim Part As Boolean = NDone > 0 AndAlso Not Done
         If Done Then
             mop.Update("Account_Delivery", "Done,Part_Done,Arrive_Date,Arrive_Ac_Book_ID,Arrive_Inventory_Type",
@@ -1041,19 +1045,16 @@ Public Class t_Account_Delivery
     End Sub
 
     ''' <summary>
-    ''' Whether book B holds, per product version, at least what the sheets (rows of
-    ''' Account_Delivery_Sheet) of this delivery carry.
+    ''' Whether the receiving books the sheets of this delivery name (Arrive_Ac_Book_ID) hold
+    ''' together, per product version, at least what the sheets carry. Read inside mop.
     ''' </summary>
-    Private Function Received_In_Full(ByVal Sheets As DataTable, ByVal B As Ac_Book, ByVal mop As Op) As Boolean
-        Dim L As New List(Of t_Account_Delivery_Sheet)
-        For Each R As DataRow In Sheets.Rows
-            L.Add(New t_Account_Delivery_Sheet(R))
-        Next
-        Dim Sql As String = Content_SQL(L, "Ac.PS_ID, Sum(Ac.Ac_Quantity) As Qty", "Ac.PS_ID")
+    Private Function Received_In_Full(ByVal Sheets As List(Of t_Account_Delivery_Sheet), ByVal mop As Op) As Boolean
+        Dim V As New List(Of Object)
+        Dim Sql As String = Content_SQL(Sheets, "Ac.PS_ID, Sum(Ac.Ac_Quantity) As Qty", "Ac.PS_ID", V)
         If Sql = "" Then Return True
-        Dim Arrived As DataTable = Delivery_get_Content_Account_Arrived_Stat(B, mop)
-        For Each R As DataRow In mop.GetTable("Select PS_ID, Sum(Qty) As Qty From (" & Sql & ") As X Group By PS_ID").Rows
-            If CDec(DC.Isnull(R("Qty"), 0)) > CDec(DC.Isnull(Arrived.Compute("Sum(Q)", "PS_ID=" & CInt(R("PS_ID"))), 0)) Then Return False
+        Dim Arrived As List(Of DataTable) = Sheets.Select(Function(S) S.f_Arrive_Ac_Book_ID).Distinct.Select(Function(B) Delivery_get_Content_Account_Arrived_Stat(New Ac_Book(CLng(B)), mop)).ToList
+        For Each R As DataRow In PTable(mop.Transaction, "Select PS_ID, Sum(Qty) As Qty From (" & Sql & ") As X Group By PS_ID", V.ToArray).Rows
+            If CDec(DC.Isnull(R("Qty"), 0)) > Arrived.Sum(Function(A) CDec(DC.Isnull(A.Compute("Sum(Q)", "PS_ID=" & CInt(R("PS_ID"))), 0))) Then Return False
         Next
         Return True
     End Function
