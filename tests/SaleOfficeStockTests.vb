@@ -1200,23 +1200,6 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J17 接收工厂到货(按发货) of 25 of a shipment of 40: the shipment is marked received in part, not 完全交付,
-    ''' so that the rest can still be received.
-    ''' </summary>
-    <Fact>
-    Public Sub J17_a_shipment_received_in_part_stays_open()
-        Dim S As Site = NewSite()
-        Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
-        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Assert.Empty(Receive(SO, S, D, Sub(F) SetQty(F, 25D)))
-        End Using
-        Assert.Equal(25D, CDec(Ledger(S).Rows(0)("Ac_Quantity")))
-        Dim AD As DataRow = DC.GetRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=" & D)
-        Assert.False(CBool(AD("Done")))
-        Assert.True(CBool(AD("Part_Done")))
-    End Sub
-
-    ''' <summary>
     ''' J42 凭空收货: a 其它入库 booked through its sheet names no shipment (Delivery_ID stays empty), so it is not
     ''' listed as a receipt without one.
     ''' </summary>
@@ -1256,6 +1239,27 @@ Public Class SaleOfficeStockTests
             Assert.Empty(Receive(SO, S, D, Sub(F) Return))
         End Using
         Assert.Equal(30D, CDec(Ledger(S).Rows(0)("Ac_Quantity")))
+        Assert.True(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
+    End Sub
+
+    ''' <summary>
+    ''' J17 接收工厂到货(按发货) of 25 of a shipment of 40: the shipment is marked received in part, not 完全交付;
+    ''' 按发货 again on it lists its sheet with the 15 still on the way, and with these it is 完全交付.
+    ''' </summary>
+    <Fact>
+    Public Sub J17_a_shipment_received_in_part_lists_the_rest_and_is_then_received_in_full()
+        Dim S As Site = NewSite()
+        Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
+        Dim Rest As Decimal
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Assert.Empty(Receive(SO, S, D, Sub(F) SetQty(F, 25D)))
+            Dim AD As DataRow = DC.GetRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=" & D)
+            Assert.False(CBool(AD("Done")))
+            Assert.True(CBool(AD("Part_Done")))
+            Assert.Empty(Receive(SO, S, D, Sub(F) Rest = CDec(Grid(F, "fg")(Grid(F, "fg").Rows.Fixed, "数量"))))
+        End Using
+        Assert.Equal(15D, Rest)
+        Assert.Equal(New Decimal() {25D, 15D}, Ledger(S).Rows.Cast(Of DataRow).Select(Function(r) CDec(r("Ac_Quantity"))).ToArray)
         Assert.True(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
     End Sub
 End Class

@@ -1032,7 +1032,7 @@ Public Class t_Account_Delivery
             If CBool(DC.Isnull(R("Done"), False)) Then NDone += 1
         Next
         Dim Done As Boolean = N > 0 AndAlso NDone = N AndAlso Received_In_Full(DT.Rows.Cast(Of DataRow).Select(Function(R) New t_Account_Delivery_Sheet(R)).ToList, mop)
-        Dim Part As Boolean = NDone > 0 AndAlso Not Done
+        Dim Part As Boolean = Not Done AndAlso (NDone > 0 OrElse Delivery_get_Content_Account_Arrived_Stat(Acs.Ac_Book, mop).Rows.Count > 0)
         If Done Then
             mop.Update("Account_Delivery", "Done,Part_Done,Arrive_Date,Arrive_Ac_Book_ID,Arrive_Inventory_Type",
                        New Object() {True, False, Acs.Ac_Day, Acs.Ac_Book.ID, DC.Isnull(GetValue(c_Arrive_Inventory_Type), 1)}, "Delivery_ID", IDValue)
@@ -1048,7 +1048,7 @@ Public Class t_Account_Delivery
     ''' Whether the receiving books the sheets of this delivery name (Arrive_Ac_Book_ID) hold
     ''' together, per product version, at least what the sheets carry. Read inside mop.
     ''' </summary>
-    Private Function Received_In_Full(ByVal Sheets As List(Of t_Account_Delivery_Sheet), ByVal mop As Op) As Boolean
+    Public Function Received_In_Full(ByVal Sheets As List(Of t_Account_Delivery_Sheet), ByVal mop As Op) As Boolean
         Dim V As New List(Of Object)
         Dim Sql As String = Content_SQL(Sheets, "Ac.PS_ID, Sum(Ac.Ac_Quantity) As Qty", "Ac.PS_ID", V)
         If Sql = "" Then Return True

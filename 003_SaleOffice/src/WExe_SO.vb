@@ -184,15 +184,18 @@ Public Class WExe_SO
                         ' Rows of this title already read Selected_ADS(0), so this guard only
                         ' takes effect when dt has no rows.
                         If Acs.Account_Delivery Is Nothing Then Return
-                        ' Each selected delivery sheet is marked done and points at this voucher's
+                        ' Each selected delivery sheet is marked done (by a receipt, which may bring
+                        ' part of them, once all they carry has arrived) and points at this voucher's
                         ' book, SID, warehouse and date, stamped with the current role and
                         ' database time. Only after all of them are written is the delivery's done
                         ' or part-done state refreshed.
                         Acs.Account_Delivery.f_Arrive_Inventory_Type = 1
                         Acs.Account_Delivery.f_Arrive_Ac_Book_ID = Acs.Ac_Book.ID
+                        Acs.Account_Delivery.Selected_ADS.ForEach(Sub(S) S.f_Arrive_Ac_Book_ID = Acs.Ac_Book.ID)
+                        Dim Done As Boolean = Acs.Ac_Title.ID_SO = Ac_Title.Title_No_SaleOffice.出口自提 OrElse Acs.Account_Delivery.Received_In_Full(Acs.Account_Delivery.Selected_ADS, mOP)
                         For i As Integer = 0 To Acs.Account_Delivery.Selected_ADS.Count - 1
                             With Acs.Account_Delivery.Selected_ADS(i)
-                                .f_Done = True
+                                .f_Done = Done
                                 .f_op_Done_By = ERP.ERP_SHB.theRole.HR_ID
                                 .f_op_Done_Time = DC.Get_Db_Now_ByLocal()
                                 .f_Arrive_Date = Acs.Ac_Day
