@@ -148,22 +148,27 @@ Public Class SaleOfficeStockTests
         Run(F, "fg_AfterEdit", fg, New C1.Win.C1FlexGrid.RowColEventArgs(fg.Rows.Fixed, fg.Cols("数量").Index))
     End Sub
 
-    Private Shared Sub PickShipment(ByVal F As SaleOffice.frmSOSheet, ByVal D As Long)
+    Private Shared Sub PickShipment(ByVal F As SaleOffice.frmSOSheet, ByVal D As Long, Optional ByVal SID As Long = 0)
         Using M As New Dialogs
             M.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
                                                       Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
                                                       G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("Delivery_ID").Value) = D).Cells("目的地")
+                                                      ' Only the sheet SID ticked, when given.
+                                                      For Each R As DataRow In If(SID = 0, New DataRow() {}, CType(Grid(P, "cfgSheet").DataSource, DataTable).Select())
+                                                          R("选择") = CLng(R("SID")) = SID
+                                                      Next
                                                       CType(Member(P, "btnOK"), Button).PerformClick()
                                                   End Sub)
             Find(Of Button)(F, "btnEntity").PerformClick()
         End Using
     End Sub
 
-    Private Shared Function Receive(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal D As Long, ByVal Edit As Action(Of SaleOffice.frmSOSheet)) As List(Of String)
+    Private Shared Function Receive(ByVal SO As SaleOffice.frmSO, ByVal S As Site, ByVal D As Long, ByVal Edit As Action(Of SaleOffice.frmSOSheet),
+                                    Optional ByVal SID As Long = 0) As List(Of String)
         Dim Msgs As List(Of String) = Nothing
         Using M As New Dialogs
             M.On(Of SaleOffice.frmSOSheet)(Sub(F)
-                                               PickShipment(F, D)
+                                               PickShipment(F, D, SID)
                                                Edit(F)
                                                Find(Of TextBox)(F, "txtRecord").Text = "ARR" & S.T
                                                Msgs = PressOK(F)
@@ -1196,23 +1201,6 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J17 接收工厂到货(按发货) of 25 of a shipment of 40: the shipment is marked received in part, not 完全交付,
-    ''' so that the rest can still be received.
-    ''' </summary>
-    <Fact>
-    Public Sub J17_a_shipment_received_in_part_stays_open()
-        Dim S As Site = NewSite()
-        Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
-        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Assert.Empty(Receive(SO, S, D, Sub(F) SetQty(F, 25D)))
-        End Using
-        Assert.Equal(25D, CDec(Ledger(S).Rows(0)("Ac_Quantity")))
-        Dim AD As DataRow = PRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=@p0", D)
-        Assert.False(CBool(AD("Done")))
-        Assert.True(CBool(AD("Part_Done")))
-    End Sub
-
-    ''' <summary>
     ''' J42 凭空收货: a 其它入库 booked through its sheet names no shipment (Delivery_ID stays empty), so the list
     ''' of receipts without one (J42_J43) leaves it out.
     ''' </summary>
@@ -1223,5 +1211,53 @@ Public Class SaleOfficeStockTests
             Assert.Empty(Book(SO, S, "rb_OtherIn_809", #3/2/2026#, "IN" & S.T, 40D))
         End Using
         Assert.True(IsDBNull(Ledger(S).Rows(0)("Delivery_ID")))
+    End Sub
+
+    ''' <summary>
+    ''' J17 接收工厂到货(按发货) of a shipment of two sheets (40 and 30 of one version), the first sheet received into
+    ''' the warehouse's book 二号帐, the second into its other book: with the second the shipment is 完全交付, what
+    ''' arrived in both books counted.
+    ''' </summary>
+    <Fact>
+    Public Sub J17_a_shipment_received_into_two_books_is_received_in_full()
+        Dim S As Site = NewSite()
+        Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
+        Dim SID As Long = CLng(DC.GetRow("Select SID From Account_Delivery_Sheet Where Delivery_ID=" & D)("SID"))
+        DC.ExecuteNonQuery("Update Account_Delivery_Sheet Set Delivery_ID=" & D & " Where Delivery_ID=" & NewShipment(S, #3/2/2026#, 30D))
+        Dim Ac2 As String = "Ac_SO2_" & S.T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac2))
+        Dim Book2 As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                      New Object() {S.B.ID, S.C, "二号帐" & S.T, CInt(Ac_Book_Type.在外仓库帐), Ac2, S.Book.Inv_Table, True, #1/1/2026#}, "Ac_Book_ID")
+        DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book2, S.Wa.ID}, "")
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            ' The main window opens on the last book, 二号帐.
+            Assert.Empty(Receive(SO, S, D, Sub(F) Return, SID))
+            Assert.False(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
+            CType(Member(SO, "cboAcBook"), C1.Win.C1Ribbon.RibbonComboBox).MenuItems.OfType(Of C1.Win.C1Ribbon.RibbonButton).First(Function(x) x.Text = "外库帐" & S.T).PerformClick()
+            Assert.Empty(Receive(SO, S, D, Sub(F) Return))
+        End Using
+        Assert.Equal(30D, CDec(Ledger(S).Rows(0)("Ac_Quantity")))
+        Assert.True(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
+    End Sub
+
+    ''' <summary>
+    ''' J17 接收工厂到货(按发货) of 25 of a shipment of 40: the shipment is marked received in part, not 完全交付;
+    ''' 按发货 again on it lists its sheet with the 15 still on the way, and with these it is 完全交付.
+    ''' </summary>
+    <Fact>
+    Public Sub J17_a_shipment_received_in_part_lists_the_rest_and_is_then_received_in_full()
+        Dim S As Site = NewSite()
+        Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
+        Dim Rest As Decimal
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Assert.Empty(Receive(SO, S, D, Sub(F) SetQty(F, 25D)))
+            Dim AD As DataRow = DC.GetRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=" & D)
+            Assert.False(CBool(AD("Done")))
+            Assert.True(CBool(AD("Part_Done")))
+            Assert.Empty(Receive(SO, S, D, Sub(F) Rest = CDec(Grid(F, "fg")(Grid(F, "fg").Rows.Fixed, "数量"))))
+        End Using
+        Assert.Equal(15D, Rest)
+        Assert.Equal(New Decimal() {25D, 15D}, Ledger(S).Rows.Cast(Of DataRow).Select(Function(r) CDec(r("Ac_Quantity"))).ToArray)
+        Assert.True(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
     End Sub
 End Class
