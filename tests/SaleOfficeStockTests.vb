@@ -1260,4 +1260,24 @@ Public Class SaleOfficeStockTests
         Assert.Equal(New Decimal() {25D, 15D}, Ledger(S).Rows.Cast(Of DataRow).Select(Function(r) CDec(r("Ac_Quantity"))).ToArray)
         Assert.True(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
     End Sub
+
+    ''' <summary>
+    ''' Deleting a 接收工厂到货(按发货) receipt gives its shipment back: it is no longer 完全交付, and 按发货 lists it
+    ''' again with all it carries.
+    ''' </summary>
+    <Fact>
+    Public Sub J17_deleting_a_receipt_gives_its_shipment_back_to_be_received()
+        Dim S As Site = NewSite()
+        Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
+        Dim Again As Decimal
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Assert.Empty(Receive(SO, S, D, Sub(F) Again = 0D))
+            Assert.Single(DeleteSheet(SO, Ledger(S).Rows(0), DialogResult.Yes))
+            Dim AD As DataRow = PRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=@p0", D)
+            Assert.False(CBool(AD("Done")))
+            Assert.False(CBool(AD("Part_Done")))
+            Assert.Empty(Receive(SO, S, D, Sub(F) Again = CDec(Grid(F, "fg")(Grid(F, "fg").Rows.Fixed, "数量"))))
+        End Using
+        Assert.Equal(40D, Again)
+    End Sub
 End Class

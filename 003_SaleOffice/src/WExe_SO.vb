@@ -424,8 +424,8 @@ Public Class WExe_SO
             If dtAc.Columns.Contains("Delivery_ID") AndAlso dtAc.Rows.Count > 0 AndAlso Not IsDBNull(dtAc.Rows(0)("Delivery_ID")) Then
                 Dim Delivery_ID As Long = dtAc.Rows(0)("Delivery_ID")
                 If Delivery_ID > 0 Then
-                    ' Delete_Act_Associate reads ns.Account_Delivery.f_Delivery_ID for 销售自提 and
-                    ' 借货, so it must be set before that call. Only the first row's Delivery_ID is
+                    ' Delete_Act_Associate reads ns.Account_Delivery.f_Delivery_ID for 销售自提, 借货 and
+                    ' the receipt (801), so it must be set before that call. Only the first row's Delivery_ID is
                     ' used.
                     ns.Account_Delivery = New t_Account_Delivery(Delivery_ID)
                 End If
@@ -470,7 +470,7 @@ Public Class WExe_SO
     ''' </summary>
     Private Sub Delete_Act_Associate(ByVal mop As Op, ByVal ns As Ac_Sheet, ByVal dtAc As DataTable)
         Select Case ns.Ac_Title.ID
-            Case Ac_Title.Title_No.销售自提, Ac_Title.Title_No.借货
+            Case Ac_Title.Title_No.销售自提, Ac_Title.Title_No.借货, Ac_Title.Title_No._OnPass
                 Dim dt As DataTable = mop.GetTable("Select * From Account_Delivery_Sheet  Where Arrive_Ac_Book_ID=" & ns.Ac_Book.ID & " And Arrive_SID=" & ns.SID & " And Delivery_ID=" & ns.Account_Delivery.f_Delivery_ID)
                 For i As Integer = 0 To dt.Rows.Count - 1
                     Dim ads As New t_Account_Delivery_Sheet(dt.Rows(i))
