@@ -621,10 +621,9 @@ Public Class IncomingGoodsTests
     ''' </summary>
     <Fact>
     Public Sub F1_issuing_a_plans_packages_books_the_line_ledger_and_the_parts_book_and_lists_the_lines()
-        DC.Ini(True)
         ' The unit as a Bu of a company of its own: 确定出库 finds it there (RALDATEC.GetBu).
-        Dim CID As Long = DC.Insert("Company", "Company_Chinese_Name,Company_English_Name,Company_Address,Company_Enabled", New Object() {NewName(), "Test", "本地", True}, "Company_ID")
-        Dim U = NewUnit(Bu:=CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {NewName(), CID, True}, "Bu_ID")))
+        Dim CID As Long = LogisticsTests.NewSession().Company.ID
+        Dim U = NewUnit(Bu:=CInt(ERP_RALDATEC.theBu.ID))
         Dim D = Stocked(U, 10D, 20D)
         Dim Lot As Long = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_LotID
         Dim MW = NewPlan(U)

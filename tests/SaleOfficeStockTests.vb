@@ -1222,8 +1222,8 @@ Public Class SaleOfficeStockTests
     Public Sub J17_a_shipment_received_into_two_books_is_received_in_full()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
-        Dim SID As Long = CLng(DC.GetRow("Select SID From Account_Delivery_Sheet Where Delivery_ID=" & D)("SID"))
-        DC.ExecuteNonQuery("Update Account_Delivery_Sheet Set Delivery_ID=" & D & " Where Delivery_ID=" & NewShipment(S, #3/2/2026#, 30D))
+        Dim SID As Long = CLng(PRow("Select SID From Account_Delivery_Sheet Where Delivery_ID=@p0", D)("SID"))
+        DC.Update("Account_Delivery_Sheet", "Delivery_ID", New Object() {D}, "Delivery_ID", NewShipment(S, #3/2/2026#, 30D))
         Dim Ac2 As String = "Ac_SO2_" & S.T
         DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac2))
         Dim Book2 As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
@@ -1232,12 +1232,12 @@ Public Class SaleOfficeStockTests
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             ' The main window opens on the last book, 二号帐.
             Assert.Empty(Receive(SO, S, D, Sub(F) Return, SID))
-            Assert.False(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
+            Assert.False(CBool(PRow("Select Done From Account_Delivery Where Delivery_ID=@p0", D)("Done")))
             CType(Member(SO, "cboAcBook"), C1.Win.C1Ribbon.RibbonComboBox).MenuItems.OfType(Of C1.Win.C1Ribbon.RibbonButton).First(Function(x) x.Text = "外库帐" & S.T).PerformClick()
             Assert.Empty(Receive(SO, S, D, Sub(F) Return))
         End Using
         Assert.Equal(30D, CDec(Ledger(S).Rows(0)("Ac_Quantity")))
-        Assert.True(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
+        Assert.True(CBool(PRow("Select Done From Account_Delivery Where Delivery_ID=@p0", D)("Done")))
     End Sub
 
     ''' <summary>
@@ -1251,14 +1251,14 @@ Public Class SaleOfficeStockTests
         Dim Rest As Decimal
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Assert.Empty(Receive(SO, S, D, Sub(F) SetQty(F, 25D)))
-            Dim AD As DataRow = DC.GetRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=" & D)
+            Dim AD As DataRow = PRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=@p0", D)
             Assert.False(CBool(AD("Done")))
             Assert.True(CBool(AD("Part_Done")))
             Assert.Empty(Receive(SO, S, D, Sub(F) Rest = CDec(Grid(F, "fg")(Grid(F, "fg").Rows.Fixed, "数量"))))
         End Using
         Assert.Equal(15D, Rest)
         Assert.Equal(New Decimal() {25D, 15D}, Ledger(S).Rows.Cast(Of DataRow).Select(Function(r) CDec(r("Ac_Quantity"))).ToArray)
-        Assert.True(CBool(DC.GetRow("Select Done From Account_Delivery Where Delivery_ID=" & D)("Done")))
+        Assert.True(CBool(PRow("Select Done From Account_Delivery Where Delivery_ID=@p0", D)("Done")))
     End Sub
 
     ''' <summary>
@@ -1271,7 +1271,7 @@ Public Class SaleOfficeStockTests
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Dim Again As Decimal
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
-            Assert.Empty(Receive(SO, S, D, Sub(F) Again = 0D))
+            Assert.Empty(Receive(SO, S, D, Sub(F) Return))
             Assert.Single(DeleteSheet(SO, Ledger(S).Rows(0), DialogResult.Yes))
             Dim AD As DataRow = PRow("Select Done, Part_Done From Account_Delivery Where Delivery_ID=@p0", D)
             Assert.False(CBool(AD("Done")))
