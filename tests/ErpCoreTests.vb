@@ -325,9 +325,9 @@ Public Class ErpCoreTests
         Row(#1/1/2026#, 1, 800, PS, 50D, 101)     ' stock taken when the book opened
         Row(#1/20/2026#, 1, 821, PS, 5D, 102)     ' a return held as not good
         Row(#2/2/2026#, 1, 801, PS, 20D, 101)     ' received from the factory
-        Row(#2/3/2026#, 1, 809, PS, 4D, 101)      ' other receipt
+        Row(#2/3/2026#, 1, 809, PS, 4D, 106)      ' other receipt, into the spare stock
         Row(#2/5/2026#, -1, 802, PS, 30D, 101)    ' taken by the customer
-        Row(#2/6/2026#, -1, 811, PS, 2D, 101)     ' spare parts
+        Row(#2/6/2026#, -1, 811, PS, 2D, 106)     ' spare parts, taken from the spare stock
         Row(#2/7/2026#, 1, 817, PS, 1D, 102)      ' a warranty return, held as not good
         Row(#3/2/2026#, 1, 805, PS, 100D, 101)    ' next month
         Row(#4/2/2026#, 1, 805, PS + 10, 9D, 101) ' a version with nothing before April
