@@ -1014,7 +1014,8 @@ Public Class Bu
     ''' the ledgers of unit B's books of that warehouse open in the month (Bu_W_Ac) and of Book: one
     ''' row per product version with Program_ID, Product_ID, PS_ID, Item_ID, IV_ID, 项目代码, 客户零件号,
     ''' 名称, 版本 and the quantities 上月库存 / 上月不合格库存 (good / other-status stock before the
-    ''' month; good is status 101 or the spare stock 106, as the sale reports count it), 本月合格入库 (good stock received from the factory, titles 801 and 804), 本月不合格入库
+    ''' month; good is status 101 or the spare stock 106, as the sale reports count it), 本月合格入库
+    ''' (good stock received from the factory, titles 801 and 804), 本月不合格入库
     ''' (received under another status), 其它入库 (other good receipts), 配套出库 (802), 备品出库 (811), 卖售后 (810), 退工程变更
     ''' (830), 退零公里退货 (820) and 退三包索赔 (817) received, 其它出库 (other good issues), 本月合格结余 and
     ''' 本月不合格结余 (stock at the month's end). Stock-taking rows (title 800) count as stock
