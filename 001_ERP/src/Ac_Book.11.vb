@@ -78,10 +78,10 @@ Partial Public Class Ac_Book
         Dim sSQL_Lot As String = ""
         For m = 0 To aAcs.Count - 1
             Dim ac As Ac_Book = aAcs(m)
-            sSQL = "Select Distinct LotID, Min(Ac_Date) As MinD, Min(Ac_ID) As MinAc_ID
+            sSQL = "Select LotID, Ac_Date As MinD, Min(Ac_ID) As MinAc_ID From (Select LotID, Ac_Date, Ac_ID, Rank() Over (Partition By LotID Order By Ac_Date) As Rk
             From " & ac.Ac_Table & " 
-            Where Ac_IO*Ac_Quantity>0 
-            Group By LotID "
+            Where Ac_IO*Ac_Quantity>0) As B Where Rk=1 
+            Group By LotID, Ac_Date "
             If m = 0 Then
                 sSQL_Lot = sSQL
             Else
@@ -89,8 +89,8 @@ Partial Public Class Ac_Book
             End If
         Next
         ' Per-book minimums are reduced again because a lot can appear in several books.
-        sSQLa &= " Select LotID, Min(MinD) As MinD, Min(MinAc_ID) As MinAc_ID
-        Into #AcLotMinD From (" & sSQL_Lot & ") As XAc Group By LotID; "
+        sSQLa &= " Select LotID, MinD, Min(MinAc_ID) As MinAc_ID
+        Into #AcLotMinD From (Select *, Rank() Over (Partition By LotID Order By MinD) As Rk From (" & sSQL_Lot & ") As U) As XAc Where Rk=1 Group By LotID, MinD; "
 
         sSQL_Lot = ""
         For m = 0 To aAcs.Count - 1
@@ -334,7 +334,7 @@ Partial Public Class Ac_Book
                     SQL = "Select Ac_Title_ID, Ac_Entity, Ac_Entity_Name, Sum(Ac_IO*Ac_Quantity) As InQty From " & Ac.Ac_Table & " " &
                         "Where 1=1 " &
                         " And Item_ID=" & Item_ID & " And " & Ac.Ac_Table & ".Ac_IO*Ac_Quantity>0 " &
-                        " And Not Ac_Title_ID IN (9,15,29,49,10,12,14,27,30,31,77,83,22) "
+                        " And Not Ac_Title_ID IN (9,15,29,49,10,12,14,27,30,31,77,82,83,22) "
                     SQL &= Bu.MakeUp_Query_Date("Ac_Date", DateOption.自定义, tSOD, tEOD) & " Group By Ac_Title_ID, Ac_Entity, Ac_Entity_Name "
                     If m = 0 Then
                         sSQL &= SQL
