@@ -77,7 +77,7 @@ Partial Public Class Ac_Book
                         SQL &= " Union All " & M
                     End If
                 Next
-                SQL = "Select * From (" & SQL & ") As TempTable " & OrderBy
+                If SQL <> "" Then SQL = "Select * From (" & SQL & ") As TempTable " & OrderBy
         End Select
 
         If SQL = "" Then
@@ -266,7 +266,7 @@ Partial Public Class Ac_Book
     Public Shared Function Get_Ac(ByVal iBu As Bu, ByVal B As Ac_Book, ByVal Filter As String, ByVal D As DateOption, Optional ByVal Precise As Boolean = False) As DataTable
         Dim SQL As String = ""
         Select Case B.Ac_Type
-            Case Ac_Book_Type.零部件帐
+            Case Ac_Book_Type.零部件帐, Ac_Book_Type.内部成品帐
                 If Filter.Trim = "" And (D = DateOption.不限 Or D = -1) Then
                     SQL = "Select Top 1000 " & B.Ac_Part_Field() &
                                            B.Ac_Part_From_Table() &
@@ -277,7 +277,7 @@ Partial Public Class Ac_Book
                     SQL = "Select " & B.Ac_Part_Field() &
                                       B.Ac_Part_From_Table() &
                                       "Where 1=1 " & _
-                                      " And " & B.Ac_Part_Filter(Filter, False) & _
+                                      " And " & B.Ac_Part_Filter(Filter, Precise) & _
                                       Bu.MakeUp_Query_Date("Ac_Date", D, #1/1/1900#, #1/1/1900#)
                 End If
                 Return DC.GetTable(SQL, True)
@@ -313,7 +313,7 @@ Partial Public Class Ac_Book
     Public Shared Function Get_Ac(ByVal iBu As Bu, ByVal B As Ac_Book, ByVal Filter As String, ByVal D As DateOption, ByVal OrderBy As String) As DataTable
         Dim SQL As String = ""
         Select Case B.Ac_Type
-            Case Ac_Book_Type.零部件帐
+            Case Ac_Book_Type.零部件帐, Ac_Book_Type.内部成品帐
                 ''Part Account
                 If Filter.Trim = "" And (D = DateOption.不限 Or D = -1) Then
                     SQL = "Select Top 1000 " & B.Ac_Part_Field() &
@@ -394,6 +394,7 @@ Partial Public Class Ac_Book
                     End If
             End Select
         Next
+        If All = "" Then Return Nothing
         All = " Select * From (" & All & ") As MM Order By 日期,AC_ID"
         Return DC.GetTable(All, True)
     End Function
