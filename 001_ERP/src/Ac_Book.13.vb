@@ -247,6 +247,9 @@ Partial Public Class Ac_Book
                     End If
                 Next
         End Select
+        If Sql_Str = "" Then
+            Sql_Str = "Select Distinct '无' From Ac_IO"
+        End If
         Rt = DC.GetTable(Sql_Str, True)
         If BT = Ac_Book_Type.成品帐 Then
             Dim ProBook As Ac_Book = iBu.Ac_Books.Get_Active_Book(Ac_Book_Type.成品帐)
