@@ -14,13 +14,13 @@ Partial Public Class Ac_Book
         Dim SQL_Text As String = ""
         ''计算基准日期
         Dim BaseDate As Date = DateAdd(DateInterval.Day, 1, DC.Get_Db_Now_ByLocal().Date)
-        Dim EndDate As Date = DateAdd(DateInterval.Day, 30, BaseDate)
-        Dim WeekDaysCount As Integer = DateDiff(DateInterval.Day, BaseDate, EndDate)
+        Dim EndDate As Date = DateAdd(DateInterval.Day, 29, BaseDate)
+        Dim WeekDaysCount As Integer = DateDiff(DateInterval.Day, BaseDate, EndDate) + 1
 
         Dim MpiTable As String = "SafeInv_MPI"
         Dim Sql_MPI As String = "if object_id('tempdb..#" & MpiTable & "') is not null drop Table #" & MpiTable & "; " & vbCrLf
         Sql_MPI &= " Select  MPI_Date,Product_ID,PS_ID,Item_ID,IV_ID,Bu_ID,Deleted,MPI_Quantity Into #" & MpiTable & " From MPI " _
-            & "Where " & iBu.mp_Get_History_Where(#1/1/1900#) & " And mpi.mpi_date Between '" & BaseDate & "' And '" & EndDate & "' " _
+            & "Where " & iBu.mp_Get_History_Where(#1/1/1900#) & " And mpi.mpi_date Between '" & DC.Date_To_SQL_String(BaseDate) & "' And '" & DC.Date_To_SQL_String(EndDate) & "' " _
             & " And MPI.Bu_ID = " & iBu.ID & "; " & vbCrLf
         Sql_MPI &= "Create Index IX_PPP_MPI_TEMP_iv_ID on #" & MpiTable & "(IV_ID);"
 
@@ -52,14 +52,14 @@ Partial Public Class Ac_Book
             & vbCrLf & " Union All " & vbCrLf & Sql_TempMPI_Need_ByItemAssist _
             & vbCrLf & ") As AllNeed Group By Item_ID,IV_ID "
 
-        Dim Sql_SafeAuto As String = "Select SafeInv.Item_ID,SafeInv.IV_ID,Cal_Type,Safe_Days_Min,Safe_Days_Max, " _
+        Dim Sql_SafeAuto As String = "Select SafeInv.Item_ID,SafeInv.IV_ID,SafeInv.Bu_ID,Cal_Type,Safe_Days_Min,Safe_Days_Max, " _
                     & "Case When " & WeekDaysCount & "<=0 Then 0 Else Need.Qty/" & WeekDaysCount & "*Safe_Days_Min End As SafeMin, " _
                     & " Case When " & WeekDaysCount & "<=0 Then 0 Else Need.Qty/" & WeekDaysCount & "*Safe_Days_Max End As SafeMax " _
                     & " From SafeInv " _
                     & " Inner Join #TempMPI_Need As Need On Need.IV_ID=SafeInv.IV_ID " _
                     & " Where SafeInv.Deleted = 0 " _
                     & "And (SafeInv.Bu_ID=" & iBu.ID & " Or SafeInv.Bu_ID=" & iBu.Share_Bu_ID & ")  And SafeInv.Cal_Type=" & SafeInvCalType.Auto
-        Dim Sql_SafeMake As String = "Select SafeInv.Item_ID,SafeInv.IV_ID,Cal_Type, Safe_Days_Min,Safe_Days_Max, " _
+        Dim Sql_SafeMake As String = "Select SafeInv.Item_ID,SafeInv.IV_ID,SafeInv.Bu_ID,Cal_Type, Safe_Days_Min,Safe_Days_Max, " _
                     & " Safe_Abso_Min As SafeMin, " _
                     & " Safe_Abso_Max As SafeMax  " _
                     & " From SafeInv " _
@@ -143,7 +143,7 @@ Partial Public Class Ac_Book
                 & " Inner Join Item ON Item.Item_ID=X.Item_ID " _
                 & " Inner Join Item_Version As V2 On Item.IV_ID=V2.IV_ID " _
                 & " Left Join #TempMPI_Need As Need On Need.IV_ID=X.IV_ID " _
-                & " Left Join #SafeI As Safe On Safe.Item_ID=X.Item_ID " _
+                & " Left Join #SafeI As Safe On Safe.IV_ID=X.IV_ID And (Safe.Bu_ID=" & iBu.ID & " Or Not Exists (Select 1 From #SafeI As S2 Where S2.IV_ID=X.IV_ID And S2.Bu_ID=" & iBu.ID & ")) " _
                 & " Left Join #InvGood On X.IV_ID=#InvGood.IV_ID " _
                 & " Left Join #Safe_PPP As PPP On PPP.IV_ID=X.IV_ID " _
                 & " Left Join #Safe_PPP_Supplier As PPPS On PPPS.IV_ID=X.IV_ID " _
@@ -219,7 +219,7 @@ Partial Public Class Ac_Book
 
         Dim SQL_Text As String = ""
 
-        Dim AllInv As DataTable = DC.GetTable("Select Distinct Inv_Table,Bu_Ac.Bu_ID,Bu_Name From Bu_Ac Inner Join Bu On Bu.Bu_ID=Bu_Ac.Bu_ID where Bu_Ac.Bu_ID=" & iBu.ID, True)
+        Dim AllInv As DataTable = DC.GetTable("Select Distinct Inv_Table,Bu_Ac.Bu_ID,Bu_Name From Bu_Ac Inner Join Bu On Bu.Bu_ID=Bu_Ac.Bu_ID where Bu_Ac.Bu_ID=" & iBu.ID & " And Not isnull(Inv_Table,'')='' ", True)
         For I As Integer = 0 To AllInv.Rows.Count - 1
             Dim Br_ID As Integer = AllInv.Rows(I)("Bu_ID")
             Dim Br_Name As String = AllInv.Rows(I)("Bu_Name")
