@@ -269,15 +269,15 @@ Partial Public Class Ac_Book
                     Dim Ac_Table As String = ActiveBook.Ac_Table
 
                     SQL = "Select " & Ac_Item_Field("X") & ", X.Inv As 数量, Item.Item_Unit As 单位,Item.KisCode From " _
-                              & "(Select Item_ID, IV_ID, Sum(Inv_Qty) As Inv From " & Inv_Table _
-                              & " Group By Item_ID,IV_ID) As X " _
-                              & "Inner Join Item ON Item.Item_ID=X.Item_ID " _
+                              & "(Select " & Inv_Table & ".Item_ID, " & Inv_Table & ".IV_ID, Sum(" & Inv_Table & ".Inv_Qty) As Inv From " & Inv_Table _
                                     & Join(Inv_Table, "Lot", "LotID") _
                                      & " And Lot.LotStatus_ID=" & 101 _
-                              & " Where 1=1 And " _
-                             & " Where Status_ID=" & 101 & t_Item.SQL_Item_Filter(ItemWhere, False)
+                             & " Where " & Inv_Table & ".Status_ID=" & 101 _
+                              & " Group By " & Inv_Table & ".Item_ID," & Inv_Table & ".IV_ID) As X " _
+                              & "Inner Join Item ON Item.Item_ID=X.Item_ID " _
+                              & " Where 1=1 And " & t_Item.SQL_Item_Filter(ItemWhere, False)
                     SQL &= " Union All "
-                    SQL = SQL & "Select Distinct " & Ac_Item_Field(Ac_Table) & ", 0 As 数量,Item.Item_Unit As 单位,Item.KisCode From " _
+                    SQL = SQL & "Select Distinct " & Ac_Item_Field(Ac_Table) & ", 0 As 数量,Item.Item_Unit As 单位,Item.KisCode " _
                                 & " From " & Ac_Table & Join(Ac_Table, "Item", "Item_ID") _
                                 & " Where 1=1 And " & t_Item.SQL_Item_Filter(ItemWhere, False) & " And Item.Item_ID Not In (Select Item_ID From " & Inv_Table & ")"
                 End If
@@ -290,12 +290,12 @@ Partial Public Class Ac_Book
                 Else
                     Dim Inv_Table As String = ActiveBook.Inv_Table
                     SQL = "Select " & Ac_Pro_Field("X") & ", X.Inv As 数量, Item.Item_Unit As 单位,Item.KisCode From " _
-                              & "(Select Product_ID,PS_ID,Item_ID, IV_ID, Sum(Inv_Qty) As Inv From " & Inv_Table _
-                              & " Group By Product_ID,PS_ID,Item_ID,IV_ID) As X " _
-                              & "Inner Join Item ON Item.Item_ID=X.Item_ID Inner Join Product On X.Product_ID=Product.Product_ID " _
-                                       & "Inner Join PS_Version On PS_Version.PS_ID=X.PS_ID " _
+                              & "(Select " & Inv_Table & ".Product_ID," & Inv_Table & ".PS_ID," & Inv_Table & ".Item_ID, " & Inv_Table & ".IV_ID, Sum(" & Inv_Table & ".Inv_Qty) As Inv From " & Inv_Table _
                       & Join(Inv_Table, "Lot", "LotID") _
                        & " And Lot.LotStatus_ID=" & 101 _
+                              & " Group By " & Inv_Table & ".Product_ID," & Inv_Table & ".PS_ID," & Inv_Table & ".Item_ID," & Inv_Table & ".IV_ID) As X " _
+                              & "Inner Join Item ON Item.Item_ID=X.Item_ID Inner Join Product On X.Product_ID=Product.Product_ID " _
+                                       & "Inner Join PS_Version On PS_Version.PS_ID=X.PS_ID " _
                                & " Where 1=1 And " & SQL_MakeUp_Multi_Filter("Product.Product_PartNo,Product.Product_Chinese_Name,Product.Abb", "X.PS_ID,X.Product_ID,X.Item_ID", ItemWhere)
 
                 End If
@@ -345,11 +345,11 @@ Partial Public Class Ac_Book
                 Else
                     Dim Inv_Table As String = ActiveBook.Inv_Table
                     SQL = "Select " & Ac_Item_Field("X") & ", X.Inv As 数量, Item.Item_Unit As 单位,Item.KisCode From " _
-                              & "(Select Item_ID, IV_ID, Sum(Inv_Qty) As Inv From " & Inv_Table _
-                              & " Group By Item_ID,IV_ID) As X " _
-                              & "Inner Join Item ON Item.Item_ID=X.Item_ID " _
+                              & "(Select " & Inv_Table & ".Item_ID, " & Inv_Table & ".IV_ID, Sum(" & Inv_Table & ".Inv_Qty) As Inv From " & Inv_Table _
                                     & Join(Inv_Table, "Lot", "LotID") _
                                      & " And Lot.LotStatus_ID=" & 101 _
+                              & " Group By " & Inv_Table & ".Item_ID," & Inv_Table & ".IV_ID) As X " _
+                              & "Inner Join Item ON Item.Item_ID=X.Item_ID " _
                               & " Where 1=1 And " & ItemWhere
                 End If
 
@@ -361,12 +361,12 @@ Partial Public Class Ac_Book
                 Else
                     Dim Inv_Table As String = ActiveBook.Inv_Table
                     SQL = "Select " & Ac_Pro_Field("X") & ", X.Inv As 数量, Item.Item_Unit As 单位,Item.KisCode From " _
-                              & "(Select Product_ID,PS_ID,Item_ID, IV_ID, Sum(Inv_Qty) As Inv From " & Inv_Table _
-                              & " Group By Product_ID,PS_ID,Item_ID,IV_ID) As X " _
-                              & "Inner Join Item ON Item.Item_ID=X.Item_ID Inner Join Product On X.Product_ID=Product.Product_ID " _
-                                       & "Inner Join PS_Version On PS_Version.PS_ID=X.PS_ID " _
+                              & "(Select " & Inv_Table & ".Product_ID," & Inv_Table & ".PS_ID," & Inv_Table & ".Item_ID, " & Inv_Table & ".IV_ID, Sum(" & Inv_Table & ".Inv_Qty) As Inv From " & Inv_Table _
                       & Join(Inv_Table, "Lot", "LotID") _
                        & " And Lot.LotStatus_ID=" & 101 _
+                              & " Group By " & Inv_Table & ".Product_ID," & Inv_Table & ".PS_ID," & Inv_Table & ".Item_ID," & Inv_Table & ".IV_ID) As X " _
+                              & "Inner Join Item ON Item.Item_ID=X.Item_ID Inner Join Product On X.Product_ID=Product.Product_ID " _
+                                       & "Inner Join PS_Version On PS_Version.PS_ID=X.PS_ID " _
                                & " Where 1=1 And " & ItemWhere
                 End If
 
