@@ -173,7 +173,7 @@ Partial Public Class Ac_Book
                 V.InvThen As 当时库存, MD.MaxOutDate As 最后出库日期, Datediff(day, MD.MaxOutDate," & Date_Y(ByDate) & ") As 呆滞天数
                 From #InvThen As V
                 Inner Join Product On V.Product_ID=Product.Product_ID
-                Left Join #MaxIODate As MD On MD.Product_ID=Product.Product_ID
+                Left Join #MaxIODate As MD On MD.Product_ID=V.Product_ID And MD.Item_ID=V.Item_ID
                 Where Not V.Product_ID In (Select Product_ID From #RecentUsedItems) 
                 And (MD.MinInDate Is null Or MD.MinInDate<" & Date_Y(HDDate) & ")"
             Case Else
