@@ -51,7 +51,7 @@ Partial Public Class Ac_Book
                 TSIn &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
             End If
         Next
-        S2 &= " ( " & TSIn & " ) As SIn Group By Item_ID,Ac_IO Having not (Case When Ac_IO=1 Then Sum(Ac_Quantity) Else Null end) is null;" & vbCrLf
+        S2 &= " ( " & Period_Rows(TSIn) & " ) As SIn Group By Item_ID,Ac_IO Having not (Case When Ac_IO=1 Then Sum(Ac_Quantity) Else Null end) is null;" & vbCrLf
         '-----------------------计算统计期内出库，发生出库的才选出来S0Item
         Dim S3 As String = "Select SOut.Item_ID,(Case When Ac_IO=-1 Then Sum(Ac_Quantity) Else Null end) As OutQty Into #SOut From " & vbCrLf
         Dim TSOut As String = ""
@@ -63,7 +63,7 @@ Partial Public Class Ac_Book
                 TSOut &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
             End If
         Next
-        S3 &= " ( " & TSOut & " ) As SOut Group By Item_ID,Ac_IO Having not (Case When Ac_IO=-1 Then Sum(Ac_Quantity) Else Null end) is null;" & vbCrLf
+        S3 &= " ( " & Period_Rows(TSOut) & " ) As SOut Group By Item_ID,Ac_IO Having not (Case When Ac_IO=-1 Then Sum(Ac_Quantity) Else Null end) is null;" & vbCrLf
         '-----------------------------采购入库
         Dim S4 As String = "Select SPur.Item_ID,Sum(Ac_IO*Ac_Quantity) As PurQty Into #SPur From " & vbCrLf
         Dim TSPur As String = ""
@@ -78,7 +78,7 @@ Partial Public Class Ac_Book
                 TSPur &= " Union All " & t
             End If
         Next
-        S4 &= " ( " & TSPur & " ) As SPur Group By Item_ID;" & vbCrLf
+        S4 &= " ( " & Period_Rows(TSPur) & " ) As SPur Group By Item_ID;" & vbCrLf
         '--------------------------半成品入库
         Dim S5 As String = "Select SHalf.Item_ID,Sum(Ac_IO*Ac_Quantity) As HalfQty Into #SHalf From " & vbCrLf
         Dim TSHalf As String = ""
@@ -93,7 +93,7 @@ Partial Public Class Ac_Book
                 TSHalf &= " Union All " & t
             End If
         Next
-        S5 &= " ( " & TSHalf & " ) As SHalf Group By Item_ID;" & vbCrLf
+        S5 &= " ( " & Period_Rows(TSHalf) & " ) As SHalf Group By Item_ID;" & vbCrLf
         '--------自制车间入库
         Dim S6 As String = "Select SSelf.Item_ID,Sum(Ac_IO*Ac_Quantity) As SelfQty Into #SSelf From " & vbCrLf
         Dim TSSelf As String = ""
@@ -108,7 +108,7 @@ Partial Public Class Ac_Book
                 TSSelf &= " Union All " & t
             End If
         Next
-        S6 &= " ( " & TSSelf & " ) As SSelf Group By Item_ID;" & vbCrLf
+        S6 &= " ( " & Period_Rows(TSSelf) & " ) As SSelf Group By Item_ID;" & vbCrLf
         '--------其它入库
         Dim S7 As String = "Select SOtherIn.Item_ID,Sum(Ac_IO*Ac_Quantity) As OtherInQty Into #SOtherIn From " & vbCrLf
         Dim TSOter As String = ""
@@ -123,7 +123,7 @@ Partial Public Class Ac_Book
                 TSOter &= " Union All " & t
             End If
         Next
-        S7 &= " ( " & TSOter & " ) As SOtherIn Group By Item_ID;" & vbCrLf
+        S7 &= " ( " & Period_Rows(TSOter) & " ) As SOtherIn Group By Item_ID;" & vbCrLf
         '---------------生产使用
         Dim S8 As String = "Select SManu.Item_ID,Sum(Ac_Quantity) As ManuQty Into #SManu From " & vbCrLf
         Dim TSManu As String = ""
@@ -138,7 +138,7 @@ Partial Public Class Ac_Book
                 TSManu &= " Union All " & t
             End If
         Next
-        S8 &= " ( " & TSManu & " ) As SManu Group By Item_ID;" & vbCrLf
+        S8 &= " ( " & Period_Rows(TSManu) & " ) As SManu Group By Item_ID;" & vbCrLf
         '-----------------实验使用
         Dim S9 As String = "Select SExperi.Item_ID,Sum(Ac_Quantity) As ExperiQty Into #SExperi From " & vbCrLf
         Dim TSExperi As String = ""
@@ -153,7 +153,7 @@ Partial Public Class Ac_Book
                 TSExperi &= " Union All " & t
             End If
         Next
-        S9 &= " ( " & TSExperi & " ) As SExperi Group By Item_ID;" & vbCrLf
+        S9 &= " ( " & Period_Rows(TSExperi) & " ) As SExperi Group By Item_ID;" & vbCrLf
         '-------------------其它出库
         Dim S10 As String = "Select SOtherOut.Item_ID,Sum(Ac_Quantity) As OtherOutQty Into #SOtherOut From " & vbCrLf
         Dim TSOterOut As String = ""
@@ -168,7 +168,7 @@ Partial Public Class Ac_Book
                 TSOterOut &= " Union All " & t
             End If
         Next
-        S10 &= " ( " & TSOterOut & " ) As SOtherOut Group By Item_ID;" & vbCrLf
+        S10 &= " ( " & Period_Rows(TSOterOut) & " ) As SOtherOut Group By Item_ID;" & vbCrLf
         '--------------------------------------------------process
         Dim S As String = Sx & Sy & S2 & S3 & S4 & S5 & S6 & S7 & S8 & S9 & S10
         S &= " Select Item.Item_ID,Item.KisCode,Item.Item As 物料编码,Item.Item_Name As 名称,Item.Item_Spec2 As 规格, " & _
@@ -202,6 +202,13 @@ Partial Public Class Ac_Book
              "  ) " & _
              " Order By Item.Item_ID" & vbCrLf
         Return DC.GetTable(S, True)
+    End Function
+
+    Private Function Period_Rows(ByVal t As String) As String
+        If t = "" Then
+            Return "Select Cast(Null As bigint) As Item_ID,Cast(Null As smallint) As Ac_IO,Cast(Null As decimal(24,4)) As Ac_Quantity Where 1=0"
+        End If
+        Return t
     End Function
 
     ''' <summary>
@@ -319,7 +326,7 @@ Partial Public Class Ac_Book
 
         Dim SPIDs As String = "Insert Into #PIDs (Item_ID,PS_ID) Select Distinct Item_ID,PS_ID From #w;"
         SPIDs &= "Insert Into #PIDs (Item_ID,PS_ID) Select Distinct Item_ID,PS_ID From #InvX " & _
-                 " Where Not PS_ID In (Select PS_ID From #PIDs);"
+                 " Where Not PS_ID In (Select PS_ID From #PIDs Where Not PS_ID Is Null);"
 
         '---------------------------------
         Dim S As String = sc & Sx & Sy & S2 & S3 & S4 & S5 & S6 & S7 & S8 & SPIDs
