@@ -192,7 +192,7 @@ Partial Public Class Ac_Book
                         Dim X As Decimal
                         Dim SQLx As String = "Select Isnull(Sum(Ac_IO*Ac_Quantity),0) As L From "
                         If Books.Count = 0 Then
-                            X = C3(III).Item("Q")
+                            X = C3(III).Item("Q") * C3(III).Item("Ac_IO")
                         ElseIf Books.Count = 1 Then
                             SQLx = SQLx & "(Select Ac_IO,Ac_Quantity From " & Books(0) & " Inner Join Lot On Lot.LotID=" & Books(0) & ".LotID Where PS_ID=" & PS_ID & " And Lot.LotStatus_ID=" & LotStatusID & ") As X "
                             X = DC.GetRow(SQLx, Nothing)("L") + C3(III).Item("Q") * C3(III).Item("Ac_IO")
@@ -261,7 +261,7 @@ Partial Public Class Ac_Book
                         Dim X As Decimal
                         Dim SQLx As String = "Select Isnull(Sum(Ac_IO*Ac_Quantity),0) As L From "
                         If Books.Count = 0 Then
-                            X = C3(III).Item("Q")
+                            X = C3(III).Item("Q") * C3(III).Item("Ac_IO")
                         ElseIf Books.Count = 1 Then
                             SQLx = SQLx & "(Select Ac_IO,Ac_Quantity From " & Books(0) & " Inner Join Lot On Lot.LotID=" & Books(0) & ".LotID Where Item_ID=" & Item_ID & " And Lot.LotStatus_ID=" & LotStatusID & ") As X "
                             X = DC.GetRow(SQLx, Nothing)("L") + C3(III).Item("Q") * C3(III).Item("Ac_IO")
