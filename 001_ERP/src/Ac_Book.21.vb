@@ -29,7 +29,7 @@ Partial Public Class Ac_Book
                     Dim NewLeft As Decimal
                     Dim _SQL As String = "Select Isnull(Sum(Ac_IO*Ac_Quantity),0) As L From "
                     If _BeforeTables.Count = 0 Then
-                        NewLeft = _drs(k)("Q")
+                        NewLeft = _drs(k)("Q") * _drs(k)("Ac_IO")
                     ElseIf _BeforeTables.Count = 1 Then
                         _SQL = _SQL & "(Select Ac_IO,Ac_Quantity From " & _BeforeTables(0) & " Inner Join Lot On Lot.LotID=" & _BeforeTables(0) & ".LotID Where Item_ID=" & Item_ID & " And Lot.LotStatus_ID=" & StatusID & ") As X "
                         ' Opening balance plus the first signed movement. For example, earlier
@@ -92,7 +92,7 @@ Partial Public Class Ac_Book
                     Dim NewLeft As Decimal
                     Dim _SQL As String = "Select Isnull(Sum(Ac_IO*Ac_Quantity),0) As L From "
                     If _BeforeTables.Count = 0 Then
-                        NewLeft = _drs(k)("Q")
+                        NewLeft = _drs(k)("Q") * _drs(k)("Ac_IO")
                     ElseIf _BeforeTables.Count = 1 Then
                         _SQL = _SQL & "(Select Ac_IO,Ac_Quantity From " & _BeforeTables(0) & " Inner Join Lot On Lot.LotID=" & _BeforeTables(0) & ".LotID Where PS_ID=" & PS_ID & " And Lot.LotStatus_ID=" & StatusID & ") As X "
                         NewLeft = DC.GetRow(_SQL, Nothing)("L") + _drs(k)("Q") * _drs(k)("Ac_IO")
@@ -237,7 +237,7 @@ Partial Public Class Ac_Book
             Dim Des_ID As Integer = r("Des_ID")
             Dim LotStatus As LotStatus = r("LotStatus_ID")
             Dim DQ As Decimal = r("DQ")
-            Dim Ac_Left As Decimal = r("Ac_Left")
+            Dim Ac_Left As Decimal = DC.Isnull(r("Ac_Left"), -1)
 
             If LotStatus = LotStatus.正常使用 Then
                 Dim PD As Decimal = 0
