@@ -102,6 +102,7 @@ Partial Public Class Ac_Book
 
             m_Op.Commit()
         Catch ex As Exception
+            If Not m_Op Is Nothing Then m_Op.RollBack()
             m_Op = Nothing
             MsgBox(ex.Message)
         End Try
@@ -211,6 +212,7 @@ Partial Public Class Ac_Book
 
             m_Op.Commit()
         Catch ex As Exception
+            If Not m_Op Is Nothing Then m_Op.RollBack()
             m_Op = Nothing
             MsgBox(ex.Message)
         End Try
@@ -414,7 +416,7 @@ Partial Public Class Ac_Book
 			delivery_ID>0 and ac_Title_ID IN (657,658) --销售出库
 			Group By Delivery_ID, PS_ID) as MaxQ  --一次发货，一个产品，数量最大的那一笔
 			On " & Pro_Table & ".delivery_ID=maxq.Delivery_ID and " & Pro_Table & ".ps_id=maxq.PS_ID and " & Pro_Table & ".Ac_Quantity=maxq.mq
-			where " & Pro_Table & ".Delivery_ID>0
+			where " & Pro_Table & ".Delivery_ID>0 and " & Pro_Table & ".ac_Title_ID IN (657,658)
 			Group By maxq.Delivery_ID, maxq.PS_ID) 
 			As MAc On " & Pro_Table & ".ac_Id=mac.MAc_ID) As Pro On Pro.Delivery_ID  =  " & Out_Table & ".Delivery_ID And Pro.PS_ID=" & Out_Table & ".PS_ID
 			Where " & Out_Table & ".Ac_Title_ID=801
