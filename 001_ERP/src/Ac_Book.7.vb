@@ -338,15 +338,16 @@ Partial Public Class Ac_Book
                            & " Inner Join Item On Item.Item_ID=I.Item_ID " _
                            & " Union " _
                            & " Select Item_ID,Item,Item_Name,Item_Spec2,Item_Unit As 单位, 0 As 库存 " _
-                           & " From  Item Where Item_ID=" & Item_ID & " And Item_ID Not In (Select Item_ID from " & Inv_Table & ")", True)
+                           & " From  Item Where Item_ID=" & Item_ID & " And Item_ID Not In (Select Item_ID from " & Inv_Table & " Where status_id=" & 101 & ")", True)
     End Function
     Public Function DB_Get_Inv_Good_PS(ByVal PS_ID As Integer) As DataTable
 
-        ' There is no Status_ID filter here, so the sum covers every Inv_Table row of this PS_ID.
+        ' Only the Inv_Table rows of this PS_ID with Status_ID 101 are summed.
         ' If there are none, the table is empty.
         Return DC.GetTable("Select I.PS_ID,Product.Item_ID, Product.abb As 产品, Product.Product_PartNo as 客户零件编号,PS_Version.PS_Version As 版本,Inv As 库存" _
                            & " From (Select PS_ID, Sum(Inv_Qty) As Inv From " & Inv_Table _
                            & "  Where PS_ID=" & PS_ID _
+                           & " And status_id=" & 101 _
                            & " Group By PS_ID) As I" _
                            & " Inner Join PS_Version On PS_Version.PS_ID=I.PS_ID" _
                            & " Inner Join Product On Product.Product_ID=Ps_Version.Product_ID ", True)
