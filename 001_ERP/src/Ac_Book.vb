@@ -227,9 +227,9 @@ Partial Public Class Ac_Book
                     "@NewAcLotNo nvarchar(30)," & vbCrLf & vbTab & _
                     "@IO int," & vbCrLf & vbTab & _
                     "@OldQty decimal(19,4)," & vbCrLf & vbTab & _
-                    "@OldPrice decimal(18,2)," & vbCrLf & vbTab & _
+                    "@OldPrice decimal(24,4)," & vbCrLf & vbTab & _
                     "@OldValue decimal(24,4)," & vbCrLf & vbTab & _
-                    "@NewPrice decimal(18,2)," & vbCrLf & vbTab & _
+                    "@NewPrice decimal(24,4)," & vbCrLf & vbTab & _
                     "@NewQty decimal(19,4)," & vbCrLf & vbTab & _
                     "@NewValue decimal(24,4)," & vbCrLf & vbTab & _
                     "@OldD datetime," & vbCrLf & vbTab & _
@@ -291,7 +291,7 @@ Partial Public Class Ac_Book
                     "@Item_ID int," & vbCrLf & vbTab & _
                     "@IV_ID int," & vbCrLf & vbTab & _
                     "@LotID bigint," & vbCrLf & vbTab & _
-                    "@Price decimal(18,2)," & vbCrLf & vbTab & _
+                    "@Price decimal(24,4)," & vbCrLf & vbTab & _
                     "@Value Decimal(24,4)," & vbCrLf & vbTab & _
                     "@Status_ID smallint," & vbCrLf & vbTab & _
                     "@AcLotNo nvarchar(30)," & vbCrLf & vbTab & _
@@ -303,7 +303,7 @@ Partial Public Class Ac_Book
                     "if @c=1" & vbCrLf & _
                     "begin" & vbCrLf & vbTab & _
                         "select @io=Ac_IO,@item_id=Item_ID,@lotid=LotID,@Status_ID=Status_ID,@AcLotNo=AcLotNo,@iv_id=IV_ID,@qty=Ac_Quantity,@Price=Ac_Price,@Value=Ac_Value,@TaxRate=TaxRate from deleted" & vbCrLf & vbTab & _
-                        "select * from #InvName Where LotID=@LotID" & vbCrLf & vbTab & _
+                        "select * from #InvName Where IV_ID=@IV_ID And LotID=@LotID" & vbCrLf & vbTab & _
                         "if @@ROWCOUNT=0 /*刚好把这个批次用完了，delete后，再生成*/" & vbCrLf & vbTab & vbTab & _
                             "Insert Into #InvName (Item_ID,IV_ID,LotID,Status_ID,AcLotNo,Inv_Qty,Inv_Price,Inv_Value,TaxRate) Values (@Item_ID,@IV_ID,@LotID,@Status_ID,@AcLotNo,-@Qty*@IO,@Price,-@Qty*@IO*@Price,@TaxRate)" & vbCrLf & vbTab & _
                         "else" & vbCrLf & vbTab & vbTab & _
@@ -318,7 +318,7 @@ Partial Public Class Ac_Book
                         "While @@fetch_status =0 " & vbCrLf & vbTab & _
                         "begin" & vbCrLf & vbTab & vbTab & _
                             "--更新Inv" & vbCrLf & vbTab & vbTab & _
-                            "select * from #InvName Where LotID=@LotID" & vbCrLf & vbTab & vbTab & _
+                            "select * from #InvName Where IV_ID=@IV_ID And LotID=@LotID" & vbCrLf & vbTab & vbTab & _
                             "if @@ROWCOUNT=0 /*刚好把这个批次用完了，delete后，再生成*/" & vbCrLf & vbTab & vbTab & vbTab & _
                                 "Insert Into #InvName (Item_ID,IV_ID,LotID,Status_ID,AcLotNo,Inv_Qty,Inv_Price,Inv_Value,TaxRate) " & vbCrLf & _
                                 "            Values (@Item_ID,@IV_ID,@LotID,@Status_ID,@AcLotNo,-@Qty*@IO,@Price,-@Qty*@IO*@Price,@TaxRate)" & vbCrLf & vbTab & vbTab & _
