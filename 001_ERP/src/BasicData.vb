@@ -275,6 +275,8 @@ Public Class Department
     ''' 3,004,007,000,000,000. Keys only sort by hierarchy while each Dep_Level_No stays below 1000.
     ''' </summary>
     Public Shared Function Get_DepOrder(ByVal Dep As Department) As Long
+        ' A missing parent adds nothing to the key.
+        If Dep Is Nothing Then Return 0
         If Dep.Dep_Level = 1 Then
             ' Rank comes from ROW_NUMBER over orderid, so it shifts whenever another level-1
             ' department is added or reordered. The 1 is passed to Isnull as the value for an
