@@ -125,7 +125,7 @@ Public Class Company
     End Property
     Public Property Suppliers() As SupplierSet
         Get
-            If mSuppliers Is Nothing Then
+            If mSuppliers Is Nothing OrElse mSuppliers.Count = 0 Then
                 Call Load_Suppliers()
             End If
             Return mSuppliers
@@ -690,18 +690,15 @@ Public Class Company
             Dim iIsVirtual As Integer = CInt(IIf(IsVirtual, 1, 0))
             Sql = "Insert Into Department (Department_Name,Department_English_Name,Department_Description,Company_ID,Hide,SubGroup,IsVirtual)" &
                 " Values ('" & DC.Y(Dep_Name) & "','" & DC.Y(Dep_English_Name) & "','" & DC.Y(Dep_Des) & "'," & ID & "," & iHide & "," & iSubGroup & "," & iIsVirtual & ")"
-            DC.T_ExecuteNonQuery(ts, Sql)
-            Department_ID = DC.T_GetRow(ts, "Select Max(Department_ID) As ID From Department")("ID")
+            Department_ID = DC.T_GetRow(ts, Sql & "; Select Scope_Identity() As ID")("ID")
             If P Is Nothing Then
                 Sql = "Insert Into Org (PID,CID,Company_ID) Values (0," & Department_ID & "," & ID & ")"
-                DC.T_ExecuteNonQuery(ts, Sql)
-                Org_ID = DC.T_GetRow(ts, "Select Max(ID) As ID From Org")("ID")
+                Org_ID = DC.T_GetRow(ts, Sql & "; Select Scope_Identity() As ID")("ID")
                 Sql = "Update Org Set OrderID=" & Org_ID & " Where ID=" & Org_ID
                 DC.T_ExecuteNonQuery(ts, Sql)
             Else
                 Sql = "Insert Into Org (PID,CID,Company_ID) Values (" & P.ID & "," & Department_ID & "," & ID & ")"
-                DC.T_ExecuteNonQuery(ts, Sql)
-                Org_ID = DC.T_GetRow(ts, "Select Max(ID) As ID From Org")("ID")
+                Org_ID = DC.T_GetRow(ts, Sql & "; Select Scope_Identity() As ID")("ID")
                 Sql = "Update Org Set OrderID=" & Org_ID & " Where ID=" & Org_ID
                 DC.T_ExecuteNonQuery(ts, Sql)
             End If
@@ -709,6 +706,7 @@ Public Class Company
         Catch ex As Exception
             ts.Rollback()
             MsgBox(ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+            Return Nothing
         Finally
             DC.Connection.Close()
         End Try
@@ -757,6 +755,7 @@ Public Class Company
     End Function
     Public Shared Function Login(ByVal Department As Long, ByVal Role As Long, ByVal HR As Long, ByVal Password As String) As Boolean
         EU.Ini_EU()
+#If DEBUG Then
         If EU.Is_Evtetix_Program_PC Then
             theRole = New Role(Role, HR)
             EU.Do_The_Hour_Watch(theRole.HR_ID, theRole.HR_Name)
@@ -766,6 +765,7 @@ Public Class Company
             If theOrg Is Nothing Then theOrg = t_QRQC_Org.Get_My_Major_Org
             Return True
         End If
+#End If
 
         Dim Str As String = "Select * From Department Where Company_ID=" & RALDATEC.ID & " And Department_ID=" & Department
         Dim dt As DataTable = DC.GetTable(Str, True)
@@ -803,6 +803,7 @@ Public Class Company
         Return True
     End Function
     Public Shared Function Login_Debug(ByVal HR_Name As String) As Boolean
+#If DEBUG Then
         Dim HR_ID As Long = AA.HR_Convert_Name_To_ID(HR_Name, False)
         Dim CurrentIP As String = Raldatec_Serv.MyIP.ToString
         Dim CurrentMac As String = Raldatec_Serv.MyMac
@@ -814,6 +815,9 @@ Public Class Company
         Else
             Return False
         End If
+#Else
+        Return False
+#End If
     End Function
     Public Shared Sub AfterLogin_Register_Me()
         Db_Record_Login_Log(True)
@@ -964,14 +968,13 @@ Public Class Company
         Dim ts As SqlClient.SqlTransaction = DC.Connection.BeginTransaction
         Dim ID As Integer
         Try
-            DC.T_ExecuteNonQuery(ts, "Insert Into Customer (Customer_Chinese_Name,Customer_English_Name,Customer_WebSite, Customer_Remark,Company_ID)" &
-                                 " Values ('" & DC.Y(Cn) & "','" & DC.Y(En) & "','" & DC.Y(Web) & "','" & DC.Y(R) & "'," & RALDATEC.ID & ")")
-            ID = DC.T_GetRow(ts, "Select max(Customer_ID) As I From Customer")("I")
+            ID = DC.T_GetRow(ts, "Insert Into Customer (Customer_Chinese_Name,Customer_English_Name,Customer_WebSite, Customer_Remark,Company_ID)" &
+                                 " Values ('" & DC.Y(Cn) & "','" & DC.Y(En) & "','" & DC.Y(Web) & "','" & DC.Y(R) & "'," & RALDATEC.ID & "); Select Scope_Identity() As I")("I")
             Dim ImgBuffer As Byte()
             Dim MI As MemoryStream = New MemoryStream()
             Logo.Save(MI, System.Drawing.Imaging.ImageFormat.Jpeg)
             ReDim ImgBuffer(MI.Length - 1)
-            ImgBuffer = MI.GetBuffer()
+            ImgBuffer = MI.ToArray()
             Dim C As New SqlClient.SqlCommand
             C.Connection = ts.Connection
             C.Parameters.Add(New SqlClient.SqlParameter("@Logo", SqlDbType.Image))
@@ -1011,16 +1014,13 @@ Public Class Company
                 Sql = "Insert Into Product (Program_ID,Product_Chinese_Name,Product_English_Name,Product_PartNo,Product_Description,Product_DrawNo,Product_Customer_DrawNo,Product_Version,Item_ID,Package_ID,MPT_ID,Use_Exist_Product)" &
                     " Values (" & P.Program.ID & ",'" & DC.Y(P.Name) & "','" & DC.Y(P.EnglishName) & "','" & DC.Y(P.PartNo) & "','" & DC.Y(P.Description) & "','" &
                     DC.Y(P.DrawNo) & "','" & DC.Y(P.CustomerDrawNo) & "','" & DC.Y(P.CurrentVersion.Version) & "',0,0,0,0)"
-                DC.T_ExecuteNonQuery(ts, Sql)
-                P.ID = CLng(DC.T_GetRow(ts, "Select Max(Product_ID) AS ID From Product")("ID"))
+                P.ID = CLng(DC.T_GetRow(ts, Sql & "; Select Scope_Identity() AS ID")("ID"))
                 M.Product_ID = P.ID
                 Sql = "Insert Into Item (Item,Item_DrawNo,Item_Name,Item_Product_ID,Item_English_Name,Item_Specification,Item_Spec2,Item_Version,Item_Type_ID,Item_Color,Item_Material," &
                       " Item_Unit,Item_Unit2,Item_Unit_Exchange,Item_Make_Buy,Warehouse_ID,Item_Remark,Company_ID)" &
                       " Values ('" & DC.Y(M.Item) & "','" & DC.Y(M.DrawNo) & "','" & DC.Y(M.Name) & "'," & M.Product_ID & ",'" & DC.Y(M.EnglishName) & "','" & DC.Y(M.Specification) & "','" & DC.Y(M.Spec2) & "','" & DC.Y(M.Version) &
                       "'," & M.Type & ",'" & DC.Y(M.Color) & "','" & DC.Y(M.Material) & "','" & DC.Y(M.Unit) & "','" & DC.Y(M.Unit2) & "'," & M.UnitExchange & ",'" & DC.Y(M.MB) & "'," & M.WareHouse.ID & ",'" & DC.Y(M.Remark) & "'," & M.Company_ID & ")"
-                DC.T_ExecuteNonQuery(ts, Sql)
-                Sql = "Select Max(Item_ID) As ID From Item"
-                Dim LID As Long = CLng(DC.T_GetRow(ts, Sql)("ID"))
+                Dim LID As Long = CLng(DC.T_GetRow(ts, Sql & "; Select Scope_Identity() As ID")("ID"))
                 M.ID = LID
                 P.Material = M
                 Sql = "Insert Into W_Item (Warehouse_ID,Item_ID) Values (" & M.WareHouse.ID & "," & LID & ")"
@@ -1028,9 +1028,7 @@ Public Class Company
                 Sql = "Update Product Set Item_ID=" & M.ID & " Where Product_ID=" & P.ID
                 DC.T_ExecuteNonQuery(ts, Sql)
                 Sql = "Insert Into Item_Version (Item_ID,Item_Version,IV_EffectiveDate) Values (" & LID & ",'" & M.Version & "',GetDate())"
-                DC.T_ExecuteNonQuery(ts, Sql)
-                Sql = "Select Max(IV_ID) As ID From Item_Version"
-                M.IV_ID = CInt(DC.T_GetRow(ts, Sql)("ID"))
+                M.IV_ID = CInt(DC.T_GetRow(ts, Sql & "; Select Scope_Identity() As ID")("ID"))
                 Sql = "Update Item Set IV_ID=" & M.IV_ID & " Where Item_ID=" & M.ID
                 DC.T_ExecuteNonQuery(ts, Sql)
                 P.CurrentVersion.IV_ID = M.IV_ID
@@ -1046,9 +1044,8 @@ Public Class Company
                 End If
                 P.CurrentVersion.PS_Table = PST
                 Sql = "Insert Into PS_Version (Product_ID, PS_Version, IV_ID, PS_Table, PS_EffectiveDate,Version_Description)" &
-                    " Values (" & P.ID & ",'" & DC.Y(P.CurrentVersion.Version) & "'," & P.CurrentVersion.IV_ID & ",'" & DC.Y(P.CurrentVersion.PS_Table) & "','" & P.CurrentVersion.EffectiveDate & "','" & P.CurrentVersion.Description & "')"
-                DC.T_ExecuteNonQuery(ts, Sql)
-                Dim M_PS As Long = DC.T_GetRow(ts, "Select Max(PS_ID) As ID From PS_Version")("ID")
+                    " Values (" & P.ID & ",'" & DC.Y(P.CurrentVersion.Version) & "'," & P.CurrentVersion.IV_ID & ",'" & DC.Y(P.CurrentVersion.PS_Table) & "','" & P.CurrentVersion.EffectiveDate & "','" & DC.Y(P.CurrentVersion.Description) & "')"
+                Dim M_PS As Long = DC.T_GetRow(ts, Sql & "; Select Scope_Identity() As ID")("ID")
 
                 Sql = "Create Table [" & P.CurrentVersion.PS_Table & "] (ID int IDENTITY(1,1) Primary Key, ParentRowID int, PIV_ID int, CIV_ID int, Quantity real,OrderID smallint,Remark Text, Unit nvarchar(10), Unit2 nvarchar(10),UnitExchange float,Qty2 real)"
                 DC.T_ExecuteNonQuery(ts, Sql)
@@ -1073,8 +1070,7 @@ Public Class Company
                     Sql = "Insert Into Product (Program_ID,Product_Chinese_Name,Product_English_Name,Product_PartNo,Product_Description,Product_DrawNo,Product_Customer_DrawNo,Product_Version,Item_ID,Package_ID,MPT_ID,Use_Exist_Product)" &
                   " Values (" & P.Program.ID & ",'" & DC.Y(P.Name) & "','" & DC.Y(P.EnglishName) & "','" & DC.Y(P.PartNo) & "','" & DC.Y(P.Description) & "','" &
                   DC.Y(P.DrawNo) & "','" & DC.Y(P.CustomerDrawNo) & "','" & DC.Y(P.CurrentVersion.Version) & "'," & M.ID & ",0,0,1)"
-                    DC.T_ExecuteNonQuery(ts, Sql)
-                    P.ID = DC.GetRow(ts, "Select Max(Product_ID) AS ID From Product")("ID")
+                    P.ID = DC.GetRow(ts, Sql & "; Select Scope_Identity() AS ID")("ID")
                     P.CurrentVersion.IV_ID = M.IV_ID
                     P.Version = P.CurrentVersion.Version
                     Dim PST As String = "PS_" & P.ID & "_" & P.Version
@@ -1087,9 +1083,8 @@ Public Class Company
                     End If
                     P.CurrentVersion.PS_Table = PST
                     Sql = "Insert Into PS_Version (Product_ID, PS_Version, IV_ID, PS_Table, PS_EffectiveDate,Version_Description)" &
-                        " Values (" & P.ID & ",'" & DC.Y(P.CurrentVersion.Version) & "'," & P.CurrentVersion.IV_ID & ",'" & DC.Y(P.CurrentVersion.PS_Table) & "','" & P.CurrentVersion.EffectiveDate & "','" & P.CurrentVersion.Description & "')"
-                    DC.T_ExecuteNonQuery(ts, Sql)
-                    Dim M_PS As Long = DC.T_GetRow(ts, "Select Max(PS_ID) As ID From PS_Version")("ID")
+                        " Values (" & P.ID & ",'" & DC.Y(P.CurrentVersion.Version) & "'," & P.CurrentVersion.IV_ID & ",'" & DC.Y(P.CurrentVersion.PS_Table) & "','" & P.CurrentVersion.EffectiveDate & "','" & DC.Y(P.CurrentVersion.Description) & "')"
+                    Dim M_PS As Long = DC.T_GetRow(ts, Sql & "; Select Scope_Identity() As ID")("ID")
                     Sql = "Create Table [" & P.CurrentVersion.PS_Table & "] (ID int IDENTITY(1,1) Primary Key, ParentRowID int, PIV_ID int, CIV_ID int, Quantity real,OrderID smallint,Remark Text, Unit nvarchar(10), Unit2 nvarchar(10),UnitExchange float,Qty2 real)"
                     DC.T_ExecuteNonQuery(ts, Sql)
                     Dim PT As String = P.CurrentVersion.PS_Table
@@ -1110,14 +1105,13 @@ Public Class Company
                     Sql = "Insert Into Product (Program_ID,Product_Chinese_Name,Product_English_Name,Product_PartNo,Product_Description,Product_DrawNo,Product_Customer_DrawNo,Product_Version,Item_ID,Package_ID,MPT_ID,Use_Exist_Product)" &
                       " Values (" & P.Program.ID & ",'" & DC.Y(P.Name) & "','" & DC.Y(P.EnglishName) & "','" & DC.Y(P.PartNo) & "','" & DC.Y(P.Description) & "','" &
                       DC.Y(P.DrawNo) & "','" & DC.Y(P.CustomerDrawNo) & "','" & DC.Y(P.CurrentVersion.Version) & "'," & M.ID & ",0,0,1)"
-                    DC.T_ExecuteNonQuery(ts, Sql)
-                    P.ID = DC.T_GetRow(ts, "Select Max(Product_ID) AS ID From Product")("ID")
+                    P.ID = DC.T_GetRow(ts, Sql & "; Select Scope_Identity() AS ID")("ID")
                     P.CurrentVersion.IV_ID = M.IV_ID
                     P.Version = P.CurrentVersion.Version
                     Dim Dt As DataTable = DC.T_GetTable(ts, "Select PS_Table From PS_Version Inner Join Product On PS_Version.Product_ID=Product.Product_ID Where Product.Product_ID=" & Exist_P_ID & " And IV_ID=" & M.IV_ID)
                     P.CurrentVersion.PS_Table = Dt.Rows(0)("PS_Table")
                     Sql = "Insert Into PS_Version (Product_ID, PS_Version, IV_ID, PS_Table, PS_EffectiveDate,Version_Description)" &
-                        " Values (" & P.ID & ",'" & DC.Y(P.CurrentVersion.Version) & "'," & P.CurrentVersion.IV_ID & ",'" & DC.Y(P.CurrentVersion.PS_Table) & "','" & P.CurrentVersion.EffectiveDate & "','" & P.CurrentVersion.Description & "')"
+                        " Values (" & P.ID & ",'" & DC.Y(P.CurrentVersion.Version) & "'," & P.CurrentVersion.IV_ID & ",'" & DC.Y(P.CurrentVersion.PS_Table) & "','" & P.CurrentVersion.EffectiveDate & "','" & DC.Y(P.CurrentVersion.Description) & "')"
                     DC.T_ExecuteNonQuery(ts, Sql)
                 End If
             End If
