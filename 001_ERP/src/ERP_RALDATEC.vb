@@ -377,6 +377,8 @@ Public Class ERP_RALDATEC
                                                   SizeConst:=80)> Public szTypeName As String
     End Structure
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Private Declare Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, _
                                           ByVal dwFileAttributes As Integer, _
                                           ByRef psfi As SHFILEINFO, _
@@ -431,7 +433,10 @@ Public Class ERP_RALDATEC
         Dim s As String = GetTempFile(Ext)
         Dim i As System.Drawing.Icon = ERP_RALDATEC.SH_Icon(s)
         My.Computer.FileSystem.DeleteFile(s)
-        Return i
+        Dim ic As System.Drawing.Icon = CType(i.Clone(), System.Drawing.Icon)
+        DestroyIcon(i.Handle)
+        i.Dispose()
+        Return ic
     End Function
     Public Shared Function GetTempFile(ByVal Ext As String) As String
         Dim s0 As String = My.Computer.FileSystem.GetTempFileName()
@@ -473,6 +478,8 @@ Public Class ERP_RALDATEC
         gIn.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBilinear
         gIn.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
         gIn.DrawImage(bmpIn, 0, 0, bmpOut.Width, bmpOut.Height)
+        gIn.Dispose()
+        bmpIn.Dispose()
         Return bmpOut
     End Function
     Public Shared Function Zoom32(ByVal i As Image) As Image
@@ -485,6 +492,7 @@ Public Class ERP_RALDATEC
         gIn.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBilinear
         gIn.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
         gIn.DrawImage(bmpIn, 0, 0, bmpOut.Width, bmpOut.Height)
+        gIn.Dispose()
         Return bmpOut
     End Function
     ''' <summary>
@@ -502,6 +510,7 @@ Public Class ERP_RALDATEC
         gIn.CompositingMode = Drawing2D.CompositingMode.SourceOver
 
         gIn.DrawImage(bmpIn, 0, 0, bmpOut.Width, bmpOut.Height)
+        gIn.Dispose()
         Return bmpOut
     End Function
     Public Shared Function Zoom16(ByVal i As Icon) As Image
@@ -516,6 +525,8 @@ Public Class ERP_RALDATEC
         gIn.CompositingMode = Drawing2D.CompositingMode.SourceOver
 
         gIn.DrawImage(bmpIn, 0, 0, bmpOut.Width, bmpOut.Height)
+        gIn.Dispose()
+        bmpIn.Dispose()
         Return bmpOut
     End Function
 
