@@ -73,12 +73,16 @@ Public Class FacilityDefinition
     Public Sub New()
     End Sub
     ''' <summary>
-    ''' Only ID, Facility_Definition and Remark are read from the row, and only Remark goes through
-    ''' DC.NotNull. The number, type, usage and supplier stay unset.
+    ''' All columns written by Save are read from the row. Remark, number, usage and supplier go
+    ''' through DC.NotNull, a null type through DC.Isnull as 0.
     ''' </summary>
     Public Sub New(ByVal Dr As DataRow)
         Me.mID = Dr("ID")
         Me.mFacilityDifinition = Dr("Facility_Definition")
+        Me.mFacilityDefinitionNo = DC.NotNull(Dr("Facility_Definition_No"))
+        Me.mFacilityType = DC.Isnull(Dr("Facility_Type"), 0)
+        Me.mUsage = DC.NotNull(Dr("Facility_Usage"))
+        Me.mSupplier = DC.NotNull(Dr("Facility_Supplier"))
         Me.mRemark = DC.NotNull(Dr("Remark"))
     End Sub
     ''' <summary>
@@ -135,8 +139,15 @@ Public Class FacilityDefinitionSet
         Return Nothing
     End Function
     Public Sub Add(ByVal FacilityDefinition As FacilityDefinition, Optional ByVal key As String = Nothing, Optional ByVal Before As FacilityDefinition = Nothing, Optional ByVal After As FacilityDefinition = Nothing)
-        mCol.Add(FacilityDefinition, key, Before, After)
+        mCol.Add(FacilityDefinition, key, IndexOfItem(Before), IndexOfItem(After))
     End Sub
+    Private Function IndexOfItem(ByVal FacilityDefinition As FacilityDefinition) As Object
+        If FacilityDefinition Is Nothing Then Return Nothing
+        For i = 1 To mCol.Count
+            If Object.Equals(mCol.Item(i), FacilityDefinition) Then Return i
+        Next
+        Return Nothing
+    End Function
     Public Sub Remove(ByVal index As Integer)
         mCol.Remove(index)
     End Sub
