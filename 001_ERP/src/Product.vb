@@ -551,11 +551,11 @@ Imports DataControl
     End Function
 
     Public Sub UpdateMPT_ID()
-        DC.ExecuteNonQuery("Update Product Set MPT_ID=" & mMPT_ID & " Where ID=" & mID)
+        DC.ExecuteNonQuery("Update Product Set MPT_ID=" & mMPT_ID & " Where Product_ID=" & mID)
     End Sub
 
     Public Sub UpdateAssembly_Line_Design_ID()
-        DC.ExecuteNonQuery("Update Product Set Assembly_Line_Design_ID=" & mAssembly_Line_Design_ID & " Where ID= " & mID)
+        DC.ExecuteNonQuery("Update Product Set Assembly_Line_Design_ID=" & mAssembly_Line_Design_ID & " Where Product_ID= " & mID)
     End Sub
 
     Public Sub CreatBOM(ByVal V As PS_Version)
@@ -609,9 +609,9 @@ Imports DataControl
             T.Commit()
             B = True
         Catch ex As Exception
+            T.Rollback()
             MsgBox(ex.ToString)
             Stop
-            T.Rollback()
             B = False
         Finally
             DC.Connection.Close()
@@ -705,6 +705,8 @@ Imports DataControl
     Public Sub ReLoadBom(ByVal V As PS_Version)
         mBomLoaded = False
         Material.BOM_Relations = New BOM_RelationSet
+        mMaterials = New MaterialSet
+        mMaterials.Add(Material)
         LoadBom(V)
     End Sub
 
