@@ -351,9 +351,12 @@ Public Class frmCheckInvPage2017
             End If
         End If
         Dim sManuLotNo As String = txtManuLotno.Text.Trim
-        ' This branch needs theIV to be loaded. Saving before an item is picked has no item to
-        ' read.
+        ' This branch needs theIV to be loaded. Saving before an item is picked is refused.
         If Ac = Ac_Book_Type.零部件帐 Or Ac = Ac_Book_Type.线边仓账 Then
+            If theIV Is Nothing Then
+                MsgBox("请先扫描或选择物料")
+                Exit Sub
+            End If
             Dim new_t_CI_Item As New t_CheckInventoryItem
             '
             Dim ss As LotStatus
@@ -424,6 +427,10 @@ Public Class frmCheckInvPage2017
 
         ' This branch needs thePS to be loaded.
         If Ac = Ac_Book_Type.成品帐 Then
+            If thePS Is Nothing Then
+                MsgBox("请先扫描或选择成品")
+                Exit Sub
+            End If
             Dim new_t_CI_Item As New t_CheckInventoryItem
             '
             Dim ss As LotStatus
@@ -493,6 +500,10 @@ Public Class frmCheckInvPage2017
 
 
         If Ac = Ac_Book_Type.完工区帐 Then
+            If thePS Is Nothing And theIV Is Nothing Then
+                MsgBox("请先扫描或选择物料")
+                Exit Sub
+            End If
             Dim new_t_CI_Item As New t_CheckInventoryItem
             '
             Dim ss As LotStatus
