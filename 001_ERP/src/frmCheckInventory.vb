@@ -86,7 +86,8 @@ Public Class frmCheckInventory
         Dim tCI As New t_CheckInventory
         '在DB中写入新的CI Record
         tCI.f_Ac_Type = Ac
-        tCI.f_Warehouse_ID = Wa.ID
+        If Not Wa Is Nothing Then tCI.f_Warehouse_ID = Wa.ID
+        If Not Wc Is Nothing Then tCI.f_WC_ID = Wc.ID
         tCI.f_Bu_ID = B.ID
         tCI.f_CI_Name = tCI_Name
         tCI.f_CheckDate = DC.Get_Db_Today
@@ -463,7 +464,7 @@ Public Class frmCheckInventory
                         Me.fgCIS.Item(Me.fgCIS.Row, "版本") = tIV_Version
                     End If
                 Catch ex As Exception
-
+                    MsgBox(ex.Message, MsgBoxStyle.OkOnly, "仓库管理")
                 End Try
             End If
 
