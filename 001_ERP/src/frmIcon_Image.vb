@@ -22,6 +22,8 @@ Public Class frmIcon_Image
             ' Cutting the last four characters drops ".ico", so "a.ico" is saved as "jpg\a.jpg".
             savePath = IO.Path.Combine(files(i).DirectoryName, "jpg", files(i).Name.Substring(0, Len(files(i).Name) - 4) & ".jpg")
             img.Save(savePath)
+            img.Dispose()
+            icon.Dispose()
         Next
     End Sub
 
