@@ -290,8 +290,8 @@ Public Class frmMR_Editor
         Me.dgv.DataSource = Nothing
         '定义dgv.datasource
         Dim T As New t_WMRi_Item
-        ' The rows are read with theBu's ID, while the window title uses Me.iBu.
-        Dim dt As DataTable = t_WMRi.WMRi_Get_ByPs_Only_Qty_Edit(CInt(theBu.ID), CInt(Me.MID))
+        ' The rows are read with Me.iBu's ID, the same unit the window title uses.
+        Dim dt As DataTable = t_WMRi.WMRi_Get_ByPs_Only_Qty_Edit(CInt(Me.iBu.ID), CInt(Me.MID))
         dt.Columns("State").DefaultValue = "Insert" '每一行都默认是插入行，你在dgvr行定位的时候如果没有发生数据变化就应该不保存
         Me.dgv.DataSource = dt
         ' Assigned after binding but before any edit can happen. The order must match the columns
@@ -719,9 +719,19 @@ Public Class frmMR_Editor
         ' ArrayList sends no change notice to the combo box.
         If Temp_Dt.IndexOf(iString) = -1 Then
             Temp_Dt.Insert(0, iString)
+            RemoveHandler cboFindString.SelectedIndexChanged, AddressOf cboFindString_SelectedIndexChanged
             Me.cboFindString.DataSource = Nothing '重新定义数据源
             Me.cboFindString.DataSource = Temp_Dt
+            AddHandler cboFindString.SelectedIndexChanged, AddressOf cboFindString_SelectedIndexChanged
             Me.cboFindString.Refresh()
+        End If
+        If RI >= dgv.Rows.Count Then
+            RI = 0
+            CI = 0
+        End If
+        If dgv.Rows.Count = 0 Then
+            MsgBox("找不到正在搜索的数据。", MsgBoxStyle.Information)
+            Exit Sub
         End If
         '1.从下一列开始查找
         Dim I As Integer = CI
@@ -897,6 +907,7 @@ Public Class frmMR_Editor
             Dim Mo0 As Integer = CInt(dt.Rows(I)("Month"))
             ' Each generated month is matched to a grid row by year and month.
             Dim R As DataGridViewRow = GetRow_SMR_CC(Ye0, Mo0)
+            If R Is Nothing Then Continue For
             Compare_Cell(R, dr0, t_SMR_CC_Item.en_SMR_CC_Item.e_截止上月应付款)
             Compare_Cell(R, dr0, t_SMR_CC_Item.en_SMR_CC_Item.e_截止上月已到货未开票)
             Compare_Cell(R, dr0, t_SMR_CC_Item.en_SMR_CC_Item.e_截止上月已开票未付款)
@@ -1090,6 +1101,7 @@ Public Class frmMR_Editor
             Dim Ye0 As Integer = CInt(dt.Rows(I)("Year"))
             Dim Mo0 As Integer = CInt(dt.Rows(I)("Month"))
             Dim R As DataGridViewRow = GetRow_SMR(Ye0, Mo0)
+            If R Is Nothing Then Continue For
             Compare_Cell(R, dr0, t_SMR_Item.en_SMR_Item.e_截止上月应付款)
             Compare_Cell(R, dr0, t_SMR_Item.en_SMR_Item.e_截止上月已到货未开票)
             Compare_Cell(R, dr0, t_SMR_Item.en_SMR_Item.e_截止上月已开票未付款)
@@ -1377,7 +1389,7 @@ Public Class frmMR_Editor
             Dim EM As Integer = CInt(dt.Rows(dt.Rows.Count - 1)("月"))
             Dim NM_Ye As Integer = DataControl.DC.GetNM_Ye(SY, SM)
             Dim NM_Mo As Integer = DataControl.DC.GetNM_Mo(SY, SM)
-            Do While Not (EY = NM_Ye And EM = NM_Mo)
+            Do While NM_Ye * 12 + NM_Mo < EY * 12 + EM
                 ' Only months with no grid row are candidates.
                 If DataControl.DC.Find_In_Table_First_Row(dt, "年,月", New Object() {NM_Ye, NM_Mo}) Is Nothing Then '找不到本月的Key
                     Dim iWMR As New t_WMRi
@@ -1418,7 +1430,7 @@ Public Class frmMR_Editor
             Dim EM As Integer = CInt(dt.Rows(dt.Rows.Count - 1)("月"))
             Dim NM_Ye As Integer = DataControl.DC.GetNM_Ye(SY, SM)
             Dim NM_Mo As Integer = DataControl.DC.GetNM_Mo(SY, SM)
-            Do While Not (EY = NM_Ye And EM = NM_Mo)
+            Do While NM_Ye * 12 + NM_Mo < EY * 12 + EM
                 If DataControl.DC.Find_In_Table_First_Row(dt, "年,月", New Object() {NM_Ye, NM_Mo}) Is Nothing Then '找不到本月的Key
                     Dim iWMR As New t_WMRi
                     iWMR = t_WMRi.Get_WMR(CInt(Me.iBu.ID), Ac_Book_Type.零部件帐, NM_Ye, NM_Mo)
