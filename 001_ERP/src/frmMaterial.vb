@@ -123,6 +123,7 @@ Public Class frmMaterial
                 Me.cboDrawer.DataSource = t_HR_Adm.Get_Dep_HR(theRole.Department_ID)
                 Me.cboDrawer.DisplayMember = "HR_Name"
                 Me.cboDrawer.ValueMember = "HR_ID"
+                dt = Me.cboDrawer.DataSource
             End If
             ' Adds a (无) entry with HR_ID 0 and selects it, so a new material starts without a
             ' drafter.
@@ -201,9 +202,11 @@ Public Class frmMaterial
             End If
 
             If Me.Check_Item_Repeat() Then
+                If Me.IsShow Then Me.Hide()
                 Exit Sub
             End If
             If Me.Check_Name_Spec_Repeat() Then
+                If Me.IsShow Then Me.Hide()
                 Exit Sub
             End If
 
@@ -788,6 +791,10 @@ Public Class frmMaterial
             Me.cboStore.DataSource = DC.GetTable("Select * From Warehouse Where Company_ID=" & RALDATEC.ID & " And Is_Wujin=1 ", True)
             Me.cboStore.DisplayMember = "WareHouse_Name"
             Me.cboStore.ValueMember = "WareHouse_ID"
+        End If
+        If JustModify Then
+            Me.cboItemType.SelectedValue = Me.Editing_Material.Type
+            Me.cboStore.Text = Me.Editing_Material.WareHouse.Name
         End If
 
     End Sub
