@@ -253,8 +253,8 @@ Public Class frmSelectProduct
         S2 = "Select Product.Product_ID,PS_Version.PS_ID,Program.Program_Name As 项目,Product_Chinese_Name As 产品,Product.Product_Chinese_Name +' '+Product.Product_PartNo+' '+ Product.Product_Customer_DrawNo As 产品,PS_Version.PS_Version As 版本 " _
                 & " From Product Inner Join PS_Version On PS_Version.Product_ID=Product.Product_ID" _
                 & " Inner Join Program On Product.Program_ID=Program.Program_ID" _
-                & " Where (Program.Company_ID=" & B.Company.ID & " And Program.Bu_ID=" & B.ID & ") " _
-                & " Or (Product.Share=1 And Program.Company_ID=" & B.Company.ID & ")"
+                & " Where ((Program.Company_ID=" & B.Company.ID & " And Program.Bu_ID=" & B.ID & ") " _
+                & " Or (Product.Share=1 And Program.Company_ID=" & B.Company.ID & "))"
         SQL = S1
     End Sub
     Private Sub Ini_Bu_Warehouse_Ini_Inventory()
@@ -293,7 +293,7 @@ Public Class frmSelectProduct
         Dim L As List(Of Ac_Book) = B.Get_Ac_Books_byType(Ac_Book_Type.在外仓库帐)
         ' The T = "(" test marks the first book, so only later books get a leading Or. Books A and
         ' B give "(PS_ID In (... From A ...) Or PS_ID In (... From B ...)) ". With no books, T is
-        ' "() ".
+        ' "(1=0) ", which matches no rows.
         Dim T As String = "("
         For I As Integer = 0 To L.Count - 1
             With L(I)
@@ -304,6 +304,7 @@ Public Class frmSelectProduct
                 End If
             End With
         Next
+        If T = "(" Then T &= "1=0"
         T &= ") "
         S1 = "Select Product.Product_ID,Product.Item_ID,PS_Version.PS_ID,Program.Program_Name As 项目,Product_Chinese_Name As 产品,Product.Product_PartNo As 客户零件号,Product.Abb As 产品通称,PS_Version.PS_Version As 版本 " _
                 & " From Product Inner Join PS_Version On PS_Version.Product_ID=Product.Product_ID And Product.Product_Version=PS_Version.PS_Version" _
@@ -711,7 +712,6 @@ Public Class frmSelectProduct
             Exit Sub
         End If
         Dim F As String = txtFilter.Text.Trim
-        F = DC.Y(F)
         Dim F2 As String
         ' Splits on single spaces only, so consecutive spaces yield empty terms.
         Dim FA() As String = F.Split(" "c)
@@ -795,6 +795,7 @@ Public Class frmSelectProduct
         dgv.CurrentCell = dgv.Rows(e.RowIndex).Cells(e.ColumnIndex)
         mProduct_ID = dgv.CurrentRow.Cells("Product_ID").Value
         mPS_ID = dgv.CurrentRow.Cells("PS_ID").Value
+        SelectDataRow = dgv.CurrentRow.DataBoundItem.Row
         ' Setting DialogResult on a modally shown form closes it.
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
