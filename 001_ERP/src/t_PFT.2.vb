@@ -473,8 +473,8 @@ Partial Class t_PFT
         Next
     End Sub
     ''' <summary>
-    ''' Each call adds another AfterEdit handler, so binding the same grid twice handles each edit
-    ''' twice.
+    ''' Each call replaces this object's AfterEdit handler, so binding the same grid twice handles
+    ''' each edit once.
     ''' </summary>
     Public Sub BindFlexGrid(fg As C1.Win.C1FlexGrid.C1FlexGrid)
 
@@ -483,6 +483,7 @@ Partial Class t_PFT
         Dim DT As DataTable = DC.GetTable(S, True)
         fg.DataSource = DT
         C1_Common.CCommon.cfg_Hide_Columns(fg, c_FI_ID, False)
+        RemoveHandler fg.AfterEdit, New C1.Win.C1FlexGrid.RowColEventHandler(AddressOf BindFlexGrid_AfterEdit)
         AddHandler fg.AfterEdit, New C1.Win.C1FlexGrid.RowColEventHandler(AddressOf BindFlexGrid_AfterEdit)
     End Sub
 
@@ -491,6 +492,7 @@ Partial Class t_PFT
         Dim DT As DataTable = DC.GetTable(S, True)
         fg.DataSource = DT
         C1_Common.CCommon.cfg_Hide_Columns(fg, c_FI_ID, False)
+        RemoveHandler fg.AfterEdit, New C1.Win.C1FlexGrid.RowColEventHandler(AddressOf BindFlexGrid_AfterEdit)
         AddHandler fg.AfterEdit, New C1.Win.C1FlexGrid.RowColEventHandler(AddressOf BindFlexGrid_AfterEdit)
     End Sub
 
@@ -504,7 +506,7 @@ Partial Class t_PFT
         Dim sColName As String = FG.Cols(e.Col).Name
         Dim EditValue As Object = FG(e.Row, e.Col)
         Dim ObjectField As String = TryGetFieldName(sColName)
-        Dim DialogObj As New t_PFT
+        Dim DialogObj As New t_PFT(mTable)
         Dim IDValue As Long = DC.Isnull(FG(e.Row, DialogObj.IDCol), 0)
         If IDValue > 0 Then
             If DialogObj.IDExistAndFill((IDValue)) Then
