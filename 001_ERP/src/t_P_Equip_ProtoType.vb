@@ -196,7 +196,7 @@ Public Class t_P_Equip_Prototype
                 SetValue(GetColName(F(i)), FV(i))
             Next
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
