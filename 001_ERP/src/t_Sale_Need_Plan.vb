@@ -429,8 +429,8 @@ Public Class t_Sale_Need_Plan
     Public Property objSPM_ID() As t_Sale_Need_Plan_Month
         Get
             If _objSPM_ID Is Nothing AndAlso f_SPM_ID > 0 Then
-                ' A failed load is ignored. The property then returns Nothing, or whatever object
-                ' was cached before.
+                ' A failed load is ignored and the property returns Nothing; a failed reload below
+                ' drops the object cached for the old key.
                 Try
                     _objSPM_ID = New t_Sale_Need_Plan_Month(MyBase.Op, f_SPM_ID)
                 Catch ex As Exception
@@ -443,6 +443,7 @@ Public Class t_Sale_Need_Plan
                 Try
                     _objSPM_ID = New t_Sale_Need_Plan_Month(MyBase.Op, f_SPM_ID)
                 Catch ex As Exception
+                    _objSPM_ID = Nothing
                 End Try
             End If
             Return _objSPM_ID
@@ -468,6 +469,7 @@ Public Class t_Sale_Need_Plan
                 Try
                     _objProduct_ID = New t_Product(MyBase.Op, f_Product_ID)
                 Catch ex As Exception
+                    _objProduct_ID = Nothing
                 End Try
             End If
             Return _objProduct_ID
@@ -493,6 +495,7 @@ Public Class t_Sale_Need_Plan
                 Try
                     _objPS_ID = New t_Ps_Version(MyBase.Op, f_PS_ID)
                 Catch ex As Exception
+                    _objPS_ID = Nothing
                 End Try
             End If
             Return _objPS_ID
@@ -520,7 +523,7 @@ Public Class t_Sale_Need_Plan
         ' before it stay set, and pairs after it are not applied.
         Try
             For i = 0 To F.GetLength(0) - 1
-                Call SetValue(GetColName(F(i)), FV(i))
+                Call MyBase.SetValue(GetColName(F(i)), FV(i))
             Next
         Catch ex As Exception
         End Try
