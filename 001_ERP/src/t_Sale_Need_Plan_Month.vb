@@ -792,8 +792,9 @@ Public Class t_Sale_Need_Plan_Month
             ' shipped and 40 received gives OnWayQty 60; a receipt with no matching shipment row
             ' gives a negative figure. The full outer join keeps keys found on only one side, and
             ' the Isnull calls take the key from whichever side exists and count a missing
-            ' quantity as 0. SQLIn must hold at least one select, so at least one
-            ' outside-warehouse book needs a non-empty Ac_Table.
+            ' quantity as 0. With no outside-warehouse book that has an Ac_Table, SQLIn is an
+            ' empty result with the same columns.
+            If SQLIn = "" Then SQLIn = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As In_Qty "
             sqlOnWay = "Select Isnull(Delivery_Out.CF_ID,SOIn.CF_ID) As CF_ID, Isnull(Delivery_Out.PS_ID,SOIn.PS_ID) As PS_ID, " _
                             & " Isnull(Delivery_Out.Delivery_Qty,0) - Isnull(SoIn.In_Qty,0) As OnWayQty " _
                             & " From (" & SQLOut & ") As Delivery_Out " _
@@ -810,7 +811,7 @@ Public Class t_Sale_Need_Plan_Month
                                                       & " From Account_Delivery As AD " _
                                                       & " Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID " _
                                                       & " Inner Join Bu_Ac On Bu_Ac.Ac_Book_ID=ADS.Ac_Book_ID " _
-                                                      & " Where AD.Delivery_Date>='" & StarTDate & "' And AD.Bu_ID=" & iBu.ID, True)
+                                                      & " Where AD.Delivery_Date>='" & Date_To_SQL_String(StarTDate) & "' And AD.Bu_ID=" & iBu.ID, True)
 
         Dim sqlAfterOnWay = ""
 
@@ -821,7 +822,7 @@ Public Class t_Sale_Need_Plan_Month
                                     " From Account_Delivery As AD " &
                                     " Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID " &
                                     " Inner Join " & AcTable & " As Ac On Ac.SID=ADS.SID " &
-                                    " Where AD.Delivery_Date>='" & StarTDate & "' And AD.Bu_ID=" & iBu.ID &
+                                    " Where AD.Delivery_Date>='" & Date_To_SQL_String(StarTDate) & "' And AD.Bu_ID=" & iBu.ID &
                                     " Group By ADS.CF_ID, Ac.PS_ID "
                 If i1 = 0 Then
                     sqlAfterOnWay = SQL
@@ -848,7 +849,7 @@ Public Class t_Sale_Need_Plan_Month
             If IB.Ac_Table <> "" Then
                 Dim SQL As String = "Select Ac.Ac_Entity As CF_ID, Ac.PS_ID, Sum(Ac_Quantity) As In_Qty" &
                                     " From " & IB.Ac_Table & " As AC " &
-                                    " Where Ac.Ac_Title_ID=801 And Isnull(Delivery_ID,0) > 0 And AC.Ac_Date>='" & StarTDate & "' " &
+                                    " Where Ac.Ac_Title_ID=801 And Isnull(Delivery_ID,0) > 0 And AC.Ac_Date>='" & Date_To_SQL_String(StarTDate) & "' " &
                                     " Group By Ac.Ac_Entity, Ac.PS_ID "
                 If sqlAIn = "" Then
                     sqlAIn = SQL
@@ -857,6 +858,10 @@ Public Class t_Sale_Need_Plan_Month
                 End If
             End If
         Next
+
+        If sqlAIn = "" Then
+            sqlAIn = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As In_Qty "
+        End If
 
         ' Returns CF_ID, PS_ID and Qty, computed as on-way now plus receipts after the cut-off
         ' minus deliveries after the cut-off. This rolls today's on-way figure back to the end of
