@@ -119,6 +119,7 @@ Partial Public Class t_sale_value
         C += " Product_ID "
         C += " From Sale_Value "
         C += " Where Bu_ID=" & Bu_ID & " And Datepart(yyyy,S_Date)=" & Ye
+        C += " And Sale_Value.Program_ID In (Select Program.Program_ID From Program Left Join Team On Program.Program_ID=Team.Program_ID Where Program.Manager=@p0 Or Team.Hr_ID=@p0)"
         C += " Group By CF_ID,Product_ID,DatePart(MM,S_Date) "
 
         Dim B As String
@@ -152,7 +153,7 @@ Partial Public Class t_sale_value
         A += DC.Join("B", "Product", c_Product_ID)
         A += " Order By B.CF_ID,Product.Abb"
 
-        Return DC.GetTable(A, True)
+        Return PTable(A, ERP_SHB.theRole.HR_ID)
 
 
     End Function
