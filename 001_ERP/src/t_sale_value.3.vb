@@ -68,7 +68,7 @@ Partial Public Class t_sale_value
         Str &= " Invoice_Item_name As 开票品名, Invoice_Item_Spec As 开票规格, "
         ' Avg(S_Price) is a plain average over rows, not weighted by quantity. Rows of 10 units at
         ' 5 and 90 units at 7 give 6, not 6.8.
-        Str &= "Sum(S_Qty*Sale_Value.Ac_IO) As 数量合计,Avg(S_Price) As 平均单价,Sum(S_Value*Sale_Value.Ac_IO) As 金额合计, Sum(S_ValuePlusTax) As 含税金额合计, Currency.Currency As 币种 "
+        Str &= "Sum(S_Qty*Sale_Value.Ac_IO) As 数量合计,Avg(S_Price) As 平均单价,Sum(S_Value*Sale_Value.Ac_IO) As 金额合计, Sum(S_ValuePlusTax*Sale_Value.Ac_IO) As 含税金额合计, Currency.Currency As 币种 "
         Str &= " From Sale_Value "
         Str &= DC.LeftJoin("Sale_Value", "Bu_Ac", c_Ac_Book_ID)
         Str &= DC.LeftJoin("Sale_Value", "Item", c_Item_ID)
@@ -161,7 +161,7 @@ Partial Public Class t_sale_value
         " Inner Join Account_Delivery As AD On ADS.Delivery_ID=AD.Delivery_ID " &
         " Where " & DC.SQL_MakeUp_Multi_Filter("Product.Product_PartNo,Product.Abb,CF_Chinese_Name,CF_English_Name",
                                                          "SV.Product_ID,SV.PS_ID,SV.Item_ID",
-                                                         "Sale_Value.S_Date", F) &
+                                                         "SV.S_Date", F) &
         " Group By Customer_Facility.CF_ID,Customer_Facility.CF_Chinese_Name, " &
         " SV.PS_ID,Invoice_Item_Name,Invoice_Item_Spec,Product.Abb,PS_Version.PS_Version, " &
         " ADS.Arrive_Date, AD.Contract_No, Ac_IO " &
@@ -217,7 +217,7 @@ Partial Public Class t_sale_value
                               " Inner Join Account_Delivery As AD On ADS.Delivery_ID=AD.Delivery_ID " &
                               " Where " & DC.SQL_MakeUp_Multi_Filter("Product.Product_PartNo,Product.Abb,CF_Chinese_Name,CF_English_Name",
                                                                "SV.Product_ID,SV.PS_ID,SV.Item_ID",
-                                                               "Sale_Value.S_Date", F) &
+                                                               "SV.S_Date", F) &
                               " Group By Customer_Facility.CF_ID,Customer_Facility.CF_Chinese_Name, " &
                               " SV.PS_ID,SV.PartX,Product.Abb,PS_Version.PS_Version, " &
                               " ADS.Arrive_Date, AD.Contract_No, Ac_IO " &
@@ -258,7 +258,7 @@ Partial Public Class t_sale_value
                 Rw("小计") = Q
                 M.Rows.Add(Rw)
             Else
-                Found(PartX) = Q
+                Found(PartX) = DC.Isnull(Found(PartX), 0) + Q
                 ' 小计 adds up every part on the row. Parts of 30 and 20 on one bill give 50.
                 Found("小计") += Q
             End If
@@ -370,7 +370,7 @@ Partial Public Class t_sale_value
                 Rw("小计") = Q
                 M.Rows.Add(Rw)
             Else
-                Found(Arrive_Date) = Q
+                Found(Arrive_Date) = DC.Isnull(Found(Arrive_Date), 0) + Q
                 ' The row subtotal collects the quantities of every date on the row.
                 Found("小计") += Q
             End If
