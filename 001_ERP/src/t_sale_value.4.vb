@@ -82,7 +82,7 @@ Partial Public Class t_sale_value
             "Sale_Value.CF_Name As 客户工厂,Sale_Value.CF_ID," & _
             "Product.Product_PartNo As 客户零件号,Product.Abb As 产品通称,PS_Version.PS_Version As 版本," & _
             " Invoice_Item_name As 开票品名, Invoice_Item_Spec As 开票规格, " & _
-            "Sum(S_Qty*Sale_Value.Ac_IO) As 数量合计,Avg(S_Price) As 平均单价,Sum(S_Value*Sale_Value.Ac_IO) As 金额合计, Sum(S_ValuePlusTax) As 含税金额合计, Currency.Currency As 币种 " & _
+            "Sum(S_Qty*Sale_Value.Ac_IO) As 数量合计,Avg(S_Price) As 平均单价,Sum(S_Value*Sale_Value.Ac_IO) As 金额合计, Sum(S_ValuePlusTax*Sale_Value.Ac_IO) As 含税金额合计, Currency.Currency As 币种 " & _
             " From Sale_Value " & _
             DC.LeftJoin("Sale_Value", "Bu_Ac", c_Ac_Book_ID) & _
             DC.LeftJoin("Sale_Value", "Item", c_Item_ID) & _
@@ -153,6 +153,7 @@ Partial Public Class t_sale_value
             SV_item.f_Checked = False
             SV_item.Update_DirtyCols()
         Next
+        Return True
     End Function
 #End Region
 #Region "生成销售"
@@ -409,9 +410,9 @@ Partial Public Class t_sale_value
 
                 R = op.GetRow("Select * From " & AcB.Ac_Table & " Where Ac_ID=" & Ac_ID)
                 Dim AcTitle As Ac_Title.Title_No = CType(R(c_Ac_Title_ID), Ac_Title.Title_No)
-                ' Any unlinked row is turned into a sale here, with no title filter. Only 减少 sets
+                ' Only an unlinked 减少 row is turned into a sale here. 减少 sets
                 ' Ac_IO and the title.
-                If IsDBNull(R(c_SV_ID)) Then
+                If IsDBNull(R(c_SV_ID)) AndAlso AcTitle = Ac_Title.Title_No.减少 Then
                     S.f_Ac_Book_ID = AcB.ID
                     S.f_Ac_ID = Ac_ID
                     Select Case AcTitle
