@@ -23,7 +23,7 @@ Partial Public Class t_sale_value
                 Try
                     _objDelivery_ID = New t_Account_Delivery(Op,f_Delivery_ID)
                 Catch ex As Exception
-
+                    _objDelivery_ID = Nothing
                 End Try
             End If 
             return _objDelivery_ID
@@ -50,7 +50,7 @@ Partial Public Class t_sale_value
                 Try
                     _objCompany_ID = New t_Company(Op,f_Company_ID)
                 Catch ex As Exception
-
+                    _objCompany_ID = Nothing
                 End Try
             End If 
             return _objCompany_ID
@@ -77,7 +77,7 @@ Partial Public Class t_sale_value
                 Try
                     _objItem_ID = New t_Item(Op,f_Item_ID)
                 Catch ex As Exception
-
+                    _objItem_ID = Nothing
                 End Try
             End If 
             return _objItem_ID
@@ -104,7 +104,7 @@ Partial Public Class t_sale_value
                 Try
                     _objCF_ID = New t_Customer_Facility(Op,f_CF_ID)
                 Catch ex As Exception
-
+                    _objCF_ID = Nothing
                 End Try
             End If 
             return _objCF_ID
@@ -131,7 +131,7 @@ Partial Public Class t_sale_value
                 Try
                     _objPS_ID = New t_Ps_Version(Op,f_PS_ID)
                 Catch ex As Exception
-
+                    _objPS_ID = Nothing
                 End Try
             End If 
             return _objPS_ID
@@ -148,14 +148,14 @@ Partial Public Class t_sale_value
         If F.GetLength(0) <> FV.GetLength(0) Then
             Throw New Exception("赋值列个数与值个数不等。")
         End If
-        ' An error on one pair stops the loop without reaching the caller. Pairs before it stay
+        ' An error on one pair stops the loop and is passed on to the caller. Pairs before it stay
         ' assigned.
         Try
             For i As Integer = 0 To F.GetLength(0) - 1
                 SetValue(GetColName(F(i)), FV(i))
             Next
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     ''' <summary>
