@@ -57,8 +57,9 @@ Public Class frmPrintInvLabel
             Dim Sub_Ist_ID As Integer = theRow("Sub_Ist_ID")
             Dim Inv_Old_Pkg As Decimal = theRow("旧包装库存")
 
-            Dim prtLotLabel As New ERP.frmPrintLotLabel(Ist_ID, Sub_Ist_ID, iv_id, Lot_ID, Inv_Old_Pkg)
-            prtLotLabel.ShowDialog()
+            Using prtLotLabel As New ERP.frmPrintLotLabel(Ist_ID, Sub_Ist_ID, iv_id, Lot_ID, Inv_Old_Pkg)
+                prtLotLabel.ShowDialog()
+            End Using
         End If
     End Sub
 
@@ -67,8 +68,9 @@ Public Class frmPrintInvLabel
         If ERP.ERP_SHB.theBu.Is_Wujin Then
             Dim item_id_list As New List(Of Long)
             item_id_list = C1_Common.CCommon.cfg_Get_Selected_ID_List(fgInv, "Item_ID")
-            Dim prtWJLabel As New frmPrintLabelWJ(item_id_list)
-            prtWJLabel.ShowDialog()
+            Using prtWJLabel As New frmPrintLabelWJ(item_id_list)
+                prtWJLabel.ShowDialog()
+            End Using
         End If
     End Sub
 End Class
