@@ -98,9 +98,9 @@ Public Class frmBox_Quality_Issue
         If DIII Is Nothing Then MsgBox(Get_Label_Err(t_Bu_Part_Box_Definition.Label_Err.不是合法包装标签), , "选择包装") : Me.txtBox.Focus() : Exit Sub
         If Not DIII.f_WarehouseIn Then MsgBox("此包装尚未入库。", , "选择包装") : Me.txtBox.Focus() : Exit Sub
 
-        ' The first accepted package fixes xBu. Later packages from any other workshop are
-        ' refused.
-        If xBu Is Nothing Then
+        ' The first package accepted into an empty grid fixes xBu. Later packages from any other
+        ' workshop are refused.
+        If xBu Is Nothing OrElse Me.fgBOX.Rows.Count <= Me.fgBOX.Rows.Fixed Then
             xBu = ERP_RALDATEC.RALDATEC.GetBu(DIII.f_Bu_ID)
         ElseIf xBu.ID <> DIII.f_Bu_ID Then
             MsgBox("不同车间的物料不可同时运送入库。", , "物流入库")
@@ -211,6 +211,12 @@ Public Class frmBox_Quality_Issue
                     Dim xDII As New t_DS_Item_Income(Li.f_DII_ID)
                     Dim objBuPartDefi As t_Bu_Part_Box_Definition = ERP_RALDATEC.RALDATEC.GetBu(xDII.f_Bu_ID).Part_Box_Definition
                     Dim xCars As t_Bu_Part_Box_Basic = objBuPartDefi.Get_Box_Inv_Info(Li)
+                    Call t_DS_Item_Income.op_Logis_Freeze(objBuPartDefi, xCars)
+                Else
+                    Dim LM As New t_Supplier_Manu_Middle_Box(SMM_ID)
+                    Dim xDII As New t_DS_Item_Income(LM.f_DII_ID)
+                    Dim objBuPartDefi As t_Bu_Part_Box_Definition = ERP_RALDATEC.RALDATEC.GetBu(xDII.f_Bu_ID).Part_Box_Definition
+                    Dim xCars As t_Bu_Part_Box_Middle = objBuPartDefi.Get_Box_Inv_Info(LM)
                     Call t_DS_Item_Income.op_Logis_Freeze(objBuPartDefi, xCars)
                 End If
             End With
