@@ -212,6 +212,12 @@ Public Class frmBox_Quality_Issue_Undo
                 Dim BPBD As ERP.t_Bu_Part_Box_Definition = ERP_SHB.SHB.GetBu(DII.f_Bu_ID).Part_Box_Definition
                 Dim xBox As t_Bu_Part_Box_Top = BPBD.Get_Box_Inv_Info(Box_Top)
                 ERP.t_DS_Item_Income.op_Logis_Freeze_Undo(BPBD, xBox)
+            ElseIf SMM_ID > 0 Then
+                Dim Box_Middle As New t_Supplier_Manu_Middle_Box(SMM_ID)
+                Dim DII As New t_DS_Item_Income(Box_Middle.f_DII_ID)
+                Dim BPBD As ERP.t_Bu_Part_Box_Definition = ERP_SHB.SHB.GetBu(DII.f_Bu_ID).Part_Box_Definition
+                Dim xBox As t_Bu_Part_Box_Middle = BPBD.Get_Box_Inv_Info(Box_Middle)
+                ERP.t_DS_Item_Income.op_Logis_Freeze_Undo(BPBD, xBox)
             ElseIf SMM_ID <= 0 Then
                 Dim Box_Lot As New t_Supplier_Manu_Lot_Item(SMLI_ID)
                 Dim DII As New t_DS_Item_Income(Box_Lot.f_DII_ID)
@@ -232,6 +238,7 @@ Public Class frmBox_Quality_Issue_Undo
             If Me.fgBOX.Row >= Me.fgBOX.Rows.Fixed Then
                 Try
                     Me.fgBOX.RemoveItem(Me.fgBOX.Row)
+                    If Me.fgBOX.Rows.Count <= Me.fgBOX.Rows.Fixed Then xBu = Nothing
                     Me.txtBox.Focus()
                 Catch ex As Exception
                 End Try
