@@ -78,10 +78,12 @@ Public Class frmDII_Role_Exe
         Dim frm = New Logistics.frmScanManifest
         frm.StartPosition = FormStartPosition.CenterParent
         Dim Result = frm.ShowDialog()
+        frm.Dispose()
         While Result = Windows.Forms.DialogResult.Retry
             frm = New Logistics.frmScanManifest
             frm.StartPosition = FormStartPosition.CenterParent
             Result = frm.ShowDialog()
+            frm.Dispose()
         End While
 
     End Sub
