@@ -250,11 +250,12 @@ Public Class frmDeliveryEditor
         Dim new_Year As String = (newYear - 2000)
         ' Rolls the two-digit year back one year, only when the prefix holds this year and the
         ' ship date falls in last year. Example: today 2025, dtpDate 2024, "2512-0818-1123"
-        ' becomes "2412-0818-1123". Replace acts on every match in the string, not only the
-        ' prefix.
+        ' becomes "2412-0818-1123". Only the first match, which lies in the prefix, is
+        ' replaced.
         If TrackNo.Substring(0, Math.Min(5, TrackNo.Length)).Contains(old_Year) Then ''替换年份
             If dtpDate.Value.Year = newYear Then
-                TrackNo = TrackNo.Replace(old_Year, new_Year)
+                Dim yearPos As Int32 = TrackNo.IndexOf(old_Year)
+                TrackNo = TrackNo.Substring(0, yearPos) & new_Year & TrackNo.Substring(yearPos + old_Year.Length)
             End If
         End If
         Dim Mon As String
