@@ -75,10 +75,10 @@ Public Class frmDeliverySheet_ByDivide
         Dim s_Year2 As String = CInt(s_LastYear - 2000)
 
         ' Only the first five characters are checked for this year's two digits (2025 gives "25"),
-        ' but Replace swaps every "25" in the number for last year's "24".
+        ' and Replace swaps only the "25" within those characters for last year's "24".
         If trackno.Substring(0, Math.Min(5, trackno.Length)).Contains(s_Year1) Then
             If dtpDate.Value.Year = s_LastYear Then
-                trackno = trackno.Replace(s_Year1, s_Year2)
+                trackno = trackno.Substring(0, Math.Min(5, trackno.Length)).Replace(s_Year1, s_Year2) + trackno.Substring(Math.Min(5, trackno.Length))
             End If
         End If
 
