@@ -40,11 +40,12 @@ Public Class frmExe_Audit_NG
         ' The delivery is reloaded by ID, so this checks current state, not the grid row; without
         ' the flag no dialog opens.
         If vII.f_Tech_NGReview_Need Then
-            Dim vfrm As New frmII_NG_Review(vII)
+            Using vfrm As New frmII_NG_Review(vII)
             ' The list reloads only on OK; a cancelled dialog leaves the grid unchanged.
             If vfrm.ShowDialog() = DialogResult.OK Then
                 Load_To_Be_Audit()
             End If
+            End Using
         End If
     End Sub
 
