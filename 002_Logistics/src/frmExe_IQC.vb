@@ -134,7 +134,7 @@ Public Class frmExe_IQC
             Dim DII As New t_DS_Item_Income
             If DII.IDExistAndFill(DII_ID) Then
                 If New frmII_IQC(DII).ShowDialog = DialogResult.OK Then
-                    Load_To_Be_IQC()
+                    Load_To_Be_IQC_Case()
                 End If
             End If
 
