@@ -239,10 +239,10 @@ Partial Public Class frmExe_Logistics
             For i As Integer = 0 To L.Count - 1
                 DII_ID = L(i)
                 Dim DII As New ERP.t_DS_Item_Income
-                ' A missing or already-sent delivery ends the whole loop, so selected rows after
-                ' it are not processed.
-                If Not DII.IDExistAndFill(DII_ID) Then Exit For
-                If DII.f_Logis_Warehouse_All_Sent Then Exit For
+                ' A missing or already-sent delivery is skipped, and the selected rows after it
+                ' are still processed.
+                If Not DII.IDExistAndFill(DII_ID) Then Continue For
+                If DII.f_Logis_Warehouse_All_Sent Then Continue For
                 ' The delivery date must be more than 7 calendar days before the database time. A
                 ' delivery dated the 1st is refused on the 8th (difference 7) and accepted on the
                 ' 9th. One refusal stops everything, while rows handled before it stay saved.
