@@ -5,9 +5,10 @@ Public Class frmExe_Warehouse_Income
     Private Sub fmExe_Warehouse_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     End Sub
     Private Sub rbToWarehouse_Take_Click(sender As Object, e As EventArgs) Handles rbToWarehouse_Take.Click
-        Dim frm As New frmToWarehouse
-        frm.WindowState = FormWindowState.Maximized
-        frm.ShowDialog()
+        Using frm As New frmToWarehouse
+            frm.WindowState = FormWindowState.Maximized
+            frm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub rbQueryToWarehouse_Click(sender As Object, e As EventArgs) Handles rbQueryToWarehouse.Click
@@ -94,9 +95,10 @@ Public Class frmExe_Warehouse_Income
             btl.Add(New t_Supplier_Manu_Top_Box(ta_ID))
         End If
         If btl.Count > 0 Then
-            Dim f As Form = New Web_Supplier_Service.frmPrintExistBoxLabelList(btl)
-            f.StartPosition = FormStartPosition.CenterParent
-            f.ShowDialog()
+            Using f As Form = New Web_Supplier_Service.frmPrintExistBoxLabelList(btl)
+                f.StartPosition = FormStartPosition.CenterParent
+                f.ShowDialog()
+            End Using
         End If
 
 
