@@ -23,11 +23,12 @@ Public Class frmII_IQC
 
         txtDSII.Enabled = False
 
-        ' Shows the saved inspector, time and verdict. Remark and sample quantity are not
+        ' Shows the saved inspector, time, remark and verdict. The sample quantity is not
         ' reloaded.
         If II.f_Income_Check_Report_Commited Then
-            txtCheckMan.Text = II.f_Income_Check_Report_Commited_By_Who_Name
-            dtpCheckDoneTime.Value = II.f_Income_Check_Report_Commited_Time
+            txtCheckMan.Text = II.f_Income_Check_Man_HR_Name
+            dtpCheckDoneTime.Value = II.f_Income_Check_Report_Done_Time
+            txtRemark.Text = II.f_Income_Check_Report_Commited_Remark
             If II.f_Income_Check_Result_Good Then
                 rbPass.Checked = II.f_Income_Check_Result_Good
             Else
