@@ -20,6 +20,7 @@ Public Class frmII_NG_Review
         If II.f_Tech_NGReview_Done Then
             txtEditor.Text = II.f_Tech_NGReview_Done_By_Who_Name
             dtpDoneTime.Value = II.f_Tech_NGReview_Done_OP_Time
+            txtRemark.Text = II.f_Tech_NGReview_Remark
             Select Case II.f_Tech_NGReview_NG_Handle_Way
                 Case ERP.t_DS_Sample_Item_Income.NG_Handle.Rework
                     rbRework.Checked = True
