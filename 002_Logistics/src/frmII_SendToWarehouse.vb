@@ -28,7 +28,7 @@ Public Class frmII_SendToWarehouse
         If II.f_Logis_Warehouse_Accept_Commited Then
             txtLogisQty.Text = theII.f_Logis_Warehouse_Accept_Qty
             txtWarehosueAcceptMan.Text = theII.f_Logis_Warehouse_Accept_W_Man_HR_Name
-            dtpAcceptTime.Value = theII.f_Logis_Warehouse_Accept_Commited_Time
+            dtpAcceptTime.Value = theII.f_Logis_Warehouse_Accept_Time
             cbAllSent.Checked = theII.f_Logis_Warehouse_All_Sent
             txtRemark.Text = theII.f_Logis_Warehouse_Accept_Remark
         Else
@@ -61,11 +61,15 @@ Public Class frmII_SendToWarehouse
         If lst_info Is Nothing OrElse lst_info.Count = 0 Then
             Return False
         End If
+        If Not IsNumeric(txtLogisQty.Text) Then
+            MsgBox("数量无效")
+            Return False
+        End If
         Return True
     End Function
     Private Sub Update_Logis_Sent_To_Warehouse(ByVal DSSII As t_DS_Item_Income)
-        ' CSng throws on empty or non-numeric quantity text; Check_Input checks only the receiver
-        ' name.
+        ' CSng throws on empty or non-numeric quantity text; Check_Input checks the receiver
+        ' name and that the quantity is numeric.
         DSSII.f_Logis_Warehouse_Accept_Qty = CSng(txtLogisQty.Text)
         DSSII.f_Logis_Warehouse_Accept_Remark = txtRemark.Text
         ' Saved as text in the picker's own format, which has no minutes, so the time is kept only
