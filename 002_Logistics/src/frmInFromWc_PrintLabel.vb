@@ -53,8 +53,8 @@ Public Class frmInFromWc_PrintLabel
         Dim frm As New ERP.frmSelectAnything
         frm.Text = "选择批次号"
 
-        Dim Str1 = "Select Top 20 LotID From Mpiwc_iss Where WC_ID=" & WC.f_WC_ID & " And IV_ID=" & IV.f_IV_ID & " Order By LotID Desc "
-        Dim Str2 = "Select Top 20 LotID  From PartScanOut  Where Ac_Title_ID =" & enTitle.生产线返回 & " And Entity_ID=" & WC.f_WC_ID & " And IV_ID=" & IV.f_IV_ID & " Order By LotID Desc "
+        Dim Str1 = "Select LotID From (Select Top 20 LotID From Mpiwc_iss Where WC_ID=" & WC.f_WC_ID & " And IV_ID=" & IV.f_IV_ID & " Order By LotID Desc) As A1 "
+        Dim Str2 = "Select LotID From (Select Top 20 LotID  From PartScanOut  Where Ac_Title_ID =" & enTitle.生产线返回 & " And Entity_ID=" & WC.f_WC_ID & " And IV_ID=" & IV.f_IV_ID & " Order By LotID Desc) As A2 "
 
         Dim STR As String = ""
         ' Lots come from both issues to this line and earlier returns from it, at most 20 of each.
