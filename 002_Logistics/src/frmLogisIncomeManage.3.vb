@@ -129,8 +129,8 @@ Partial Public Class frmLogisIncomeManage
 
         ' The button's Tag holds the numeric Logis_Role. A sender without a numeric Tag changes
         ' nothing.
-        Dim bt As C1.Win.C1Ribbon.RibbonButton = sender
-        If IsNumeric(bt.Tag) Then
+        Dim bt As C1.Win.C1Ribbon.RibbonButton = TryCast(sender, C1.Win.C1Ribbon.RibbonButton)
+        If bt IsNot Nothing AndAlso IsNumeric(bt.Tag) Then
             Dim theRole As t_DS_Item_Income.Logis_Role = CInt(bt.Tag)
             ' MyRole is later passed to frmItemIncoming when a new outsourced-processing record is
             ' created.
