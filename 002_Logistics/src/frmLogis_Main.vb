@@ -426,7 +426,8 @@ Public Class frmLogis_Main
 
         ' The goods grid always shows the current delivery, so its row supplies the source
         ' Delivery_ID.
-        lDID = cfgDelivery(cfgDelivery.Row, "Delivery_ID")
+        lDID = Get_Current_Row_ID(cfgDelivery, "Delivery_ID")
+        If lDID <= 0 Then Exit Sub
         tIDs = cfg_Get_Selected_ID_List(cfgAcs, "ADS_ID")
 
         Dim mF As frmDeliverySheet_ByDivide
