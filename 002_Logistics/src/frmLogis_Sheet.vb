@@ -101,9 +101,14 @@ Public Class frmLogis_Sheet
         Dim dLPTotal As Decimal
         Dim sRemark As String
 
-        If dgvLogis_Detail.RowCount = 0 Then
+        If dgvLogis_Detail.RowCount = 0 OrElse (dgvLogis_Detail.RowCount = 1 AndAlso dgvLogis_Detail.Rows(0).IsNewRow) Then
             MsgBox("请输入费用明细内容。") : Exit Sub
         End If
+        For Each tChkRow As DataGridViewRow In dgvLogis_Detail.Rows
+            If Not tChkRow.IsNewRow AndAlso (tChkRow.Cells("CLO_PT_ID").Value Is Nothing OrElse IsDBNull(tChkRow.Cells("CLO_PT_ID").Value)) Then
+                MsgBox("请选择计价方式。") : Exit Sub
+            End If
+        Next
         For i As Integer = 0 To dgvLogis_Detail.RowCount - 1
             ' The blank entry row at the bottom of the grid is not a fee line.
             If dgvLogis_Detail.Rows(i).IsNewRow Then Continue For
