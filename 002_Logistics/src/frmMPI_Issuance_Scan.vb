@@ -23,7 +23,7 @@ Public Class frmMPI_Issuance_Scan
 
     ''' <summary>
     ''' Rows waiting to be sent to the line. They are added by scans and removed either by
-    ''' rbRemoveToIss or once signed after rbNewIss.
+    ''' rbRemoveToIss, once signed after rbNewIss, or when their plan tab is closed.
     ''' </summary>
     Dim NewIssList As New List(Of DataRow)
 
@@ -105,6 +105,7 @@ Public Class frmMPI_Issuance_Scan
                 MWS.Remove(mpi.IDValue)
                 MWS_Page.Remove(mpi.IDValue)
                 MWS_Page_UC.Remove(mpi.IDValue)
+                NewIssList.RemoveAll(Function(d) CLng(d("MPIWC_ID")) = mpi.IDValue)
 
                 pgs.Add(pg)
             End If
@@ -118,7 +119,7 @@ Public Class frmMPI_Issuance_Scan
     End Sub
 
     ''' <summary>
-    ''' Runs when the user confirms closing a plan tab. It only forgets the plan, so reopening it
+    ''' Runs when the user confirms closing a plan tab. It forgets the plan and its pending rows, so reopening it
     ''' builds a fresh page.
     ''' </summary>
     Private Sub cdpMW_Closed(sender As Object, e As EventArgs)
@@ -129,6 +130,7 @@ Public Class frmMPI_Issuance_Scan
                 MWS.Remove(mpi.IDValue)
                 MWS_Page.Remove(mpi.IDValue)
                 MWS_Page_UC.Remove(mpi.IDValue)
+                NewIssList.RemoveAll(Function(d) CLng(d("MPIWC_ID")) = mpi.IDValue)
             End If
         End If
     End Sub
@@ -402,6 +404,9 @@ Public Class frmMPI_Issuance_Scan
         End If
 
         Dim dt As DataTable = ucMWISS.dtISS
+        If dt.Select("SMT_ID=0 AND SMM_ID=0 AND SMLI_ID=0 AND IV_ID=" & IV.IDValue & " AND LotID=" & Lot.IDValue & " AND Ist_ID=" & V.f_IST_ID & " AND Sub_Ist_ID=" & V.f_Sub_IST_ID & " AND 签收=0").Length > 0 Then
+            Return
+        End If
 
         Dim dr As DataRow = dt.NewRow
         Fill_New_Iss_Common(dr, Item, IV)
@@ -501,7 +506,9 @@ Public Class frmMPI_Issuance_Scan
 
                 ' Example: with MaxInv 50, an entry of 40 is accepted and an entry of 60 is
                 ' rejected with a message.
-                If new_Q <= Max Then
+                If new_Q <= 0 Then
+                    MsgBox("输入数量(" & frm.Get_Input_Text & ")必须大于0。", MsgBoxStyle.Critical, "选择投料")
+                ElseIf new_Q <= Max Then
                     r.Item("数量") = frm.Get_Input_Text
                 Else
                     MsgBox("输入数量(" & frm.Get_Input_Text & ")超出库存值(" & Max & ")。", MsgBoxStyle.Critical, "选择投料")
