@@ -545,6 +545,12 @@ Public Class frmMoveLocation
                     Dim bu = ERP.ERP_RALDATEC.RALDATEC.GetBu(x.f_Bu_ID).Part_Box_Definition
                     Dim y = bu.Get_Box_Inv_Info(m)
                     Result = ERP.t_DS_Item_Income.op_Logis_Move(bu, y, Next_IST, Next_Sub_IST)
+                Else
+                    Dim LM As New ERP.t_Supplier_Manu_Middle_Box(R_SMM)
+                    Dim x As New ERP.t_DS_Item_Income(LM.f_DII_ID)
+                    Dim bu = ERP.ERP_RALDATEC.RALDATEC.GetBu(x.f_Bu_ID).Part_Box_Definition
+                    Dim y = bu.Get_Box_Inv_Info(LM)
+                    Result = ERP.t_DS_Item_Income.op_Logis_Move(bu, y, Next_IST, Next_Sub_IST)
                 End If
 
                 If Result Then
