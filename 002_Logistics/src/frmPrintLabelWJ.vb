@@ -47,8 +47,10 @@ Public Class frmPrintLabelWJ
         If tsbLabelPrinter.Items.Count = 0 Then LoadPrinters()
         Dim tb As DataTable = DC.GetTable("Select * From Item Where Item_ID In " & DC.SQL_Get_List_For_In(theList), True)
 
+        theList = New List(Of Long)
         For i As Integer = 0 To tb.Rows.Count - 1
             ItemList.Add(New t_Item(tb.Rows(i)))
+            theList.Add(CLng(tb.Rows(i)("Item_ID")))
         Next
         GenerateFirstTag()
     End Sub
@@ -59,6 +61,7 @@ Public Class frmPrintLabelWJ
     End Sub
     Private Sub Generate_N(ByVal Index As Integer)
         ' Index counts from 1, so label n is ItemList(n - 1).
+        If Index < 1 OrElse Index > ItemList.Count Then Return
         Dim D As t_Item = ItemList(Index - 1)
         Generate_I(D)
     End Sub
@@ -198,6 +201,7 @@ Public Class frmPrintLabelWJ
             fg.PrintParameters.PrintDocument.DefaultPageSettings.Margins.Top = 0
         End If
         fg.PrintParameters.PrintDocument.DefaultPageSettings.Margins.Bottom = 0
+        CreateImage.Dispose()
 
     End Sub
 
