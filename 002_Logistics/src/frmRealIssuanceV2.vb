@@ -54,8 +54,6 @@ Public Class frmRealIssuanceV2
             MW = f.theMPI
             If Not MWS.ContainsKey(MW.IDValue) Then
                 Dim tpMW As C1.Win.C1Command.C1DockingTabPage = Append_New_MW(Me.MW)
-                MWS_Page_UC(MW.IDValue).Ini()
-                Append_Pending_Iss(MWS_Page_UC(MW.IDValue).Get_Pending_Iss)
 
                 '将 Tabpage 设置为激活状态
                 cdtMPIWC.SelectedTab = tpMW
@@ -274,6 +272,11 @@ Public Class frmRealIssuanceV2
     ''' </summary>
     Private Sub rbNewIss_Click(sender As Object, e As EventArgs) Handles rbNewIss.Click
         Save_Iss()
+        For Each drSaved As DataRow In Me.NewIssList
+            If DC.Isnull(drSaved("MIS_ID"), 0) = 0 Then
+                Exit Sub
+            End If
+        Next
         Dim f As New frmPartScanOut(Me.NewIssList)
         f.StartPosition = FormStartPosition.CenterParent
         f.ShowDialog()
@@ -335,6 +338,7 @@ Public Class frmRealIssuanceV2
             Catch ex As Exception
                 ' The first failure ends the loop. Rows after it keep MIS_ID 0 and are inserted on
                 ' the next call.
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "选择投料")
                 Exit For
             End Try
         Next
@@ -867,7 +871,9 @@ Public Class frmRealIssuanceV2
                     Dim mx As Decimal = R("MaxInv")
                     ' The limit is inclusive. With MaxInv 50, an input of 50 is accepted and 51 is
                     ' rejected.
-                    If q1 <= mx Then
+                    If q1 <= 0 Then
+                        MsgBox("输入数量(" & f.Get_Input_Text & ")必须大于0。", MsgBoxStyle.Critical, "选择投料")
+                    ElseIf q1 <= mx Then
                         R("数量") = f.Get_Input_Text
                     Else
                         MsgBox("输入数量(" & f.Get_Input_Text & ")超出库存值(" & mx & ")。", MsgBoxStyle.Critical, "选择投料")
@@ -1199,7 +1205,11 @@ Public Class frmRealIssuanceV2
                 Dim Q As Decimal = C1_Common.CCommon.Get_Current_Row(Me.fgInvLot)("库存")
                 ' The entered figure is the new total. The difference is posted as a movement with
                 ' sign w: current 80 and input 95 posts 15 with w 1; input 70 posts 10 with w -1.
-                Dim Q0 As Decimal = InputBox("新库存数量", , Q)
+                Dim S0 As String = InputBox("新库存数量", , Q)
+                If Not IsNumeric(S0) Then
+                    Exit Sub
+                End If
+                Dim Q0 As Decimal = CDec(S0)
                 Dim NQ As Decimal = Q0 - Q
                 Dim w As Int32 = 1
                 If NQ > 0 Then
@@ -1285,8 +1295,6 @@ Public Class frmRealIssuanceV2
             MW = m.MW
             If Not MWS.ContainsKey(MW.IDValue) Then
                 Dim tpMW As C1.Win.C1Command.C1DockingTabPage = Append_New_MW(Me.MW)
-                MWS_Page_UC(MW.IDValue).Ini()
-                Append_Pending_Iss(MWS_Page_UC(MW.IDValue).Get_Pending_Iss)
 
                 '将 Tabpage 设置为激活状态
                 cdtMPIWC.SelectedTab = tpMW
