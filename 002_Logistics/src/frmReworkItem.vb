@@ -17,6 +17,10 @@ Public Class frmReworkItem
 
         Dim dt As DataTable = t_Dep_Service_Company.dtGetServiceCompany(theRole.Department_ID)
 
+        If dt Is Nothing OrElse dt.Rows.Count = 0 Then
+            Exit Sub
+        End If
+
         Dim theCompany_ID As Integer = dt.Rows(0)("Company_ID")
 
         cboCompany.DataSource = dt
