@@ -77,7 +77,7 @@ Public Class frmSelectDeliveryService
             cfgDelivery.DataSource = dt
             Formt_Table()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Formt_Table()
@@ -95,12 +95,13 @@ Public Class frmSelectDeliveryService
     End Function
 
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
-        Dim d As New frmDeliveryEditor(Bu_ID, CF_ID)
-        If d.ShowDialog() = DialogResult.OK Then
-            ' Clears the filter so the reload is not narrowed by the previous text.
-            txtFilter.Text = ""
-            Load_Table()
-        End If
+        Using d As New frmDeliveryEditor(Bu_ID, CF_ID)
+            If d.ShowDialog() = DialogResult.OK Then
+                ' Clears the filter so the reload is not narrowed by the previous text.
+                txtFilter.Text = ""
+                Load_Table()
+            End If
+        End Using
     End Sub
 
     Private Sub btnQuery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuery.Click
@@ -114,10 +115,11 @@ Public Class frmSelectDeliveryService
             Dim Delivery_ID As Long = CLng(cfgDelivery(cfgDelivery.Row, "Delivery_ID"))
             Dim del As New t_Account_Delivery(Delivery_ID)
             del.GetListOfAccount_Delivery_Sheet()
-            Dim d As New frmDeliveryEditor(del)
-            If d.ShowDialog() = DialogResult.OK Then
-                Load_Table()
-            End If
+            Using d As New frmDeliveryEditor(del)
+                If d.ShowDialog() = DialogResult.OK Then
+                    Load_Table()
+                End If
+            End Using
         End If
     End Sub
 
@@ -157,19 +159,21 @@ Public Class frmSelectDeliveryService
         Dim row As DataRow = DC.GetRow("Select Top 1 * From Account_Delivery Where Bu_ID=" & Bu_ID & " And CF_ID=" & CF_ID & " Order By Delivery_ID Desc", Nothing)
 
         If row Is Nothing Then
-            Dim d As New frmDeliveryEditor(Bu_ID, CF_ID)
-            If d.ShowDialog() = DialogResult.OK Then
-                txtFilter.Text = ""
-                Load_Table()
-            End If
+            Using d As New frmDeliveryEditor(Bu_ID, CF_ID)
+                If d.ShowDialog() = DialogResult.OK Then
+                    txtFilter.Text = ""
+                    Load_Table()
+                End If
+            End Using
         Else
             Dim del As New t_Account_Delivery(row)
 
-            Dim d As New frmDeliveryEditor(del)
-            d.Make_It_Creat_New()
-            If d.ShowDialog() = DialogResult.OK Then
-                Load_Table()
-            End If
+            Using d As New frmDeliveryEditor(del)
+                d.Make_It_Creat_New()
+                If d.ShowDialog() = DialogResult.OK Then
+                    Load_Table()
+                End If
+            End Using
         End If
 
     End Sub
