@@ -88,6 +88,7 @@ Public Class frmSelectMPI_Touch
 
         Me.TileSelect_WC_List.Tag = WCL
         Me.TileSelect_WC_List.Text = t.Text
+        Me.TileSelect_WC.Tag = Nothing
 
         Load_WC_List(WCL)
     End Sub
