@@ -148,7 +148,7 @@ Public Class frmToWarehouse
             dr("SMM_ID") = Isnull(r("SMM_ID"), 0)
             dr("SMLI_ID") = Isnull(r("SMLI_ID"), 0)
 
-            dr("Bu_ID") = r("Bu_ID")
+            dr("Bu_ID") = Bu.Get_Possible_New_Bu_ID(CInt(r("Bu_ID")))
             dr("入库车间") = r("Bu_Name")
 
             dr("IV_ID") = r("IV_ID")
