@@ -10,7 +10,7 @@ Public Class frmTouchSheet_InFromWc
     End Sub
 
     Private Sub Tile_Select_WC_Click(sender As Object, e As EventArgs) Handles Tile_Select_WC.Click
-        Dim frm As New frmTouchSelectWC
+        Using frm As New frmTouchSelectWC
         If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' Cancelling the dialog keeps the previous line; on OK the tile's Tag, caption and WC
             ' field all take the new selection.
@@ -18,6 +18,7 @@ Public Class frmTouchSheet_InFromWc
             Tile_Select_WC.Text = frm.Selected_WC.f_WC_Name
             WC = frm.Selected_WC
         End If
+        End Using
     End Sub
 
     Private Sub Tile_Select_Item_Click(sender As Object, e As EventArgs) Handles Tile_Select_Item.Click
