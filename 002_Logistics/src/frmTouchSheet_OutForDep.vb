@@ -18,7 +18,7 @@ Public Class frmTouchSheet_OutForDep
     End Sub
 
     Private Sub Tile_Select_WC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Tile_Select_Dep.Click
-        Dim T As New frmTouchSelectDepartment()
+        Using T As New frmTouchSelectDepartment()
 
         If T.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
@@ -29,6 +29,7 @@ Public Class frmTouchSheet_OutForDep
             Load_Iss()
 
         End If
+        End Using
     End Sub
 
     Private Sub Load_Iss()
@@ -116,7 +117,7 @@ Public Class frmTouchSheet_OutForDep
     End Sub
     Private Function Check_To_Iss_OK() As Boolean
         If fgIss.DataSource Is Nothing Then Return False
-        If fgIss.Rows.Count = 0 Then Return False
+        If fgIss.Rows.Count = fgIss.Rows.Fixed Then Return False
         Return True
     End Function
 
