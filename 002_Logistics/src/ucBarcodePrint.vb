@@ -717,11 +717,15 @@ Public Class ucBarcodePrint
                     Generate_Barcode_DII(DII)
                 End If
             Case BarcodePrintCase.来料包装标签打印
+                If DII Is Nothing OrElse Index <= 1 Then Exit Sub
+                Index = 1
+                Generate_Barcode_DII_Package(DII, Index)
             Case BarcodePrintCase.来料包装标签打印_V2
                 If DII IsNot Nothing AndAlso Index > 1 Then
                     Index = 1
                     Generate_Label(Box_Level, Index)
                 End If
+                Set_Index_Text()
         End Select
     End Sub
 
@@ -818,6 +822,7 @@ Public Class ucBarcodePrint
             fg.PrintParameters.PrintDocument.DefaultPageSettings.Margins.Top = 0
         End If
         fg.PrintParameters.PrintDocument.DefaultPageSettings.Margins.Bottom = 0
+        img.Dispose()
 
     End Sub
 
@@ -891,11 +896,14 @@ Public Class ucBarcodePrint
     Public Sub Print_DII_Package_V2()
         For I = 1 To DII.f_DII_Package_Qty
             Index = I
+            Generate_Label(Box_Level, I)
             Print_DII_Package_V2_i()
         Next
     End Sub
     Public Sub Print_DII_Package_V2(FromPage As Integer, ToPage As Integer)
         For I = FromPage To ToPage
+            Index = I
+            Generate_Label(Box_Level, I)
             Print_DII_Package_V2_i()
         Next
     End Sub
