@@ -113,7 +113,7 @@ Public Class ucMPIWC_Iss
 
         ' Item columns merge only when both the sheet and the item match.
         Dim MergeCols As New List(Of String)(New String() {"MIS_ID", "Item_ID"})
-        MergeCol_ByManyCols(fgIss, 1, MergeCols, "物料")
+        MergeCol_ByManyCols(fgIss, 1, MergeCols, "名称")
         MergeCol_ByManyCols(fgIss, 1, MergeCols, "图号")
         MergeCol_ByManyCols(fgIss, 1, MergeCols, "版本")
 
@@ -146,7 +146,7 @@ Public Class ucMPIWC_Iss
         Dim dtBom As DataTable = fgBOM.DataSource
         ' fgBOM must already be bound to a table, so Load_BOM has to run before any scan.
         Dim ISS_Qty As Decimal = DC.Isnull(dtIssue.Compute("Sum(数量)", "Item_ID=" & Item_ID), 0)
-        Dim Need_Qty As Decimal = DC.Isnull(dtBom.Compute("Sum(需求数)", "Item_ID=" & Item_ID), 0)
+        Dim Need_Qty As Decimal = DC.Isnull(dtBom.Compute("Max(需求数)", "Item_ID=" & Item_ID), 0)
 
         Dim R As Row = cfg_Get_Row(fgBomItems, "Item_ID", Item_ID)
         If R IsNot Nothing Then
@@ -538,8 +538,9 @@ Public Class ucMPIWC_Iss
         Dim Lot As New ERP.t_Lot(V.f_LotID)
 
         If Check_Iss_Item(Item) = False Then Exit Sub
-        ' This path checks BOM membership and FIFO only; no package lookup or frozen check applies
-        ' to old stock cards.
+        If dtISS.Select("SMT_ID=0 And SMM_ID=0 And SMLI_ID=0 And IV_ID=" & IV.IDValue & " And LotID=" & Lot.IDValue & " And Ist_ID=" & V.f_IST_ID & " And Sub_Ist_ID=" & V.f_Sub_IST_ID & " And 签收=0").Length > 0 Then Exit Sub
+        ' This path checks BOM membership, a pending repeat of the same card and FIFO only; no
+        ' package lookup or frozen check applies to old stock cards.
         If Check_FIFO(V.f_IV_ID, V.f_LotID) = False Then Exit Sub
 
         Dim dtIssue As DataTable = dtISS
@@ -595,12 +596,13 @@ Public Class ucMPIWC_Iss
         Dim MIS_ID As Long = DC.Isnull(dr("MIS_ID"), 0)
         Dim MI_ID As Long = DC.Isnull(dr("MI_ID"), 0)
         ' Only rows that are already saved (both IDs greater than 0) touch the database. The
-        ' header and the item are each deleted only while unaccepted.
+        ' item is deleted only while unaccepted; the header likewise, and only when no other row of
+        ' its sheet remains in the grid.
         If MIS_ID > 0 And MI_ID > 0 Then
             Dim II_Head As New ERP.t_MPIWC_ISS_Sheet
             Dim II_Item As New ERP.t_MPIWC_ISS
             If II_Head.IDExistAndFill(MIS_ID) Then
-                If II_Head.f_Accepted = False Then II_Head.Delete()
+                If II_Head.f_Accepted = False AndAlso dtISS.Select("MIS_ID=" & MIS_ID).Length <= 1 Then II_Head.Delete()
             End If
             If II_Item.IDExistAndFill(MI_ID) Then
                 If II_Item.f_Accepted = False Then II_Item.Delete()
