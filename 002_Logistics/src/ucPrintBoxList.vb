@@ -30,8 +30,10 @@ Public Class ucPrintBoxList
         If tsbLabelPrinter.Items.Count() = 0 Then LoadPrinters()
 
         Dim dt As DataTable = DC.GetTable("Select * From DS_Item_Income_Item Where DIII_ID In " & DC.SQL_Get_List_For_In(theList), True)
+        theList = New List(Of Long)
         For i As Integer = 0 To dt.Rows.Count - 1
             DList.Add(New ERP.t_DS_Item_Income_Item(dt.Rows(i)))
+            theList.Add(CLng(dt.Rows(i)("DIII_ID")))
         Next
 
         GenerateFirstTag()
@@ -50,6 +52,7 @@ Public Class ucPrintBoxList
     ''' Index is 1-based, as shown in lblIndex, so label N is built from DList item N-1.
     ''' </summary>
     Private Sub Generate_N(ByVal Index As Integer)
+        If Index < 1 OrElse Index > DList.Count Then Return
         Dim D1 As ERP.t_DS_Item_Income_Item = DList(Index - 1)
         Generate_I(D1)
     End Sub
@@ -223,6 +226,7 @@ Public Class ucPrintBoxList
             fg.PrintParameters.PrintDocument.DefaultPageSettings.Margins.Top = 0
         End If
         fg.PrintParameters.PrintDocument.DefaultPageSettings.Margins.Bottom = 0
+        image1.Dispose()
     End Sub
 
     Private Sub tsbPrintPage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbPrintPage.Click
@@ -244,6 +248,7 @@ Public Class ucPrintBoxList
             ToPrint = CInt(txtPrintTo.Text)
         End If
 
+        If From < 1 Then From = 1
         If ToPrint > theList.Count Then ToPrint = theList.Count
 
         ' Each label is built and printed as its own job. The view is left on the last label
