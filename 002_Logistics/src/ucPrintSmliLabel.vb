@@ -187,6 +187,7 @@ Public Class ucPrintSmliLabel
             fg.PrintParameters.PrintDocument.DefaultPageSettings.Margins.Top = 0
         End If
         fg.PrintParameters.PrintDocument.DefaultPageSettings.Margins.Bottom = 0
+        theGridImage.Dispose()
     End Sub
 
     Private Sub tsbPrintAll_Click(sender As Object, e As System.EventArgs) Handles tsbPrintAll.Click
