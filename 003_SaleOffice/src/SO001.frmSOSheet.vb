@@ -36,6 +36,7 @@ Partial Public Class frmSOSheet
                 fg.Row = fg.Rows.Count - 1
                 fg.Col = fg.Cols("数量").Index
             End If
+            f.Dispose()
         End If
 
         '2.借，还单据
@@ -58,6 +59,7 @@ Partial Public Class frmSOSheet
                 fg.Row = fg.Rows.Count - 1
                 fg.Col = fg.Cols("数量").Index
             End If
+            f.Dispose()
         End If
 
         '3.内部调拨类
@@ -96,6 +98,7 @@ Partial Public Class frmSOSheet
                 ' grid holds.
                 Ini_DicDrDataTable_802(dr)
             End If
+            f.Dispose()
         End If
 
         '4.销售领用单
@@ -137,6 +140,7 @@ Partial Public Class frmSOSheet
                     Ini_DicDrDataTable_811_Plus(dr)
                 End If
             End If
+            f.Dispose()
         End If
 
         '5.代工入库
@@ -169,6 +173,7 @@ Partial Public Class frmSOSheet
 
                 Ini_DicDrDataTable_812(dr)
             End If
+            f.Dispose()
         End If
 
         '内部调拨换产品（原代工转仓，换仓类）
@@ -219,6 +224,7 @@ Partial Public Class frmSOSheet
                     Ini_DicDrDataTable_830Plus(dr)
                 End If
             End If
+            f.Dispose()
         End If
 
         '6.对外出库
@@ -243,6 +249,7 @@ Partial Public Class frmSOSheet
 
                 Ini_DicDrDataTable_810(dr)
             End If
+            f.Dispose()
         End If
 
 
@@ -271,6 +278,7 @@ Partial Public Class frmSOSheet
                 fg.Col = fg.Cols("数量").Index
                 Ini_DicDrDataTable_825(dr)
             End If
+            f.Dispose()
         End If
 
         ' There is no customer check here. If none is chosen, intCustomerID is 0 for both the
@@ -295,6 +303,7 @@ Partial Public Class frmSOSheet
 
                 Ini_DicDrDataTable_802(dr)
             End If
+            f.Dispose()
         End If
 
         If DC.Equals_Any(Ti.ID_SO, ERP.Ac_Title.Title_No_SaleOffice.MC返品入库) Then
@@ -316,6 +325,7 @@ Partial Public Class frmSOSheet
 
                 Ini_DicDrDataTable_811(dr)
             End If
+            f.Dispose()
         End If
         ' Row numbers are recomputed even when the picker was cancelled. This is skipped only when
         ' a missing customer exits early.
