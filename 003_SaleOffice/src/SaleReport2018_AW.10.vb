@@ -202,7 +202,7 @@ Partial Public Class SaleReport2018_AW
         SQL &= " And CU_Pay.CF_ID=" & CF_ID
         SQL &= " Group by Cu_Pay.CP_ID"
 
-        Dim S2 As String = "Select " & Get_CF_CC(CF_ID) & "Pay_Date As 支付日期, Pay_Money As 金额, Pay_Money As 关联金额 "
+        Dim S2 As String = "Select " & Get_CF_CC(CF_ID) & "Pay_Date As 支付日期, Pay_Money As 金额, PayForBu As 关联金额 "
         S2 &= " From Cu_Pay "
         S2 &= " Inner Join (" & SQL & ") As P2 On P2.CP_ID=Cu_Pay.CP_ID "
         S2 &= " Where Company_ID<>" & iBu.Company.ID & " And CF_ID =" & CF_ID & " And Pay_Date>='" & Get_SD() & "' And Pay_Date<'" & Get_ED() & "' "
