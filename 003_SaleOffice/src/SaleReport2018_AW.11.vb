@@ -282,7 +282,10 @@ Partial Public Class SaleReport2018_AW
             Return
         End If
         If Not IsHideCh Then
-            SetDetailSumNotMatchStyle(Ri, Ci)
+            If Not fgCF.Styles.Contains("DetailNotMatch") Then
+                fgCF.Styles.Add("DetailNotMatch", fgPro.Styles("DetailNotMatch"))
+            End If
+            fgCF.SetCellStyle(Ri, Ci, fgCF.Styles("DetailNotMatch"))
         End If
     End Sub
 

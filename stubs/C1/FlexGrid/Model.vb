@@ -795,6 +795,17 @@ Namespace C1.Win.C1FlexGrid
             Return s
         End Function
 
+        ''' <summary>Adds a style with that name, taking the colours and font of basedOn.</summary>
+        Public Function Add(name As String, basedOn As CellStyle) As CellStyle
+            Dim s As CellStyle = Add(name)
+            If basedOn IsNot Nothing Then
+                s.BackColor = basedOn.BackColor
+                s.ForeColor = basedOn.ForeColor
+                If basedOn.OwnFont IsNot Nothing Then s.Font = basedOn.OwnFont
+            End If
+            Return s
+        End Function
+
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _list.ToList().GetEnumerator()
         End Function
