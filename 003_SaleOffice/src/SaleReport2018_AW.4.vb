@@ -228,6 +228,7 @@ Partial Public Class SaleReport2018_AW
                                        & " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID _
                                        & " Where PS_Version.PS_ID In " & SQL_Get_List_For_In(PSList) _
                                        & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
+        PSList = PSList.Distinct().ToList()
         Return PSList
     End Function
 
@@ -266,6 +267,7 @@ Partial Public Class SaleReport2018_AW
                                                        & " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID _
                                                        & " Where Product.Product_ID In " & SQL_Get_List_For_In(Product_IDList) _
                                                        & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "Product_ID")
+        Product_IDList = Product_IDList.Distinct().ToList()
         Return Product_IDList
     End Function
 
@@ -408,7 +410,7 @@ Partial Public Class SaleReport2018_AW
                 dtMain.Rows.Add(Row)
             Next
         Next
-        CleanZero(dtMain, "本月结余,本月结余,日装车量,公司要求库存")
+        CleanZero(dtMain, "本月结余,本月出库,日装车量,公司要求库存")
         Return dtMain
     End Function
 
