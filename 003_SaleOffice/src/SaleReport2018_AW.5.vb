@@ -36,6 +36,9 @@ Partial Public Class SaleReport2018_AW
         ' in transit at ED are found.
         Dim Books As List(Of ERP.Ac_Book) = iBu.Get_Ac_Books_byType(ERP.Ac_Book_Type.Sale, DateAdd(DateInterval.Year, -1, SD), ED)
         Dim S, SOut, SIn, SQLCF As String
+        If Books.Count = 0 Then
+            Return " Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Qty "
+        End If
         ' These are the customer sites attached to this warehouse; only postings to them count.
         SQLCF = "select cf_aw.CF_ID  from cf_aw inner join customer_facility on cf_aw.cf_id=customer_facility.cf_id where cf_aw.aw_id=" & AW.f_AW_ID
 
