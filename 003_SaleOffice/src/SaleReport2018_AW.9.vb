@@ -48,9 +48,8 @@ Partial Public Class SaleReport2018_AW
         sql = sql & " And Ac.Ac_Title_ID In (820,830) "
 
         Dim iBooks As List(Of Ac_Book) = iBu.Get_Ac_Books_byType(Ac_Book_Type.Ot, Get_SD(), Get_ED())
-        ' When there are no Ot books in the period the method returns Nothing, so the 820/830 rows
-        ' built above are not returned either. Callers must handle Nothing, not an empty table.
-        If iBooks.Count = 0 Then Return Nothing
+        ' When there are no Ot books in the period, only the 820/830 rows built above are returned.
+        If iBooks.Count = 0 Then Return DataControl.DC.GetTable(sql, True)
 
         For i As Integer = 0 To iBooks.Count - 1
             Dim iBook As Ac_Book = iBooks.Item(i)
