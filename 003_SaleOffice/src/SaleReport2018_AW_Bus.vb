@@ -258,14 +258,14 @@ Public Class SaleReport2018_AW_Bus
 
     Sub Show_Sale_Product_Report()
         fgPro.DataSource = dtMR
-        fgCF.Visible = False
+        fgPro.Visible = False
         SetupColumnHeader(fgPro)
         Merge_Data(fgPro)
         Format_Data(fgPro)
         Format_Data_CF(fgPro)
         Hide_Sum_Cols(fgPro)
         CFSubTotal(fgPro)
-        fgCF.Visible = True
+        fgPro.Visible = True
 
     End Sub
 
@@ -304,6 +304,7 @@ Public Class SaleReport2018_AW_Bus
         SR.Ini_Data(Wa, AW, iBu, iBook, Ye, Mo)
         SR.Ini_Control(fgReport, fgReport_CF, fgDetail, ShowCellInfoLabel, PanelDetailDes, txtColDes)
         SR.Remove_Fg_Handle()
+        SR_List.Clear()
         SR_List.Add(SR)
         Dim dt As DataTable = SR.Real_Time_Stat_Sale(Ye, Mo, Cal_All_Cols)
         ShowCurrency = SR.ShowCurrency
@@ -317,6 +318,7 @@ Public Class SaleReport2018_AW_Bus
     Private Function More_Ac_Book_Stat(Ye As Integer, Mo As Integer, Optional Cal_All_Cols As Boolean = True) As DataTable
         '获取所有的datatable
         Dim dtList As New List(Of DataTable)
+        Dim dt_Empty As DataTable = Nothing
         SR_List.Clear()
         For i As Integer = 0 To iBooks.Count - 1
             SR = New SaleReport2018_AW
@@ -338,12 +340,14 @@ Public Class SaleReport2018_AW_Bus
             ' queries still cover them.
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 dtList.Add(dt)
+            ElseIf dt IsNot Nothing Then
+                dt_Empty = dt
             End If
             SR_List.Add(SR)
         Next
 
         '第一步：将所有DataTable的数值相加
-        Dim dt_All As DataTable = dtList(0)
+        Dim dt_All As DataTable = If(dtList.Count > 0, dtList(0), dt_Empty)
         For i As Integer = 1 To dtList.Count - 1
             Dim o_dt As DataTable = dtList(i)
             ' CF_List is rebuilt for each source table. Customer-level columns are combined at
@@ -375,9 +379,9 @@ Public Class SaleReport2018_AW_Bus
                         Dim i_SameCF As Integer = GetLastIndexOfRow(dt_All, "CF_ID", CF_ID)
                         If i_SameCF = -1 And i_ZhongItem = -1 And i_Sameitem = -1 Then
                             AppendRow(dt_All, DR)
-                        ElseIf i_Sameitem > 0 Then
+                        ElseIf i_Sameitem >= 0 Then
                             InsertRow(dt_All, DR, i_Sameitem + 1)
-                        ElseIf i_ZhongItem > 0 Then
+                        ElseIf i_ZhongItem >= 0 Then
                             InsertRow(dt_All, DR, i_ZhongItem + 1)
                         Else
                             InsertRow(dt_All, DR, i_SameCF + 1)
