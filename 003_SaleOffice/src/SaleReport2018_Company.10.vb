@@ -106,6 +106,7 @@ Partial Public Class SaleReport2018_Company
         q_Po &= " And Cu_Invoice.Company_ID=" & iBu.Company.ID
         q_Po &= " And Cu_Invoice.CI_Type<> 4 " 'CI_Type : 0 : 开票结算 1 ：冲红退回 2 ：开票结算 3 ：冲红退回 4：冲红减项（冲红不退回） 
         q_Po &= " And Sale_Value.Ac_Title_ID = " & 2351
+        q_Po &= " AND Cu_Invoice.Bu_ID= " & iBu.ID
         q_Po &= " Group By Cu_Invoice.CF_ID "
 
         Return q_Po
@@ -429,7 +430,11 @@ Partial Public Class SaleReport2018_Company
     ''' <param name="f"></param>
     Public Sub MainSubTotal(f As C1FlexGrid)
         ' Existing subtotal rows are cleared first; otherwise each call would stack another total
-        ' row.
+        ' row. The RMB row is a plain row below the grand total, so it is removed here as well.
+        Dim iLast As Integer = f.Rows.Count - 1
+        If iLast > f.Rows.Fixed AndAlso f.Rows(iLast - 1).IsNode AndAlso "人民币".Equals(f.Rows(iLast)("客户")) Then
+            f.Rows.Remove(iLast)
+        End If
         f.Subtotal(AggregateEnum.Clear)
         f.SubtotalPosition = SubtotalPositionEnum.BelowData
         ' Level -1 with group -1 produces a single grand-total row below the data, labelled in
