@@ -63,10 +63,9 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 ReturnAll = ReturnSQL
             Else
-                ' Union, not Union All, drops duplicate rows across the whole result. With only
-                ' date and quantity selected, two entries on the same day with the same quantity
-                ' count once, whether they come from one book or two.
-                ReturnAll &= " Union " & vbNewLine & ReturnSQL
+                ' Union All keeps every row, so two entries on the same day with the same
+                ' quantity both count, whether they come from one book or two.
+                ReturnAll &= " Union All " & vbNewLine & ReturnSQL
             End If
         Next
         Return DC.GetTable(ReturnAll, True)
@@ -256,6 +255,8 @@ Partial Public Class SaleReport2018_Company
                 strSql &= " And Ac.Ac_Entity = " & CF_ID & " And PS_ID=" & PS_ID & vbNewLine
                 ' Same titles as GetDetail_LocalOut.
                 strSql &= " And Ac.Ac_Title_ID In (658,657) "
+                If SC = t_Sale_Report.SettleScope.未完全结算 Then strSql &= " And Exists (" & ZenleVo_CP(CF_ID, PS_ID) & ")"
+                If SC = t_Sale_Report.SettleScope.结算 Then strSql &= " And Not Exists (" & ZenleVo_CP(CF_ID, PS_ID) & ")"
                 If i = 0 Then
                     SaleOutSql = strSql
                 Else
@@ -272,7 +273,7 @@ Partial Public Class SaleReport2018_Company
         Dim SaleOutBackSql As String = ""
         Dim strSql As String = ""
         Dim aBooks As List(Of Ac_Book) = Ac_Book.Get_Aw_AcBooks_By_CF_ID(iBu.ID, CF_ID)
-        If aBooks Is Nothing Then Return Nothing
+        If aBooks Is Nothing OrElse aBooks.Count = 0 Then Return Nothing
         For i As Integer = 0 To aBooks.Count - 1
             Dim aBook As Ac_Book = aBooks(i)
             ' The 账本 label keeps rows from different books apart under Union.
@@ -338,6 +339,8 @@ Partial Public Class SaleReport2018_Company
                 strSql &= " And Ac.Ac_Entity = " & CF_ID & " And PS_ID=" & PS_ID & vbNewLine
                 ' Same titles and columns as the non-AW path of GetDetail_GoodOut.
                 strSql &= " And Ac.Ac_Title_ID In (658,657) "
+                If SC = t_Sale_Report.SettleScope.未完全结算 Then strSql &= " And Exists (" & ZenleVo_CP(CF_ID, PS_ID) & ")"
+                If SC = t_Sale_Report.SettleScope.结算 Then strSql &= " And Not Exists (" & ZenleVo_CP(CF_ID, PS_ID) & ")"
                 If i = 0 Then
                     SaleOutBackSql = strSql
                 Else
@@ -404,7 +407,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 NGAll = NGSql
             Else
-                NGAll &= " Union " & vbNewLine & NGSql
+                NGAll &= " Union All " & vbNewLine & NGSql
             End If
         Next
         Return DC.GetTable(NGAll, True)
@@ -429,7 +432,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 NGAll = NGSql
             Else
-                NGAll &= " Union " & vbNewLine & NGSql
+                NGAll &= " Union All " & vbNewLine & NGSql
             End If
         Next
         Return DC.GetTable(NGAll, True)
