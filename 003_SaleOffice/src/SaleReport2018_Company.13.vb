@@ -11,8 +11,8 @@ Partial Public Class SaleReport2018_Company
         End If
         Dim iSQL As String = ""
 
-        ' Each book adds one Select, and the Selects are joined with Union. Union merges identical
-        ' rows, and the book name column keeps rows from different books apart.
+        ' Each book adds one Select, and the Selects are joined with Union All, which keeps
+        ' identical rows, and the book name column keeps rows from different books apart.
         For i = 0 To iBooks.Count - 1
             Dim iBook As ERP.Ac_Book = iBooks(i)
 
@@ -36,7 +36,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 iSQL = SQL
             Else
-                iSQL &= " Union " & vbCrLf & SQL
+                iSQL &= " Union All " & vbCrLf & SQL
             End If
         Next
 
@@ -86,8 +86,14 @@ Partial Public Class SaleReport2018_Company
         ' goes to the stock-in date, the shipped count to the original lot quantity, and the
         ' in-transit count to the remaining quantity. The tracking number goes to the description,
         ' and the status is fixed as 在途. These rows carry no book name.
-        Dim iT As DataTable = GetDetail_Inv(CF_ID, PS_ID)
+        Dim iT As DataTable = GetDetail_Inv(CF_ID, PS_ID, SC)
         Dim iT_O As DataTable = GetDetail_Inv_Onway(CF_ID, PS_ID)
+        If iT Is Nothing Then
+            iT = New DataTable()
+            For Each iName As String In New String() {"帐本", "事业部", "客户", "入库日期", "原批次数量", "剩余数量", "状态", "描述"}
+                iT.Columns.Add(iName, GetType(Object))
+            Next
+        End If
 
         For iii = 0 To iT_O.Rows.Count - 1
             Dim iRO As DataRow = iT_O.Rows(iii)
@@ -194,7 +200,7 @@ Partial Public Class SaleReport2018_Company
         For i = 0 To iBooks.Count - 1
             Dim iBook As ERP.Ac_Book = iBooks(i)
 
-            SQL = "select " & Get_CF_CC(CF_ID) & "L.LotDate 入库日期, L.LotQty As 原批次数量, Lx.Qty As 剩余数量, LotStatus.LotStatus As 状态,L.LotDescription As 描述 " & _
+            SQL = "select '" & DataControl.DC.Y(iBook.Name) & "' As 帐本," & Get_CF_CC(CF_ID) & "L.LotDate 入库日期, L.LotQty As 原批次数量, Lx.Qty As 剩余数量, LotStatus.LotStatus As 状态,L.LotDescription As 描述 " & _
                       "from " & _
                       " (Select LotID,  Sum(Ac_IO*Ac_Quantity) As Qty From [" & iBook.Ac_Table & "] " & _
                       " Where (Status_ID=" & 107 & " Or Status_ID=" & 102 & ")" & _
@@ -256,7 +262,7 @@ Partial Public Class SaleReport2018_Company
         iSV_Cii &= " Where "
         ' Only invoices dated in the month after Y/M are gathered here, for the column of that
         ' month's invoices.
-        iSV_Cii &= " Cu_Invoice.CI_Date> = '" & NM_SD & "' And Cu_Invoice.CI_Date< '" & NM_ED & "' "
+        iSV_Cii &= " Cu_Invoice.CI_Date> = " & DataControl.DC.Date_Y(NM_SD) & " And Cu_Invoice.CI_Date< " & DataControl.DC.Date_Y(NM_ED) & " "
         iSV_Cii &= " And Cu_Invoice.CF_ID=" & CF_ID & " And CII.PS_ID=" & PS_ID
         iSV_Cii &= " And Not Cu_Invoice.CI_Type=4 "
 
@@ -426,7 +432,7 @@ Partial Public Class SaleReport2018_Company
 
         Dim iSQL_Inv As String = " Select "
         ' Money is taken before tax and grossed up here. Example: 100 at rate 0.13 gives 113.
-        iSQL_Inv &= " Sale_Value.CF_ID, Sale_Value.PS_ID, Sum(SV_Cii.Qty) As Invoiced_Qty, Sum(SV_Cii.Money*(1+CII.TaxRate)) As Invoiced_Value "
+        iSQL_Inv &= " Sale_Value.CF_ID, Sale_Value.PS_ID, Sum(SV_Cii.Qty) As Invoiced_Qty, Sum(SV_Cii.Money*(1+isnull(CII.TaxRate,0))) As Invoiced_Value "
         iSQL_Inv &= " From Sale_Value "
         iSQL_Inv &= " Inner Join SV_CII On Sale_Value.SV_ID=SV_CII.SV_ID "
         iSQL_Inv &= " Inner Join CII On SV_CII.CII_ID=CII.CII_ID "
