@@ -420,9 +420,9 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 SSS = SS
             Else
-                ' Union removes identical rows. Rows from different books differ only by 帐本, so
-                ' two books with the same name and the same monthly figures collapse into one row.
-                SSS += " Union " & SS
+                ' Union All keeps every row. Rows from different books differ only by 帐本, so
+                ' two books with the same name and the same monthly figures still give one row each.
+                SSS += " Union All " & SS
             End If
         Next
         Dim tb As DataTable = DC.GetTable(SSS, True)
