@@ -76,7 +76,7 @@ Partial Public Class SaleReport2018_Company
                     SQL = SQL & " Union All " & AwSQL
                     ' dicOnwayAdjustMonth must hold the same CF_ID key, otherwise the lookup
                     ' below throws KeyNotFoundException.
-                    If dicOnWayAdjust.ContainsKey(CF_ID) Then
+                    If Bi = 0 AndAlso dicOnWayAdjust.ContainsKey(CF_ID) Then
                         Dim AdjustMonth As Integer = dicOnwayAdjustMonth(CF_ID)
                         ' A product missing from the adjustment table counts as 0. The stored
                         ' Qty is negated.
