@@ -155,6 +155,7 @@ Partial Public Class SaleReport2018_Company
                                                      " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID &
                                                      " Where PS_Version.PS_ID In " & DC.SQL_Get_List_For_In(PSList) &
                                                      " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
+        PSList = PSList.Distinct().ToList()
         Return PSList
     End Function
 
@@ -191,6 +192,7 @@ Partial Public Class SaleReport2018_Company
                                                           " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID &
                                                           " Where Product.Product_ID In " & DC.SQL_Get_List_For_In(ProductList) &
                                                           " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "Product_ID")
+        ProductList = ProductList.Distinct().ToList()
         Return ProductList
     End Function
 
@@ -336,7 +338,7 @@ Partial Public Class SaleReport2018_Company
             Next
 
         Next
-        DC.CleanZero(dtReport, "本月结余,本月结余,日装车量,公司要求库存")
+        DC.CleanZero(dtReport, "本月结余,本月出库,日装车量,公司要求库存")
         Return dtReport
     End Function
 
