@@ -71,7 +71,7 @@ Partial Public Class SaleReport2018_Company
                 " Isnull(Delivery_Out.Product_ID,SOIn.Product_ID) As Product_ID, " &
                 " Isnull(Delivery_Out.Delivery_Qty,0) - Isnull(SoIn.In_Qty,0) As OnWayQty " &
                 " From (" & sSQL & ") As Delivery_Out " &
-                " Full Outer Join (" & sInSQL & ") As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
+                " Full Outer Join (Select CF_ID,PS_ID,Product_ID,Sum(In_Qty) As In_Qty From (" & sInSQL & ") As BooksIn Group By CF_ID,PS_ID,Product_ID) As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
         Else
             ' With no open deliveries, an empty row set with the same column names keeps the outer
             ' query valid. The result then comes only from movements after the month.
@@ -79,7 +79,7 @@ Partial Public Class SaleReport2018_Company
         End If
 
         ' tiếp tục tính OnWay sau tháng chọn
-        Dim dtStartMonth As Date = DateAdd(DateInterval.Month, 1, New Date(Y, M, 1))
+        Dim dtStartMonth As String = DateAdd(DateInterval.Month, 1, New Date(Y, M, 1)).ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)
         ' dtStartMonth is the first day of the month after the chosen one, and M=12 rolls into
         ' January of Y+1. This lookup has no Done filter, so deliveries already marked done still
         ' count if they are dated from then on.
@@ -137,13 +137,14 @@ Partial Public Class SaleReport2018_Company
 
         Next
 
+        If sInAfterSQL = "" Then sInAfterSQL = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Product_ID, 0 As In_Qty "
         ' The result is what was in transit at the end of the chosen month. It takes what is in
         ' transit now, adds what arrived after the month (it was still travelling then), and
         ' subtracts what was shipped after the month (it had not left yet). Example: 10 now + 4
         ' received later - 6 shipped later = 8.
         Dim sSQLOnWayAfter = "Select Isnull(VNow.CF_ID,AI.CF_ID) As CF_ID, Isnull(VNow.PS_ID,AI.PS_ID) As PS_ID, Isnull(VNow.Product_ID,AI.Product_ID) As Product_ID, " &
             "Isnull(VNow.OnWayQty,0)+ Isnull(AI.In_Qty,0) - Isnull(SO.Delivery_Qty,0) As Qty From (" & sSQL & ") As VNow " &
-            " Full Outer Join (" & sInAfterSQL & ") As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID " &
+            " Full Outer Join (Select CF_ID,PS_ID,Product_ID,Sum(In_Qty) As In_Qty From (" & sInAfterSQL & ") As AllAfterIn Group By CF_ID,PS_ID,Product_ID) As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID " &
             " Left Join (" & sWaitingDone & ") As SO On Isnull(VNow.CF_ID,AI.CF_ID)=SO.CF_ID And Isnull(VNow.PS_ID,AI.PS_ID)=SO.PS_ID "
         Return sSQLOnWayAfter
     End Function
@@ -209,7 +210,7 @@ Partial Public Class SaleReport2018_Company
                 " Isnull(Delivery_Out.Product_ID,SOIn.Product_ID) As Product_ID, " &
                 " Isnull(Delivery_Out.Delivery_Qty,0) - Isnull(SoIn.In_Qty,0) As OnWayQty  Into #NowX " &
                 " From (" & sSQL & ") As Delivery_Out " &
-                " Full Outer Join (" & sInSQL & ") As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
+                " Full Outer Join (Select CF_ID,PS_ID,Product_ID,Sum(In_Qty) As In_Qty From (" & sInSQL & ") As BooksIn Group By CF_ID,PS_ID,Product_ID) As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
         Else
             sSQL = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Product_ID, 0 As OnWayQty Into #NowX"
         End If
@@ -344,7 +345,7 @@ Partial Public Class SaleReport2018_Company
                 " Isnull(Delivery_Out.Product_ID,SOIn.Product_ID) As Product_ID, " &
                 " Isnull(Delivery_Out.Delivery_Qty,0) - Isnull(SoIn.In_Qty,0) As OnWayQty  Into #NowX " &
                 " From (" & sSQL & ") As Delivery_Out " &
-                " Full Outer Join (" & sInSQL & ") As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
+                " Full Outer Join (Select CF_ID,PS_ID,Product_ID,Sum(In_Qty) As In_Qty From (" & sInSQL & ") As BooksIn Group By CF_ID,PS_ID,Product_ID) As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
         Else
             sSQL = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Product_ID, 0 As OnWayQty  Into #NowX "
         End If
@@ -403,11 +404,12 @@ Partial Public Class SaleReport2018_Company
 
         Next
 
+        If sInAfterSQL = "" Then sInAfterSQL = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Product_ID, 0 As In_Qty "
         Dim sSQLOnWayAfter = "if Object_ID('tempdb..#NowX') is not null drop table #NowX; " & vbCrLf &
                 sSQL & ";" & vbCrLf &
                 "Select Isnull(VNow.CF_ID,AI.CF_ID) As CF_ID, Isnull(VNow.PS_ID,AI.PS_ID) As PS_ID, Isnull(VNow.Product_ID,AI.Product_ID) As Product_ID, " &
             "Isnull(VNow.OnWayQty,0)+ Isnull(AI.In_Qty,0) - Isnull(SO.Delivery_Qty,0) As Qty From  #NowX As VNow " &
-            " Full Outer Join (" & sInAfterSQL & ") As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID " &
+            " Full Outer Join (Select CF_ID,PS_ID,Product_ID,Sum(In_Qty) As In_Qty From (" & sInAfterSQL & ") As AllAfterIn Group By CF_ID,PS_ID,Product_ID) As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID " &
             " Left Join (" & sWaitingDone & ") As SO On Isnull(VNow.CF_ID,AI.CF_ID)=SO.CF_ID And Isnull(VNow.PS_ID,AI.PS_ID)=SO.PS_ID "
         Return sSQLOnWayAfter
     End Function
