@@ -18,7 +18,7 @@ Partial Public Class SaleReport2018_Company
         Dim YE2 As String = DC.Date_Y(ToDate)
         ' With no books, an empty result with the same columns as the normal output keeps
         ' callers working.
-        If BookList.Count = 0 Then Return "Select Top 0 0 As Y, 0 As M,0 As DQ, 0 As Inv "
+        If BookList.Count = 0 Then Return "Select Top 0 0 As Y, 0 As M,0 As OnWay "
 
         '*Get On Process
         Dim OP As Decimal = 0
@@ -57,9 +57,9 @@ Partial Public Class SaleReport2018_Company
                 Dim BOK As ERP.Ac_Book = BookList.Item(sv)
                 ' Quantity already booked in on the same open deliveries. Summing across every
                 ' CF book gives the received side.
-                Dim SQL_DIt = "Select Sum(Ac_Quantity) As In_Qty From " & BOK.Ac_Table & " As AC " & _
+                Dim SQL_DIt = "Select Sum(Ac.Ac_IO*Ac.Ac_Quantity) As In_Qty From " & BOK.Ac_Table & " As AC " & _
                                 " Inner Join Account_Delivery As AD On Ac.Delivery_ID=AD.Delivery_ID " & _
-                                " Where Isnull(AD.Done,0)=0 And Ac.Ac_Entity=" & CF_ID & " And Ac.PS_ID=" & PS_ID
+                                " Where Isnull(AD.Done,0)=0 And Ac.Ac_Title_ID=801 And Ac.Ac_Entity=" & CF_ID & " And Ac.PS_ID=" & PS_ID
                 If sv = 0 Then
                     SQL_DI = SQL_DIt
                 Else
@@ -232,7 +232,7 @@ Partial Public Class SaleReport2018_Company
             Dim BOK As ERP.Ac_Book = BookList.Item(I)
             Dim SQLt = "Select Datepart(yyyy,Ac_Date) As Y, Datepart(month,Ac_Date) As M, Sum(Ac_Quantity) As Qty From " & BOK.Ac_Table & " As Ac " & _
                         " Where Ac_Title_ID In (" & 658 & "," & 657 & ") " & _
-                        " And Ac_Date>=" & DC.Date_Y(YearFromDate) & " And Ac_Date<" & DC.Date_Y(ToDate) & _
+                        " And Ac_Date>=" & DC.Date_Y(YearFromDate) & " And Ac_Date<" & DC.Date_Y(DateAdd(DateInterval.Day, 1, ToDate)) & _
                         " And Ac.Ac_Entity=" & CF_ID & " And Ac.PS_ID = " & PS_ID & _
                         " Group By Datepart(yyyy,Ac_Date), Datepart(month,Ac_Date) "
             If I = 0 Then
@@ -321,7 +321,7 @@ Partial Public Class SaleReport2018_Company
     ''' </summary>
     Private Function SQL_Local_Out_Accu_Before_AW_Start(ByVal CF_ID As Integer, ByVal PS_ID As Integer, ByVal StartDate As Date, ByVal EndDate As Date) As String
         Dim BookList As List(Of ERP.Ac_Book) = iBu.Get_Ac_Books_byType(ERP.Ac_Book_Type.Local, StartDate, EndDate)
-        If BookList.Count = 0 Then Return " Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Qty "
+        If BookList.Count = 0 Then Return " Select Top 0 0 As Y, 0 As M, 0 As Qty "
         Dim YearFromDate = New Date(Ye, 1, 1)
         Dim AW_Start_Date = Get_AW_CF_Date(CF_ID)
         Dim SQL As String = ""
@@ -408,7 +408,7 @@ Partial Public Class SaleReport2018_Company
             Dim BOK As ERP.Ac_Book = BookList.Item(I)
             Dim SQLt = "Select Datepart(yyyy,Ac_Date) As Y, Datepart(month,Ac_Date) As M,  Sum(-Ac_IO*Ac_Quantity) As Qty From " & BOK.Ac_Table & " As Ac " & _
                         " Where Ac_Title_ID In (" & 606 & ") " & _
-                        " And Ac_Date>=" & DC.Date_Y(FromDate) & " And Ac_Date<" & DC.Date_Y(ToDate) & _
+                        " And Ac_Date>=" & DC.Date_Y(FromDate) & " And Ac_Date<" & DC.Date_Y(DateAdd(DateInterval.Day, 1, ToDate)) & _
                         " And Ac.Ac_Entity=" & CF_ID & " And Ac.PS_ID = " & PS_ID & _
                         " Group By Datepart(yyyy,Ac_Date), Datepart(month,Ac_Date) "
             If I = 0 Then
