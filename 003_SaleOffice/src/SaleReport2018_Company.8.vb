@@ -23,7 +23,7 @@ Partial Public Class SaleReport2018_Company
             ' The quantity is negated, so Ac_IO = -1 with Ac_Quantity = 3 gives +3.
             SQLAC = "Select Datepart(yyyy,Ac_Date) As Y, Datepart(month,Ac_Date) As M,  Sum(-Ac_IO*Ac_Quantity) As Qty From " & Ac.Ac_Table & " As Ac " _
                                  & " Where Ac_Title_ID In (" & 616 & ") " _
-                                 & " And Ac_Date>=" & Date_Y(SD) & " And Ac_Date<" & Date_Y(ED) _
+                                 & " And Ac_Date>=" & Date_Y(SD) & " And Ac_Date<" & Date_Y(ED.AddDays(1)) _
                                 & " And Ac.Ac_Entity=" & CF_ID & " And Ac.PS_ID = " & PS_ID _
                                     & " Group By Datepart(yyyy,Ac_Date), Datepart(month,Ac_Date) "
             If i = 0 Then
@@ -148,7 +148,7 @@ Partial Public Class SaleReport2018_Company
             sSQL += " Sum(Case When Ac_Title_ID In (825) Then Ac_Quantity Else 0 End) As OtherOut "
             sSQL = sSQL & "  From [" & AC.Ac_Table & "] As Ac "
             sSQL = sSQL & " Inner Join " & iBu.Lot_Table & " As L on Ac.LotID=L.LotID "
-            sSQL = sSQL & " Where Ac.Ac_Date>=" & Date_Y(SD_Accu) & " And Ac.Ac_Date< " & Date_Y(ED) & ""
+            sSQL = sSQL & " Where Ac.Ac_Date>=" & Date_Y(SD_Accu) & " And Ac.Ac_Date< " & Date_Y(ED.AddDays(1)) & ""
             sSQL = sSQL & " And L.Des_ID=" & CF_ID & " And Ac.PS_ID=" & PS_ID
             sSQL += " Group By Datepart(yyyy,AC.Ac_Date), datepart(month,AC.Ac_Date) " & vbCrLf
 
