@@ -77,6 +77,7 @@ Partial Public Class SaleReport2018_Company
         SQL_Inv = SQL_Inv + " Where Sale_Value.Bu_ID=" & iBu.ID
         SQL_Inv = SQL_Inv + " And Sale_Value.S_Date <" & DC.Date_Y(EDay)
         SQL_Inv = SQL_Inv + " And Sale_Value.CF_ID>0 And Sale_Value.PS_ID>0 "
+        SQL_Inv = SQL_Inv + " And " & t_Sale_Value.SQL_No_NotNormal_Title("Sale_Value")
         SQL_Inv = SQL_Inv + " Group By Sale_Value.CF_ID, Sale_Value.PS_ID  "
 
         ' The left join makes pairs with no invoices subtract 0. Example: 500 delivered, 320
@@ -194,6 +195,7 @@ Partial Public Class SaleReport2018_Company
         SQL_Inv = SQL_Inv + " Where Sale_Value.Bu_ID=" & iBu.ID
         SQL_Inv = SQL_Inv + " And Sale_Value.S_Date <" & DC.Date_Y(ED)
         SQL_Inv = SQL_Inv + " And Sale_Value.CF_ID=" & CF_ID & " And Sale_Value.PS_ID= " & PS_ID
+        SQL_Inv = SQL_Inv + " And " & t_Sale_Value.SQL_No_NotNormal_Title("Sale_Value")
 
         Dim SQL_INV_2 As String = "Select Datepart(yyyy,CI_Date) As Y, DatePart(month,Ci_Date) As M," & vbCrLf &
                 "                Sum(Invoiced_Qty) As Invoiced_Qty, Sum(Invoiced_Value) As Invoiced_Value" & vbCrLf &
@@ -298,7 +300,7 @@ Partial Public Class SaleReport2018_Company
         Dim SD As Date = Get_SD()
 
         Dim S_I As String = "Select Cu_Invoice.CF_ID,Sum(CI_MoneyPlusTax) As Invoice From Cu_Invoice "
-        S_I = S_I + " Where Cu_Invoice.Company_ID=" & iBu.Company.ID & " AND Cu_Invoice.Bu_ID= " & iBu.ID & "  And CI_Date <'" & SD & "' "
+        S_I = S_I + " Where Cu_Invoice.Company_ID=" & iBu.Company.ID & " AND Cu_Invoice.Bu_ID= " & iBu.ID & "  And CI_Date <" & DC.Date_Y(SD) & " "
         ' SH keeps invoices with SubjectCompany_ID 6, NO_SH keeps the rest, and ALL adds no
         ' filter.
         If SC = t_Sale_Report.SettleScope.SH Then
@@ -335,7 +337,7 @@ Partial Public Class SaleReport2018_Company
         Dim SQL_Unsigned_Pay As String = "Select CF_ID, -Sum(Pay_Money) As LeftPay From Cu_Pay Where Company_ID=" & iBu.Company.ID & " And Isnull(Associated_Invoice_Sum,0)=0 And Pay_Date<" & DC.Date_Y(SD) & "  AND CU_Pay.Bu_ID= " & iBu.ID & " Group By CF_ID "
 
 
-        Return "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & SQL_IV_P & ") Union (" & SQL_Unsigned_Pay & ")) As U Group By CF_ID "
+        Return "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & SQL_IV_P & ") Union All (" & SQL_Unsigned_Pay & ")) As U Group By CF_ID "
     End Function
     ''' <summary>
     ''' Same balance as SQL_NotPay_Lm, taken at period end ED.
@@ -346,7 +348,7 @@ Partial Public Class SaleReport2018_Company
         Dim ED As Date = Get_ED()
 
         Dim S_I As String = "Select Cu_Invoice.CF_ID,Sum(CI_MoneyPlusTax) As Invoice From Cu_Invoice "
-        S_I = S_I & " Where Cu_Invoice.Company_ID=" & iBu.Company.ID & " And CI_Date<'" & ED & "' "
+        S_I = S_I & " Where Cu_Invoice.Company_ID=" & iBu.Company.ID & " And CI_Date<" & DC.Date_Y(ED) & " "
         If SC = t_Sale_Report.SettleScope.SH Then
             S_I = S_I & " And Cu_Invoice.SubjectCompany_ID=6 "
         End If
@@ -377,7 +379,7 @@ Partial Public Class SaleReport2018_Company
         Dim SQL_Unsigned_Pay As String = "Select CF_ID, -Sum(Pay_Money) As LeftPay From Cu_Pay Where Company_ID=" & iBu.Company.ID & " And Isnull(Associated_Invoice_Sum,0)=0 And Pay_Date<" & DC.Date_Y(ED) & " AND CU_Pay.Bu_ID= " & iBu.ID & " Group By CF_ID "
 
 
-        Return "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & SQL_IV_P & ") Union (" & SQL_Unsigned_Pay & ")) As U Group By CF_ID "
+        Return "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & SQL_IV_P & ") Union All (" & SQL_Unsigned_Pay & ")) As U Group By CF_ID "
     End Function
     Private Function SQL_NotPay_PS() As String
         Return "Select Distinct Customer_ID,CF_ID, PS_ID, Item_ID, Product_ID, IV_ID From Sale_Value Where Ac_Title_ID Not In (" & 2302 & "," & 2306 & "," & 2303 & ")  And Sale_Value.Company_ID=" & iBu.Company.ID & " And Not PS_ID Is null And Not CF_ID = 0 "
