@@ -284,14 +284,14 @@ Partial Public Class SaleReport2018_Company
 
     Public Sub Show_Sale_Product_Report()
         fgPro.DataSource = dtMR
-        fgCF.Visible = False
+        fgPro.Visible = False
         SetupColumnHeader(fgPro)
         Merge_Data(fgPro)
         Format_Data(fgPro)
         Format_Data_CF(fgPro)
         Hide_Sum_Cols(fgPro)
         CFSubTotal(fgPro)
-        fgCF.Visible = True
+        fgPro.Visible = True
     End Sub
 
     ''' <summary>
