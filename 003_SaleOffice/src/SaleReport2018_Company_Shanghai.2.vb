@@ -204,7 +204,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
         ' and those declared as 0.0 are decimal. This local table shadows the dtMR field, which
         ' this function does not change.
         Dim dtMR As DataTable = GetTable("Select Top 0 0 As CF_ID, '' As 客户,'' As 项目,0 As No,0 As Product_ID, 0 As PS_ID, '' As 名称,'' As 编码, '' As 客户图号,'' As 版本, 0 As 上月结余," & _
-            "0 As 公司出库, 0 As 配套入库, 0 As 配套出库, 0 As 备品出库, 0 As 客户退件,0 As 客户提取小计,0.0 As 客户提取金额小计, 0 As 零售出库, 0 As 其它, " & _
+            "0 As 公司出库, 0 As 配套入库, 0 As 不合格入库, 0 As 配套出库, 0 As 备品出库, 0 As 客户退件,0 As 客户提取小计,0.0 As 客户提取金额小计, 0 As 零售出库, 0 As [0公里], 0 As 三包, 0 As 其它, " & _
             "0 As 本月结余, 0 As 合格结余, 0 As 不合格结余,0 As 在途, 0 As 结算上月结余, 0 As 结算本月入库, 0 As 结算数量, 0 As 本月退件, 0 As 结算本月结余, " & _
             "0.0 As 应收款上月结余, 0.0 As 本月票额, 0.0 As 转账, 0.0 as 承兑, 0.0 As 三包罚款, 0.0 As 应收款本月结余," & _
             "0.0 As 累计入库, 0.0 As 累计出库,  0.0 As 累计结算数量, 0.0 As 累计结算金额汇总, 0.0 As 累计回款, 0.0 As 累计三包  ", True)
