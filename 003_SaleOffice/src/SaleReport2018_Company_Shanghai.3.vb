@@ -20,7 +20,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                 Price = Isnull(DC.Find_In_Table(dtOldPrice, "CF_ID,PS_ID", New Object() {CF_ID, PS_ID}, "备品含税价"), 0)
                 If Math.Abs(Price) < 0.0001 Then '不能判断=0,因为单价是幅度很小的数字
                     Price = Isnull(DC.Find_In_Table(dtOldPrice, "CF_ID,PS_ID", New Object() {CF_ID, PS_ID}, "批量含税价"), 0)
-                    If Math.Abs(Price) < 0.001 Then '不能判断=0,因为单价是幅度很小的数字
+                    If Math.Abs(Price) < 0.0001 Then '不能判断=0,因为单价是幅度很小的数字
                         Price = Isnull(DC.Find_In_Table(dtPrice, "CF_ID,Product_ID", New Object() {CF_ID, Product_ID}, "备品含税价"), 0)
                         If Math.Abs(Price) < 0.0001 Then '不能判断=0,因为单价是幅度很小的数字
                             Price = Isnull(DC.Find_In_Table(dtPrice, "CF_ID,Product_ID", New Object() {CF_ID, Product_ID}, "批量含税价"), 0)
@@ -309,6 +309,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
         ' customer is kept, since its null flag counts as 0.
         Rs = Column_To_ListOfLong(GetTable("Select PS_Version.PS_ID From PS_Version  Inner Join Product On PS_Version.Product_ID=Product.Product_ID  Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID  Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID & " Left join Program On Cu_Pm.Program_ID = Program.Program_ID  Where PS_Version.PS_ID In " & SQL_Get_List_For_In(Rs) & " And Not Isnull(Program.Zenlevo,0)=1  Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
 
+        Rs = Rs.Distinct().ToList()
         Return Rs
     End Function
 
@@ -344,6 +345,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
         Next
         ' Same ordering as GetCF_PSList, without the Zenlevo exclusion.
         Rs = Column_To_ListOfLong(GetTable("Select Product.Product_ID  From Product  Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID  Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID & " Where Product.Product_ID In " & SQL_Get_List_For_In(Rs) & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "Product_ID")
+        Rs = Rs.Distinct().ToList()
         Return Rs
     End Function
 
@@ -474,7 +476,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
             Next
         Next
 
-        CleanZero(dt, "本月结余,本月结余,日装车量,公司要求库存")
+        CleanZero(dt, "本月结余,本月出库,日装车量,公司要求库存")
 
         Return dt
     End Function
