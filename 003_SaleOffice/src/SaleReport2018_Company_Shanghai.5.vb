@@ -153,9 +153,9 @@ Partial Public Class SaleReport2018_Company_Shanghai
     Private Function SQL_Invoiced_Normal_Not()
         '排除一个客户的错误开票，代码15071501-------------------------------------
         Dim SQLByTitle As String
-        ' Title 2351 is missing from this list, so lines tied only to 2351 are dropped by
-        ' SQL_Invoiced_Normal and not picked up here either.
-        SQLByTitle = "select distinct CII_ID from sv_cii Inner join sale_value on sv_cii.sv_id=sale_value.sv_ID where Sale_value.Ac_Title_ID in (2305,2349,2399) "
+        ' This list matches SQL_Invoiced_Normal, so lines tied to 2351 that it drops are
+        ' picked up here.
+        SQLByTitle = "select distinct CII_ID from sv_cii Inner join sale_value on sv_cii.sv_id=sale_value.sv_ID where Sale_value.Ac_Title_ID in (2305,2349,2351,2399) "
 
         Dim sCreateTempTable As String = ""
         sCreateTempTable = sCreateTempTable & " if object_id('tempdb..#temp_SVCII') is not null "
@@ -413,9 +413,9 @@ Partial Public Class SaleReport2018_Company_Shanghai
         ' Payments linked to no invoice are subtracted as well. For example, invoices 5000,
         ' matched payments 3000 and an unmatched payment of 500 leave 5000-3000-500 = 1500.
         Dim sSelect4 As String = "Select CF_ID, -Sum(Pay_Money) As LeftPay From Cu_Pay Where Company_ID=" & iBu.Company.ID & " And Isnull(Associated_Invoice_Sum,0)=0 And Pay_Date<" & DC.Date_Y(SD) & " Group By CF_ID "
-        ' Union, unlike Union All, drops a row of sSelect4 that equals a row of sSelect3 in both
-        ' CF_ID and LeftPay before the sum.
-        SQL_NotPay_Lm = "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & sSelect3 & ") Union (" & sSelect4 & ")) As U Group By CF_ID "
+        ' Union All, unlike Union, keeps a row of sSelect4 that equals a row of sSelect3 in both
+        ' CF_ID and LeftPay, so both count in the sum.
+        SQL_NotPay_Lm = "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & sSelect3 & ") Union All (" & sSelect4 & ")) As U Group By CF_ID "
 
     End Function
 
@@ -444,7 +444,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
         sSelect3 = sSelect3 & " Full Outer Join (" & sSelect2 & ") As P On IV.CF_ID=P.CF_ID "
 
         Dim sSelect4 As String = "Select CF_ID, -Sum(Pay_Money) As LeftPay From Cu_Pay Where Company_ID=" & iBu.Company.ID & " And Isnull(Associated_Invoice_Sum,0)=0 And Pay_Date<" & DC.Date_Y(ED) & " Group By CF_ID "
-        SQL_NotPay = "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & sSelect3 & ") Union (" & sSelect4 & ")) As U Group By CF_ID "
+        SQL_NotPay = "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & sSelect3 & ") Union All (" & sSelect4 & ")) As U Group By CF_ID "
 
     End Function
 
