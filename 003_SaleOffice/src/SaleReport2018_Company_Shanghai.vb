@@ -238,15 +238,15 @@ Partial Public Class SaleReport2018_Company_Shanghai
     ''' Binds the unfiltered dtMR, so rows of every currency show regardless of ShowCurrency.
     ''' </summary>
     Public Sub Show_Sale_Product_Report()
+        fgPro.Visible = False
         fgPro.DataSource = Me.dtMR
-        fgCF.Visible = False
         SetupColumnHeader(fgPro)
         Merge_Data(fgPro)
         Format_Data(fgPro)
         Format_Data_CF(fgPro)
         Hide_Sum_Cols(fgPro)
         CFSubTotal(fgPro)
-        fgCF.Visible = True
+        fgPro.Visible = True
     End Sub
 
 
