@@ -282,6 +282,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
                                                                            " And  Isnull(Program.ZenleVo,0)=1 " & _
                                                                            " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
 
+        List = List.Distinct().ToList()
         Return List
     End Function
     ''' <summary>
@@ -319,6 +320,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
                                                                            " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID & _
                                                                            " Where Product.Product_ID In " & DataControl.DC.SQL_Get_List_For_In(List) & _
                                                                            " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "Product_ID")
+        List = List.Distinct().ToList()
         Return List
     End Function
 #End Region
@@ -467,7 +469,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
             Next
 
         Next
-        DataControl.DC.CleanZero(dt_Res, "本月结余,本月结余,日装车量,公司要求库存")
+        DataControl.DC.CleanZero(dt_Res, "本月结余,本月出库,日装车量,公司要求库存")
 
         Return dt_Res
     End Function
