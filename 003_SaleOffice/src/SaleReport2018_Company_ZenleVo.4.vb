@@ -122,7 +122,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
                 & "  Isnull(Delivery_Out.Product_ID,SOIn.Product_ID) As Product_ID, " _
                 & " Isnull(Delivery_Out.Delivery_Qty,0) - Isnull(SoIn.In_Qty,0) As OnWayQty " _
                 & " From (" & SUB_Main_SQL & ") As Delivery_Out " _
-                & " Full Outer Join (" & nSQL_In & ") As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
+                & " Full Outer Join (Select CF_ID, PS_ID, Product_ID, Sum(In_Qty) As In_Qty From (" & nSQL_In & ") As BooksIn Group By CF_ID, PS_ID, Product_ID) As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
 
         Else
             ' Same columns as the full query, but no rows.
@@ -200,7 +200,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
         Main_SQL = "Select Isnull(VNow.CF_ID,AI.CF_ID) As CF_ID, Isnull(VNow.PS_ID,AI.PS_ID) As PS_ID, Isnull(VNow.Product_ID,AI.Product_ID) As Product_ID," _
             & " Isnull(VNow.OnWayQty,0)+ Isnull(AI.In_Qty,0) - Isnull(SO.Delivery_Qty,0) As Qty" _
             & " From (" & nSQL_VNow & ") As VNow " _
-            & " Full Outer Join (" & SUB_Next_SQL_INPut & ") As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID " _
+            & " Full Outer Join (Select CF_ID, PS_ID, Product_ID, Sum(In_Qty) As In_Qty From (" & SUB_Next_SQL_INPut & ") As AllAfterIn Group By CF_ID, PS_ID, Product_ID) As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID " _
             & " Left Join (" & SUB_Next_SQL_OutPut & ") As SO On Isnull(VNow.CF_ID,AI.CF_ID)=SO.CF_ID And Isnull(VNow.PS_ID,AI.PS_ID)=SO.PS_ID "
 
         Return Main_SQL
@@ -269,7 +269,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
                 & " Isnull(Delivery_Out.Delivery_Qty,0) - Isnull(SoIn.In_Qty,0) As OnWayQty " _
                 & " Into #NowX " _
                 & " From (" & SUB_Main_SQL & ") As Delivery_Out " _
-                & " Full Outer Join (" & nSQL_In & ") As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
+                & " Full Outer Join (Select CF_ID, PS_ID, Product_ID, Sum(In_Qty) As In_Qty From (" & nSQL_In & ") As BooksIn Group By CF_ID, PS_ID, Product_ID) As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
 
         Else
             ' Select Into with Top 0 still creates #NowX with these columns, so the later join
