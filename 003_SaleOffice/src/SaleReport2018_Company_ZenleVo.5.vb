@@ -191,8 +191,9 @@ Partial Public Class SaleReport2018_Company_ZenleVo
     End Function
 
     Private Function SQL_Invoiced_Normal_Not()
-        ' This title list leaves out 2351, which SQL_Invoiced_Normal includes.
-        Dim eSQL = "select distinct CII_ID from sv_cii Inner join sale_value on sv_cii.sv_id=sale_value.sv_ID where Sale_value.Ac_Title_ID in (2305,2349,2399) "
+        ' This title list matches SQL_Invoiced_Normal, so lines tied to 2351 that it drops are
+        ' picked up here.
+        Dim eSQL = "select distinct CII_ID from sv_cii Inner join sale_value on sv_cii.sv_id=sale_value.sv_ID where Sale_value.Ac_Title_ID in (2305,2349,2351,2399) "
 
         Dim iSQL As String = ""
         iSQL &= ""
@@ -413,7 +414,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
         ' These payments have no associated invoice sum, so they reduce the balance directly.
         Dim zSQL = "Select CF_ID, -Sum(Pay_Money) As LeftPay From Cu_Pay Where Company_ID=6 And Isnull(Associated_Invoice_Sum,0)=0 And Pay_Date<" & DC.Date_Y(theSD) & " Group By CF_ID "
 
-        Return "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & eSQL & ") Union (" & zSQL & ")) As U Group By CF_ID "
+        Return "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & eSQL & ") Union All (" & zSQL & ")) As U Group By CF_ID "
 
     End Function
 
@@ -443,7 +444,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
 
         Dim zSQL = "Select CF_ID, -Sum(Pay_Money) As LeftPay From Cu_Pay Where Company_ID=6 And Isnull(Associated_Invoice_Sum,0)=0 And Pay_Date<" & DC.Date_Y(theSD) & " Group By CF_ID "
 
-        Return "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & eSQL & ") Union (" & zSQL & ")) As U Group By CF_ID "
+        Return "Select CF_ID, Sum(LeftPay) As LeftPay From ((" & eSQL & ") Union All (" & zSQL & ")) As U Group By CF_ID "
     End Function
 
     Private Function SQL_NotPay_PS() As String
