@@ -237,14 +237,14 @@ Public Class SaleReport2018_Companys
     End Sub
     Public Sub Show_Sale_Product_Report()
         fgPro.DataSource = dtMR
-        fgCF.Visible = False
+        fgPro.Visible = False
         SetupColumnHeader(fgPro)
         Merge_Data(fgPro)
         Format_Data(fgPro)
         Format_Data_CF(fgPro)
         Hide_Sum_Cols(fgPro)
         CFSubTotal(fgPro)
-        fgCF.Visible = True
+        fgPro.Visible = True
     End Sub
     Public Sub Show_Sale_Report_Single_Product(ByVal CF_ID As Integer, ByVal PS_ID As Integer, ByVal StartDate As Date, ByVal EndDate As Date)
         SR.Single_CF_ID = CF_ID
@@ -284,6 +284,7 @@ Public Class SaleReport2018_Companys
         SR.ShowCellInfoLabel = ShowCellInfoLabel
         SR.PanelDetailDes = PanelDetailDes
         SR.Remove_Fg_Handle()
+        SR_List.Clear()
         SR_List.Add(SR)
         Dim dto As DataTable = SR.Real_Time_Stat_Sale(Ye, Mo, Cal_All_Cols)
         ShowCurrency = SR.ShowCurrency
@@ -294,6 +295,7 @@ Public Class SaleReport2018_Companys
     Private Function More_Ac_Book_Stat(ByVal Ye As Integer, ByVal Mo As Integer, Optional ByVal Cal_All_Cols As Boolean = True) As DataTable
         Dim AWList As New List(Of SaleReport2018_AW)
         Dim dtList As New List(Of DataTable)
+        Dim dtNoRows As DataTable = Nothing
         Dim dto As DataTable
         Dim CF_IDList As List(Of Integer)
 
@@ -324,11 +326,14 @@ Public Class SaleReport2018_Companys
             End If
             If dti IsNot Nothing AndAlso dti.Rows.Count > 0 Then
                 dtList.Add(dti)
+            ElseIf dti IsNot Nothing Then
+                dtNoRows = dti
             End If
             SR_List.Add(SR)
         Next
         ' The first unit that returned rows becomes the base table, and every later table is
-        ' folded into it. If no unit returns rows, dtList(0) raises ArgumentOutOfRangeException.
+        ' folded into it. If no unit returns rows, the empty table of the last unit is returned.
+        If dtList.Count = 0 Then Return dtNoRows
         dto = dtList(0)
         For i As Integer = 1 To dtList.Count - 1
             Dim dt = dtList(i)
@@ -358,9 +363,9 @@ Public Class SaleReport2018_Companys
                         If iRow_CF_ID = -1 And iRow_CF_Des = -1 And iRow_Product = -1 Then
                             DC.AppendRow(dto, dr)
                         Else
-                            If iRow_Product > 0 Then
+                            If iRow_Product >= 0 Then
                                 DC.InsertRow(dto, dr, iRow_Product + 1)
-                            ElseIf iRow_CF_Des > 0 Then
+                            ElseIf iRow_CF_Des >= 0 Then
                                 DC.InsertRow(dto, dr, iRow_CF_Des + 1)
                             Else
                                 DC.InsertRow(dto, dr, iRow_CF_ID + 1)
@@ -466,9 +471,13 @@ Public Class SaleReport2018_Companys
                 ' Rows from later units are matched to the base on 年 and 月 and merged in with
                 ' GroupSumCols.
                 Dim drf = DC.Find_In_Table_First_Row(dto, "年,月", New Object() {Ye, Mo})
-                Dim drn As DataRow = dto.NewRow
-                DC.CopyRow(drf, drn)
-                DC.Row_Plus(drf, drf, dr, SaleReport2018_AW.GroupSumCols)
+                If drf Is Nothing Then
+                    DC.AppendRow(dto, dr)
+                Else
+                    Dim drn As DataRow = dto.NewRow
+                    DC.CopyRow(drf, drn)
+                    DC.Row_Plus(drf, drf, dr, SaleReport2018_AW.GroupSumCols)
+                End If
             Next
         Next
         Return dto
@@ -640,14 +649,23 @@ Public Class SaleReport2018_Companys
             Dim PS_ID As Integer = SR.Single_PS_ID
             ' Every unit's Ye/Mo is moved to the entered row's month, so the detail query below
             ' runs for that month rather than the report month.
+            Dim OldPeriods As New List(Of Integer())
             For i As Integer = 0 To SR_List.Count - 1
                 Dim s = SR_List(i)
+                OldPeriods.Add(New Integer() {s.Ye, s.Mo})
                 s.Ye = Ye
                 s.Mo = Mo
             Next
             Dim ColName As String = F.Cols(F.Col).Name
             Dim ColCap As String = F(0, F.Col) & "/" & F(1, F.Col) & "/" & F(2, F.Col)
-            CommonShowDetail(fgDetail_Single, ColName, CF_ID, PS_ID)
+            Try
+                CommonShowDetail(fgDetail_Single, ColName, CF_ID, PS_ID)
+            Finally
+                For i As Integer = 0 To OldPeriods.Count - 1
+                    SR_List(i).Ye = OldPeriods(i)(0)
+                    SR_List(i).Mo = OldPeriods(i)(1)
+                Next
+            End Try
             If PanelDetailDes Is Nothing = False Then
                 PanelDetailDes.Text = "列注释：" & ColCap
                 Dim ColDes As String = ERP.t_Sale_Report_Col_Des.Get_Col_Des(ColName)
