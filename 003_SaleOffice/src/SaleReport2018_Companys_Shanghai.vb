@@ -195,6 +195,7 @@ Public Class SaleReport2018_Companys_Shanghai
   ''' </summary>
   Public Sub Load_Sale_Report()
     Dim dt As DataTable
+    _CF_ID = 0
     '显示汇总 CF 
     Show_Process("开始查询数据")
     dt = Load_Real_Time_Stat_Sale_Total()
@@ -248,14 +249,14 @@ Public Class SaleReport2018_Companys_Shanghai
   Public Sub Show_Sale_Product_Report()
     ' The product grid is bound to the full merged table, not to one CF.
     fgPro.DataSource = dtMR
-    fgCF.Visible = False
+    fgPro.Visible = False
     SetupColumnHeader(fgPro) '设置列标题
     Merge_Data(fgPro) '数据并行
     Format_Data(fgPro) '格式化数据
     Format_Data_CF(fgPro) '格式化数据
     Hide_Sum_Cols(fgPro)
     CFSubTotal(fgPro) '形成CF分组小计、合计行
-    fgCF.Visible = True
+    fgPro.Visible = True
   End Sub
   ''' <summary>
   ''' 单个或者全部业务账簿的真实月报
@@ -319,6 +320,7 @@ Public Class SaleReport2018_Companys_Shanghai
     Dim SRC As New List(Of SaleReport2018_AW)
     Dim dt As DataTable
     Dim DTL As New List(Of DataTable)
+    Dim dtNoRows As DataTable = Nothing
     SR_List.Clear()
     SR_Shanghai_List.Clear()
     For i As Integer = 0 To iBuList.Count - 1
@@ -360,14 +362,16 @@ Public Class SaleReport2018_Companys_Shanghai
       If Not d Is Nothing Then
         If d.Rows.Count > 0 Then
           DTL.Add(d)
+        Else
+          dtNoRows = d
         End If
       End If
       SR_List.Add(SR)
-      SR_Shanghai_List.Add(SR_Shanghai)
     Next
     DataControl.AA.Debug_ShowTime("Combine 0")
     ' DTL(0) is the base table, and every later ledger's rows are merged into it. Only ledgers
     ' that returned at least one row are in DTL.
+    If DTL.Count = 0 Then Return dtNoRows
     Dim j1 As DataTable = DTL(0)
     Dim Exist_CF_ID_List As List(Of Integer)
     '合并报表
@@ -402,9 +406,9 @@ Public Class SaleReport2018_Companys_Shanghai
             Dim iLast_Index_of_Row_By_CF As Integer = DataControl.DC.GetLastIndexOfRow(j1, "CF_ID", CF_ID)
             If iLast_Index_of_Row_By_CF = -1 And iLast_Index_of_Row_By_CF_ProName = -1 And iLast_Index_of_Row_By_CF_ProName_ProID = -1 Then
               DataControl.DC.AppendRow(j1, R2)
-            ElseIf iLast_Index_of_Row_By_CF_ProName_ProID > 0 Then
+            ElseIf iLast_Index_of_Row_By_CF_ProName_ProID >= 0 Then
               DataControl.DC.InsertRow(j1, R2, iLast_Index_of_Row_By_CF_ProName_ProID + 1)
-            ElseIf iLast_Index_of_Row_By_CF_ProName > 0 Then
+            ElseIf iLast_Index_of_Row_By_CF_ProName >= 0 Then
               DataControl.DC.InsertRow(j1, R2, iLast_Index_of_Row_By_CF_ProName + 1)
             Else
               DataControl.DC.InsertRow(j1, R2, iLast_Index_of_Row_By_CF + 1)
