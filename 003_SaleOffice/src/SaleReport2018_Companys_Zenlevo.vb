@@ -109,6 +109,7 @@ Public Class SaleReport2018_Companys_Zenlevo
 
 
     Public Sub Show_Sale_Report()
+        _CF_ID = 0
         Show_Process("开始查询数据")
         Dim dt As DataTable = Real_Time_Stat_Sale_Total(Ye, Mo)
 
@@ -185,7 +186,7 @@ Public Class SaleReport2018_Companys_Zenlevo
     End Sub
     Public Sub Show_Sale_Product_Report()
         fgPro.DataSource = dtMR
-        fgCF.Visible = False
+        fgPro.Visible = False
         SetupColumnHeader(fgPro)
         Merge_Data(fgPro)
         Format_Data(fgPro)
@@ -193,7 +194,7 @@ Public Class SaleReport2018_Companys_Zenlevo
         Hide_Sum_Cols(fgPro)
         CFSubTotal(fgPro)
 
-        fgCF.Visible = True
+        fgPro.Visible = True
 
     End Sub
     Public Function Real_Time_Stat_Sale(_Ye As Integer, _Mo As Integer, Optional Cal_All_Cols As Boolean = True) As DataTable
@@ -253,6 +254,7 @@ Public Class SaleReport2018_Companys_Zenlevo
         Dim dtCFList As New List(Of DataTable)
         SR_List.Clear()
         SR_Zenlevo_List.Clear()
+        Dim dtNoRows As DataTable = Nothing
 
         For i As Integer = 0 To iBuList.Count - 1
             SR = New SaleReport2018_Company
@@ -293,11 +295,12 @@ Public Class SaleReport2018_Companys_Zenlevo
             End If
 
             If dtCF IsNot Nothing AndAlso dtCF.Rows.Count > 0 Then dtCFList.Add(dtCF)
+            If dtCF IsNot Nothing AndAlso dtCF.Rows.Count = 0 Then dtNoRows = dtCF
             SR_List.Add(SR)
-            SR_Zenlevo_List.Add(SR_Zenlevo)
         Next
 
         '合并数据
+        If dtCFList.Count = 0 Then Return dtNoRows
         Dim dtCF_M As DataTable = dtCFList(0)
         Dim dtRow1 As DataRow
         Dim CF_IDList As List(Of Integer)
@@ -333,9 +336,9 @@ Public Class SaleReport2018_Companys_Zenlevo
                         If CFIndex = -1 And L = -1 And LsItem = -1 Then
                             DataControl.DC.AppendRow(dtCF_M, dr)
                         Else
-                            If LsItem > 0 Then
+                            If LsItem >= 0 Then
                                 DataControl.DC.InsertRow(dtCF_M, dr, LsItem + 1)
-                            ElseIf L > 0 Then
+                            ElseIf L >= 0 Then
                                 DataControl.DC.InsertRow(dtCF_M, dr, L + 1)
                             Else
                                 DataControl.DC.InsertRow(dtCF_M, dr, CFIndex + 1)
