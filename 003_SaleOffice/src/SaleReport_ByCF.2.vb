@@ -93,7 +93,7 @@ Partial Public Class SaleReport_ByCF
                                                                              " Inner Join Product On PS_Version.Product_ID=Product.Product_ID " & _
                                                                             " Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                                                                             " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID & _
-                                                                            " Where PS_Version.PS_ID In " & DataControl.DC.SQL_Get_List_For_In(result) & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
+                                                                            " Where PS_Version.PS_ID In " & DataControl.DC.SQL_Get_List_For_In(result) & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID").Distinct().ToList()
         Return result
     End Function
 
@@ -116,7 +116,7 @@ Partial Public Class SaleReport_ByCF
                                                                              " From Product " & _
                                                                             " Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                                                                             " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID & _
-                                                                            " Where Product.Product_ID In " & DataControl.DC.SQL_Get_List_For_In(result) & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "Product_ID")
+                                                                            " Where Product.Product_ID In " & DataControl.DC.SQL_Get_List_For_In(result) & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "Product_ID").Distinct().ToList()
         Return result
     End Function
     Private Function Get_SD() As Date
@@ -187,6 +187,7 @@ Partial Public Class SaleReport_ByCF
 
             End If
         Next
+        If SS1 = "" Then SS1 = "Select Top 0 0 As Ac_Entity, 0 As PS_ID, 0 As Qty "
         OnWay1 = "Select Ac_Entity As CF_ID, PS_ID, Sum(Qty) As Qty From (" & SS1 & ") As SS Group by Ac_Entity, PS_ID "
 
         SS1 = ""
@@ -205,6 +206,7 @@ Partial Public Class SaleReport_ByCF
 
             End If
         Next
+        If SS1 = "" Then SS1 = "Select Top 0 0 As Ac_Entity, 0 As PS_ID, 0 As Qty "
         OnWay2 = "Select Ac_Entity As CF_ID, PS_ID, Sum(Qty) As Qty From (" & SS1 & ") As SS Group by Ac_Entity, PS_ID "
 
         Dim Str As String = "Select CF_ID, PS_ID, Sum(Qty) As Qty From (" & OnWay1 & " Union All " & OnWay2 & ") As OnWay Group by CF_ID, PS_ID "
@@ -223,8 +225,8 @@ Partial Public Class SaleReport_ByCF
         Dim [iS] As String, iS2 As String
         Dim TableTmp As String
         TableTmp = DataControl.DC.GetTempTable("#SVNow")
-        TableTmp = DataControl.DC.GetTempTable("#SNotDoneOut")
-        TableTmp = DataControl.DC.GetTempTable("#SNotDoneIn")
+        TableTmp &= DataControl.DC.GetTempTable("#SNotDoneOut")
+        TableTmp &= DataControl.DC.GetTempTable("#SNotDoneIn")
         ''#Danh sách phiếu xuất chưa giao.
         Dim Condition As String = "Select Distinct cf_aw.CF_ID " & _
          " from cf_aw inner join customer_facility on cf_aw.cf_id=customer_facility.cf_id where cf_aw.aw_id=" & AW.f_AW_ID
