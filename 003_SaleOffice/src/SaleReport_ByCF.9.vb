@@ -547,7 +547,7 @@ Partial Public Class SaleReport_ByCF
 
         Next
 
-        DataControl.DC.CleanZero(vdt_V, "本月结余,本月结余,日装车量,公司要求库存")
+        DataControl.DC.CleanZero(vdt_V, "本月结余,本月出库,日装车量,公司要求库存")
 
         Return vdt_V
     End Function
