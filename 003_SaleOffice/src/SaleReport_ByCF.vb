@@ -139,7 +139,7 @@ Partial Public Class SaleReport_ByCF
         ' site with only a receivable balance can still be visited.
         Dim lCF As List(Of Long) = GetCFList({dtInv_LM, dtOWLm, dtInOutAccumulate, dtInv, dtOW, dtNotInvLmMo, dtInvAcc, dtNotInv, dtLeft, dtLeftLm})
         Dim lPS As List(Of Long) = GetPSList({dtInv_LM, dtOWLm, dtInOutAccumulate, dtInv, dtOW, dtNotInvLmMo, dtInvAcc, dtNotInv})
-        Dim dtPMPD As DataTable = DC.GetTable("Select Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID,Program_Name,Product_Chinese_Name,Abb,Product_PartNo,PS_Version " & _
+        Dim dtPMPD As DataTable = DC.GetTable("Select Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID,Program_Name,Product_Chinese_Name,Abb,Product_PartNo,PS_Version,Cu_Pm.CF_ID " & _
                           " From PS_Version  Inner Join Product On Product.Product_ID=PS_Version.Product_ID  Inner Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                           " Inner Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID " & _
                           " Inner Join Program On Program.Program_ID=Pm_PD.Program_ID " & _
@@ -149,10 +149,23 @@ Partial Public Class SaleReport_ByCF
         For Each CF_ID As Long In lCF
             Dim lCF_PS As List(Of Long) = GetCF_PSList(CF_ID, {dtInv_LM, dtOWLm, dtInOutAccumulate, dtInv, dtOW, dtNotInvLmMo, dtInvAcc, dtNotInv})
             Dim oTCustomerFacilityMini As New ERP.t_Customer_Facility(CF_ID)
+            ' A site with no part still gets one row, with PS_ID 0, for its receivable figures.
+            If lCF_PS.Count = 0 Then
+                Dim drCF = dtR.NewRow()
+                drCF("CF_ID") = CF_ID : drCF("客户") = oTCustomerFacilityMini.f_CF_Chinese_Name : drCF("PS_ID") = 0
+                drCF("应收款上月结余") = DC.Find_In_Table(dtLeftLm, "CF_ID", CF_ID, "LeftPay")
+                drCF("转账") = DC.Find_In_Table(dtPay, "CF_ID", CF_ID, "Cash")
+                drCF("承兑") = DC.Find_In_Table(dtPay, "CF_ID", CF_ID, "Acceptance")
+                drCF("三包罚款") = DC.FormatDot2(DC.PlusNullable(DC.Find_In_Table(dtW, "CF_ID", CF_ID, "InvoicedValue"), DC.Find_In_Table(dtWKou, "CF_ID", CF_ID, "InvoicedValue")))
+                drCF("应收款本月结余") = DC.Find_In_Table(dtLeft, "CF_ID", CF_ID, "LeftPay")
+                drCF("累计回款") = DC.Find_In_Table(dtPayAcc, "CF_ID", CF_ID, "Pay")
+                dtR.Rows.Add(drCF)
+            End If
             For Each _PS_ID As Long In lCF_PS
                 Dim PM_PD_ID As Integer
                 Dim dr = dtR.NewRow()
-                Dim drT As DataRow = DC.Find_In_Table_First_Row(dtPMPD, "PS_ID", _PS_ID)
+                Dim drsT As DataRow() = dtPMPD.Select("CF_ID=" & CF_ID & " And PS_ID=" & _PS_ID)
+                Dim drT As DataRow = If(drsT.Length > 0, drsT(0), Nothing)
                 If Not drT Is Nothing Then
                     dr("CF_ID") = CF_ID : dr("客户") = oTCustomerFacilityMini.f_CF_Chinese_Name
                     dr("项目") = drT("Program_Name") : dr("No") = drT("NO") : dr("Product_ID") = drT("Product_ID")
