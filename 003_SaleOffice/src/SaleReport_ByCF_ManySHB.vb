@@ -245,7 +245,7 @@ Public Class SaleReport_ByCF_ManySHB
 
                             DC.AppendRow(dt_all, DR)
 
-                        ElseIf LastIndex > 0 Then
+                        ElseIf LastIndex >= 0 Then
                             DC.InsertRow(dt_all, DR, LastIndex + 1)
                         Else
                             DC.InsertRow(dt_all, DR, LastIndex_CF + 1)
@@ -293,6 +293,12 @@ Public Class SaleReport_ByCF_ManySHB
 
                             Find_CF.Add(CF_ID)
 
+                        Else
+                            For Each D As DataRow In dt_all.Select("CF_ID=" & CF_ID)
+                                For Each ColN As String In New String() {"库存金额汇总", "结余金额汇总", "应收款上月结余", "本月票额", "转账", "承兑", "三包罚款", "应收款本月结余", "本月出库金额汇总", "期初未结算金额汇总", "累计出库金额", "累计结算金额汇总", "累计回款", "累计三包"}
+                                    D(ColN) = DR_A_CF(ColN)
+                                Next
+                            Next
                         End If
 
                     End If
@@ -1513,7 +1519,7 @@ Public Class SaleReport_ByCF_ManySHB
 
                             DC.AppendRow(dt_all, DR)
 
-                        ElseIf LastIndex > 0 Then
+                        ElseIf LastIndex >= 0 Then
                             DC.InsertRow(dt_all, DR, LastIndex + 1)
                         Else
                             DC.InsertRow(dt_all, DR, LastIndex_CF + 1)
@@ -1571,13 +1577,17 @@ Public Class SaleReport_ByCF_ManySHB
                     ' For example, with a daily volume of 20 and 5 days, the required stock is
                     ' 100. A stock of 130 gives an excess of 30, which at a price of 2.5 is worth
                     ' 75 with a fine of 0.75. When stock is within the requirement, the excess
-                    ' fields keep the values already on the base row.
+                    ' fields are set to zero.
                     If Qty > DayN * DayQty Then
                         Dim ExtQty As Integer = Qty - DayN * DayQty
 
                         Dr_Find.Item("库存超出数量") = ExtQty
                         Dr_Find.Item("库存超出金额") = ExtQty * Up
                         Dr_Find.Item("库存超出罚款额") = ExtQty * Up * Dr_Find.Item("超出率")
+                    Else
+                        Dr_Find.Item("库存超出数量") = 0
+                        Dr_Find.Item("库存超出金额") = 0
+                        Dr_Find.Item("库存超出罚款额") = 0
                     End If
 
                 End If
