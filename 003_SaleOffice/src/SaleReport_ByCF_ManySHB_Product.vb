@@ -199,12 +199,12 @@ Public Class SaleReport_ByCF_ManySHB_Product
                         Dim LII_P As Integer = GetLastIndexOfRow(T, "CF_ID", CF_ID, "项目", ProjectName)
                         Dim LII_C As Integer = GetLastIndexOfRow(T, "CF_ID", CF_ID)
 
-                        ' Only an index above zero counts as a project match. Otherwise the row
+                        ' Any index of zero or above counts as a project match. Otherwise the row
                         ' goes after the customer's last row.
                         If LII_C = -1 And LII_P = -1 Then
                             AppendRow(T, R)
                         Else
-                            If LII_P > 0 Then
+                            If LII_P >= 0 Then
                                 InsertRow(T, R, LII_P + 1)
                             Else
                                 InsertRow(T, R, LII_C + 1)
@@ -239,6 +239,12 @@ Public Class SaleReport_ByCF_ManySHB_Product
                             Next
                             '统计应收款余额合计
                             CFIDs.Add(CF_ID)
+                        Else
+                            For Each D As DataRow In T.Select("CF_ID=" & CF_ID)
+                                For Each ColN As String In New String() {"库存金额汇总", "结余金额汇总", "应收款上月结余", "本月票额", "转账", "承兑", "三包罚款", "应收款本月结余", "本月出库金额汇总", "期初未结算金额汇总", "累计出库金额", "累计结算金额汇总", "累计回款", "累计三包"}
+                                    D(ColN) = NR(ColN)
+                                Next
+                            Next
                         End If
                     End If
                 Else
@@ -1109,7 +1115,7 @@ Public Class SaleReport_ByCF_ManySHB_Product
                         If LII_C = -1 And LII_P = -1 Then
                             AppendRow(T, R)
                         Else
-                            If LII_P > 0 Then
+                            If LII_P >= 0 Then
                                 InsertRow(T, R, LII_P + 1)
                             Else
                                 InsertRow(T, R, LII_C + 1)
@@ -1141,14 +1147,18 @@ Public Class SaleReport_ByCF_ManySHB_Product
                     G("日装车量") = Day_Qty
                     ' Example: 1300 out gives 50 per day; with 7 days, the required stock is 350.
                     G("公司要求库存") = Days * Day_Qty
-                    ' The excess fields are written only when stock is over the requirement.
-                    ' Example: 400 in stock is 50 over; at a price of 20 that is 1000, and the
-                    ' penalty is 10.
+                    ' The excess fields are set when stock is over the requirement and zeroed
+                    ' otherwise. Example: 400 in stock is 50 over; at a price of 20 that is 1000,
+                    ' and the penalty is 10.
                     If Inv_Qty > Days * Day_Qty Then
                         Dim Over_Qty As Integer = Convert.ToInt32(Inv_Qty - Days * Day_Qty)
                         G("库存超出数量") = Over_Qty
                         G("库存超出金额") = Over_Qty * Price_I_T
                         G("库存超出罚款额") = Over_Qty * Price_I_T * G("超出率")
+                    Else
+                        G("库存超出数量") = 0
+                        G("库存超出金额") = 0
+                        G("库存超出罚款额") = 0
                     End If
                 End If
             Next
