@@ -274,7 +274,7 @@ Partial Public Class SaleReport_ByCF_Product
                 TableResult.Rows.Add(dr)
             Next
         Next
-        Call DC.CleanZero(TableResult, "本月结余,本月结余,日装车量,公司要求库存")
+        Call DC.CleanZero(TableResult, "本月结余,本月出库,日装车量,公司要求库存")
         Return TableResult
     End Function
 #End Region
