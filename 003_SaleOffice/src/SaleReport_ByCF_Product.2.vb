@@ -398,10 +398,11 @@ Partial Public Class SaleReport_ByCF_Product
         ' Products are ordered by the site's program number, then program, then position in the
         ' program. The CF filter is in the join, so a product with no program for this site keeps
         ' a NULL sort key, and SQL Server sorts NULLs first. A product linked to several programs
-        ' can come back once per link.
+        ' is kept once, at its first position.
         Product_IDList = DC.Column_To_ListOfLong(DC.GetTable("Select Product.Product_ID  From Product  Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                                                              " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID & " " & _
                                                              "Where Product.Product_ID In " & DC.SQL_Get_List_For_In(Product_IDList) & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "Product_ID")
+        Product_IDList = Product_IDList.Distinct().ToList()
 
         Return Product_IDList
     End Function
