@@ -75,7 +75,7 @@ Partial Public Class SaleReport_ByCF
 
         ' One query for all listed versions and sites, instead of one per row. Rows missing here
         ' take the slower per-version path.
-        Dim dt_PS As DataTable = DC.GetTable("Select Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID,Program_Name,Product_Chinese_Name,Abb,Product_PartNo,PS_Version " + _
+        Dim dt_PS As DataTable = DC.GetTable("Select Cu_Pm.CF_ID, Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID,Program_Name,Product_Chinese_Name,Abb,Product_PartNo,PS_Version " + _
                    " From PS_Version " + _
                 " Inner Join Product On Product.Product_ID=PS_Version.Product_ID " + _
                 " Inner Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " + _
@@ -97,9 +97,10 @@ Partial Public Class SaleReport_ByCF
             For Each PS_ID In PS_ID_List_CF
 
                 Dim NewRow As DataRow = dt.NewRow
-                ' The match is by PS_ID alone, so when a version sits under several programs the
-                ' first row found is used whatever the CF_ID.
-                Dim Pm_PD As DataRow = DC.Find_In_Table_First_Row(dt_PS, "PS_ID", PS_ID)
+                ' The match is by CF_ID and PS_ID, so when a version sits under several programs the
+                ' first row found for this site is used.
+                Dim Pm_PD_Rows() As DataRow = dt_PS.Select("CF_ID=" & CF_ID & " And PS_ID=" & PS_ID)
+                Dim Pm_PD As DataRow = If(Pm_PD_Rows.Length > 0, Pm_PD_Rows(0), Nothing)
                 If Pm_PD IsNot Nothing Then
                     NewRow.Item("CF_ID") = CF_ID
                     NewRow.Item("客户") = C1Pm.f_CF_Chinese_Name
