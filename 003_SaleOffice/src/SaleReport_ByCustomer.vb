@@ -130,7 +130,7 @@ Public Class SaleReport_ByCustomer
         ' in payments, receivables, prices or warranty penalties is not listed.
         Dim CustomerList As List(Of Long) = GetCustomerList(dtInvLM, dtOnWayLM, dtInOutAccu, dtInv, dtOnWay, dtNotInvoiced, dtInvoicedAccu, dtNotInvoice)
         Dim PSList As List(Of Long) = GetPSList(dtInvLM, dtOnWayLM, dtInOutAccu, dtInv, dtOnWay, dtNotInvoiced, dtInvoicedAccu, dtNotInvoice)
-        Dim dtPm_PD As DataTable = DC.GetTable("Select Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID,Program_Name,Product_Chinese_Name,Abb,Product_PartNo,PS_Version  From PS_Version " & _
+        Dim dtPm_PD As DataTable = DC.GetTable("Select CF.Customer_ID, Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID,Program_Name,Product_Chinese_Name,Abb,Product_PartNo,PS_Version  From PS_Version " & _
                 " Inner Join Product On Product.Product_ID=PS_Version.Product_ID " & _
                 " Inner Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                 " Inner Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID " & _
@@ -148,9 +148,9 @@ Public Class SaleReport_ByCustomer
             Dim CF As New t_Customer(Customer_ID)
             For Each PS_ID In PSL
                 Dim thisRow As DataRow = dtNull.NewRow
-                ' The lookup uses PS_ID alone. When a product belongs to several programs, the
-                ' first row found supplies 项目 and No.
-                Dim PDRow As DataRow = DC.Find_In_Table_First_Row(dtPm_PD, "PS_ID", PS_ID)
+                ' The lookup uses Customer_ID and PS_ID. When a product belongs to several of the
+                ' customer's programs, the first row found supplies 项目 and No.
+                Dim PDRow As DataRow = DC.Find_In_Table_First_Row(dtPm_PD, "Customer_ID,PS_ID", New Object() {Customer_ID, PS_ID})
                 If PDRow IsNot Nothing Then
                     thisRow("Customer_ID") = Customer_ID
                     thisRow("客户") = Me.AW.Get_CF_Names(Customer_ID)
@@ -466,7 +466,7 @@ Public Class SaleReport_ByCustomer
                 " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID " & _
                 " Left Join Customer_Facility As CF On CF.CF_ID=Cu_Pm.CF_ID And CF.Customer_ID=" & Cu_ID & _
                 " Where PS_Version.PS_ID In " & DC.SQL_Get_List_For_In(GetCu_PSList) & _
-                " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
+                " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID").Distinct().ToList()
     End Function
 
 
