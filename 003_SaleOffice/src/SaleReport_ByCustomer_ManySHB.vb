@@ -192,7 +192,7 @@ Public Class SaleReport_ByCustomer_ManySHB
                         If LastIndex_Cu = -1 And LastIndex_CuPjt = -1 Then
                             DC.AppendRow(T_Final, R_)
                         Else
-                            If LastIndex_CuPjt > 0 Then
+                            If LastIndex_CuPjt >= 0 Then
                                 DC.InsertRow(T_Final, R_, LastIndex_CuPjt + 1)
                             Else
                                 DC.InsertRow(T_Final, R_, LastIndex_Cu + 1)
@@ -224,6 +224,12 @@ Public Class SaleReport_ByCustomer_ManySHB
                                 T_Cu_Sum_By_Rows(C)("累计三包") = DC.PlusNullable(FD_Cu_Sum_Row("累计三包"), R_("累计三包"))
                             Next
                             Cu_Cached.Add(Customer_ID)
+                        Else
+                            For Each D As DataRow In T_Final.Select("Customer_ID=" & Customer_ID)
+                                For Each ColN As String In New String() {"库存金额汇总", "结余金额汇总", "应收款上月结余", "本月票额", "转账", "承兑", "三包罚款", "应收款本月结余", "本月出库金额汇总", "累计出库金额", "累计结算金额汇总", "累计回款", "累计三包"}
+                                    D(ColN) = FD_Cu(ColN)
+                                Next
+                            Next
                         End If
                     End If
                 Else
