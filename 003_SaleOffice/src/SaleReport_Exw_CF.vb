@@ -236,18 +236,18 @@ Public Class SaleReport_Exw_CF
         Return TBL_R
     End Function
     ''' <summary>
-    ''' Blanks the price and money columns so the row shows quantities only. Every column named here
-    ''' must exist in the row's table, or the assignment throws.
+    ''' Blanks the price and money columns so the row shows quantities only. The stock and outbound
+    ''' value columns are blanked only when the row's table has them; the others must exist.
     ''' </summary>
     Public Shared Sub Block_Price_Cols(ByVal dr As DataRow, Optional ByVal Cal_All_Col As Boolean = True)
         If Cal_All_Col = False Then
             dr("单价含税") = DBNull.Value
-            dr("库存金额(90%)") = DBNull.Value
-            dr("库存金额汇总") = DBNull.Value
+            If dr.Table.Columns.Contains("库存金额(90%)") Then dr("库存金额(90%)") = DBNull.Value
+            If dr.Table.Columns.Contains("库存金额汇总") Then dr("库存金额汇总") = DBNull.Value
             dr("金额") = DBNull.Value
             dr("结余金额") = DBNull.Value
             dr("结余金额汇总") = DBNull.Value
-            dr("本月出库金额") = DBNull.Value
+            If dr.Table.Columns.Contains("本月出库金额") Then dr("本月出库金额") = DBNull.Value
         End If
     End Sub
     ''' <summary>
@@ -369,7 +369,7 @@ Public Class SaleReport_Exw_CF
                                                 " Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                                                 " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID & _
                                                 " Where PS_Version.PS_ID In " & DC.SQL_Get_List_For_In(l) & _
-                                                " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
+                                                " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID").Distinct().ToList()
         Return l
     End Function
     ''' <summary>
@@ -514,10 +514,10 @@ Public Class SaleReport_Exw_CF
         Dim Start_Date As Date = New Date(Ye, 1, 1)
         Dim SQL As String = "Select "
         SQL = SQL & " " & CF_ID & " As CF_ID,Sale_Value.Program_ID, Sale_Value.PS_ID, "
-        SQL = SQL & "   Sum(Case When Sale_Value.Ac_Title_ID In (2302,2350) Then SV_CII.Qty*(1+ isnull(CII.TaxRate,0))*CII.Price Else 0 End) As InvoicedValue,  "
+        SQL = SQL & "   Sum(Case When Sale_Value.Ac_Title_ID In (2302,2350) And Not Cu_Invoice.CI_Type=4 Then SV_CII.Qty*(1+ isnull(CII.TaxRate,0))*CII.Price Else 0 End) As InvoicedValue,  "
         SQL = SQL & "   Sum(Case When Sale_Value.Ac_Title_ID In (2300,2305,2349) Then SV_CII.Qty*(1+ isnull(CII.TaxRate,0))*CII.Price Else 0 End) As InvoicedPlusValue,  "
         SQL = SQL & "   Sum(Case When Sale_Value.Ac_Title_ID In (2351,2399) Then SV_CII.Qty*(1+ isnull(CII.TaxRate,0))*CII.Price Else 0 End) As InvoicedMinusValue, "
-        ' Total over all titles and products, summed per CF_ID into 累计结算金额汇总. This query keeps
+        ' Total over all titles and products, summed per CF_ID into 累计结算金额汇总. This total keeps
         ' CI_Type 4 invoices, as does GetDetail_Invoiced_Value_Accu, which the detail check
         ' compares it with.
         SQL = SQL & "   Sum(SV_CII.Qty*(1+ isnull(CII.TaxRate,0))*CII.Price) As InvoicedValueTotal "    '总开票金额
@@ -901,7 +901,7 @@ Public Class SaleReport_Exw_CF
         sR = sR & " Left Join (" & SQL_Invoiced_Qty & ") As IVed On Sale_Value.SV_ID=IVed.SV_ID "
         sR = sR & " Left Join (" & sCI & ") As n On Sale_Value.SV_ID=n.SV_ID "
         sR = sR & " Where "
-        sR = sR & " S_Date>='2014-1-1' And S_Date <'" & ED & "' "
+        sR = sR & " Sale_Value.Bu_ID=" & Bu.ID & " And S_Date>='2014-1-1' And S_Date <'" & ED & "' "
         sR = sR & " And Not (S_Date<'2015-1-1' And S_Invoice=0) "
         sR = sR & " And Sale_Value.Ac_Title_ID In (2302,2350) "
         sR = sR & " And Sale_Value.CF_ID=" & CF_ID & "And Sale_Value.Program_ID=" & Program_ID & " And Sale_Value.PS_ID=" & PS_ID
@@ -940,7 +940,7 @@ Public Class SaleReport_Exw_CF
         sR = sR & " Inner Join Ac_Title On Sale_Value.Ac_Title_ID = Ac_Title.Ac_Title_ID "
         sR = sR & " Inner Join (" & SQL_Invoiced_Qty & ") As IVed On Sale_Value.SV_ID=IVed.SV_ID "
         sR = sR & " Where "
-        sR = sR & " S_Date>='2014-1-1' And S_Date <'" & ED & "' "
+        sR = sR & " Sale_Value.Bu_ID=" & Bu.ID & " And S_Date>='2014-1-1' And S_Date <'" & ED & "' "
         sR = sR & " And Not (S_Date<'2015-1-1' And S_Invoice=0) "
         sR = sR & " And Sale_Value.Ac_Title_ID In (2302,2350) "
         sR = sR & " And Sale_Value.CF_ID=" & CF_ID & "And Sale_Value.Program_ID=" & Program_ID & " And Sale_Value.PS_ID=" & PS_ID
@@ -1122,6 +1122,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Cu_Invoice.CF_ID = " & CF_ID
         SQL = SQL & " And Sale_Value.Program_ID=" & Program_ID
         SQL = SQL & " And Sale_Value.Ac_Title_ID in (2302,2350) "
+        SQL = SQL & " And Not Cu_Invoice.CI_Type=4 "
         SQL = SQL & " Group By Cu_Invoice.CI_ID, CI_Date,CI_No,CI_MoneyPlusTax"
         Dim dt As DataTable = DC.GetTable(SQL, True)
         Return dt
@@ -1709,7 +1710,7 @@ Public Class SaleReport_Exw_CF
     Private Sub CheckSum_CF(ByVal Ri As Integer, ByVal ColName As String, ByVal GetDetailFuncName As String, ByVal DetailCol As String)
         '-- GetDetailFuncName FUNC需要以CF_ID为参数
         Dim CF_ID As Integer = DC.Isnull(fgMR(Ri, "CF_ID"), 0)
-        If CF_ID = 0 Then Exit Sub
+        If CF_ID = 0 OrElse fgMR.Rows(Ri).IsNode Then Exit Sub
         Dim IsOk As Boolean = False
         Dim CV As Integer = fgMR.Cols(ColName).Index
         Dim dt As DataTable = Exe_Query_By_Func_Name(GetDetailFuncName, CF_ID)
