@@ -159,7 +159,7 @@ Public Class SaleReport_Exw_CF_Sample_All
             ' One worker instance is reused; Ini_Data is called on every pass so the previous
             ' facility is replaced.
             Obj.Ini_Data(Bu, CF_ID, Ye, Mo)
-            Dim dt As DataTable = Obj.Exe_Real_Time_Stat_Sale(Ye, Mo)
+            Dim dt As DataTable = Obj.Exe_Real_Time_Stat_Sale(Ye, Mo, Cal_All_Cols)
             ' The first facility's table becomes the accumulator, and later tables are added to it
             ' through AppendTable.
             If i = 0 Then
@@ -329,7 +329,7 @@ Public Class SaleReport_Exw_CF_Sample_All
             & " Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " _
             & " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID _
             & " Where PS_Version.PS_ID In " & DataControl.DC.SQL_Get_List_For_In(List) _
-            & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No "), "PS_ID")
+            & " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No "), "PS_ID").Distinct().ToList()
 
         Return List
     End Function
@@ -1755,8 +1755,8 @@ Public Class SaleReport_Exw_CF_Sample_All
             fgMR.Subtotal(C1.Win.C1FlexGrid.AggregateEnum.Sum, 1, "项目", "累计结算金额")
         End If
         ' The Min of identical CF_IDs copies the facility id onto each program subtotal row. Code
-        ' keyed on CF_ID, such as the CF_ID merges and CheckSum_CF, therefore treats that row as
-        ' part of its facility.
+        ' keyed on CF_ID, such as the CF_ID merges, therefore treats that row as part of its
+        ' facility; CheckSum_CF skips it.
         If SubTotal_Program = True Then
 
             fgMR.Subtotal(C1.Win.C1FlexGrid.AggregateEnum.Min, 1, "项目", "CF_ID")
@@ -1953,11 +1953,11 @@ Public Class SaleReport_Exw_CF_Sample_All
     End Sub
 
     ''' <summary>
-    ''' Per-facility form of CheckSum; only CF_ID has to be non-zero.
+    ''' Per-facility form of CheckSum; only CF_ID has to be non-zero, and subtotal rows are skipped.
     ''' </summary>
     Private Sub CheckSum_CF(Ri As Integer, ColName As String, GetDetailFuncName As String, DetailCol As String)
         Dim CF_ID As Integer = DataControl.DC.Isnull(fgMR.Item(Ri, "CF_ID"), 0)
-        If CF_ID <> 0 Then
+        If CF_ID <> 0 AndAlso Not fgMR.Rows(Ri).IsNode Then
             Dim CI As Integer = fgMR.Cols(ColName).Index
             Dim DetailTb As DataTable = Exe_Query_By_Func_Name(GetDetailFuncName, CF_ID)
             Dim SkipCheck As Boolean = False
