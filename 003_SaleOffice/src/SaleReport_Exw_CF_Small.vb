@@ -133,7 +133,7 @@ Public Class SaleReport_Exw_CF_Small
             ' loop.
             CF_ID = dt.Rows(i)("CF_ID")
             S.Ini_Data(Bu, CF_ID, Ye, Mo)
-            Dim dt1 As DataTable = S.Exe_Real_Time_Stat_Sale(Ye, Mo, True)
+            Dim dt1 As DataTable = S.Exe_Real_Time_Stat_Sale(Ye, Mo, Cal_All_Cols)
             If i = 0 Then
                 dtT = dt1
             Else
@@ -267,7 +267,7 @@ Public Class SaleReport_Exw_CF_Small
                                                      " Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                                                      " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID & " " & _
                                                      "Where PS_Version.PS_ID In " & SQL_Get_List_For_In(PSList) & " " & _
-                                                     "Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
+                                                     "Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID").Distinct().ToList()
         Return PSList
     End Function
 
@@ -1590,13 +1590,13 @@ Public Class SaleReport_Exw_CF_Small
     End Sub
 
     ''' <summary>
-    ''' Site-level variant that needs only CF_ID. It therefore also runs on program subtotal rows,
-    ''' which carry the site's CF_ID through the Min subtotal in Exe_SubTotal_ByProgram. The detail
+    ''' Site-level variant that needs only CF_ID. Program subtotal rows, which carry the site's
+    ''' CF_ID through the Min subtotal in Exe_SubTotal_ByProgram, are skipped. The detail
     ''' method is called with CF_ID alone.
     ''' </summary>
     Private Sub CheckSum_CF(Ri As Integer, ColName As String, GetDetailFuncName As String, DetailCol As String)
         Dim CF_ID As Integer = Isnull(fgMR.Item(Ri, "CF_ID"), 0)
-        If Not CF_ID = 0 Then
+        If Not CF_ID = 0 AndAlso Not fgMR.Rows(Ri).IsNode Then
             Dim NotMatch As Boolean = False
             Dim Ci As Integer = fgMR.Cols(ColName).Index
             Dim dt As DataTable = Exe_Query_By_Func_Name(GetDetailFuncName, CF_ID)
