@@ -45,7 +45,7 @@ Partial Public Class SaleReport_Union_CF
         ' All statements are concatenated into one batch that ends in the final Select, so the
         ' temp tables created here exist when that Select runs.
         sql = "Select Company.Brief As 公司, Dx.Delivery_ID,Isnull(AD.Done,0) As Done, AD.Delivery_Date, ADS.SID, AD.TrackNo Into #CF_PS_Delivery " & _
-                " From (" & Dx_ByDelivery & ") As Dx " & _
+                " From (Select Distinct Delivery_ID From (" & Dx_ByDelivery & ") As Dx0) As Dx " & _
                 " Inner Join Account_Delivery As AD On Dx.Delivery_ID=AD.Delivery_ID " & _
                 " Inner Join Account_Delivery_Sheet As ADS On ADS.Delivery_ID=AD.Delivery_ID " & _
                 " Inner Join Company On AD.Company_ID=Company.Company_ID " & _
