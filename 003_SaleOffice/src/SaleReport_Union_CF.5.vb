@@ -88,7 +88,7 @@ Partial Public Class SaleReport_Union_CF
         SQL &= " Where Sale_Value.Ac_Book_ID=" & AcBook.ID
         SQL &= " And S_Date <'" & ED & "' "
         SQL &= " And Sale_Value.CF_ID=" & CF_ID & " And Sale_Value.PS_ID=" & PS_ID
-        SQL &= " And (Sale_Value.S_Qty - Isnull(Invoiced_Qty,0)) <>0 "
+        SQL &= " And (Sale_Value.Ac_IO*Sale_Value.S_Qty - Isnull(Invoiced_Qty,0)) <>0 "
         Return SQL
     End Function
 #Region "--发票--"
