@@ -158,6 +158,7 @@ Partial Public Class SaleReport_Union_CF
             Exit Sub
         End If
         ReportRowValue = DC.Isnull(fgMR.Item(Ri, ColIdx), 0)
+        If Dt Is Nothing Then SetDetailSumNotMatchStyle(Ri, ColIdx) : Exit Sub
         SumByDetailValue = DC.Isnull(Dt.Compute("Sum(" & DetailCol & ")", ""), 0)
 
         If Math.Abs(ReportRowValue - SumByDetailValue) >= 1 Then
