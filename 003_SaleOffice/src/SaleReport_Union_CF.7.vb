@@ -132,7 +132,7 @@ Partial Public Class SaleReport_Union_CF
             Next
         Next
 
-        DC.CleanZero(Dt_Look, "本月结余,本月结余,日装车量,公司要求库存")
+        DC.CleanZero(Dt_Look, "本月结余,本月出库,日装车量,公司要求库存")
 
         Return Dt_Look
     End Function
