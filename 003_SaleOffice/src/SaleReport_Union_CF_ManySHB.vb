@@ -176,6 +176,11 @@ Public Class SaleReport_Union_CF_ManySHB
                         CF_ID_Exist_List.Add(CF_ID)
                     Else
                         '如果CF_ID匹配上,则插入本行,插入位置 是最后一个磅重CF_ID的行+1
+                        If CF_ID_Exist_List.Contains(CF_ID) = True Then
+                            For Each colName As String In New String() {"库存金额汇总", "结余金额汇总", "应收款上月结余", "本月票额", "转账", "承兑", "三包罚款", "应收款本月结余", "本月出库金额汇总", "累计出库金额", "累计结算金额汇总", "累计回款", "累计三包"}
+                                r.Item(colName) = rdest拼CF_ID.Item(colName)
+                            Next
+                        End If
                         InsertRow(dtResult, r)
                         '在这里需要,如果是第一个插入的行,则需要在dtResult表中创建一行以存放当前 CF_ID 的所有合计数.
                         If CF_ID_Exist_List.Contains(CF_ID) = False Then '不存在,新建行,为对应 的 CF_ID新增一行以容纳累加的合计数. 后续这一行会一直用不会再建立了.
@@ -1192,6 +1197,10 @@ Public Class SaleReport_Union_CF_ManySHB
                         rdest.Item("库存超出数量") = 库存超出数量
                         rdest.Item("库存超出金额") = 库存超出数量 * 本月金额
                         rdest.Item("库存超出罚款额") = 库存超出数量 * 本月金额 * rdest.Item("超出率")
+                    Else
+                        rdest.Item("库存超出数量") = 0
+                        rdest.Item("库存超出金额") = 0
+                        rdest.Item("库存超出罚款额") = 0
                     End If
 
                 End If
