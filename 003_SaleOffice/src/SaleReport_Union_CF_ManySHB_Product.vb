@@ -153,6 +153,12 @@ Public Class SaleReport_Union_CF_ManySHB_Product
                         CF_List.Add(CF_ID)
                     Else   'find CF_row, but not find CF_Pro_ID row
                         InsertRow(dtTotal, drItem)
+                        If CF_List.Contains(CF_ID) Then
+                            Dim drNew As DataRow = Find_In_Table_First_Row(dtTotal, "CF_ID,Product_ID", CF_ID, Product_ID)
+                            For Each c As String In New String() {"库存金额汇总", "结余金额汇总", "应收款上月结余", "本月票额", "转账", "承兑", "三包罚款", "应收款本月结余", "本月出库金额汇总", "期初未结算金额汇总", "累计出库金额", "累计结算金额汇总", "累计回款", "累计三包"}
+                                drNew(c) = drTotal_CF(c)
+                            Next
+                        End If
                         If Not CF_List.Contains(CF_ID) Then
                             ' The Select runs after InsertRow, so the new row is included and gets
                             ' the combined customer totals too. This keeps every row of the
@@ -919,12 +925,16 @@ Public Class SaleReport_Union_CF_ManySHB_Product
                     ' gives a penalty of 6.
                     drTotal("公司要求库存") = Days * QtyDay
                     ' The excess columns are written only when stock exceeds the requirement;
-                    ' otherwise they keep the values the row already had.
+                    ' otherwise they are set to zero.
                     If Inv > Days * QtyDay Then
                         Dim q As Integer = Inv - Days * QtyDay
                         drTotal("库存超出数量") = q
                         drTotal("库存超出金额") = q * Unit_Price
                         drTotal("库存超出罚款额") = q * Unit_Price * drTotal("超出率")
+                    Else
+                        drTotal("库存超出数量") = 0
+                        drTotal("库存超出金额") = 0
+                        drTotal("库存超出罚款额") = 0
                     End If
                 End If
             Next
