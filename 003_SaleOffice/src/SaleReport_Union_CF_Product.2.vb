@@ -404,6 +404,9 @@ Partial Public Class SaleReport_Union_CF_Product
                 End If
             End If
         Next
+        If Part_B = "" Then
+            Part_B = "Select Top 0 0 As CF_ID, 0 As Product_ID, 0 As In_Qty "
+        End If
         ' This rolls the current open in-transit balance back to the end of the report month: open
         ' now, plus receipts posted on or after month end, minus shipments dated on or after month
         ' end. Example: 30 open now, 10 received since and 15 shipped since gives 25 at month end.
