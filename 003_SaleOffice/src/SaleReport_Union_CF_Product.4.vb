@@ -173,7 +173,7 @@ Partial Public Class SaleReport_Union_CF_Product
         Dim Sql_SWI_Pre As String
         Sql_SWI_Pre = "Select Company.Brief As 公司, Dx.Delivery_ID,Isnull(AD.Done,0) As Done, AD.Delivery_Date, ADS.SID, AD.TrackNo " _
                     & " Into #CF_PS_Delivery" _
-                    & " From (" & SqlAllAcBk_Delivery & ") As Dx " _
+                    & " From (Select Distinct Delivery_ID From (" & SqlAllAcBk_Delivery & ") As Dx0) As Dx " _
                     & " Inner Join Account_Delivery As AD On Dx.Delivery_ID=AD.Delivery_ID " _
                     & " Inner Join Account_Delivery_Sheet As ADS On ADS.Delivery_ID=AD.Delivery_ID" _
                     & " Inner Join Company On AD.Company_ID=Company.Company_ID" _
