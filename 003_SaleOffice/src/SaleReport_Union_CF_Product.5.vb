@@ -291,8 +291,8 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " Where Sale_Value.Ac_Book_ID=" & AB.ID
         SQL &= " And S_Date <'" & ED & "' "
         SQL &= " And Sale_Value.CF_ID=" & CF_ID & " And Sale_Value.Product_ID=" & Product_ID
-        ' Rows where the invoiced total equals S_Qty drop out.
-        SQL &= " And (Sale_Value.S_Qty - Isnull(Invoiced_Qty,0)) <>0 "
+        ' Rows where the invoiced total equals Ac_IO*S_Qty drop out.
+        SQL &= " And (Sale_Value.Ac_IO*Sale_Value.S_Qty - Isnull(Invoiced_Qty,0)) <>0 "
         Return SQL
     End Function
 
