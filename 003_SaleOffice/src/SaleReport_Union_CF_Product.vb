@@ -226,7 +226,7 @@ Partial Public Class SaleReport_Union_CF_Product
 
         ' The product info is loaded in one query for all products. Products not in that result
         ' are loaded one at a time in Fill_dr_Basic.
-        Dim proL As List(Of Long) = Me.GetProductList(dt_Inv_LM, dt_OnWay_LM, dt_In_Out_Accu, dt_Inv, dt_OnWay, dt_LM_NOT_Invoiced_Qty, dt_Invoice, dt_Not_Invoiced_Qty)
+        Dim proL As List(Of Long) = Me.GetProductList(dt_Inv_LM, dt_OnWay_LM, dt_In_Out_Accu, dt_Inv, dt_OnWay, dt_LM_NOT_Invoiced_Qty, dt_Invoiced_Accu, dt_Not_Invoiced_Qty)
 
         tssQueryStatus.Text = "查询产品信息"
         Dim dtProduct As DataTable = DC.GetTable(SQL_Product(proL), True)
