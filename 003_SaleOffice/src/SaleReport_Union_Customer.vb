@@ -184,13 +184,14 @@ Public Class SaleReport_Union_Customer
 
         Dim lstP As List(Of Long) = GetPSList(dtInvest, dtLmOnWay, dtIOBook, dtInv, dtOnWay, dtNotInvoiceLm, dtInvoiceBook, dtNotInvoice)
         tssQueryStatus.Text = "查询产品信息"
-        Dim dtP As DataTable = DC.GetTable("Select Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID," & _
+        Dim dtP As DataTable = DC.GetTable("Select CF.Customer_ID, Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID," & _
                                            "Program_Name,Product_Chinese_Name,Abb,Product_PartNo,PS_Version " & _
                                            " From PS_Version " & _
                                            " Inner Join Product On Product.Product_ID=PS_Version.Product_ID " & _
                                            " Inner Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                                            " Inner Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID " & _
                                            " Inner Join Program On Program.Program_ID=Pm_PD.Program_ID " & _
+                                           " Inner Join Customer_Facility As CF On CF.CF_ID=Cu_Pm.CF_ID " & _
                                            " Where PS_Version.PS_ID In " + dc.SQL_Get_List_For_In(lstP), True)
         Application.DoEvents()
 
@@ -206,7 +207,7 @@ Public Class SaleReport_Union_Customer
             For Each _PS_ID As Long In lstPS
                 Dim dr As DataRow = dt.NewRow
                 ' DataRow column names are case-insensitive, so "NO" reads the "No" column.
-                Dim drP As DataRow = dc.Find_In_Table_First_Row(dtP, "PS_ID", _PS_ID)
+                Dim drP As DataRow = dc.Find_In_Table_First_Row(dtP, "Customer_ID,PS_ID", New Object() {_Cu_ID, _PS_ID})
                 If Not drP Is Nothing Then
                     dr("Customer_ID") = _Cu_ID : dr("客户") = oC.f_Customer_Chinese_Name
                     dr("项目") = drP("Program_Name") : dr("No") = drP("NO")
@@ -503,7 +504,7 @@ Public Class SaleReport_Union_Customer
                     " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID " & _
                     " Left Join Customer_Facility As CF On CF.CF_ID=Cu_Pm.CF_ID And CF.Customer_ID=" & Cu_ID & _
                     " Where PS_Version.PS_ID In " & dc.SQL_Get_List_For_In(lst) & _
-                    " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
+                    " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID").Distinct().ToList()
         Return lst
     End Function
 
@@ -540,7 +541,7 @@ Public Class SaleReport_Union_Customer
         Dim sSQLLmInv As String = ""
         ' With no books, this returns a typed empty result instead of an empty union.
         If lst.Count = 0 Then
-            Return "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Qty "
+            Return "Select Top 0 0 As Customer_ID, 0 As PS_ID, 0 As Qty "
         End If
 
         For i As Integer = 0 To lst.Count - 1
@@ -628,7 +629,7 @@ Public Class SaleReport_Union_Customer
             sSQLOnWay_V2 = "Select Isnull(Delivery_Out.CF_ID,SOIn.CF_ID) As CF_ID, Isnull(Delivery_Out.PS_ID,SOIn.PS_ID) As PS_ID, " & _
                 " Isnull(Delivery_Out.Delivery_Qty,0) - Isnull(SoIn.In_Qty,0) As OnWayQty " & _
                 " From (" & sSQLLastOrLocalOutBooks & ") As Delivery_Out " & _
-                " Full Outer Join (" & sSQLCFSetInBooks & ") As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
+                " Full Outer Join (" & If(sSQLCFSetInBooks = "", "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As In_Qty ", sSQLCFSetInBooks) & ") As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
         Else
             sSQLOnWay_V2 = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As OnWayQty "
         End If
@@ -699,7 +700,7 @@ Public Class SaleReport_Union_Customer
         ' 25 in transit at month end.
         Dim sSQLQty As String = "Select Isnull(VNow.CF_ID,AI.CF_ID) As CF_ID, Isnull(VNow.PS_ID,AI.PS_ID) As PS_ID, Isnull(VNow.OnWayQty,0)+ Isnull(AI.In_Qty,0) - Isnull(SO.Delivery_Qty,0) As Qty" & _
                 " From (" & sSQLOnWay_V2 & ") As VNow " & _
-                " Full Outer Join (" & sngAcBookBegin & ") As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID " & _
+                " Full Outer Join (" & If(sngAcBookBegin = "", "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As In_Qty ", sngAcBookBegin) & ") As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID " & _
                 " Left Join (" & _sql2 & ") As SO On Isnull(VNow.CF_ID,AI.CF_ID)=SO.CF_ID And Isnull(VNow.PS_ID,AI.PS_ID)=SO.PS_ID "
 
         Return " Select CF.Customer_ID, PS_ID, Sum(Qty) As Qty" & _
@@ -711,6 +712,7 @@ Public Class SaleReport_Union_Customer
     '库存
     Private Function SQL_Inv() As String
         Dim lst As List(Of ERP.Ac_Book) = iBu.Get_Ac_Books_byType(ERP.Ac_Book_Type.InvestAndAsset)
+        If lst.Count = 0 Then Return "Select Top 0 0 As Customer_ID, 0 As PS_ID, 0 As GoodQty, 0 As NGQty "
 
         Dim sSQLInv As String = ""
         For i As Integer = 0 To lst.Count - 1
@@ -783,6 +785,7 @@ Public Class SaleReport_Union_Customer
     '合并取值出入库
     Private Function SQL_In_Out() As String
         Dim lst As List(Of ERP.Ac_Book) = iBu.Get_Ac_Books_byType(ERP.Ac_Book_Type.InvestAndAsset)
+        If lst.Count = 0 Then Return "Select Top 0 0 As Customer_ID, 0 As PS_ID, 0 As SetIn, 0 As NGIn, 0 As SetOut, 0 As BackOut, 0 As RetailOut, 0 As NGOut, 0 As WarrantIn, 0 As OtherOut "
 
         Dim sSQLInOut As String = ""
         For i As Integer = 0 To lst.Count - 1
@@ -824,15 +827,16 @@ Public Class SaleReport_Union_Customer
     '累计合并取值出入库
     Private Function SQL_In_Out_Accu()
         Dim lst As List(Of ERP.Ac_Book) = iBu.Get_Ac_Books_byType(ERP.Ac_Book_Type.InvestAndAsset)
+        If lst.Count = 0 Then Return "Select Top 0 0 As Customer_ID, 0 As PS_ID, 0 As SetIn, 0 As NGIn, 0 As SetOut, 0 As BackOut, 0 As RetailOut, 0 As NGOut, 0 As WarrantIn, 0 As OtherOut "
 
         Dim sSQLInOut As String = ""
         Dim dtBegin As Date = New Date(Ye, 1, 1)
         For i As Integer = 0 To lst.Count - 1
             Dim oB As ERP.Ac_Book = lst(i)
             Dim _sql As String = "Select L.Des_ID As CF_ID, PS_ID,"
-            ' SetIn here ignores Ac_IO, unlike the monthly query. The year-to-date inflow can
-            ' therefore differ from the sum of monthly 配套入库 when reversals exist.
-            _sql += " Sum(Case When Ac_Title_ID In (800,801,804,807,808,809,840,841,843) Then Ac_Quantity Else 0 End) As SetIn, "
+            ' SetIn here is netted by Ac_IO, as in the monthly query, so reversed entries
+            ' subtract.
+            _sql += " Sum(Case When Ac_Title_ID In (800,801,804,807,808,809,840,841,843) Then Ac_IO*Ac_Quantity Else 0 End) As SetIn, "
             _sql += " Sum(Case When Ac_Title_ID In (820) Then Ac.Ac_IO*Ac_Quantity Else 0 End) As NGIn, "
             _sql += " Sum(Case When Ac_Title_ID In (802,805,821) Then -Ac.Ac_IO*Ac_Quantity Else 0 End) As SetOut, "
             _sql += " Sum(Case When Ac_Title_ID In (811) Then Ac_Quantity Else 0 End) As BackOut, "
@@ -1178,6 +1182,7 @@ Public Class SaleReport_Union_Customer
         s += " Inner Join Sale_Value On Sale_Value.SV_ID=SV_Cii.SV_ID "
         s += " Where "
         s += " Cu_Invoice.CI_Date> = '" & Get_SD() & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
+        s += " And Cu_Invoice.Bu_ID=" & iBu.ID
         s += " And Cu_Invoice.CI_Type<> 4 "
 
         s += " And Sale_Value.Ac_Title_ID = " & 2351
@@ -1200,6 +1205,7 @@ Public Class SaleReport_Union_Customer
         s += " Inner Join Sale_Value On Sale_Value.SV_ID=SV_Cii.SV_ID "
         s += " Where "
         s += " Cu_Invoice.CI_Date> = '" & y1 & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
+        s += " And Cu_Invoice.Bu_ID=" & iBu.ID
         s += " And Cu_Invoice.CI_Type<> 4 "
         s += " And Sale_Value.Ac_Title_ID = " & 2351
         s += " Group By Cu_Invoice.CF_ID "
