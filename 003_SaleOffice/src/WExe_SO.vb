@@ -465,7 +465,7 @@ Public Class WExe_SO
 
     ''' <summary>
     ''' Delivery sheets that this voucher marked as arrived are reset to not done, and then the
-    ''' delivery state is refreshed. Loan titles drop their sale values, and a reconciled one blocks
+    ''' delivery state is refreshed. Loan and customer money titles drop their sale values, and a reconciled one blocks
     ''' the delete.
     ''' </summary>
     Private Sub Delete_Act_Associate(ByVal mop As Op, ByVal ns As Ac_Sheet, ByVal dtAc As DataTable)
@@ -478,7 +478,7 @@ Public Class WExe_SO
                     ads.Update_DirtyCols(mop)
                 Next
                 ns.Account_Delivery.Update_Done_PartDone(ns, mop)
-            Case Ac_Title.Title_No.供应商借贷, Ac_Title.Title_No.供应商借贷归还, Ac_Title.Title_No.供应商借贷利息收入, Ac_Title.Title_No.客户借贷, Ac_Title.Title_No.客户借贷归还, Ac_Title.Title_No.客户借贷利息支出
+            Case Ac_Title.Title_No.供应商借贷, Ac_Title.Title_No.供应商借贷归还, Ac_Title.Title_No.供应商借贷利息收入, Ac_Title.Title_No.客户借贷, Ac_Title.Title_No.客户借贷归还, Ac_Title.Title_No.客户借贷利息支出, Ac_Title.Title_No.客户收现金, Ac_Title.Title_No.客户POS刷卡, Ac_Title.Title_No.客户支票, Ac_Title.Title_No.客户退款, Ac_Title.Title_No.客户现金划账
                 For i As Integer = 0 To dtAc.Rows.Count - 1
                     Dim Ac_ID As Long = dtAc.Rows(i)("Ac_ID")
                     Dim s As New t_sale_value(mop)
@@ -534,15 +534,13 @@ Public Class WExe_SO
             theASC.Update(mop)
 
             For i As Integer = 0 To theASC.Ac_Sheets.Count - 1
-                ' Each sheet goes through SO_Update_Act_Data, which opens and commits its own Op
-                ' and catches its own exceptions. Its result is not checked here, so a failing
-                ' sheet still lets mop, which holds only theASC.Update, be committed below.
-                SO_Update_Act_Data(theASC.Ac_Sheets(i), theASC.Ac_Sheets.Item(i).dtSheet, theASC.Ac_Sheets(i).Deleted)
+                ' Each sheet is written into mop, so a failing sheet throws and nothing is committed.
+                Update_Act_Data_Sub(mop, theASC.Ac_Sheets(i), theASC.Ac_Sheets.Item(i).dtSheet, theASC.Ac_Sheets(i).Deleted)
             Next
 
             mop.Commit()
         Catch ex As Exception
-            mop = Nothing
+            Op.AfterFail(mop)
             MsgBox(ex.Message)
         End Try
 
@@ -561,6 +559,26 @@ Public Class WExe_SO
             Exe_Act_Data_Row_Other(mOP, Acs, Dr)
         Next
         Exe_Act_Data_Associate(mOP, Acs, Acs.dtSheet)
+    End Sub
+
+    Private Sub Update_Act_Data_Sub(ByVal mOP As Op, ByVal Acs As Ac_Sheet, ByVal dt As DataTable, ByVal Deleted As ArrayList)
+        Acs.Update(mOP)
+        For I As Integer = 0 To Deleted.Count - 1
+            Dim Ac_ID As Long = Deleted.Item(I)
+            Delete_Act_Row_Other(mOP, Acs, Ac_ID)
+        Next
+        For i As Integer = 0 To dt.Rows.Count - 1
+            Dim Dr As DataRow = dt.Rows(i)
+            Select Case Dr("State")
+                Case "Insert"
+                    Exe_Act_Data_Row_Other(mOP, Acs, Dr)
+                Case "Update"
+                    Update_Act_Data_Row_Other(mOP, Acs, Dr)
+                Case ""
+                    Update_Act_Data_Row_Simple_Other(mOP, Acs, Dr)
+            End Select
+        Next
+        Update_Act_Data_Associate(mOP, Acs, dt, Deleted)
     End Sub
 
     ''' <summary>
