@@ -231,6 +231,7 @@ Public Class frmCheckDeliveryMain
     '///////////////////////////////////////////////////////////////////////////////////////////////////////////////////
 #Region "Load & Check from Delivery"
     Private Sub btnCheckDelivery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCheckDelivery.Click
+        If AW Is Nothing Then Exit Sub
         Dim Check_Option As ERP.DateOption
         Check_Option = Bu.Get_Date_Option(cboCheckDeliveryDate)
 
@@ -245,7 +246,7 @@ Public Class frmCheckDeliveryMain
                 " Inner Join DT On AD.DT_ID=Dt.Dt_ID " & vbCrLf & _
                 " Left Join Customer_Facility On AD.CF_ID=Customer_Facility.CF_ID " & vbCrLf & _
                 " Where AD.Bu_ID=" & iBu.ID & vbCrLf & _
-                " And Ad.CF_ID In (Select CF_ID From CF_AW Inner Join Awarehouse On CF_AW.AW_ID=Awarehouse.AW_ID Where Awarehouse.AW_ID=" & WA.AW_ID & ") " & vbCrLf & _
+                " And Ad.CF_ID In (Select CF_ID From CF_AW Inner Join Awarehouse On CF_AW.AW_ID=Awarehouse.AW_ID Where Awarehouse.AW_ID=" & AW.f_AW_ID & ") " & vbCrLf & _
                 Bu.MakeUp_Query_Date("Delivery_Date", Check_Option, #1/1/1900#, #1/1/1900#) & vbCrLf & _
                 " Order By Delivery_Date Desc "
 
@@ -255,7 +256,7 @@ Public Class frmCheckDeliveryMain
     End Sub
 
     Private Sub dgvCheckDelivery_RowEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCheckDelivery.RowEnter
-        If Not dgvCheckDelivery.DataSource Is Nothing Then
+        If Not dgvCheckDelivery.DataSource Is Nothing AndAlso Not iBook Is Nothing Then
             If dgvCheckDelivery.Columns.Contains("Delivery_ID") Then
                 Dim Delivery_ID As Long
                 ' RowEnter fires before CurrentRow moves to the new row, so the row is read
@@ -274,11 +275,11 @@ Public Class frmCheckDeliveryMain
 
                     Compare_Delivery_Out_In()
                     ' The receipt-detail grid's source is reset before the read, so a failed read
-                    ' leaves it empty. The error is dropped.
+                    ' leaves it empty. The error is shown to the user.
                     Try
                         Load_DeliveryReceive(Delivery_ID)
                     Catch ex As Exception
-
+                        MessageBox.Show(ex.Message)
                     End Try
 
                 End If
@@ -298,7 +299,7 @@ Public Class frmCheckDeliveryMain
 #Region "Check in dgvCheckDelivery"
     Private Sub btnCheckOutDelivery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCheckOutDelivery.Click
 
-        If Not CType(dgvCheckDelivery.DataSource, DataTable) Is Nothing Then
+        If Not CType(dgvCheckDelivery.DataSource, DataTable) Is Nothing AndAlso Not iBook Is Nothing Then
             ' The style is copied from the grid default so only the back color changes. One
             ' instance is shared by all marked rows.
             Dim DeliveryStyle As New DataGridViewCellStyle(dgvCheckDelivery.DefaultCellStyle)
@@ -365,11 +366,11 @@ Public Class frmCheckDeliveryMain
             Return False
         End If
         ' Both sides are sorted by CF_ID,PS_ID and were checked above to have equal row counts, so
-        ' index i lines up on both sides. Only the quantities are compared at each position.
+        ' index i lines up on both sides. CF_ID, PS_ID and quantity are compared at each position.
         Dim dr_Out() As DataRow = dtOut.Select("", "CF_ID,PS_ID")
         Dim dr_In() As DataRow = dtIn.Select("", "CF_ID,PS_ID")
         For i As Integer = 0 To dr_Out.Length - 1
-            If dr_Out(i)("数量") <> dr_In(i)("数量") Then
+            If CLng(dr_Out(i)("CF_ID")) <> CLng(dr_In(i)("CF_ID")) OrElse CLng(dr_Out(i)("PS_ID")) <> CLng(dr_In(i)("PS_ID")) OrElse dr_Out(i)("数量") <> dr_In(i)("数量") Then
                 Return False
             End If
         Next
@@ -416,7 +417,7 @@ Public Class frmCheckDeliveryMain
 #Region "Check in OnWay"
 
     Private Sub btnOnWayQuery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOnWayQuery.Click
-        If Not IsNumeric(cboOnWayDesCF.SelectedValue) Then
+        If Not IsNumeric(cboOnWayDesCF.SelectedValue) OrElse iBook Is Nothing Then
             fgOnWay.DataSource = Nothing
             Exit Sub
         End If
