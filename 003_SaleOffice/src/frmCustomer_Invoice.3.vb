@@ -23,7 +23,7 @@ Partial Public Class frmCustomer_Invoice
                 cboCF_SelectedIndexChanged(Nothing, Nothing)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -460,10 +460,16 @@ Partial Public Class frmCustomer_Invoice
             CellChanging = True
             ' Works back from the tax-inclusive total, e.g. 113 at rate 0.13 for qty 10 gives
             ' price 10, 金额 100 and 税额 13.
-            Dim Value_Exc As Single = Value_Inc / ((1 + Rate) * Qty)
-            dgvSII.Rows(e.RowIndex).Cells("单价").Value = Value_Exc
-            dgvSII.Rows(e.RowIndex).Cells("金额").Value = Value_Exc * Qty
-            dgvSII.Rows(e.RowIndex).Cells("税额").Value = Value_Exc * Qty * Rate
+            ' With zero quantity the unit price keeps its old value and only 金额 and 税额 are split.
+            If Qty = 0 Then
+                dgvSII.Rows(e.RowIndex).Cells("金额").Value = Value_Inc / (1 + Rate)
+                dgvSII.Rows(e.RowIndex).Cells("税额").Value = Value_Inc / (1 + Rate) * Rate
+            Else
+                Dim Value_Exc As Decimal = Value_Inc / ((1 + Rate) * Qty)
+                dgvSII.Rows(e.RowIndex).Cells("单价").Value = Value_Exc
+                dgvSII.Rows(e.RowIndex).Cells("金额").Value = Value_Exc * Qty
+                dgvSII.Rows(e.RowIndex).Cells("税额").Value = Value_Exc * Qty * Rate
+            End If
             CellChanging = False
         End If
         ' Same rule as after sale-line changes: untouched stored rows are marked "Update".
