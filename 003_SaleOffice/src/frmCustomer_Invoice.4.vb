@@ -30,7 +30,7 @@ Partial Public Class frmCustomer_Invoice
             col = .Cols("税额").Index
             .Subtotal(AggregateEnum.Sum, -1, -1, col)
 
-            cfgSV.AllowMerging = AllowMergingEnum.RestrictCols
+            .AllowMerging = AllowMergingEnum.RestrictCols
             cfg_Set_Col_Merging(cfgSV_CII, "开票编码,货物,规格型号", True)
             cfg_Hide_Columns(cfgSV_CII, "SV_CII_ID,State,SV_ID", False)
             cfg_AutoSize_Columns(cfgSV_CII, "SV_ID,货物", 0)
