@@ -166,7 +166,7 @@ Partial Public Class frmCustomer_Invoice
                     Dim cii As New t_CII(dr_ii)
                     ' The invoice already exists, so a new line takes its ID directly.
                     cii.f_CI_ID = CI.IDValue
-                    cii.f_Abstract = CStr(dr_ii("Abstract"))
+                    cii.f_Abstract = DC.Isnull(dr_ii("Abstract"), "")
                     cii.f_Invoice_Item_No = DC.Isnull(dr_ii("开票编码"), "")
                     cii.f_Invoice_Item_Name = DC.Isnull(dr_ii("货物"), "")
                     cii.f_Invoice_Item_Spec = DC.Isnull(dr_ii("规格型号"), "")
