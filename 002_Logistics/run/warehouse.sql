@@ -191,9 +191,9 @@ declare @Item_ID bigint,
 	@NewAcLotNo nvarchar(30),
 	@IO int,
 	@OldQty decimal(19,4),
-	@OldPrice decimal(18,2),
+	@OldPrice decimal(24,4),
 	@OldValue decimal(24,4),
-	@NewPrice decimal(18,2),
+	@NewPrice decimal(24,4),
 	@NewQty decimal(19,4),
 	@NewValue decimal(24,4),
 	@OldD datetime,
@@ -256,7 +256,7 @@ DECLARE @IO int,
 	@Item_ID int,
 	@IV_ID int,
 	@LotID bigint,
-	@Price decimal(18,2),
+	@Price decimal(24,4),
 	@Value Decimal(24,4),
 	@Status_ID smallint,
 	@AcLotNo nvarchar(30),
@@ -270,7 +270,7 @@ select @c=count(*) from deleted
 if @c=1
 begin
 	select @io=Ac_IO,@item_id=Item_ID,@lotid=LotID,@Status_ID=Status_ID,@AcLotNo=AcLotNo,@iv_id=IV_ID,@qty=Ac_Quantity,@Price=Ac_Price,@Value=Ac_Value,@TaxRate=TaxRate from deleted
-	select * from Inv_Part_1 Where LotID=@LotID
+	select * from Inv_Part_1 Where IV_ID=@IV_ID And LotID=@LotID
 	if @@ROWCOUNT=0 /*刚好把这个批次用完了，delete后，再生成*/
 		Insert Into Inv_Part_1 (Item_ID,IV_ID,LotID,Status_ID,AcLotNo,Inv_Qty,Inv_Price,Inv_Value,TaxRate) Values (@Item_ID,@IV_ID,@LotID,@Status_ID,@AcLotNo,-@Qty*@IO,@Price,-@Qty*@IO*@Price,@TaxRate)
 	else
@@ -285,7 +285,7 @@ begin
 	While @@fetch_status =0 
 	begin
 		--更新Inv
-		select * from Inv_Part_1 Where LotID=@LotID
+		select * from Inv_Part_1 Where IV_ID=@IV_ID And LotID=@LotID
 		if @@ROWCOUNT=0 /*刚好把这个批次用完了，delete后，再生成*/
 			Insert Into Inv_Part_1 (Item_ID,IV_ID,LotID,Status_ID,AcLotNo,Inv_Qty,Inv_Price,Inv_Value,TaxRate) 
             Values (@Item_ID,@IV_ID,@LotID,@Status_ID,@AcLotNo,-@Qty*@IO,@Price,-@Qty*@IO*@Price,@TaxRate)
