@@ -440,4 +440,84 @@ Public Class ErpCoreTests
             Assert.Equal(New String() {"本月" & T}, dt.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("盘存名称"))).ToArray)
         End Using
     End Sub
+    <Fact>
+    Public Sub Parts_ledger_triggers_keep_a_four_decimal_price_when_a_lot_row_is_made_again()
+        Dim T As String = Tag()
+        Dim Ac As String = "Ac_PartTr_" & T, Inv As String = "Inv_PartTr_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ac))
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Inv_Table().Replace("#InvName", Inv))
+        For Each Tr As String In New String() {Ac_Book.Ac_Part_Wujin_Create_Trigger_Insert, Ac_Book.Ac_Part_Wujin_Create_Trigger_Update, Ac_Book.Ac_Part_Wujin_Create_Trigger_Delete}
+            DC.ExecuteNonQuery(Tr.Replace("#TableName", Ac).Replace("#InvName", Inv))
+        Next
+        Dim It As Integer = New Random().Next(100000, 900000)
+        Dim L1 As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"P1" & T, 101, It}, "LotID")
+        Dim L2 As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"P2" & T, 101, It}, "LotID")
+        Dim Row = Function(IO As Integer, Lot As Long, Q As Decimal)
+                      Return DC.Insert(Ac, "Ac_Date,Ac_IO,Ac_Title_ID,Item_ID,IV_ID,LotID,Ac_Quantity,Ac_Price,Status_ID",
+                                       New Object() {#3/2/2026#, IO, If(IO = 1, 801, 657), It, It, Lot, Q, 1.2345D, 101}, "Ac_ID")
+                  End Function
+        Dim Price = Function(Lot As Long) CDec(DC.GetRow("Select Inv_Price From [" & Inv & "] Where LotID=" & Lot)("Inv_Price"))
+
+        ' An issue that empties lot 1, then deleted: the lot's stock row is made again.
+        Row(1, L1, 10D)
+        Dim Issue As Long = Row(-1, L1, 10D)
+        Assert.Equal(0, CInt(DC.GetRow("Select Count(*) As N From [" & Inv & "] Where LotID=" & L1)("N")))
+        DC.ExecuteNonQuery("Delete From [" & Ac & "] Where Ac_ID=" & Issue)
+        Assert.Equal(1.2345D, Price(L1))
+
+        ' A receipt moved to lot 2, which has no stock row yet.
+        Dim R2 As Long = Row(1, L1, 5D)
+        DC.ExecuteNonQuery("Update [" & Ac & "] Set LotID=" & L2 & " Where Ac_ID=" & R2)
+        Assert.Equal(1.2345D, Price(L2))
+        Assert.Equal(5D, CDec(DC.GetRow("Select Inv_Qty From [" & Inv & "] Where LotID=" & L2)("Inv_Qty")))
+    End Sub
+
+    <Fact>
+    Public Sub Parts_ledger_balances_are_recalculated_from_a_first_movement_that_is_an_issue()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("结存测试" & T, Bu_ID)
+        Dim Ac As String = "Ac_PartLeft_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ac))
+        Dim Book_ID As Integer = CInt(DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,wujin,StartDate",
+                                                New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), Ac, "Inv_PartLeft_" & T, True, False, #1/1/2026#}, "Ac_Book_ID"))
+        Dim It As Integer = New Random().Next(100000, 900000)
+        Dim Lot As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"B" & T, 101, It}, "LotID")
+        Dim Row = Function(D As Date, IO As Integer, Q As Decimal)
+                      Return DC.Insert(Ac, "Ac_Date,Ac_IO,Ac_Title_ID,Item_ID,IV_ID,LotID,Ac_Quantity,Status_ID",
+                                       New Object() {D, IO, If(IO = 1, 801, 657), It, It, Lot, Q, 101}, "Ac_ID")
+                  End Function
+        Row(#3/2/2026#, -1, 4D)
+        Row(#3/3/2026#, 1, 10D)
+        LoadGroup(C)
+        Dim B As New Ac_Book(CLng(Book_ID))
+        Dim Left = Function() DC.GetTable("Select Ac_Left From [" & Ac & "] Order By Ac_ID", True).Rows.Cast(Of DataRow).Select(Function(x) CDec(x("Ac_Left"))).ToArray
+
+        B.Re_Calculate_Left()
+        Assert.Equal(New Decimal() {-4D, 6D}, Left())
+
+        DC.ExecuteNonQuery("Update [" & Ac & "] Set Ac_Left=Null")
+        B.Re_Calculate_Left_Item(It)
+        Assert.Equal(New Decimal() {-4D, 6D}, Left())
+    End Sub
+
+    <Fact>
+    Public Sub Good_stock_of_a_part_is_found_in_the_units_parts_book()
+        Dim T As String = Tag()
+        Dim Inv As String = "Inv_PartGI_" & T
+        Dim B As Bu = PartsBook(T, "Ac_PartGI_" & T, Inv)
+        Dim It As Integer = CInt(DC.Insert("Item", "Item,Item_Name", New Object() {"GI" & T, "零件" & T}, "Item_ID"))
+        Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {It, "A"}, "IV_ID"))
+        Dim Good As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"G" & T, 101, IV}, "LotID")
+        Dim Bad As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"B" & T, 102, IV}, "LotID")
+        For Each R As Object() In New Object()() {New Object() {Good, 30D}, New Object() {Bad, 7D}}
+            DC.Insert(Inv, "Item_ID,IV_ID,LotID,Status_ID,Inv_Qty", New Object() {It, IV, R(0), 101, R(1)}, "Inv_ID")
+        Next
+        Dim Book As Ac_Book = B.Ac_Books.Get_Active_Book(Ac_Book_Type.零部件帐)
+
+        Dim dt As DataTable = Ac_Book.Get_Inv(B, Book, It)
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal(30D, CDec(dt.Rows(0)("数量")))
+        Assert.Equal("GI" & T, CStr(dt.Rows(0)("物料编码")))
+    End Sub
 End Class
