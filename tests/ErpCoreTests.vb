@@ -520,4 +520,45 @@ Public Class ErpCoreTests
         Assert.Equal(30D, CDec(dt.Rows(0)("数量")))
         Assert.Equal("GI" & T, CStr(dt.Rows(0)("物料编码")))
     End Sub
+    <Fact>
+    Public Sub A_lots_first_receipt_is_its_earliest_dated_one_even_when_entered_later()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("首次入库" & T, Bu_ID)
+        Dim Ac As String = "Ac_PartFI_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ac))
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,wujin,StartDate",
+                  New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), Ac, "Inv_PartFI_" & T, True, False, #1/1/2026#}, "Ac_Book_ID")
+        Dim It As Integer = New Random().Next(100000, 900000)
+        Dim Lot As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"F" & T, 101, It}, "LotID")
+        ' The arrival of 5 March is entered first; an other receipt back-dated to 1 March after it.
+        For Each R As Object() In New Object()() {New Object() {#3/5/2026#, 801, "到货" & T}, New Object() {#3/1/2026#, 809, "其它" & T}}
+            DC.Insert(Ac, "Ac_Date,Ac_IO,Ac_Title_ID,Item_ID,IV_ID,LotID,Ac_Quantity,Status_ID,Ac_Entity,Ac_Entity_Name",
+                      New Object() {R(0), 1, R(1), It, It, Lot, 10D, 101, 1, R(2)}, "Ac_ID")
+        Next
+        Dim B As Bu = LoadGroup(C).GetBu(CLng(Bu_ID))
+
+        Dim dt As DataTable = DC.GetTable(Ac_Book.Get_Lot_First_In(B, Ac_Book_Type.零部件帐, #1/1/2026#, #12/31/2026#, "#LotSourceT") &
+                                          " Select * From #LotSourceT Where LotID=" & Lot, True)
+        Assert.Equal(New Integer() {809}, dt.Rows.Cast(Of DataRow).Select(Function(x) CInt(x("Ac_Title_ID"))).ToArray)
+        Assert.Equal("其它" & T, CStr(dt.Rows(0)("Ac_Entity_Name")))
+    End Sub
+    <Fact>
+    Public Sub Part_stock_summary_of_a_month_after_the_book_closed_carries_its_stock_with_no_movements()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("期间汇总" & T, Bu_ID)
+        Dim Ac As String = "Ac_PartSum_" & T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ac))
+        Dim Book_ID As Integer = CInt(DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,wujin,StartDate,EndDate",
+                                                New Object() {Bu_ID, C, "零件帐" & T, CInt(Ac_Book_Type.零部件帐), Ac, "Inv_PartSum_" & T, True, False, #1/1/2025#, #12/31/2025#}, "Ac_Book_ID"))
+        Dim It As Integer = CInt(DC.Insert("Item", "Item,Item_Name", New Object() {"SU" & T, "零件" & T}, "Item_ID"))
+        Dim Lot As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"S" & T, 101, It}, "LotID")
+        DC.Insert(Ac, "Ac_Date,Ac_IO,Ac_Title_ID,Item_ID,IV_ID,LotID,Ac_Quantity,Status_ID", New Object() {#6/2/2025#, 1, 801, It, It, Lot, 10D, 101}, "Ac_ID")
+        LoadGroup(C)
+        Dim B As New Ac_Book(CLng(Book_ID))
+
+        Dim R As DataRow = B.Get_Ac_Before_Date_Sum_Part(#1/1/2026#, #1/31/2026#, "SU" & T).Rows.Cast(Of DataRow).Single
+        Assert.Equal(New Decimal() {10D, 0D, 0D, 10D}, New String() {"开始库存", "入库", "出库", "截止库存"}.Select(Function(x) CDec(R(x))).ToArray)
+    End Sub
 End Class
