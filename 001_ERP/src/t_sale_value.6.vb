@@ -598,7 +598,7 @@ Partial Public Class t_sale_value
                 Try
                     _objAW_ID = New t_Awarehouse(Op, f_AW_ID)
                 Catch ex As Exception
-
+                    _objAW_ID = Nothing
                 End Try
             End If
             Return _objAW_ID
@@ -621,7 +621,7 @@ Partial Public Class t_sale_value
                 Try
                     _objCurrency = New t_Currency(Op, f_Currency)
                 Catch ex As Exception
-
+                    _objCurrency = Nothing
                 End Try
             End If
             Return _objCurrency
@@ -642,7 +642,7 @@ Partial Public Class t_sale_value
                 Try
                     _objAc_Book_ID = New t_Bu_ac(Op, f_Ac_Book_ID)
                 Catch ex As Exception
-
+                    _objAc_Book_ID = Nothing
                 End Try
             End If
             Return _objAc_Book_ID
@@ -663,7 +663,7 @@ Partial Public Class t_sale_value
                 Try
                     _objIV_ID = New t_Item_Version(Op, f_IV_ID)
                 Catch ex As Exception
-
+                    _objIV_ID = Nothing
                 End Try
             End If
             Return _objIV_ID
@@ -684,7 +684,7 @@ Partial Public Class t_sale_value
                 Try
                     _objSID = New t_Account_Sheet(Op, f_SID)
                 Catch ex As Exception
-
+                    _objSID = Nothing
                 End Try
             End If
             Return _objSID
@@ -705,7 +705,7 @@ Partial Public Class t_sale_value
                 Try
                     _objBu_ID = New t_Bu(Op, f_Bu_ID)
                 Catch ex As Exception
-
+                    _objBu_ID = Nothing
                 End Try
             End If
             Return _objBu_ID
@@ -726,7 +726,7 @@ Partial Public Class t_sale_value
                 Try
                     _objCustomer_ID = New t_Customer(Op, f_Customer_ID)
                 Catch ex As Exception
-
+                    _objCustomer_ID = Nothing
                 End Try
             End If
             Return _objCustomer_ID
@@ -747,7 +747,7 @@ Partial Public Class t_sale_value
                 Try
                     _objProgram_ID = New t_Program(Op, f_Program_ID)
                 Catch ex As Exception
-
+                    _objProgram_ID = Nothing
                 End Try
             End If
             Return _objProgram_ID
@@ -768,7 +768,7 @@ Partial Public Class t_sale_value
                 Try
                     _objAc_Title_ID = New t_Ac_Title(Op, f_Ac_Title_ID)
                 Catch ex As Exception
-
+                    _objAc_Title_ID = Nothing
                 End Try
             End If
             Return _objAc_Title_ID
@@ -789,7 +789,7 @@ Partial Public Class t_sale_value
                 Try
                     _objProduct_ID = New t_Product(Op, f_Product_ID)
                 Catch ex As Exception
-
+                    _objProduct_ID = Nothing
                 End Try
             End If
             Return _objProduct_ID
