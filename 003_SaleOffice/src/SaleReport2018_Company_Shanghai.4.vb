@@ -69,6 +69,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                     End If
                 End If
             Next
+            If In_Sis = "" Then In_Sis = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Product_ID, 0 As In_Qty "
             ' On way = delivered out minus received in, matched on CF_ID and PS_ID. Example: 10
             ' shipped on open deliveries, 4 already received, gives 6 on way. The full outer join
             ' keeps keys found on only one side, and Isnull takes the key from whichever side has
@@ -93,7 +94,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                                                "From Account_Delivery As AD  " &
                                                "Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID  " &
                                                "Inner Join Bu_Ac On Bu_Ac.Ac_Book_ID=ADS.Ac_Book_ID  " &
-                                               "Where AD.Delivery_Date>='" & DMY1 & "'  And ADS.Ac_Title_ID In (657,658)  And AD.Bu_ID=" & iBu.ID, True)
+                                               "Where AD.Delivery_Date>='" & DataControl.DC.Date_To_SQL_String(DMY1) & "'  And ADS.Ac_Title_ID In (657,658)  And AD.Bu_ID=" & iBu.ID, True)
         SQL_Delivery_Out = ""
         If DT_Out_Books.Rows.Count > 0 Then
             Dim Ac_Table As String
@@ -103,7 +104,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                                     "From Account_Delivery As AD  " &
                                     "Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID  " &
                                     "Inner Join " & Ac_Table & " As Ac On Ac.SID=ADS.SID  " &
-                                    "Where AD.Delivery_Date>='" & DMY1 & "'  And ADS.Ac_Title_ID In (657,658)  And AD.Bu_ID=" & iBu.ID & " " &
+                                    "Where AD.Delivery_Date>='" & DataControl.DC.Date_To_SQL_String(DMY1) & "'  And ADS.Ac_Title_ID In (657,658)  And AD.Bu_ID=" & iBu.ID & " " &
                                     "Group By ADS.CF_ID, Ac.PS_ID, Ac.Product_ID "
 
                 If MXX = 0 Then
@@ -133,7 +134,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
             If Not T_Book.Ac_Table = "" Then
                 Dim Vx As String = "Select Ac.Ac_Entity As CF_ID, Ac.PS_ID, Ac.Product_ID, Sum(Ac_Quantity) As In_Qty " &
                                     "From " & T_Book.Ac_Table & " As AC  " &
-                                    "Where Ac.Ac_Title_ID=801 And Isnull(Delivery_ID,0) > 0 And AC.Ac_Date>='" & DMY1 & "'  " &
+                                    "Where Ac.Ac_Title_ID=801 And Isnull(Delivery_ID,0) > 0 And AC.Ac_Date>='" & DataControl.DC.Date_To_SQL_String(DMY1) & "'  " &
                                     "Group By Ac.Ac_Entity, Ac.PS_ID, Ac.Product_ID "
                 If SQL_In_Sis = "" Then
                     SQL_In_Sis = Vx
@@ -142,6 +143,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                 End If
             End If
         Next
+        If SQL_In_Sis = "" Then SQL_In_Sis = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Product_ID, 0 As In_Qty "
 
         ' The name SQL_OnWay_V2 still holds the on-way-now query built above, and here it becomes
         ' the inner VNow. This rolls today's on-way figure back to the end of month M. Goods
@@ -228,6 +230,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                     End If
                 End If
             Next
+            If In_Sis_In_Not_Out = "" Then In_Sis_In_Not_Out = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As In_Qty "
 
             In_Sis_In_Not_Out = "Select CF_ID, PS_ID, Sum(In_Qty) As In_Qty Into #DNot_In " &
                                 "From (" & In_Sis_In_Not_Out & ") As Books Group By CF_ID, PS_ID "
@@ -254,7 +257,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                                                "From Account_Delivery As AD  " &
                                                "Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID  " &
                                                "Inner Join Bu_Ac On Bu_Ac.Ac_Book_ID=ADS.Ac_Book_ID  " &
-                                               "Where AD.Delivery_Date>='" & DMY1 & "'  And ADS.Ac_Title_ID In (657,658)  And AD.Bu_ID=" & iBu.ID, True)
+                                               "Where AD.Delivery_Date>='" & DataControl.DC.Date_To_SQL_String(DMY1) & "'  And ADS.Ac_Title_ID In (657,658)  And AD.Bu_ID=" & iBu.ID, True)
         SQL_Table = SQL_Table & DataControl.DC.GetTempTable("#AfterOut")
         SQL_Delivery_Out = ""
         If DT_Out_Books.Rows.Count > 0 Then
@@ -265,7 +268,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                                     "From Account_Delivery As AD  " &
                                     "Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID  " &
                                     "Inner Join " & Ac_Table & " As Ac On Ac.SID=ADS.SID  " &
-                                    "Where AD.Delivery_Date>='" & DMY1 & "'  And ADS.Ac_Title_ID In (657,658)  And AD.Bu_ID=" & iBu.ID & " " &
+                                    "Where AD.Delivery_Date>='" & DataControl.DC.Date_To_SQL_String(DMY1) & "'  And ADS.Ac_Title_ID In (657,658)  And AD.Bu_ID=" & iBu.ID & " " &
                                     "Group By ADS.CF_ID, Ac.PS_ID "
 
                 If MXX = 0 Then
@@ -302,7 +305,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
             If Not T_Book.Ac_Table = "" Then
                 Dim Vx As String = "Select Ac.Ac_Entity As CF_ID, Ac.PS_ID,  Sum(Ac_Quantity) As In_Qty " &
                                     "From " & T_Book.Ac_Table & " As AC  " &
-                                    "Where Ac.Ac_Title_ID=801 And Isnull(Delivery_ID,0) > 0 And AC.Ac_Date>='" & DMY1 & "'  " &
+                                    "Where Ac.Ac_Title_ID=801 And Isnull(Delivery_ID,0) > 0 And AC.Ac_Date>='" & DataControl.DC.Date_To_SQL_String(DMY1) & "'  " &
                                     "Group By Ac.Ac_Entity, Ac.PS_ID "
                 If SQL_In_Sis = "" Then
                     SQL_In_Sis = Vx
@@ -311,6 +314,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                 End If
             End If
         Next
+        If SQL_In_Sis = "" Then SQL_In_Sis = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As In_Qty "
 
         SQL_In_Sis = "Select CF_ID,PS_ID,Sum(In_Qty) As In_Qty Into #AfterIn From (" & SQL_In_Sis & ") AS AI Group By CF_ID,PS_ID; "
 
