@@ -211,7 +211,7 @@ Partial Public Class SaleReport_Union_CF
             Dim SS As String = "Select ADS.CF_ID, Ac.PS_ID, Ac.Product_ID, Sum(Ac_Quantity) As Delivery_Qty From Account_Delivery As AD " & _
                                " Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID " & _
                                " Inner Join " & CStr(Ac_After.Rows(I)("Ac_Table")) & " As Ac On Ac.SID=ADS.SID " & _
-                               " Where AD.Delivery_Date>='" & D_ED & "' And ADS.Ac_Title_ID In (657,658) And AD.Bu_ID=" & iBu.ID & _
+                               " Where AD.Delivery_Date>='" & DC.Date_To_SQL_String(D_ED) & "' And ADS.Ac_Title_ID In (657,658) And AD.Bu_ID=" & iBu.ID & _
                                " Group By ADS.CF_ID, Ac.PS_ID, Ac.Product_ID "
             Part_Out_After = If(I = 0, SS, Part_Out_After & " Union All " & vbCrLf & SS)
         Next
@@ -223,7 +223,7 @@ Partial Public Class SaleReport_Union_CF
         For Each B As ERP.Ac_Book In LT
             If B.Ac_Table = "" Then Continue For
             Dim SS As String = "Select Ac.Ac_Entity As CF_ID, Ac.PS_ID, Ac.Product_ID, Sum(Ac_Quantity) As In_Qty From " & B.Ac_Table & " As Ac " & _
-                               " Where Ac.Ac_Title_ID=801 And Isnull(Delivery_ID,0)>0 And Ac.Ac_Date>='" & D_ED & "' " & _
+                               " Where Ac.Ac_Title_ID=801 And Isnull(Delivery_ID,0)>0 And Ac.Ac_Date>='" & DC.Date_To_SQL_String(D_ED) & "' " & _
                                " Group By Ac.Ac_Entity, Ac.PS_ID, Ac.Product_ID "
             Part_In_After = If(Part_In_After = "", SS, Part_In_After & " Union All " & SS)
         Next
