@@ -581,4 +581,62 @@ Public Class SalesJobsTests
         Assert.Equal(CByte(1), New t_sale_value(C.IDValue).f_Payed)
         Assert.Equal(CByte(0), New t_sale_value(A.IDValue).f_Payed)
     End Sub
+
+    ''' <summary>
+    ''' E4b: of a consignment book's entries only a draw (671) becomes a sale; goods put into it do not.
+    ''' </summary>
+    <Fact>
+    Public Sub E4b_goods_put_into_consignment_do_not_become_a_sale()
+        Dim S As Site = NewSite(Ac_Book_Type.成品寄存客户帐)
+        Dim Dep As Ac_Book = S.Books(Ac_Book_Type.成品寄存客户帐)
+        Dim Put As Long = Entry(S, Dep, #3/7/2026#, 670, 1, 9D, 3)
+        Dim Draw As Long = Entry(S, Dep, #3/8/2026#, 671, -1, -4D, 4)
+        Dim mop As Op = Nothing
+        Assert.Empty(Answering(DialogResult.OK, Sub() mop = t_sale_value.op_Sale_Deposit(S.B, Rows(Dep, Put, Draw))))
+        Assert.Equal(0L, LinkOf(Dep, Put))
+        Assert.Equal(4, New t_sale_value(LinkOf(Dep, Draw)).f_S_Qty)
+        Assert.Equal(1, Count("From Sale_Value Where Bu_ID=" & S.B.ID))
+    End Sub
+
+    ''' <summary>
+    ''' E12b: the monthly quantities per facility and product count the sales of the user's programs only.
+    ''' </summary>
+    <Fact>
+    Public Sub E12b_monthly_quantities_per_product_cover_the_users_programs_only()
+        Dim S As Site = NewSite()
+        Dim HR As Integer = CInt(DC.Insert("HR", "HR_Name", New Object() {"经理" & S.T}, "HR_ID"))
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = HR, .HR_Name = "经理" & S.T}
+        DC.ExecuteNonQuery("Update Program Set Manager=" & HR & " Where Program_ID=" & S.Program_ID)
+        NewSale(S, 10, 5D, #1/10/2026#)
+        NewSale(S, 4, 5D, #3/10/2026#)
+
+        Dim Q As DataTable = t_sale_value._Sale_Sum_Get_Authorized_All_CF_Product_Year_Month_Q(S.B.ID, 2026)
+        Assert.Equal(1, Q.Rows.Count)
+        Assert.Equal(10D, CDec(Q.Rows(0)("1月")))
+        Assert.Equal(14D, CDec(Q.Rows(0)("2026年合计")))
+
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = HR + 100000, .HR_Name = "别人"}
+        Assert.Equal(0, t_sale_value._Sale_Sum_Get_Authorized_All_CF_Product_Year_Month_Q(S.B.ID, 2026).Rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' F3b: a unit with no outside-warehouse book still gets its goods on the way at a date: 100 shipped
+    ''' before the day on an open delivery, while one shipped after it does not count.
+    ''' </summary>
+    <Fact>
+    Public Sub F3b_goods_on_the_way_of_a_unit_without_an_outside_warehouse_book()
+        Dim S As Site = NewSite(Ac_Book_Type.成品帐)
+        Dim Fg As Ac_Book = S.Books(Ac_Book_Type.成品帐)
+        For Each Sh As Object() In New Object()() {New Object() {#3/1/2026#, 100D}, New Object() {#3/20/2026#, 50D}}
+            Dim Dv As Long = DC.Insert("Account_Delivery", "Delivery_Date,Company_ID,Bu_ID,Done,CF_ID", New Object() {Sh(0), S.Company_ID, S.B.ID, False, S.CF}, "Delivery_ID")
+            Dim SID As Long = DC.Insert("Account_Sheet", "IO,Date,Entity,Title,Ac_Book_ID,Bu_ID,Delivery_ID", New Object() {-1, Sh(0), S.CF, 657, Fg.ID, S.B.ID, Dv}, "SID")
+            DC.Insert("Account_Delivery_Sheet", "Delivery_ID,CF_ID,Ac_Book_ID,Ac_Title_ID,SID", New Object() {Dv, S.CF, Fg.ID, 657, SID}, "ADS_ID")
+            Entry(S, Fg, CDate(Sh(0)), 657, -1, CDec(Sh(1)), SID)
+        Next
+
+        Dim L As DataTable = DC.GetTable(t_Sale_Need_Plan_Month.SQL_OnWay_V2(S.B, 2026, 3, 10), True)
+        Dim R() As DataRow = L.Select("CF_ID=" & S.CF & " And PS_ID=" & S.PS_ID)
+        Assert.Equal(1, R.Length)
+        Assert.Equal(100D, CDec(R(0)("Qty")))
+    End Sub
 End Class

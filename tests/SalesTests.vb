@@ -120,4 +120,27 @@ Public Class SalesTests
         Assert.True(SV.IsNormalTitle())
         Assert.StartsWith(" Not X.Ac_Title_ID In (", t_sale_value.SQL_No_NotNormal_Title("X"))
     End Sub
+
+    <Fact>
+    Public Sub Sale_sums_take_a_return_off_the_total_with_tax_as_off_the_others()
+        DC.Ini(True)
+        Dim T As String = Tag()
+        Dim B As Bu = NewBu("退货" & T)
+        Dim Cu As Integer
+        Dim CF As Integer = NewFacility("退货" & T, Cu)
+        Dim A As t_sale_value = NewSale(B, Cu, CF, 10, 5D, "")
+        Dim Back As t_sale_value = NewSale(B, Cu, CF, 2, 5D, "")
+        DC.ExecuteNonQuery("Update Sale_Value Set Ac_IO=-1 Where SV_ID=" & Back.IDValue)
+        Dim C As New Customer(Cu)
+
+        ' 10 sold and 2 returned at 5 (13% tax): 8 units, 40, and 45.2 with tax.
+        Dim R As DataRow = t_sale_value._Sale_Get_Authorized_To_Be_Checked_Sum(B.ID, DateOption.不限, "", C, CF).Rows(0)
+        Assert.Equal(8D, CDec(R("数量合计")))
+        Assert.Equal(40D, CDec(R("金额合计")))
+        Assert.Equal(45.2D, Math.Round(CDec(R("含税金额合计")), 2))
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {A.IDValue, Back.IDValue})
+        R = t_sale_value._Sale_Get_Authorized_Checked_Sum(B.ID, DateOption.不限, "", C, CF).Rows(0)
+        Assert.Equal(40D, CDec(R("金额合计")))
+        Assert.Equal(45.2D, Math.Round(CDec(R("含税金额合计")), 2))
+    End Sub
 End Class
