@@ -309,4 +309,20 @@ Public Class ProductBomTests
         Assert.Equal(30D, CDec(dt.Select("IV_ID=" & A)(0)("数量")))
         Assert.True(IsDBNull(dt.Select("IV_ID=" & Z)(0)("数量")))
     End Sub
+
+    <Fact>
+    Public Sub Reloading_the_BOM_keeps_one_entry_per_material()
+        Dim P As Product = NewProduct()
+        Dim Bolt As Integer = NewPart("螺栓")
+        Dim Nut As Integer = NewPart("螺母")
+        Dim Line1 As Long = NewBomLine(P.CurrentVersion.PS_Table, 0, P.CurrentVersion.IV_ID, Bolt, 2, 1)
+        NewBomLine(P.CurrentVersion.PS_Table, Line1, Bolt, Nut, 1, 2)
+        Dim L As New Product(P.ID)
+        L.LoadProduct_Versions()
+        L.LoadBom(L.CurrentVersion)
+        L.ReLoadBom(L.CurrentVersion)
+        L.ReLoadBom(L.CurrentVersion)
+        Assert.Equal(3, L.Materials.Count)
+        Assert.Equal("螺母", L.GetMaterial(CLng(Nut)).Name)
+    End Sub
 End Class
