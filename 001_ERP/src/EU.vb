@@ -34,8 +34,8 @@ Public Module EU
     End Function
     ''' <summary>
     ''' True when this PC is registered as a program (development) PC: its LoginPC row by address
-    ''' has Program_PC set. Such a PC signs in without the department and password checks of
-    ''' Company.Login.
+    ''' has Program_PC set. In a Debug build such a PC signs in without the department and
+    ''' password checks of Company.Login.
     ''' </summary>
     Public ReadOnly Property Is_Evtetix_Program_PC As Boolean
         Get
