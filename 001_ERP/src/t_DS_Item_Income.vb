@@ -1179,6 +1179,10 @@ Public Partial Class t_DS_Item_Income
     Public Shared Function op_Logis_Freeze(Def As t_Bu_Part_Box_Definition, Basic As t_Bu_Part_Box_Basic) As Op
         Return Freeze_Basic(Def, Basic, True)
     End Function
+    ''' <summary>Freezes a middle box and every package in it.</summary>
+    Public Shared Function op_Logis_Freeze(Def As t_Bu_Part_Box_Definition, Middle As t_Bu_Part_Box_Middle) As Op
+        Return Freeze_Middle(Def, Middle, True)
+    End Function
     ''' <summary>Lifts the freeze of a top box and of everything in it.</summary>
     Public Shared Function op_Logis_Freeze_Undo(Def As t_Bu_Part_Box_Definition, Top As t_Bu_Part_Box_Top) As Op
         Return Freeze_Top(Def, Top, False)
@@ -1186,6 +1190,10 @@ Public Partial Class t_DS_Item_Income
     ''' <summary>Lifts the freeze of one package.</summary>
     Public Shared Function op_Logis_Freeze_Undo(Def As t_Bu_Part_Box_Definition, Basic As t_Bu_Part_Box_Basic) As Op
         Return Freeze_Basic(Def, Basic, False)
+    End Function
+    ''' <summary>Lifts the freeze of a middle box and of every package in it.</summary>
+    Public Shared Function op_Logis_Freeze_Undo(Def As t_Bu_Part_Box_Definition, Middle As t_Bu_Part_Box_Middle) As Op
+        Return Freeze_Middle(Def, Middle, False)
     End Function
     Private Shared Function Freeze_Top(Def As t_Bu_Part_Box_Definition, Top As t_Bu_Part_Box_Top, Freezed As Boolean) As Op
         If Top Is Nothing OrElse Top.IDValue <= 0 Then Return Nothing
@@ -1209,6 +1217,28 @@ Public Partial Class t_DS_Item_Income
             Next
             mop.Commit()
             Top.f_Freezed = Freezed
+            Return mop
+        Catch ex As Exception
+            Op.AfterFail(mop)
+            Return Nothing
+        End Try
+    End Function
+    Private Shared Function Freeze_Middle(Def As t_Bu_Part_Box_Definition, Middle As t_Bu_Part_Box_Middle, Freezed As Boolean) As Op
+        If Middle Is Nothing OrElse Middle.IDValue <= 0 Then Return Nothing
+        Dim mop As Op = Nothing
+        Try
+            mop = New Op(0, "op_Logis_Freeze", False, False, "")
+            Dim M As New t_Bu_Part_Box_Middle(mop, Def.f_Bu_Part_Box_Middle, Middle.f_SMM_ID)
+            M.f_Freezed = Freezed
+            M.Update(mop, t_Bu_Part_Box_Middle.c_Freezed)
+            Dim PB As New t_Bu_Part_Box_Basic(mop, Def.f_Bu_Part_Box_Basic, 0)
+            For Each dr As DataRow In PB.SmartQuery("SMLI_ID", "SMM_ID", New Object() {Middle.f_SMM_ID}).Rows
+                Dim B As New t_Bu_Part_Box_Basic(mop, Def.f_Bu_Part_Box_Basic, CLng(dr("SMLI_ID")))
+                B.f_Freezed = Freezed
+                B.Update(mop, t_Bu_Part_Box_Basic.c_Freezed)
+            Next
+            mop.Commit()
+            Middle.f_Freezed = Freezed
             Return mop
         Catch ex As Exception
             Op.AfterFail(mop)
@@ -1277,6 +1307,29 @@ Public Partial Class t_DS_Item_Income
             mop.Commit()
             Basic.f_Ist_ID = Ist_ID
             Basic.f_Sub_Ist_ID = Sub_Ist_ID
+            Return True
+        Catch ex As Exception
+            Op.AfterFail(mop)
+            Return False
+        End Try
+    End Function
+    ''' <summary>Moves a middle box with every package in it to another storage place.</summary>
+    Public Shared Function op_Logis_Move(Def As t_Bu_Part_Box_Definition, Middle As t_Bu_Part_Box_Middle, Ist_ID As Integer, Sub_Ist_ID As Integer) As Boolean
+        If Middle Is Nothing OrElse Middle.IDValue <= 0 Then Return False
+        Dim Basics As DataTable = ERP_Sql.PTable("Select SMLI_ID From [" & Def.f_Bu_Part_Box_Basic & "] Where SMM_ID=@p0", Middle.f_SMM_ID)
+        Dim mop As Op = Nothing
+        Try
+            mop = New Op(0, "op_Logis_Move", False, False, "")
+            Dim M As New t_Bu_Part_Box_Middle(mop, Def.f_Bu_Part_Box_Middle, Middle.f_SMM_ID)
+            M.f_Ist_ID = Ist_ID
+            M.f_Sub_Ist_ID = Sub_Ist_ID
+            M.Update(mop, t_Bu_Part_Box_Middle.c_Ist_ID & "," & t_Bu_Part_Box_Middle.c_Sub_Ist_ID)
+            For Each dr As DataRow In Basics.Rows
+                Move_Basic(mop, Def, New t_Bu_Part_Box_Basic(mop, Def.f_Bu_Part_Box_Basic, CLng(dr("SMLI_ID"))), Ist_ID, Sub_Ist_ID)
+            Next
+            mop.Commit()
+            Middle.f_Ist_ID = Ist_ID
+            Middle.f_Sub_Ist_ID = Sub_Ist_ID
             Return True
         Catch ex As Exception
             Op.AfterFail(mop)
