@@ -442,6 +442,41 @@ Public Class IncomingGoodsTests
         Assert.False(U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1))).f_Freezed)
     End Sub
 
+    ''' <summary>
+    ''' A middle box in no pallet, held through frmBox_Quality_Issue and released through
+    ''' frmBox_Quality_Issue_Undo (封存 / 封存解除), freezes and frees the box and its packages.
+    ''' </summary>
+    <Fact>
+    Public Sub C6_C7_a_middle_box_held_and_released_through_the_hold_screens_freezes_and_frees_it_and_its_packages()
+        Dim CID As Long = LogisticsTests.NewSession().Company.ID
+        Dim U = NewUnit(Bu:=CInt(ERP_RALDATEC.theBu.ID))
+        Dim Pk = NewLot(U, Cs.Supplier, Nothing, 10D, 20D)
+        Dim M As New t_Supplier_Manu_Middle_Box With {.f_Item_ID = U.Item, .f_IV_ID = U.IV, .f_No = 1, .f_Box_Name = "中箱", .f_IQty = 30D}
+        M.Insert()
+        For Each P In Pk
+            DC.Update("Supplier_Manu_Lot_Item", "SMM_ID", New Object() {M.IDValue}, "SMLI_ID", P)
+        Next
+        Dim DII As Long = Inc.op_Insert_Supplier_Income_Box(1, U.Bu, 0, U.Item, U.IV, Today, "L" & U.Bu, "M" & U.Bu, "箱", "个", 2, 30D, Pk,
+                                                            New List(Of Long) From {M.IDValue}, New List(Of Long), "", Cs.Supplier, "供方" & U.Bu,
+                                                            Nothing, Nothing, Nothing, Nothing)
+        Dim Line As New t_DS_Item_Income_Item(DC.GetRow("Select * From DS_Item_Income_Item Where DII_ID=" & DII & " And SMLI_ID=0 And SMM_ID=" & M.IDValue))
+        Assert.NotNull(Inc.op_Logis_Send_To_Warehouse(Nothing, Line, CInt(U.A.IDValue), CInt(U.A1.IDValue)))
+        ERP_RALDATEC.RALDATEC = New Company(New t_Company().SmartQuery("*", "Company_ID", CID).Rows(0))
+        Dim MB As New t_Supplier_Manu_Middle_Box With {.f_SMM_ID = M.IDValue}
+        Dim Frozen = Function() New Boolean() {U.Def.Get_Box_Inv_Info(MB).f_Freezed, U.Def.Get_Box_Inv_Info(Pkg(Pk(0))).f_Freezed, U.Def.Get_Box_Inv_Info(Pkg(Pk(1))).f_Freezed}
+
+        For Each F As Windows.Forms.Form In New Windows.Forms.Form() {New Logistics.frmBox_Quality_Issue, New Logistics.frmBox_Quality_Issue_Undo}
+            Using F
+                CType(Ctl(F, "txtBox"), Windows.Forms.TextBox).Text = "SMM-" & M.IDValue
+                Assert.Empty(Answering(Windows.Forms.DialogResult.OK, Sub() Raise(F, "txtBox_KeyPress", New Windows.Forms.KeyPressEventArgs(ChrW(13)))))
+                Assert.Equal(1, CType(CType(Ctl(F, "fgBOX"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource, DataTable).Rows.Count)
+                Answering(Windows.Forms.DialogResult.OK, Sub() Raise(F, "btnOK_Click"))
+            End Using
+            Dim Held As Boolean = TypeOf F Is Logistics.frmBox_Quality_Issue
+            Assert.Equal(New Boolean() {Held, Held, Held}, Frozen())
+        Next
+    End Sub
+
     <Fact>
     Public Sub G6_a_pallet_is_taken_out_in_label_order_and_its_outgoing_movements_can_be_undone()
         Dim U = NewUnit()
