@@ -295,6 +295,64 @@ Public Class IncomingGoodsTests
         Assert.Equal(2, R.f_Tech_NGReview_NG_Handle_Way)
     End Sub
 
+    ''' <summary>
+    ''' An inspection reopened in frmII_IQC shows the inspector, inspection time and remark it was saved
+    ''' with, and OK again keeps them.
+    ''' </summary>
+    <Fact>
+    Public Sub C1_a_reopened_inspection_shows_and_keeps_its_inspector_time_and_remark()
+        Dim U = NewUnit()
+        Dim D = ToInspect(U)
+        Dim Man As String = "检验员" & U.Bu
+        Dim Done As Date = Today.AddDays(-2).AddHours(8)
+        Using F As New Logistics.frmII_IQC(D)
+            Ctl(F, "txtSampleQty").Text = "5"
+            Ctl(F, "txtCheckMan").Text = Man
+            Ctl(F, "txtRemark").Text = "外观良好"
+            Ctl(F, "dtpCheckDoneTime").Value = Done
+            Ctl(F, "rbPass").Checked = True
+            Raise(F, "btnOk_Click")
+        End Using
+        Using F As New Logistics.frmII_IQC(New t_DS_Item_Income(D.IDValue))
+            Assert.Equal(Man, Ctl(F, "txtCheckMan").Text)
+            Assert.Equal(Done, Ctl(F, "dtpCheckDoneTime").Value)
+            Assert.Equal("外观良好", Ctl(F, "txtRemark").Text)
+            Ctl(F, "txtSampleQty").Text = "5"
+            Raise(F, "btnOk_Click")
+            Assert.Equal(Windows.Forms.DialogResult.OK, F.DialogResult)
+        End Using
+        Dim Again As New t_DS_Item_Income(D.IDValue)
+        Assert.Equal(Man, Again.f_Income_Check_Man_HR_Name)
+        Assert.Equal(Done, Again.f_Income_Check_Report_Done_Time)
+        Assert.Equal("外观良好", Again.f_Income_Check_Report_Commited_Remark)
+    End Sub
+
+    ''' <summary>
+    ''' A hand-over to the warehouse reopened in frmII_SendToWarehouse shows the accept time it was
+    ''' saved with, not when it was confirmed, and OK again keeps it.
+    ''' </summary>
+    <Fact>
+    Public Sub A_reopened_hand_over_to_the_warehouse_shows_and_keeps_its_accept_time()
+        Dim U = NewUnit()
+        Dim D = ToInspect(U)
+        Dim Man As String = "仓管" & U.Bu
+        NewHR(Man)
+        Dim Accepted As Date = Today.AddDays(-2).AddHours(8)
+        For Each At As Date? In New Date?() {Accepted, Nothing}
+            Using F As New Logistics.frmII_SendToWarehouse(New t_DS_Item_Income(D.IDValue))
+                If At.HasValue Then
+                    Ctl(F, "txtWarehosueAcceptMan").Text = Man
+                    Ctl(F, "dtpAcceptTime").Value = At.Value
+                Else
+                    Assert.Equal(Accepted, Ctl(F, "dtpAcceptTime").Value)
+                End If
+                Assert.Empty(Answering(Windows.Forms.DialogResult.OK, Sub() Raise(F, "btnOk_Click")))
+                Assert.Equal(Windows.Forms.DialogResult.OK, F.DialogResult)
+            End Using
+            Assert.Equal(Accepted, New t_DS_Item_Income(D.IDValue).f_Logis_Warehouse_Accept_Time)
+        Next
+    End Sub
+
 #End Region
 
 #Region "Sorting blacklist (C3)"
