@@ -22,6 +22,22 @@ Public Class LogisticsMainWindowTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The role combo's own SelectedIndexChanged (its sender the combo, not a role button) is taken
+    ''' without an error and leaves the role and its list as they were.
+    ''' </summary>
+    <Fact>
+    Public Sub The_role_combos_own_selection_change_leaves_the_role_as_it_was()
+        Dim B As Bu = NewSession()
+        Dim ToCheck As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.待检验, True)
+        Using F As New frmLogisIncomeManage(B, t_DS_Item_Income.Logis_Role.Logistics)
+            Run(F, "rcbRole_SelectedIndexChanged", Member(F, "rbRoleIQC"), EventArgs.Empty)
+            Run(F, "rcbRole_SelectedIndexChanged", Member(F, "rcbRole"), EventArgs.Empty)
+            Assert.Contains(ToCheck.IDValue, IDs_In(Member(F, "fgII")))
+            Assert.Equal(CType(Member(F, "rbRoleIQC"), C1.Win.C1Ribbon.RibbonButton).Text, CType(Member(F, "rcbRole"), C1.Win.C1Ribbon.RibbonComboBox).Text)
+        End Using
+    End Sub
+
     ''' <summary>The rework, outsourcing and put-away tabs, opened in turn, each list the deliveries at their own step.</summary>
     <Fact>
     Public Sub The_rework_outsourcing_and_put_away_tabs_list_the_deliveries_at_their_step()
