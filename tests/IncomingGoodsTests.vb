@@ -501,14 +501,13 @@ Public Class IncomingGoodsTests
     End Sub
 
     ''' <summary>
-    ''' A middle box in no pallet, held through frmBox_Quality_Issue and released through
-    ''' frmBox_Quality_Issue_Undo (封存 / 封存解除), freezes and frees the box and its packages.
+    ''' A middle box in no pallet holding packages of 10 and 20, put into stock at A区 1层, of a unit of
+    ''' the session's company (RALDATEC.GetBu finds it).
     ''' </summary>
-    <Fact>
-    Public Sub C6_C7_a_middle_box_held_and_released_through_the_hold_screens_freezes_and_frees_it_and_its_packages()
+    Private Shared Function StockedMiddle(ByRef U As Unit, ByRef Pk As List(Of Long)) As t_Supplier_Manu_Middle_Box
         Dim CID As Long = LogisticsTests.NewSession().Company.ID
-        Dim U = NewUnit(Bu:=CInt(ERP_RALDATEC.theBu.ID))
-        Dim Pk = NewLot(U, Cs.Supplier, Nothing, 10D, 20D)
+        U = NewUnit(Bu:=CInt(ERP_RALDATEC.theBu.ID))
+        Pk = NewLot(U, Cs.Supplier, Nothing, 10D, 20D)
         Dim M As New t_Supplier_Manu_Middle_Box With {.f_Item_ID = U.Item, .f_IV_ID = U.IV, .f_No = 1, .f_Box_Name = "中箱", .f_IQty = 30D}
         M.Insert()
         For Each P In Pk
@@ -520,6 +519,17 @@ Public Class IncomingGoodsTests
         Dim Line As New t_DS_Item_Income_Item(DC.GetRow("Select * From DS_Item_Income_Item Where DII_ID=" & DII & " And SMLI_ID=0 And SMM_ID=" & M.IDValue))
         Assert.NotNull(Inc.op_Logis_Send_To_Warehouse(Nothing, Line, CInt(U.A.IDValue), CInt(U.A1.IDValue)))
         ERP_RALDATEC.RALDATEC = New Company(New t_Company().SmartQuery("*", "Company_ID", CID).Rows(0))
+        Return M
+    End Function
+
+    ''' <summary>
+    ''' A middle box in no pallet, held through frmBox_Quality_Issue and released through
+    ''' frmBox_Quality_Issue_Undo (封存 / 封存解除), freezes and frees the box and its packages.
+    ''' </summary>
+    <Fact>
+    Public Sub C6_C7_a_middle_box_held_and_released_through_the_hold_screens_freezes_and_frees_it_and_its_packages()
+        Dim U As Unit = Nothing, Pk As List(Of Long) = Nothing
+        Dim M = StockedMiddle(U, Pk)
         Dim MB As New t_Supplier_Manu_Middle_Box With {.f_SMM_ID = M.IDValue}
         Dim Frozen = Function() New Boolean() {U.Def.Get_Box_Inv_Info(MB).f_Freezed, U.Def.Get_Box_Inv_Info(Pkg(Pk(0))).f_Freezed, U.Def.Get_Box_Inv_Info(Pkg(Pk(1))).f_Freezed}
 
@@ -580,6 +590,33 @@ Public Class IncomingGoodsTests
         Assert.True(Inc.op_Logis_Move(U.Def, U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))), CInt(U.A.IDValue), CInt(U.A1.IDValue)))
         Assert.Equal(10D, Stock(U, U.A.IDValue, U.A1.IDValue, Lot))
         Assert.Equal(20D, Stock(U, U.B.IDValue, 0, Lot))
+    End Sub
+
+    ''' <summary>
+    ''' A middle box in no pallet, moved through frmMoveLocation (loaded, given a place, 确定), moves
+    ''' with its packages and their stock to the new place.
+    ''' </summary>
+    <Fact>
+    Public Sub G8_moving_a_middle_box_through_the_move_screen_moves_its_packages_and_their_stock()
+        Dim U As Unit = Nothing, Pk As List(Of Long) = Nothing
+        Dim M = StockedMiddle(U, Pk)
+        Dim Lot As Long = U.Def.Get_Box_Inv_Info(Pkg(Pk(0))).f_LotID
+        Dim Enter = Sub(F As Object, Text As String)
+                        CType(Ctl(F, "txtBox"), Windows.Forms.TextBox).Text = Text
+                        Assert.Empty(Answering(Windows.Forms.DialogResult.OK, Sub() Raise(F, "txtBox_KeyPress", New Windows.Forms.KeyPressEventArgs(ChrW(13)))))
+                    End Sub
+        Using F As New Logistics.frmMoveLocation
+            Enter(F, "SMM-" & M.IDValue)
+            Raise(F, "btnFinishLoad_Click")
+            Enter(F, "IST-" & U.B.IDValue)
+            Assert.Empty(Answering(Windows.Forms.DialogResult.OK, Sub() Raise(F, "btnOK_Click")))
+            Assert.Equal(Windows.Forms.DialogResult.OK, F.DialogResult)
+        End Using
+        Dim MB As New t_Supplier_Manu_Middle_Box With {.f_SMM_ID = M.IDValue}
+        Assert.Equal(CInt(U.B.IDValue), U.Def.Get_Box_Inv_Info(MB).f_Ist_ID)
+        Assert.Equal(CInt(U.B.IDValue), U.Def.Get_Box_Inv_Info(Pkg(Pk(1))).f_Ist_ID)
+        Assert.Equal(0D, Stock(U, U.A.IDValue, U.A1.IDValue, Lot))
+        Assert.Equal(30D, Stock(U, U.B.IDValue, 0, Lot))
     End Sub
 #End Region
 
