@@ -215,4 +215,96 @@ Public Class LogisticsTests
             Assert.Empty(Answering(DialogResult.OK, Sub() Run(F, "btnQueryStatus_Click", F, EventArgs.Empty)))
         End Using
     End Sub
+    ''' <summary>部门领料 (frmTouchSheet_OutForDep): 确认出库 with nothing scanned issues nothing and does not close the window as done.</summary>
+    <Fact>
+    Public Sub Confirming_a_department_issue_with_nothing_scanned_does_not_close_it_as_done()
+        NewSession()
+        Using F As New frmTouchSheet_OutForDep
+            Run(F, "Load_Iss")
+            Run(F, "Tile_Exe_Click", F, EventArgs.Empty)
+            Assert.NotEqual(DialogResult.OK, F.DialogResult)
+        End Using
+    End Sub
+
+    ''' <summary>The item label window (frmPrintLabelWJ) counts and steps over the items it found, not the IDs it was given.</summary>
+    <Fact>
+    Public Sub The_item_label_window_steps_over_the_items_found()
+        NewSession()
+        Dim Item As Long = DC.Insert("Item", "Item,Item_Name,Item_Spec2,Item_Unit", New Object() {NewName(), "垫片", "M8", "个"}, "Item_ID")
+        Using F As New frmPrintLabelWJ(New List(Of Long) From {Item, -1})
+            Run(F, "tsbLast_Click", F, EventArgs.Empty)
+            Assert.Equal("1/1", Member(Of ToolStripLabel)(F, "lblIndex").Text)
+        End Using
+    End Sub
+
+    ''' <summary>物流费用明细 (frmLogis_Sheet): OK with no fee line asks for one and saves nothing.</summary>
+    <Fact>
+    Public Sub The_fee_sheet_asks_for_a_fee_line_and_saves_nothing_without_one()
+        Dim B As Bu = NewSession(True)
+        Dim DID As Long = DC.Insert("Account_Delivery", "TrackNo,Delivery_Date,Company_ID,Bu_ID,Done,Part_Done,Mass,Abroad,Fee",
+                                    New Object() {NewName(), Today, B.Company.ID, B.ID, False, False, True, False, 5D}, "Delivery_ID")
+        Using F As New frmLogis_Sheet(DID)
+            F.Show()
+            Application.DoEvents()
+            Member(Of TextBox)(F, "txtFee").Text = "9"
+            Assert.Equal({"请输入费用明细内容。"}, Answering(DialogResult.OK, Sub() Press(F, "btnOk")))
+            Assert.NotEqual(DialogResult.OK, F.DialogResult)
+        End Using
+        Assert.Equal(5D, CDec(PRow("Select Fee From Account_Delivery Where Delivery_ID=@p0", DID)("Fee")))
+    End Sub
+
+    ''' <summary>A plan of unit B on a line of its own, with a stored issue sheet not yet signed of two lines (two parts).</summary>
+    Private Shared Function PlanWithSheet(ByVal B As Bu, ByRef Sheet As Long) As t_MPI_WC
+        Dim WC As New t_P_WC With {.f_WC_Name = NewName(), .f_Bu_ID = CInt(B.ID)}
+        WC.Insert()
+        Dim MW As New t_MPI_WC With {.f_Bu_ID = CInt(B.ID), .f_WC_ID = CInt(WC.IDValue), .f_MPI_Quantity = 5, .f_MPI_Date = Today}
+        MW.Insert()
+        MW.objItem_ID = New t_Item
+        MW.objPShift_ID = New t_PShift With {.f_Shift_Name = "白班"}
+        Dim SH As New t_MPIWC_ISS_Sheet With {.f_Bu_ID = CInt(B.ID), .f_WC_ID = MW.f_WC_ID, .f_MPIWC_ID = MW.IDValue, .f_ISS_Moment = Now, .f_Accepted = False}
+        SH.Insert()
+        Sheet = SH.IDValue
+        For Each Name As String In {"垫片", "螺栓"}
+            Dim Item As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_DrawNo,Item_Unit", New Object() {NewName(), Name, NewName(), "个"}, "Item_ID"))
+            Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {Item, "A"}, "IV_ID"))
+            Dim I As New t_MPIWC_ISS With {.f_MIS_ID = Sheet, .f_Bu_ID = CInt(B.ID), .f_WC_ID = MW.f_WC_ID, .f_MPIWC_ID = MW.IDValue, .f_Item_ID = Item, .f_IV_ID = IV,
+                                           .f_Qty = 3D, .f_Unit = "个", .f_ISS_Moment = Now, .f_Accepted = False}
+            I.Insert()
+        Next
+        Return MW
+    End Function
+
+    ''' <summary>投料出库 (frmRealIssuanceV2): a plan opened through the plan picker queues its unsigned lines once.</summary>
+    <Fact>
+    Public Sub A_plan_opened_for_issue_queues_its_unsigned_lines_once()
+        Dim B As Bu = NewSession()
+        Dim Sheet As Long
+        Dim MW As t_MPI_WC = PlanWithSheet(B, Sheet)
+        Using F As New frmRealIssuanceV2
+            Using D As New Dialogs
+                D.On(Of frmSelectMPI_Touch)(Sub(S)
+                                                 S.theMPI = MW
+                                                 S.DialogResult = DialogResult.OK
+                                             End Sub)
+                Run(F, "rbOpenWMPI_Click", F, EventArgs.Empty)
+                Assert.Empty(D.Messages)
+            End Using
+            Assert.Equal(2, Member(Of List(Of DataRow))(F, "NewIssList").Count)
+        End Using
+    End Sub
+
+    ''' <summary>Taking one line off an unsigned issue sheet (ucMPIWC_Iss) keeps the sheet for its other line.</summary>
+    <Fact>
+    Public Sub Taking_one_line_off_an_unsigned_issue_sheet_keeps_the_sheet_for_the_other()
+        Dim B As Bu = NewSession()
+        Dim Sheet As Long
+        Dim MW As t_MPI_WC = PlanWithSheet(B, Sheet)
+        Using U As New ucMPIWC_Iss With {.MW = MW}
+            U.Ini()
+            U.theFG.Row = U.theFG.Rows.Fixed
+            Assert.NotNull(U.Remove_Current_Row())
+        End Using
+        Assert.NotNull(PRow("Select MIS_ID From MPIWC_ISS_Sheet Where MIS_ID=@p0", Sheet))
+        Assert.NotNull(PRow("Select MI_ID From MPIWC_ISS Where MIS_ID=@p0", Sheet))
+    End Sub
 End Class
