@@ -307,4 +307,71 @@ Public Class LogisticsTests
         Assert.NotNull(PRow("Select MIS_ID From MPIWC_ISS_Sheet Where MIS_ID=@p0", Sheet))
         Assert.NotNull(PRow("Select MI_ID From MPIWC_ISS Where MIS_ID=@p0", Sheet))
     End Sub
+    ''' <summary>
+    ''' 10 of a lot of a new part in stock at a new place of unit B's storage book (the plain stock tables, the unit
+    ''' reloaded with that book); returns the stock label of 4 of it, as frmPrintLotLabel prints it.
+    ''' </summary>
+    Private Shared Function StockLabel(ByVal B As Bu, ByRef Lot As Long) As String
+        DC.Insert("Account_Storage_Part2_Definition", "Bu_ID,Table_Storage_Inv,Table_Storage_Account", New Object() {B.ID, "Account_Storage_Part2_Inv", "Account_Storage_Part2_IO"}, "")
+        ERP_RALDATEC.RALDATEC = New Company(New t_Company().SmartQuery("*", "Company_ID", B.Company.ID).Rows(0))
+        ERP_RALDATEC.theBu = ERP_RALDATEC.RALDATEC.GetBu(B.ID)
+        Dim Item As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_DrawNo,Item_Unit", New Object() {NewName(), "垫片", NewName(), "个"}, "Item_ID"))
+        Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {Item, "A"}, "IV_ID"))
+        Dim Place As New t_Item_Storage With {.f_Ist_Name = "A区", .f_Ist_No = "A01", .f_Bu_ID = CInt(B.ID), .f_Ac_Type = 1}
+        Place.Insert()
+        Lot = DC.Insert("Lot", "LotNo,LotDate,LotStatus_ID,IV_ID", New Object() {NewName(), Today, CInt(LotStatus.良品), IV}, "LotID")
+        Dim S2 As t_Account_Storage_Part2_Definition = ERP_RALDATEC.theBu.Storage_Part2_Definition
+        Dim IO As New t_Account_Storage_Part2_IO(S2.f_Table_Storage_Account)
+        IO.Fill_All(Item, IV, 0, Lot, 10D, Place.IDValue, 0, 1, CInt(B.Company.ID), CInt(B.ID), 1)
+        S2.Adjust_Inv(S2, IO)
+        Return RaldatecBarcode.Code_Old_Inv_VC(CInt(Place.IDValue), 0, IV, Lot, 4D)
+    End Function
+
+    ''' <summary>投料 by plan (ucMPIWC_Iss): a stock label scanned twice queues its lot once; the queued line may take the whole lot.</summary>
+    <Fact>
+    Public Sub A_stock_label_scanned_twice_for_a_plan_queues_its_lot_once()
+        Dim B As Bu = NewSession()
+        Dim Sheet As Long, Lot As Long
+        Dim MW As t_MPI_WC = PlanWithSheet(B, Sheet)
+        Dim Label As String = StockLabel(B, Lot)
+        Using U As New ucMPIWC_Iss With {.MW = MW}
+            U.Ini()
+            For i As Integer = 1 To 2
+                Member(Of TextBox)(U, "txtBox").Text = Label
+                Run(U, "txtScan_KeyPress", U, New KeyPressEventArgs(ChrW(13)))
+            Next
+            Dim Queued() As DataRow = U.dtISS.Select("LotID=" & Lot)
+            Assert.Single(Queued)
+            Assert.Equal(10D, CDec(Queued(0)("MaxInv")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' 投料 by scanning (frmMPI_Issuance_Scan): a stock label scanned twice queues its lot once, and once that line is
+    ''' signed the label takes the rest of the lot again.
+    ''' </summary>
+    <Fact>
+    Public Sub A_stock_label_queues_once_while_pending_and_again_once_signed()
+        Dim B As Bu = NewSession()
+        Dim Sheet As Long, Lot As Long
+        Dim MW As t_MPI_WC = PlanWithSheet(B, Sheet)
+        Dim Label As String = StockLabel(B, Lot)
+        Using F As New frmMPI_Issuance_Scan
+            Dim Page As Control = Run(F, "Append_New_MW", MW)
+            Member(Of C1.Win.C1Command.C1DockingTab)(F, "cdtMPIWC").SelectedTab = Page
+            Run(F, "cdtMPIWC_SelectedTabChanged", F, EventArgs.Empty)
+            Dim Scan = Sub()
+                           For Each c As Char In Label & ChrW(13)
+                               Run(F, "frmMPI_Issuance_Scan_KeyPress", F, New KeyPressEventArgs(c))
+                           Next
+                       End Sub
+            Scan()
+            Scan()
+            Dim G As DataTable = CType(Page.Controls(0), ucMPIWC_Iss).dtISS
+            Assert.Single(G.Select("LotID=" & Lot))
+            G.Select("LotID=" & Lot)(0)("签收") = True
+            Scan()
+            Assert.Equal(2, G.Select("LotID=" & Lot).Length)
+        End Using
+    End Sub
 End Class
