@@ -301,7 +301,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
         ' The product grid binds Me.dtMR directly, so it shows every currency, unlike the
         ' filtered main grid.
         fgPro.DataSource = dtMR
-        fgCF.Visible = False
+        fgPro.Visible = False
 
         SetupColumnHeader(fgPro)
 
@@ -311,7 +311,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
         Hide_Sum_Cols(fgPro)
         CFSubTotal(fgPro)
 
-        fgCF.Visible = True
+        fgPro.Visible = True
     End Sub
 
 
