@@ -727,6 +727,32 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
+    ''' J70 in a foreign currency, totals laid again on the same grid (SaleReport2018_AW.MainSubTotal a second
+    ''' time): the RMB row below the total is not summed into the new total and stays the only RMB row, 150 × 7.
+    ''' </summary>
+    <Fact>
+    Public Sub J70_totals_laid_again_keep_one_RMB_row()
+        Dim S As MainSite = NewMainSite()
+        Dim CID As Integer = CInt(DC.Insert("Currency", "Currency,Symbol,RMB_Rate", New Object() {"美元" & S.T, "$", 7D}, "CID"))
+        Price(S, CID)
+        Feb_And_March(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using R As SaleOffice.frmSR = March_Report(Main, "rbNewSaleReport")
+                Pick_Currency(R, "美元" & S.T)
+                Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMR")
+                Member(Of SaleOffice.SaleReport2018_AW)(R, "SR_AW").MainSubTotal(fg)
+                Dim RMB As Integer = fg.Rows.Count - 1
+                Assert.Equal("人民币", CStr(fg(RMB, "客户")))
+                Assert.Equal("合计", CStr(fg(RMB - 1, "客户")))
+                Assert.Equal(150D, CDec(fg(RMB - 1, "上月结余金额")))
+                Assert.Equal(1050D, CDec(fg(RMB, "上月结余金额")))
+                R.Close()
+            End Using
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' J69 按产品统计: on March's 统计报表客户公司 the cursor on the version's row (the first) opens frmSaleMR_Product
     ''' for that facility and version.
     ''' </summary>
