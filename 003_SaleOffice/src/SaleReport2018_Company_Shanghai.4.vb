@@ -78,7 +78,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                             " Isnull(Delivery_Out.Product_ID,SOIn.Product_ID) As Product_ID, " &
                             " Isnull(Delivery_Out.Delivery_Qty,0) - Isnull(SoIn.In_Qty,0) As OnWayQty  " &
                             "From (" & SQL_Delivery_Out_Each & ") As Delivery_Out  " &
-                            "Full Outer Join (" & In_Sis & ") As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
+                            "Full Outer Join (Select CF_ID, PS_ID, Product_ID, Sum(In_Qty) As In_Qty From (" & In_Sis & ") As BooksIn Group By CF_ID, PS_ID, Product_ID) As SOIn On Delivery_Out.CF_ID=SOIn.CF_ID And Delivery_Out.PS_ID=SOIn.PS_ID "
         Else
             SQL_OnWay_V2 = "Select Top 0 0 As CF_ID, 0 As PS_ID, 0 As Product_ID, 0 As OnWayQty "
         End If
@@ -154,7 +154,7 @@ Partial Public Class SaleReport2018_Company_Shanghai
                         "Isnull(VNow.Product_ID,AI.Product_ID) As Product_ID, " &
                         "Isnull(VNow.OnWayQty,0)+ Isnull(AI.In_Qty,0) - Isnull(SO.Delivery_Qty,0) As Qty " &
                         "From (" & SQL_OnWay_V2 & ") As VNow  " &
-                        "Full Outer Join (" & SQL_In_Sis & ") As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID  " &
+                        "Full Outer Join (Select CF_ID, PS_ID, Product_ID, Sum(In_Qty) As In_Qty From (" & SQL_In_Sis & ") As AllAfterIn Group By CF_ID, PS_ID, Product_ID) As AI On VNow.CF_ID=AI.CF_ID And VNow.PS_ID=AI.PS_ID  " &
                         "Left Join (" & SQL_Delivery_Out & ") As SO On Isnull(VNow.CF_ID,AI.CF_ID)=SO.CF_ID And Isnull(VNow.PS_ID,AI.PS_ID)=SO.PS_ID "
 
     End Function
