@@ -371,6 +371,11 @@ Partial Public Class SaleReport2018_Company_Shanghai
         ' Old subtotals are cleared first so repeated calls do not stack extra total rows. With
         ' BelowData, the grand total is the last row, which GetTotalDataRow and the conversion row
         ' rely on.
+        ' The RMB row is a plain row below the grand total, so it is removed here as well.
+        Dim iLast As Integer = f.Rows.Count - 1
+        If iLast > f.Rows.Fixed AndAlso f.Rows(iLast - 1).IsNode AndAlso "人民币".Equals(f.Rows(iLast)("客户")) Then
+            f.Rows.Remove(iLast)
+        End If
         f.Subtotal(AggregateEnum.Clear)
         f.SubtotalPosition = SubtotalPositionEnum.BelowData
         '合计 
