@@ -391,6 +391,11 @@ Partial Public Class SaleReport2018_Company_ZenleVo
 
     Public Sub MainSubTotal(ByVal f As C1FlexGrid)
         ' Existing subtotal rows are cleared first, so repeated calls do not stack totals.
+        ' The RMB row is a plain row below the grand total, so it is removed here as well.
+        Dim iLast As Integer = f.Rows.Count - 1
+        If iLast > f.Rows.Fixed AndAlso f.Rows(iLast - 1).IsNode AndAlso "人民币".Equals(f.Rows(iLast)("客户")) Then
+            f.Rows.Remove(iLast)
+        End If
         f.Subtotal(AggregateEnum.Clear)
         f.SubtotalPosition = SubtotalPositionEnum.BelowData
         ' Group -1 makes one grand total row, with its caption in column 2.
