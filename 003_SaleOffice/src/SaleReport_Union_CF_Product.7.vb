@@ -348,7 +348,7 @@ Partial Public Class SaleReport_Union_CF_Product
             Next
         Next
 
-        CleanZero(nDTR, "本月结余,本月结余,日装车量,公司要求库存")
+        CleanZero(nDTR, "本月结余,本月出库,日装车量,公司要求库存")
 
         Return nDTR
     End Function
