@@ -493,7 +493,7 @@ Public Class SaleReport_Exw_CF_Sample
                                          " And Cu_Pm.CF_ID=" & CF_ID & _
                                          " Where PS_Version.PS_ID In " & DataControl.DC.SQL_Get_List_For_In(alPs) & _
                                          " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True)
-        alPs = DataControl.DC.Column_To_ListOfLong(tbTemp, "PS_ID")
+        alPs = DataControl.DC.Column_To_ListOfLong(tbTemp, "PS_ID").Distinct().ToList()
         Return alPs
     End Function
     ''' <summary>
@@ -1940,7 +1940,7 @@ Public Class SaleReport_Exw_CF_Sample
     Private Sub CheckSum_CF(ByVal Ri As Integer, ByVal ColName As String, _
                             ByVal GetDetailFuncName As String, ByVal DetailCol As String)
         Dim CF_ID As Integer = DataControl.DC.Isnull(fgMR(Ri, "CF_ID"), 0)
-        If CF_ID <> 0 Then
+        If CF_ID <> 0 AndAlso Not fgMR.Rows(Ri).IsNode Then
             Dim HasSpecialCase As Boolean = False
             Dim CiBegin As Integer = fgMR.Cols(ColName).Index
             Dim dt As DataTable
