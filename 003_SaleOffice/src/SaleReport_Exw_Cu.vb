@@ -274,7 +274,7 @@ Public Class SaleReport_Exw_Cu
                                         " Left Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " & _
                                         " Left Join Cu_Pm On Cu_Pm.Program_ID=Pm_PD.Program_ID And Cu_Pm.CF_ID=" & CF_ID & _
                                         " Where PS_Version.PS_ID In " & DC.SQL_Get_List_For_In(PSList) & _
-                                        " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID")
+                                        " Order By Cu_PM.CF_PM_NO, Pm_PD.Program_ID, Pm_PD.No ", True), "PS_ID").Distinct().ToList()
         Return PSList
     End Function
 
