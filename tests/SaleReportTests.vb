@@ -134,6 +134,25 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
+    ''' The union over-stock report blanks a zero month outbound like the other zero figures: 100 received
+    ''' and nothing set out leaves 本月出库 empty, not 0.
+    ''' </summary>
+    <Fact>
+    Public Sub Union_report_blanks_a_zero_month_outbound()
+        Dim S As Site = NewSite(10, 5D, 4D)
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                  New Object() {S.B.ID, S.B.Company.ID, "维修帐", CInt(Ac_Book_Type.Repair), S.Book.Ac_Table, "", True, New Date(Y - 1, 1, 1)}, "Ac_Book_ID")
+        Entry(S, New Date(Y, M, 2), 801, 1, 100D)
+
+        Dim R As New SaleReport_Union_CF
+        R.Ini_Data(S.B, Y, M)
+        R.fgReport = New C1.Win.C1FlexGrid.C1FlexGrid
+        Dim Row As DataRow = Assert.Single(R.Real_Time_Stat_Inv_Too_Much(Y, M).Rows.Cast(Of DataRow))
+        Assert.Equal(100D, CDec(Row("本月结余")))
+        Assert.True(IsDBNull(Row("本月出库")))
+    End Sub
+
+    ''' <summary>
     ''' J64 统计报表客户公司: the user with the settlement permit presses 统计报表客户公司 for March: 30 left from
     ''' February, 100 received, 52 set out and 5 sent out as spare parts leave 73, all good stock.
     ''' </summary>
