@@ -206,7 +206,7 @@ Partial Public Class SaleReport_Union_CF
 
         'Get_PS_Information
         tssQueryStatus.Text = "查询产品信息"
-        Dim dt_PS As DataTable = DC.GetTable("Select Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID,Product.ITEM_ID,Program_Name,Product_Chinese_Name,Abb,Product_PartNo,PS_Version " & _
+        Dim dt_PS As DataTable = DC.GetTable("Select Cu_Pm.CF_ID, Pm_PD.No, Product.Product_ID,PS_Version.PS_ID,Program.Program_ID,Product.ITEM_ID,Program_Name,Product_Chinese_Name,Abb,Product_PartNo,PS_Version " & _
         " From PS_Version " & _
         " Inner Join Product On Product.Product_ID=PS_Version.Product_ID " & _
         " Inner Join Pm_PD On Product.Product_ID=Pm_PD.Product_ID " &
@@ -228,7 +228,7 @@ Partial Public Class SaleReport_Union_CF
             For Each PS As Long In lstCF_PS
                 Dim R As DataRow = dt_Total.NewRow
                 'Fill value
-                Dim RPS As DataRow = DC.Find_In_Table_First_Row(dt_PS, "PS_ID", PS)
+                Dim RPS As DataRow = DC.Find_In_Table_First_Row(dt_PS, "CF_ID,PS_ID", New Object() {CF_ID, PS})
                 ' The joined query needs Pm_PD and Cu_Pm links. Products missing from it are
                 ' loaded one by one through t_Ps_Version, and in that case No and ITEM_ID stay
                 ' unset.
