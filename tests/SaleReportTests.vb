@@ -153,6 +153,38 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
+    ''' The union sales report names the facility's own program when the version also sits, as item 7,
+    ''' in another customer's program: the row shows item 1 of the facility's program.
+    ''' </summary>
+    <Fact>
+    Public Sub Union_report_names_the_facilitys_own_program_for_a_version_in_several_programs()
+        Dim S As Site = NewSite(10, 5D, 4D)
+        DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                  New Object() {S.B.ID, S.B.Company.ID, "维修帐", CInt(Ac_Book_Type.Repair), S.Book.Ac_Table, "", True, New Date(Y - 1, 1, 1)}, "Ac_Book_ID")
+        Entry(S, New Date(Y, M, 2), 801, 1, 100D)
+        Dim T As String = Tag()
+        Dim Cu As Integer = CInt(DC.Insert("Customer", "Customer_Chinese_Name,Customer_English_Name", New Object() {"客户" & T, "Cu " & T}, "Customer_ID"))
+        Dim CF2 As Integer = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name,OutInvDays", New Object() {Cu, "工厂" & T, 10}, "CF_ID"))
+        Dim Pm2 As Long = DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"别的项目" & T, Today, S.B.Company.ID, S.B.ID}, "Program_ID")
+        ' The other customer's links are stored first.
+        Dim Pm1 As Long = CLng(DC.GetRow("Select Program_ID From Cu_Pm Where CF_ID=" & S.CF_ID)("Program_ID"))
+        DC.ExecuteNonQuery("Delete From Cu_Pm Where CF_ID=" & S.CF_ID)
+        DC.ExecuteNonQuery("Delete From PM_PD Where Program_ID=" & Pm1)
+        DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {Pm2, S.Product_ID, 7, True}, "PM_PD_ID")
+        DC.Insert("Cu_Pm", "CF_PM_NO,CF_ID,Program_ID", New Object() {1, CF2, Pm2}, "Cu_PM_ID")
+        DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {Pm1, S.Product_ID, 1, True}, "PM_PD_ID")
+        DC.Insert("Cu_Pm", "CF_PM_NO,CF_ID,Program_ID", New Object() {1, S.CF_ID, Pm1}, "Cu_PM_ID")
+
+        Dim R As New SaleReport_Union_CF
+        R.Ini_Data(S.B, Y, M)
+        R.StatusLabel = New ToolStripStatusLabel
+        Dim Row As DataRow = Assert.Single(R.Real_Time_Stat_Sale().Rows.Cast(Of DataRow))
+        Assert.Equal(S.CF_ID, CInt(Row("CF_ID")))
+        Assert.Equal(1, CInt(Row("No")))
+        Assert.StartsWith("项目", CStr(Row("项目")))
+    End Sub
+
+    ''' <summary>
     ''' J64 统计报表客户公司: the user with the settlement permit presses 统计报表客户公司 for March: 30 left from
     ''' February, 100 received, 52 set out and 5 sent out as spare parts leave 73, all good stock.
     ''' </summary>
