@@ -387,6 +387,35 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
+    ''' J56 新的发票, the amount typed with tax (含税金额) of a registered line: 12,345,678.91 is split into
+    ''' 金额 and 税额 to the cent, and a line whose 数量 is 0 is split too, without failing.
+    ''' </summary>
+    <Fact>
+    Public Sub J56_an_amount_typed_with_tax_is_split_to_the_cent()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {SV.IDValue})
+        Dim Split As New List(Of Decimal)
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpInvoice")
+            Click(F, "btnNewInvoice",
+                  Sub(D)
+                      Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(D, "cfgSV")
+                      Pick(fg, Row_Of(fg, "SV_ID", SV.IDValue))
+                      Member(Of ToolStripMenuItem)(D, "登记ToolStripMenuItem").PerformClick()
+                      Dim R As DataGridViewRow = Member(Of DataGridView)(D, "dgvSII").Rows(0)
+                      R.Cells("含税金额").Value = 12345678.91D
+                      Split.Add(CDec(R.Cells("金额").Value) + CDec(R.Cells("税额").Value))
+                      R.Cells("数量").Value = 0D
+                      R.Cells("含税金额").Value = 113D
+                      Split.Add(CDec(R.Cells("金额").Value) + CDec(R.Cells("税额").Value))
+                      Member(Of Button)(D, "btnCancel").PerformClick()
+                  End Sub)
+        End Using
+        Assert.Equal(New Decimal() {12345678.91D, 113D}, Split.Select(Function(V) Math.Round(V, 2)).ToArray())
+    End Sub
+
+    ''' <summary>
     ''' J57 修改发票: the number and remark changed in the dialog opened on the listed invoice are saved.
     ''' </summary>
     <Fact>
