@@ -440,6 +440,40 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
+    ''' J57 修改发票 with a sale registered as a new line: a sale with no product (its line has no
+    ''' Abstract) is added to the listed invoice and saved with it.
+    ''' </summary>
+    <Fact>
+    Public Sub J57_a_sale_without_a_product_registered_on_a_listed_invoice_is_saved()
+        Dim S As Site = NewSite()
+        Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        Dim CI As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
+        Dim Bare As t_sale_value = SaleOf(S.B, S.Cu, S.CF_ID, Ac_Title_SV.主营业务收入, Today.AddDays(-2), 5, 6D)
+        Bare.f_Program_ID = CInt(DC.GetRow("Select Program_ID From Product Where Product_ID=" & S.Product_ID)("Program_ID"))
+        Bare.f_Product_ID = 0
+        Bare.f_PS_ID = 0
+        Bare.f_Item_ID = 0
+        Bare.f_IV_ID = 0
+        Bare.f_Ac_Book_ID = S.Book.ID
+        Bare.f_Currency = 1
+        Bare.Insert()
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {Bare.IDValue})
+        Using F As SaleOffice.frmSO = Open(S)
+            Pick_Invoice(F, CI)
+            Dim Said As List(Of String) = Click(F, "rbUpdateInvoice",
+                                                Sub(D)
+                                                    Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(D, "cfgSV")
+                                                    Pick(fg, Row_Of(fg, "SV_ID", Bare.IDValue))
+                                                    Member(Of ToolStripMenuItem)(D, "tsmiRegisterNewRow").PerformClick()
+                                                    Member(Of Button)(D, "btnSave").PerformClick()
+                                                End Sub)
+            Assert.Empty(Said)
+        End Using
+        Assert.Equal(2, CInt(DC.GetRow("Select Count(*) As N From CII Where CI_ID=" & CI.IDValue)("N")))
+        Assert.Equal(5D, CDec(New t_sale_value(Bare.IDValue).f_S_Real_Invoiced_Qty))
+    End Sub
+
+    ''' <summary>
     ''' J58 删除发票, confirmed: the invoice with its lines and links is gone and its sale is no longer
     ''' invoiced.
     ''' </summary>
