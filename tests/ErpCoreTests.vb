@@ -561,4 +561,44 @@ Public Class ErpCoreTests
         Dim R As DataRow = B.Get_Ac_Before_Date_Sum_Part(#1/1/2026#, #1/31/2026#, "SU" & T).Rows.Cast(Of DataRow).Single
         Assert.Equal(New Decimal() {10D, 0D, 0D, 10D}, New String() {"开始库存", "入库", "出库", "截止库存"}.Select(Function(x) CDec(R(x))).ToArray)
     End Sub
+
+    ''' <summary>
+    ''' A new count from a production line's count window is that line's (no warehouse); saving a line
+    ''' on its page before an item is picked is refused with a word and stores nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub A_new_count_of_a_production_line_is_the_lines_and_its_page_refuses_a_save_before_an_item_is_picked()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("线边盘存" & T, Bu_ID)
+        Dim WC As Integer = CInt(DC.Insert("P_WC", "WC_Name,Bu_ID,Company_ID", New Object() {"生产线" & T, Bu_ID, C}, "WC_ID"))
+        Dim Co As Company = LoadGroup(C)
+        ERP_RALDATEC.theRole = New Role With {.HR_ID = NewHR("盘点员" & T), .HR_Name = "盘点员" & T}
+        Dim Said As List(Of String)
+
+        Using F As New frmCheckInventory(Co.GetWc(WC), Co.GetBu(CLng(Bu_ID)), Ac_Book_Type.零部件帐)
+            F.Show()
+            Using D As New Dialogs With {.Others = Sub(Box)
+                                                       Box.Controls.OfType(Of TextBox).First.Text = "一号线" & T
+                                                       Box.DialogResult = DialogResult.OK
+                                                   End Sub}
+                D.On(Of frmCheckInvPage2017)(Sub(P)
+                                                 Member(Of C1.Win.C1Input.C1NumericEdit)(P, "cnePackageN").Value = 1D
+                                                 Member(Of C1.Win.C1Input.C1NumericEdit)(P, "cneQty").Value = 5D
+                                                 Press(P, "btnSaveRec")
+                                                 P.DialogResult = DialogResult.Cancel
+                                             End Sub)
+                Press(F, "rbCI_New")
+                Said = D.Messages
+            End Using
+            Dim dt As DataTable = Member(F, "fgCIQuery").DataSource
+            Assert.Equal(New String() {"一号线" & T}, dt.Rows.Cast(Of DataRow).Select(Function(x) CStr(x("盘存名称"))).ToArray)
+        End Using
+
+        Dim CI As DataRow = PRow("Select CI_ID, WC_ID, Warehouse_ID From CheckInventory Where CI_Name=@p0", "一号线" & T)
+        Assert.Equal(WC, CInt(CI("WC_ID")))
+        Assert.True(IsDBNull(CI("Warehouse_ID")))
+        Assert.Equal(New String() {"请先扫描或选择物料"}, Said.ToArray)
+        Assert.Null(PRow("Select CII_ID From CheckInventoryItem Where CI_ID=@p0", CLng(CI("CI_ID"))))
+    End Sub
 End Class
