@@ -325,4 +325,103 @@ Public Class ProductBomTests
         Assert.Equal(3, L.Materials.Count)
         Assert.Equal("螺母", L.GetMaterial(CLng(Nut)).Name)
     End Sub
+
+    ''' <summary>A unit of a new company, loaded as the programs load it.</summary>
+    Private Shared Function NewUnit() As Bu
+        Dim C As Integer = AddCompany("", "月报" & Tag())
+        Dim Bu_ID As Long = DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {NewName("车间"), C, True}, "Bu_ID")
+        Return New Bu(New Company(DC.GetRow("Select * From Company Where Company_ID=" & C)), DC.GetRow("Select * From Bu Where Bu_ID=" & Bu_ID), Nothing, Nothing, Nothing)
+    End Function
+
+    ''' <summary>Unit U's finished-goods stock report of a month, with a line of version PS_ID when Line.</summary>
+    Private Shared Function NewStockReport(ByVal U As Bu, ByVal Mo As Integer, ByVal PS_ID As Long, ByVal Line As Boolean) As Long
+        Dim MR As Long = DC.Insert("WMRi", "Bu_ID,Ac_Type,Year,Month,Deleted", New Object() {U.ID, CInt(Ac_Book_Type.成品帐), 2026, Mo, False}, "MR_ID")
+        If Line Then DC.Insert("WMRi_Item", "MR_ID,PS_ID", New Object() {MR, PS_ID}, "MRI_ID")
+        Return MR
+    End Function
+
+    ''' <summary>
+    ''' frmMR_Editor on one product version across months lists the months of the unit it is opened
+    ''' for, not those of the unit signed in.
+    ''' </summary>
+    <Fact>
+    Public Sub The_months_of_a_product_are_listed_for_the_unit_the_editor_is_opened_for()
+        Dim P As Product = NewProduct()
+        Dim U As Bu = NewUnit(), Other As Bu = NewUnit()
+        Dim Mine As Long = NewStockReport(U, 3, P.CurrentVersion.ID, True)
+        NewStockReport(Other, 3, P.CurrentVersion.ID, True)
+        NewStockReport(Other, 4, P.CurrentVersion.ID, True)
+        Dim OldCom As Company = ERP_RALDATEC.RALDATEC, OldBu As Bu = ERP_RALDATEC.theBu
+        ERP_RALDATEC.RALDATEC = U.Company
+        ERP_RALDATEC.theBu = Other
+        Try
+            Using F As New frmMR_Editor(MR_Type.仓库库存月报_成品_仅数量_限定成品, U, P.CurrentVersion.ID)
+                Dim dt As DataTable = Member(F, "dgv").DataSource
+                Assert.Equal(New Long() {Mine}, dt.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("MR_ID"))).ToArray)
+            End Using
+        Finally
+            ERP_RALDATEC.RALDATEC = OldCom
+            ERP_RALDATEC.theBu = OldBu
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "Insert the missing month" on a product's months fills a gap between its first and last month,
+    ''' and with a single month it has no gap to fill: no line goes into a later month's report.
+    ''' </summary>
+    <Fact>
+    Public Sub Inserting_the_missing_month_fills_only_a_gap_between_the_products_months()
+        Dim P As Product = NewProduct()
+        Dim U As Bu = NewUnit()
+        Dim PS As Long = P.CurrentVersion.ID
+        NewStockReport(U, 3, PS, True)
+        Dim Apr As Long = NewStockReport(U, 4, PS, False)
+        Dim Lines = Function(MR As Long) CInt(DC.GetRow("Select Count(*) As N From WMRi_Item Where MR_ID=" & MR & " And PS_ID=" & PS)("N"))
+        Dim OldCom As Company = ERP_RALDATEC.RALDATEC, OldBu As Bu = ERP_RALDATEC.theBu
+        ERP_RALDATEC.RALDATEC = U.Company
+        ERP_RALDATEC.theBu = U
+        Try
+            Using F As New frmMR_Editor(MR_Type.仓库库存月报_成品_仅数量_限定成品, U, PS)
+                F.Show()
+                Run(F, "tsmInsertMissedMonth_Click", Nothing, EventArgs.Empty)
+                Assert.Equal(0, Lines(Apr))
+
+                NewStockReport(U, 1, PS, True)
+                Dim Feb As Long = NewStockReport(U, 2, PS, False)
+                Run(F, "LoadNewMR_Inv_Product_PS")
+                Run(F, "tsmInsertMissedMonth_Click", Nothing, EventArgs.Empty)
+                Assert.Equal(1, Lines(Feb))
+                Assert.Equal(0, Lines(Apr))
+            End Using
+        Finally
+            ERP_RALDATEC.RALDATEC = OldCom
+            ERP_RALDATEC.theBu = OldBu
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The picker of products for a unit's new stock report: with "more" ticked, the filter narrows the
+    ''' unit's own products too, and a term with an apostrophe finds the product whose name has it.
+    ''' </summary>
+    <Fact>
+    Public Sub The_new_stock_report_pickers_more_list_is_filtered_also_by_a_term_with_an_apostrophe()
+        Dim U As Bu = NewUnit()
+        Dim P1 As Product = NewProduct(), P2 As Product = NewProduct()
+        Dim Name As String = "O'Ring " & Tag()
+        DC.Update("Product", "Product_Chinese_Name", New Object() {Name}, "Product_ID", P2.ID)
+        For Each P In New Product() {P1, P2}
+            DC.Update("Program", "Company_ID,Bu_ID", New Object() {U.Company.ID, U.ID}, "Program_ID", P.Program.ID)
+        Next
+        Dim f As New frmSelectProduct(U, en_Bu_Select_Product_Option.Bu_WMRi_New_Product)
+        f.ShowItemPic = False
+        f.Show()
+        Try
+            Find(Of CheckBox)(f, "cbMore").Checked = True
+            Assert.Equal(2, f.dgv.Rows.Count)
+            f.Filter = Name
+            Assert.Equal(New Integer() {CInt(P2.ID)}, f.dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("Product_ID").Value)).ToArray)
+        Finally
+            f.Close()
+        End Try
+    End Sub
 End Class
