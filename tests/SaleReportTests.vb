@@ -213,6 +213,32 @@ Public Class SaleReportTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' J64 with a second facility of the outside warehouse that has in the period only a February invoice
+    ''' of 500 unpaid: it gets its own row (PS_ID 0) with the 500 owed at the start and end of March, and the
+    ''' price marking after the report passes over that row.
+    ''' </summary>
+    <Fact>
+    Public Sub J64_monthly_report_shows_a_facility_with_only_a_receivable_balance()
+        Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.SO_Invoice_Mark_AsKT)
+        Price(S)
+        Entry(S, New Date(Y, M, 2), 801, 1, 100D, 0)
+        Dim CF2 As Integer = AddFacility(S.C, S.B.ID, S.AW.IDValue, S.T & "b", 30)
+        DC.Insert("Cu_Invoice", "CI_Date,CF_ID,Company_ID,CI_MoneyPlusTax", New Object() {New Date(Y, M - 1, 10), CF2, S.C, 500D}, "CI_ID")
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            March(Main)
+            Press(Main, "rbStat")
+            Dim dt As DataTable = CType(Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgMR").DataSource, DataTable)
+            Assert.Single(dt.Select("CF_ID=" & S.CF_ID & " And PS_ID=" & S.PS_ID))
+            Dim Rows() As DataRow = dt.Select("CF_ID=" & CF2)
+            Assert.Single(Rows)
+            Assert.Equal(0, CInt(Rows(0)("PS_ID")))
+            Assert.Equal(500D, CDec(Rows(0)("应收款上月结余")))
+            Assert.Equal(500D, CDec(Rows(0)("应收款本月结余")))
+            Main.Close()
+        End Using
+    End Sub
+
 #Region " The main window "
 
     Private Class MainSite
