@@ -403,13 +403,8 @@ Public Class ErpCoreTests
         Dim T As String = Tag()
         Dim Inv As String = "Inv_PartDU_" & T
         Dim B As Bu = PartsBook(T, "Ac_PartDU_" & T, Inv)
-        Dim It As Integer = CInt(DC.Insert("Item", "Item,Item_Name", New Object() {"DU" & T, "零件" & T}, "Item_ID"))
-        Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {It, "A"}, "IV_ID"))
-        Dim Good As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"G" & T, 101, IV}, "LotID")
-        Dim Bad As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"B" & T, 102, IV}, "LotID")
-        For Each R As Object() In New Object()() {New Object() {Good, 30D}, New Object() {Bad, 7D}}
-            DC.Insert(Inv, "Item_ID,IV_ID,LotID,Status_ID,Inv_Qty", New Object() {It, IV, R(0), 101, R(1)}, "Inv_ID")
-        Next
+        Dim IV As Integer
+        Dim It As Integer = PartInGoodAndBadLot("DU" & T, T, Inv, IV)
         For Each Use As Decimal In New Decimal() {1D, 3D}
             Dim WR As Long = DC.Insert("WMR", "Bu_ID,Year,Month", New Object() {B.ID, 2026, CInt(Use)}, "WR_ID")
             DC.Insert("WMR_Item", "WR_ID,Item_ID,IV_ID,Ave_Use", New Object() {WR, It, IV, Use}, "WRI_ID")
@@ -501,18 +496,27 @@ Public Class ErpCoreTests
         Assert.Equal(New Decimal() {-4D, 6D}, Left())
     End Sub
 
-    <Fact>
-    Public Sub Good_stock_of_a_part_is_found_in_the_units_parts_book()
-        Dim T As String = Tag()
-        Dim Inv As String = "Inv_PartGI_" & T
-        Dim B As Bu = PartsBook(T, "Ac_PartGI_" & T, Inv)
-        Dim It As Integer = CInt(DC.Insert("Item", "Item,Item_Name", New Object() {"GI" & T, "零件" & T}, "Item_ID"))
-        Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {It, "A"}, "IV_ID"))
+    ''' <summary>
+    ''' A part (version A) with 30 in a good lot and 7 in a rejected lot, both rows of stock table Inv under
+    ''' status 101; returns the item, and its version in IV.
+    ''' </summary>
+    Private Shared Function PartInGoodAndBadLot(Code As String, T As String, Inv As String, ByRef IV As Integer) As Integer
+        Dim It As Integer = CInt(DC.Insert("Item", "Item,Item_Name", New Object() {Code, "零件" & T}, "Item_ID"))
+        IV = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {It, "A"}, "IV_ID"))
         Dim Good As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"G" & T, 101, IV}, "LotID")
         Dim Bad As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"B" & T, 102, IV}, "LotID")
         For Each R As Object() In New Object()() {New Object() {Good, 30D}, New Object() {Bad, 7D}}
             DC.Insert(Inv, "Item_ID,IV_ID,LotID,Status_ID,Inv_Qty", New Object() {It, IV, R(0), 101, R(1)}, "Inv_ID")
         Next
+        Return It
+    End Function
+
+    <Fact>
+    Public Sub Good_stock_of_a_part_is_found_in_the_units_parts_book()
+        Dim T As String = Tag()
+        Dim Inv As String = "Inv_PartGI_" & T
+        Dim B As Bu = PartsBook(T, "Ac_PartGI_" & T, Inv)
+        Dim It As Integer = PartInGoodAndBadLot("GI" & T, T, Inv, 0)
         Dim Book As Ac_Book = B.Ac_Books.Get_Active_Book(Ac_Book_Type.零部件帐)
 
         Dim dt As DataTable = Ac_Book.Get_Inv(B, Book, It)

@@ -1209,12 +1209,7 @@ Public Partial Class t_DS_Item_Income
                 M.f_Freezed = Freezed
                 M.Update(mop, t_Bu_Part_Box_Middle.c_Freezed)
             Next
-            Dim PB As New t_Bu_Part_Box_Basic(mop, Def.f_Bu_Part_Box_Basic, 0)
-            For Each dr As DataRow In PB.SmartQuery("SMLI_ID", "SMT_ID", New Object() {Top.f_SMT_ID}).Rows
-                Dim B As New t_Bu_Part_Box_Basic(mop, Def.f_Bu_Part_Box_Basic, CLng(dr("SMLI_ID")))
-                B.f_Freezed = Freezed
-                B.Update(mop, t_Bu_Part_Box_Basic.c_Freezed)
-            Next
+            Freeze_Packages(mop, Def, "SMT_ID", Top.f_SMT_ID, Freezed)
             mop.Commit()
             Top.f_Freezed = Freezed
             Return mop
@@ -1231,12 +1226,7 @@ Public Partial Class t_DS_Item_Income
             Dim M As New t_Bu_Part_Box_Middle(mop, Def.f_Bu_Part_Box_Middle, Middle.f_SMM_ID)
             M.f_Freezed = Freezed
             M.Update(mop, t_Bu_Part_Box_Middle.c_Freezed)
-            Dim PB As New t_Bu_Part_Box_Basic(mop, Def.f_Bu_Part_Box_Basic, 0)
-            For Each dr As DataRow In PB.SmartQuery("SMLI_ID", "SMM_ID", New Object() {Middle.f_SMM_ID}).Rows
-                Dim B As New t_Bu_Part_Box_Basic(mop, Def.f_Bu_Part_Box_Basic, CLng(dr("SMLI_ID")))
-                B.f_Freezed = Freezed
-                B.Update(mop, t_Bu_Part_Box_Basic.c_Freezed)
-            Next
+            Freeze_Packages(mop, Def, "SMM_ID", Middle.f_SMM_ID, Freezed)
             mop.Commit()
             Middle.f_Freezed = Freezed
             Return mop
@@ -1245,6 +1235,15 @@ Public Partial Class t_DS_Item_Income
             Return Nothing
         End Try
     End Function
+    ''' <summary>Marks every package of the box whose ID stands in column Col.</summary>
+    Private Shared Sub Freeze_Packages(mop As Op, Def As t_Bu_Part_Box_Definition, Col As String, ID As Long, Freezed As Boolean)
+        Dim PB As New t_Bu_Part_Box_Basic(mop, Def.f_Bu_Part_Box_Basic, 0)
+        For Each dr As DataRow In PB.SmartQuery("SMLI_ID", Col, New Object() {ID}).Rows
+            Dim B As New t_Bu_Part_Box_Basic(mop, Def.f_Bu_Part_Box_Basic, CLng(dr("SMLI_ID")))
+            B.f_Freezed = Freezed
+            B.Update(mop, t_Bu_Part_Box_Basic.c_Freezed)
+        Next
+    End Sub
     Private Shared Function Freeze_Basic(Def As t_Bu_Part_Box_Definition, Basic As t_Bu_Part_Box_Basic, Freezed As Boolean) As Op
         If Basic Is Nothing OrElse Basic.IDValue <= 0 Then Return Nothing
         Dim mop As Op = Nothing

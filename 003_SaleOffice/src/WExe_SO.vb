@@ -327,23 +327,7 @@ Public Class WExe_SO
     Public Function SO_Update_Act_Data(ByVal Acs As Ac_Sheet, ByVal dt As DataTable, ByVal Deleted As ArrayList) As Op
         Try
             Dim mOP As New Op(Acs.Ac_Title.ID, Acs.Ac_Book.Name, Acs.Ac_Title.Act, OP_Mode.Update)
-            Acs.Update(mOP)
-            For I As Integer = 0 To Deleted.Count - 1
-                Dim Ac_ID As Long = Deleted.Item(I)
-                Delete_Act_Row_Other(mOP, Acs, Ac_ID)
-            Next
-            For i As Integer = 0 To dt.Rows.Count - 1
-                Dim Dr As DataRow = dt.Rows(i)
-                Select Case Dr("State")
-                    Case "Insert"
-                        Exe_Act_Data_Row_Other(mOP, Acs, Dr)
-                    Case "Update"
-                        Update_Act_Data_Row_Other(mOP, Acs, Dr)
-                    Case ""
-                        Update_Act_Data_Row_Simple_Other(mOP, Acs, Dr)
-                End Select
-            Next
-            Update_Act_Data_Associate(mOP, Acs, dt, Deleted)
+            Update_Act_Data_Sub(mOP, Acs, dt, Deleted)
             mOP.Commit()
             Return mOP
         Catch ex As Exception
@@ -561,6 +545,7 @@ Public Class WExe_SO
         Exe_Act_Data_Associate(mOP, Acs, Acs.dtSheet)
     End Sub
 
+    ''' <summary>SO_Update_Act_Data's work, written into the caller's Op.</summary>
     Private Sub Update_Act_Data_Sub(ByVal mOP As Op, ByVal Acs As Ac_Sheet, ByVal dt As DataTable, ByVal Deleted As ArrayList)
         Acs.Update(mOP)
         For I As Integer = 0 To Deleted.Count - 1
