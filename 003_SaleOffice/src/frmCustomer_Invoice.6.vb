@@ -25,9 +25,8 @@ Partial Public Class frmCustomer_Invoice
         ' An unchanged quantity leaves the breakdown untouched.
         If strInputQty = Input_Qty Then Exit Sub
 
-        ' CLng rounds a fractional entry to the nearest whole number, with halves going to the
-        ' even number, so 2.5 becomes 2.
-        Dim Iq As Long = CLng(strInputQty)
+        ' CDec keeps a fractional entry as entered, so 2.5 stays 2.5.
+        Dim Iq As Decimal = CDec(strInputQty)
         Dim dr As DataRow = dgvr.DataBoundItem.Row
         Dim PS_ID As Integer = DC.Isnull(dr("PS_ID"), 0)
 
@@ -57,7 +56,7 @@ Partial Public Class frmCustomer_Invoice
                     Dim drOVER() = dtCII.Select("SV_ID" & "=" & SV_ID)
                     Dim oversv() As DataRow = drOVER
                     '这里是取第一条数据
-                    Dim overqty As Int64 = CType((Qty_CII - Iq), Int64)
+                    Dim overqty As Decimal = Qty_CII - Iq
                     Dim svobj As New ERP.t_sale_value(SV_ID)
                     oversv(0)("数量") = oversv(0)("数量") - overqty
                     oversv(0)("金额") = oversv(0)("数量") * svobj.f_S_Price
@@ -167,7 +166,7 @@ Partial Public Class frmCustomer_Invoice
         Dim ids As New List(Of Long) '出库单价在这个范围内,同时存在 过量开票  is nothing, '客户退货'
         For i = 0 To dt.Rows.Count - 1 Step 1
             Dim PS_ID As Long = dt.Rows(i)("PS_ID")
-            Dim dj As Single = dt.Rows(i)("单价")
+            Dim dj As Decimal = dt.Rows(i)("单价")
             ' Rows are grouped by the same PS_ID and unit price. Over-invoiced rows exclude 客户退货,
             ' and open rows need 待开数量>0.
             Dim OverInvoice_Count = dt.Select("PS_ID" & "=" & PS_ID & " And 单价" & "=" & dj & " And 开票='过量开票' and 科目<>'客户退货'")
@@ -210,6 +209,7 @@ Partial Public Class frmCustomer_Invoice
 
         Dim F = New frmSaleValue_Invoice_Adjust(CU_ID, CF_ID, PS_ID)
         F.ShowDialog()
+        F.Dispose()
         ' The reload makes the grid show any adjustment made in the dialog.
         Reload_SV()
     End Sub
