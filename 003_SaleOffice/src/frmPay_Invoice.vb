@@ -40,7 +40,7 @@ Public Class frmPay_Invoice
         Dim CC_ID As Integer = theBu.CC_ID
         Dim union_cc = t_CC.Get_CC_Pay_Union(CC_ID)
         Dim union_Company = t_CC.Get_Company_Pay_Union(CC_ID)
-        Dim PayedToOtherInvoice As String = "Select Cu_Invoice.CI_ID, Sum(PI_Money) As OtherMoney From Cu_Pay_Invoice " + DC.Join("Cu_Pay_Invoice", "Cu_Invoice", "CI_ID") + " Where Cu_Invoice.Company_ID in " + union_Company + " And Cu_Invoice.CF_ID=" & thePay.f_CF_ID & " Group By Cu_Invoice.CI_ID "
+        Dim PayedToOtherInvoice As String = "Select Cu_Invoice.CI_ID, Sum(PI_Money) As OtherMoney From Cu_Pay_Invoice " + DC.Join("Cu_Pay_Invoice", "Cu_Invoice", "CI_ID") + " Where Cu_Invoice.Company_ID in " + union_Company + " And Cu_Invoice.CF_ID=" & thePay.f_CF_ID & " And Cu_Pay_Invoice.CP_ID<>" & thePay.f_CP_ID & " Group By Cu_Invoice.CI_ID "
         ' Lists open invoices of this site (Pay_Status null, 0 or 1) plus every invoice already
         ' linked to this payment, whatever its status. Existing links therefore always show up and
         ' can be edited or removed.
@@ -171,7 +171,7 @@ Public Class frmPay_Invoice
                 Dim CP_CI_ID As Long = theData.Rows(i)("CP_CI_ID")
                 Dim theIP As New t_Cu_Pay_Invoice(CP_CI_ID)
                 ' For an existing link, a non-zero amount updates it and zero deletes it.
-                If dr("本支付关联金额") <> 0 Then
+                If Isnull(dr("本支付关联金额"), 0) <> 0 Then
                     Dim CI_ID As Long = dr("CI_ID")
                     theIP.f_PI_Money = dr("本支付关联金额")
                     theIP.f_CC_Remark = Isnull(dr("说明"), "")
@@ -210,6 +210,7 @@ Public Class frmPay_Invoice
                 theData.Rows.Add(dr)
             End If
         End If
+        frm.Dispose()
     End Sub
     ''' <summary>
     ''' CP_CI_ID is left null, so Save inserts this row as a new link. Any exception is swallowed,
