@@ -126,7 +126,7 @@ Public Class frmProductBOM
     End Sub
 
     Private Sub frmProductBOM_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
-        If dgvBOM.RowCount > 0 Then
+        If dgvProducts.RowCount > 0 Then
             AA.DV_ReEnterCurrentRow(dgvProducts, AddressOf dgvProducts_RowEnter)
         End If
     End Sub
