@@ -130,7 +130,7 @@ Public Class frmProductBomEdit
         ' btnOK sets no DialogResult, so these early returns keep the dialog open with nothing
         ' written.
         If P_PS Is Nothing Then Return
-        If dgvBOM.RowCount = 0 Then Return
+        If fm = DataControl.OP_Mode.ADD AndAlso dgvBOM.RowCount = 0 Then Return
 
         ' All quantities are checked before any write, so a blank quantity never leaves a partial
         ' save.
