@@ -296,9 +296,8 @@ Partial Public Class frmSO
 
                 Dim row As DataRow = DataControl.DC.Find_In_Table_First_Row(dtArrive, "LotID", LotID)
                 If Not row Is Nothing Then
-                    ' A later row for the same lot and date replaces the earlier value rather than
-                    ' adding to it.
-                    row.Item(AcDate.ToShortDateString) = dtAcOut.Rows(j).Item("OutQ")
+                    ' Rows for the same lot and date are added together.
+                    row.Item(AcDate.ToShortDateString) = DataControl.DC.Isnull(row.Item(AcDate.ToShortDateString), 0) + dtAcOut.Rows(j).Item("OutQ")
                 End If
             Next
 
