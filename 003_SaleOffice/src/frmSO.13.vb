@@ -327,7 +327,7 @@ Partial Public Class frmSO
 
                 '入庫、出庫合計欄
                 PS_tb.Rows(i)("入库合计") = dc.Find_In_Table_Compute(IOData, "PS_ID", New Object() {PS_ID}, "Sum(InQ)")
-                PS_tb.Rows(i)("出库合计") = dc.Find_In_Table_Compute(OutTitleDate, "PS_ID", New Object() {PS_ID}, "Sum(OutQ)")
+                PS_tb.Rows(i)("出库合计") = dc.Find_In_Table_Compute(OutTitleDate, "Program_ID,PS_ID", New Object() {Program_ID, PS_ID}, "Sum(OutQ)")
 
             Next
 
