@@ -157,6 +157,8 @@ Partial Public Class frmSO
               & " Inner Join Program On Pm_PD.Program_ID=Program.Program_ID " _
               & " Inner Join PS_Version On Product.Product_ID=PS_Version.Product_ID " _
               & " Inner Join (" & sum_Inv_Temp & " Union " & sum_Flow_Temp & " Union " & sum_Pm_Temp & ") As PS On PS.PS_ID=PS_Version.PS_ID " _
+              & " Left Join CF_Base On CF_Base_Program.CFB_ID=CF_Base.CFB_ID " _
+              & " Left Join Cu_Pm On Pm_PD.Program_ID=Cu_Pm.Program_ID And Cu_Pm.CF_ID=CF_Base.CF_ID " _
               & " Where CF_Base_Program.CFB_ID=" & OutCF_Base_ID _
               & " Order By Cu_Pm.CF_Pm_No,Pm_PD.Program_ID,PS.No "
             End If
@@ -280,10 +282,7 @@ Partial Public Class frmSO
                     End If
                 Next
                 dt.Rows(i)("入库合计") = DC.Find_In_Table_Compute(dtInQ, "PS_ID", New Object() {PS_ID}, "Sum(InQ)")
-                ' This total sums every program's shipments for the PS_ID. If the same version
-                ' appears under several programs, it can differ from the row's own daily shipment
-                ' cells.
-                dt.Rows(i)("出库合计") = DC.Find_In_Table_Compute(dtOutQ, "PS_ID", New Object() {PS_ID}, "Sum(OutQ)")
+                dt.Rows(i)("出库合计") = DC.Find_In_Table_Compute(dtOutQ, "Program_ID,PS_ID", New Object() {Program_ID, PS_ID}, "Sum(OutQ)")
             Next
 
             ' Old merged ranges are cleared before rebinding so they do not apply to the new
