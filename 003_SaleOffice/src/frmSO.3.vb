@@ -19,19 +19,19 @@ Partial Public Class frmSO
 
     Private Sub fgSale_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cfgChecked.AfterEdit
         If cfgChecked.Cols(e.Col).Name = "对帐" Then
-            ' Ticking registers the line and unticking removes it. The pending-invoice grid is
-            ' rebuilt either way because it is summed from the same records.
+            ' Ticking registers the line and unticking removes it. The unchecked grid is
+            ' refreshed either way because it is read from the same records.
             If cfgChecked(e.Row, e.Col) = True Then
                 Register_Sale(e.Row)
-                LoadNewSettle()
+                Me.Refresh_Check()
             Else
-                ' If the removal returns no operation, the edit is cancelled so the tick stays on
+                ' If the removal returns no operation, the tick is put back so it stays on
                 ' and matches the stored state.
                 If Not RegisterNot_Sale(e.Row) Then
-                    e.Cancel = True
+                    cfgChecked(e.Row, e.Col) = True
                     Return
                 End If
-                LoadNewSettle()
+                Me.Refresh_Check()
             End If
         End If
 
@@ -299,11 +299,13 @@ Partial Public Class frmSO
                 ' screen.
                 Query_Sale_Single_Customer()
             End If
+            mForm.Dispose()
         Else
             Dim mForm As New ERP.frmSaleValue(mlist)
             If mForm.ShowDialog() = DialogResult.OK Then
                 Query_Sale_Single_Customer()
             End If
+            mForm.Dispose()
         End If
     End Sub
     Private Sub rbInputPriceMany_Click(sender As System.Object, e As System.EventArgs)
@@ -323,11 +325,13 @@ Partial Public Class frmSO
             If mForm.ShowDialog() = DialogResult.OK Then
                 Query_Sale_Single_Customer()
             End If
+            mForm.Dispose()
         Else
             Dim mForm As New frmSaleValue(mlist)
             If mForm.ShowDialog() = DialogResult.OK Then
                 Query_Sale_Single_Customer()
             End If
+            mForm.Dispose()
         End If
     End Sub
     Private Sub rbInputPriceByContract_Click(sender As System.Object, e As System.EventArgs) Handles rbInputPriceByContract.Click
