@@ -76,11 +76,12 @@ Partial Public Class frmSO
         If Cur_CF Is Nothing Then Exit Sub
         ' The new invoice is opened for the customer and site of the current selection.
         If SHB.Check_Permit(en_Fun.SO_Invoice_Query_Auto, iBu, "AW_ID", AW.IDValue, 0, False) Then
-            Dim frm As New frmCustomer_Invoice(iBu, Cur_CF.f_Customer_ID, Cur_CF.f_CF_ID)
-            ' A cancelled dialog leaves the invoice list as it is.
-            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Query_Invoice_Current_Customer()
-            End If
+            Using frm As New frmCustomer_Invoice(iBu, Cur_CF.f_Customer_ID, Cur_CF.f_CF_ID)
+                ' A cancelled dialog leaves the invoice list as it is.
+                If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    Query_Invoice_Current_Customer()
+                End If
+            End Using
         End If
 
     End Sub
@@ -124,10 +125,11 @@ Partial Public Class frmSO
         CI_ID = Get_Current_Row_ID(cfgInvoice, "CI_ID")
         If CI_ID <= 0 Then Exit Sub
         ' Editing opens the dialog by invoice id, so no customer selection is needed.
-        Dim frm As New frmCustomer_Invoice(iBu, CI_ID)
-        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Query_Invoice_Current_Customer()
-        End If
+        Using frm As New frmCustomer_Invoice(iBu, CI_ID)
+            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                Query_Invoice_Current_Customer()
+            End If
+        End Using
     End Sub
     Private Sub rbDeleteInvoice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbDeleteInvoice.Click
 
