@@ -107,6 +107,7 @@ Partial Public Class frmSO
         If f.ShowDialog = Windows.Forms.DialogResult.OK Then
             Load_Sheet_Template()
         End If
+        f.Dispose()
     End Sub
 
     Private Sub rbModifyTemplate_Click(sender As Object, e As System.EventArgs) Handles rbModifyTemplate.Click
@@ -118,12 +119,13 @@ Partial Public Class frmSO
         If f.ShowDialog <> Windows.Forms.DialogResult.None Then
             Load_Sheet_Template()
         End If
+        f.Dispose()
     End Sub
 
     Private Sub dgvSheetTemplate_RowEnter(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSheetTemplate.RowEnter
         If dgvSheetTemplate.DataSource Is Nothing Then Return
         If dgvSheetTemplate.CurrentCell Is Nothing Then Return
-        Dim TemplID As Long = dgvSheetTemplate.CurrentRow.Cells("模板ID").Value
+        Dim TemplID As Long = dgvSheetTemplate.Rows(e.RowIndex).Cells("模板ID").Value
         Dim sSql As String
         sSql = "Select STI_ID, STI.No, STI.PS_ID, " & _
                                 "Product.Product_Chinese_Name As 产品名称, " & _
@@ -146,13 +148,19 @@ Partial Public Class frmSO
 
     Private Sub Export_Sale_Report_Excel()
         Dim HExcel As New Microsoft.Office.Interop.Excel.Application
-        ' The template is read from the program folder. Add creates a new workbook based on it,
-        ' leaving the .xlt unchanged.
-        Dim WB As Microsoft.Office.Interop.Excel.Workbook = HExcel.Workbooks.Add(Application.StartupPath & "\销售月报.xlt")
-        Dim SH As Microsoft.Office.Interop.Excel.Worksheet = WB.Sheets("Sheet1")
-        Export_Sale_Report_Excel_Sheet(SH)
-        ' Excel is shown only after the sheet is filled and is left open for the user.
-        HExcel.Visible = True
+        Try
+            ' The template is read from the program folder. Add creates a new workbook based on it,
+            ' leaving the .xlt unchanged.
+            Dim WB As Microsoft.Office.Interop.Excel.Workbook = HExcel.Workbooks.Add(Application.StartupPath & "\销售月报.xlt")
+            Dim SH As Microsoft.Office.Interop.Excel.Worksheet = WB.Sheets("Sheet1")
+            Export_Sale_Report_Excel_Sheet(SH)
+            ' Excel is shown only after the sheet is filled and is left open for the user.
+            HExcel.Visible = True
+        Catch
+            HExcel.DisplayAlerts = False
+            HExcel.Quit()
+            Throw
+        End Try
     End Sub
 
     Private Sub Export_Sale_Report_Excel_Sheet(SH As Microsoft.Office.Interop.Excel.Worksheet)
@@ -240,10 +248,16 @@ Partial Public Class frmSO
     End Sub
     Private Sub Export_Sale_Report_Excel_Wan()
         Dim HExcel As New Microsoft.Office.Interop.Excel.Application
-        Dim WB As Microsoft.Office.Interop.Excel.Workbook = HExcel.Workbooks.Add(Application.StartupPath & "\销售月报.xlt")
-        Dim SH As Microsoft.Office.Interop.Excel.Worksheet = WB.Sheets("Sheet1")
-        Export_Sale_Report_Excel_Sheet_Wan(SH)
-        HExcel.Visible = True
+        Try
+            Dim WB As Microsoft.Office.Interop.Excel.Workbook = HExcel.Workbooks.Add(Application.StartupPath & "\销售月报.xlt")
+            Dim SH As Microsoft.Office.Interop.Excel.Worksheet = WB.Sheets("Sheet1")
+            Export_Sale_Report_Excel_Sheet_Wan(SH)
+            HExcel.Visible = True
+        Catch
+            HExcel.DisplayAlerts = False
+            HExcel.Quit()
+            Throw
+        End Try
     End Sub
 
 

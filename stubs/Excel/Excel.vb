@@ -63,6 +63,12 @@ Namespace Microsoft.Office.Interop.Excel
                 End If
             End Set
         End Property
+        ''' <summary>
+        ''' Quitting closes the open workbooks without writing them.
+        ''' </summary>
+        Public Sub Quit()
+            mWorkbooks.Items.Clear()
+        End Sub
     End Class
 
     ''' <summary>
