@@ -194,7 +194,7 @@ Partial Public Class frmSO
                 Dim PS_ID As Integer = fgCheckSumSHB.Item(R, "PS_ID")
                 Dim qty As Integer = fgCheckSumSHB.Item(R, "数量")
                 Dim KH As String = fgCheckSumSHB.Item(R, "客户")
-                Dim cDrs() As DataRow = dtSO.Select("客户='" & KH & "' And PS_ID=" & PS_ID & " And 数量=" & qty)
+                Dim cDrs() As DataRow = dtSO.Select("客户='" & KH.Replace("'", "''") & "' And PS_ID=" & PS_ID & " And 数量=" & qty)
                 If cDrs.GetLength(0) = 0 Then
                     fgCheckSumSHB.Rows(R).Style = fgCheckSumSHB.Styles("Red")
                 Else
@@ -214,7 +214,7 @@ Partial Public Class frmSO
                 Dim PS_ID As Integer = fgCheckSumSO.Item(R, "PS_ID")
                 Dim qty As Integer = fgCheckSumSO.Item(R, "数量")
                 Dim KH As String = fgCheckSumSO.Item(R, "客户")
-                Dim cDrs() As DataRow = dtSHB.Select("客户='" & KH & "' And PS_ID=" & PS_ID & " And 数量=" & qty)
+                Dim cDrs() As DataRow = dtSHB.Select("客户='" & KH.Replace("'", "''") & "' And PS_ID=" & PS_ID & " And 数量=" & qty)
                 If cDrs.GetLength(0) = 0 Then
                     fgCheckSumSO.Rows(R).Style = fgCheckSumSO.Styles("Red")
                 Else
@@ -238,7 +238,7 @@ Partial Public Class frmSO
             Dim PS_ID As Integer = fgCheckSumSHB.Item(R, "PS_ID")
             Dim qty As Integer = fgCheckSumSHB.Item(R, "数量")
             Dim KH As String = fgCheckSumSHB.Item(R, "客户")
-            Dim cDrs() As DataRow = dtSO.Select("客户='" & KH & "' And PS_ID=" & PS_ID & " And 数量=" & qty)
+            Dim cDrs() As DataRow = dtSO.Select("客户='" & KH.Replace("'", "''") & "' And PS_ID=" & PS_ID & " And 数量=" & qty)
             If cDrs.Length = 0 Then
                 fgCheckSumSHB.Rows(R).Style = fgCheckSumSHB.Styles("Red")
             End If
@@ -248,7 +248,7 @@ Partial Public Class frmSO
             Dim PS_ID As Integer = fgCheckSumSO.Item(R, "PS_ID")
             Dim qty As Integer = fgCheckSumSO.Item(R, "数量")
             Dim KH As String = fgCheckSumSO.Item(R, "客户")
-            Dim cDrs() As DataRow = dtSHB.Select("客户='" & KH & "' And PS_ID=" & PS_ID & " And 数量=" & qty)
+            Dim cDrs() As DataRow = dtSHB.Select("客户='" & KH.Replace("'", "''") & "' And PS_ID=" & PS_ID & " And 数量=" & qty)
             If cDrs.GetLength(0) = 0 Then
                 fgCheckSumSO.Rows(R).Style = fgCheckSumSO.Styles("Red")
             End If
@@ -349,7 +349,7 @@ Partial Public Class frmSO
         Dim DrO() As DataRow = dtOut.Select("", "CF_ID,PS_ID")
         Dim DrI() As DataRow = dtIn.Select("", "CF_ID,PS_ID")
         For I As Integer = 0 To DrO.Length - 1
-            If DrO(I).Item("数量") <> DrI(I).Item("数量") Then
+            If DrO(I).Item("数量") <> DrI(I).Item("数量") OrElse DrO(I).Item("CF_ID") <> DrI(I).Item("CF_ID") OrElse DrO(I).Item("PS_ID") <> DrI(I).Item("PS_ID") Then
                 Return False
             End If
         Next
