@@ -192,7 +192,7 @@ Partial Public Class frmSO
         Else
             f = Nothing
             Do While re = DialogResult.Retry
-                f = New frmSOSheet(DataControl.OP_Mode.Insert, Wa, Bo, T)
+                f = New frmSOSheet(DataControl.OP_Mode.Insert, Wa, Bo, T, D)
                 re = f.ShowDialog()
                 If re = Windows.Forms.DialogResult.OK Then
                     Return f.Op
