@@ -186,6 +186,7 @@ Partial Public Class frmSOSheet
                     txtEntity.Text = F.dgvItem.CurrentRow.Cells("客户工厂/机构").Value
                     Empty_Detail_Table()
                 End If
+                F.Dispose()
             Case Else
                 Dim F As New ERP.frmSelectAnything
                 F.Text = "选择客户"
@@ -200,6 +201,7 @@ Partial Public Class frmSOSheet
                     txtEntity.Text = F.dgvItem.CurrentRow.Cells("客户工厂/机构").Value
                     Empty_Detail_Table()
                 End If
+                F.Dispose()
         End Select
         Try
             cboCF_Base.DataSource = GetTable("Select CFB_ID, CF_Base_Name From CF_Base Where CF_ID=" & Sheet.Entity, True)
@@ -209,16 +211,18 @@ Partial Public Class frmSOSheet
         End Try
     End Sub
     Private Sub btnEntity_Click_Delivery(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim F As New frmSelectDelivery(Bo.Bu, en_Bu_Delivery_Option.New_Arrival_For_SaleOffice, New Long() {Wa.AW_ID})
-        If F.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
-        Dim DeliveryID = F.Select_Delivery_ID
-        Dim xCF_ID = F.Select_CF_ID
-        Dim D As New ERP.t_Account_Delivery(DeliveryID)
+        Using F As New frmSelectDelivery(Bo.Bu, en_Bu_Delivery_Option.New_Arrival_For_SaleOffice, New Long() {Wa.AW_ID})
+            If F.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+            Dim DeliveryID = F.Select_Delivery_ID
+            Dim xCF_ID = F.Select_CF_ID
+            Dim D As New ERP.t_Account_Delivery(DeliveryID)
 
-        Try
-            After_Select_Delivery(D, xCF_ID, F.ListOfSelection)
-        Catch ex As Exception
-        End Try
+            Try
+                After_Select_Delivery(D, xCF_ID, F.ListOfSelection)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, MsgTitle)
+            End Try
+        End Using
     End Sub
 #End Region
 
