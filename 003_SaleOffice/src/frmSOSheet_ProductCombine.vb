@@ -179,6 +179,7 @@ Public Class frmSOSheet_ProductCombine
                     Me.Sheet.EntityName = ASP.dgvItem.CurrentRow.Cells("客户工厂/机构").Value
                     Me.txtEntity.Text = ASP.dgvItem.CurrentRow.Cells("客户工厂/机构").Value
                 End If
+                ASP.Dispose()
             Case Else
                 Dim ASP As New ERP.frmSelectAnything
                 ASP.Text = "选择客户"
@@ -193,6 +194,7 @@ Public Class frmSOSheet_ProductCombine
                     Me.Sheet.EntityName = ASP.dgvItem.CurrentRow.Cells("客户工厂/机构").Value
                     Me.txtEntity.Text = ASP.dgvItem.CurrentRow.Cells("客户工厂/机构").Value
                 End If
+                ASP.Dispose()
         End Select
     End Sub
 
@@ -317,6 +319,7 @@ Public Class frmSOSheet_ProductCombine
             Me.txtNewProduct.Text = Me.P_PS.Show_Name()
 
         End If
+        SFP.Dispose()
     End Sub
 
     Private Sub Load_C_PS(ByVal P_PS As ERP.t_Ps_Version, ByVal Qty As Long)
@@ -384,7 +387,7 @@ Public Class frmSOSheet_ProductCombine
     ''' Non-numeric input is ignored without a message.
     ''' </summary>
     Private Sub btnCalItems_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCalItems.Click
-        If IsNumeric(Me.txtQty.Text) Then
+        If IsNumeric(Me.txtQty.Text) AndAlso Me.P_PS IsNot Nothing Then
             Dim Qty As Decimal = Me.txtQty.Text
             Load_C_PS(Me.P_PS, Qty)
         End If
