@@ -164,6 +164,7 @@ Public Class frmSOSheet_ProductDesembly
                     Sheet.EntityName = xF.dgvItem.CurrentRow.Cells("客户工厂/机构").Value
                     txtEntity.Text = xF.dgvItem.CurrentRow.Cells("客户工厂/机构").Value
                 End If
+                xF.Dispose()
         End Select
     End Sub
     Private Sub IniOther()
@@ -293,6 +294,7 @@ Public Class frmSOSheet_ProductDesembly
             Me.cboLot.DisplayMember = "NoQ"
             Me.cboLot.ValueMember = "LotID"
         End If
+        xF.Dispose()
     End Sub
 
 
@@ -340,6 +342,7 @@ Public Class frmSOSheet_ProductDesembly
     End Sub
 
     Private Sub btnCalItems_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCalItems.Click
+        If P_PS Is Nothing Then Exit Sub
         If IsNumeric(txtQty.Text) Then
             Dim Qty As Decimal = CDec(txtQty.Text)
             Load_C_PS(P_PS, Qty)
@@ -473,6 +476,11 @@ Public Class frmSOSheet_ProductDesembly
 
         If P_PS Is Nothing Then
             MsgBox("尚未选择出库的分解产品。", MsgBoxStyle.Information, MsgTitle)
+            Return False
+        End If
+
+        If fm = OP_Mode.Add_New AndAlso cboLot.SelectedValue Is Nothing Then
+            MsgBox("尚未选择出库的分解产品的批次。", MsgBoxStyle.Information, MsgTitle)
             Return False
         End If
 
