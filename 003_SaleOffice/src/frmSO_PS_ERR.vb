@@ -39,6 +39,7 @@ Public Class frmSO_PS_ERR
 
             iBook = Nothing
             dgvAcBook.DataSource = Nothing
+            dgv.DataSource = Nothing
             Exit Sub
         End If
 
