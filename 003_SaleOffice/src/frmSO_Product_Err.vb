@@ -149,11 +149,15 @@ Public Class frmSO_Product_Err
     End Sub
 
     Private Sub Multi_LotNo_Update()
+        If txtPS_ID.Text.Trim = "" OrElse Not IsNumeric(txtPS_ID.Text) Then
+            MsgBox("请输入PS_ID。")
+            Exit Sub
+        End If
         Dim aPS_ID As Integer = txtPS_ID.Text
         Dim LotN As String() = txtLotNo.Text.Trim.Split(",")
         Dim i As Integer
         For i = 0 To LotN.Length - 1
-            Dim aLotNo As String = LotN(i)
+            Dim aLotNo As String = LotN(i).Trim
 
             If Bo.Ac_Type <> ERP.Ac_Book_Type.OS Then
                 Exit Sub
