@@ -50,7 +50,7 @@ Public Class frmSR
     End Sub
     ''' <summary>
     ''' Load_Ac_Book fills Wa.Ac_Books before it is read. With exactly one book that book is used.
-    ''' Otherwise the book at index 1 becomes the default, and iBu always follows the chosen book.
+    ''' With more than one, the book at index 1 becomes the default, and iBu follows the chosen book.
     ''' </summary>
     Public Sub Ini(ByVal xAW As ERP.t_Awarehouse, ByVal xWa As ERP.WareHouse)
         Me.Wa = xWa
@@ -59,7 +59,7 @@ Public Class frmSR
         If Wa.Ac_Books.Count = 1 Then '出错的情况 只有一个事业部
             iBook = Wa.Ac_Books(0)
             iBu = iBook.Bu
-        Else
+        ElseIf Wa.Ac_Books.Count > 1 Then
             iBook = Wa.Ac_Books(1) '修改 02-13 上海默认事业部位 上海
             iBu = iBook.Bu
         End If
@@ -636,7 +636,7 @@ Public Class frmSR
         Me.SR_C_ZenleVo.Remove_Fg_Handle()
         SR_C_Shanghai.Set_Fg_Handle()
 
-        Ini_MoneyKind(SR_C_ZenleVo.CurrencyList, SR_C_ZenleVo.ShowCurrency)
+        Ini_MoneyKind(SR_C_Shanghai.CurrencyList, SR_C_Shanghai.ShowCurrency)
     End Sub
 
     Private Sub Cal_And_Show_Report_Company_ZenleVo_Total()
@@ -730,7 +730,7 @@ Public Class frmSR
         If opf.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' Each data row of fgMR is made current in turn, and fgMrP is written into the same
             ' file as a sheet named after that row's customer. Rows with no positive CF_ID are
-            ' skipped. An exception on one sheet is caught, so the loop goes on to the next row.
+            ' skipped. A failure on one sheet is shown, and the loop goes on to the next row.
             For i As Integer = Me.fgMR.Rows.Fixed To Me.fgMR.Rows.Count - 1
                 Me.fgMR.Row = i
                 Dim icf As Long = C1_Common.CCommon.Get_Current_Row_ID(Me.fgMR, "CF_ID")
@@ -743,7 +743,7 @@ Public Class frmSR
                         End If
                         C1_Common.CCommon.SaveExcel(fgMrP, opf.FileName, sheetname, C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells Or C1.Win.C1FlexGrid.FileFlags.VisibleOnly Or C1.Win.C1FlexGrid.FileFlags.SaveMergedRanges Or C1.Win.C1FlexGrid.FileFlags.ExcludeEmptyRows)
                     Catch ex As Exception
-
+                        MsgBox("CF_ID " & icf & ": " & ex.Message)
                     End Try
                 End If
             Next
@@ -1191,7 +1191,7 @@ Public Class frmSR
             If (IsDBNull(fg(i, "Cf_ID")) OrElse fg(i, "CF_ID") = 0) And Not IsNumeric(fg(i, "本月结余")) Then
             Else
 
-                Dim xCF_Id As Integer = fg(i, "CF_ID")
+                Dim xCF_Id As Integer = DataControl.DC.Isnull(fg(i, "CF_ID"), 0)
                 ' DoEvents on each row keeps the window repainting during a long check. Clicks on
                 ' the form are also processed while the loop runs.
                 System.Windows.Forms.Application.DoEvents()
