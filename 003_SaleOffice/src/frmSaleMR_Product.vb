@@ -161,16 +161,16 @@ Public Class frmSaleMR_Product
             ' with no 90% factor.
             nR("结余金额") = Format(DC.Isnull(nR("结算本月结余"), 0) * DC.Isnull(nR("单价含税"), 0), "###,###,###,###,###,##0.##")
 
-            ' This sums every DTIO row of year Ye. DTIO reaches up to ED, so all months of one
-            ' year within the range show the same total.
-            nR("累计入库") = DC.Find_In_Table_Compute(DTIO, "Y", New Object() {Ye}, "Sum(SetIn)")
-            Dim vSUMQC = DC.Find_In_Table_Compute(DTIO, "Y", New Object() {Ye}, "Sum(BackOut)")
+            ' This sums the DTIO rows of year Ye up to and including month Mo.
+            Dim sYTD As String = "Y=" & Ye & " And M<=" & Mo
+            nR("累计入库") = DTIO.Compute("Sum(SetIn)", sYTD)
+            Dim vSUMQC = DTIO.Compute("Sum(BackOut)", sYTD)
             ' When there is no backup issue, the year's set issue stands alone, so the column
             ' stays empty rather than 0 when both are missing.
             If IsDBNull(vSUMQC) Then
-                nR("累计出库") = DC.Find_In_Table_Compute(DTIO, "Y", New Object() {Ye}, "Sum(SetOut)")
+                nR("累计出库") = DTIO.Compute("Sum(SetOut)", sYTD)
             Else
-                nR("累计出库") = DC.Isnull(DC.Find_In_Table_Compute(DTIO, "Y", New Object() {Ye}, "Sum(SetOut)"), 0) + DC.Isnull(vSUMQC, 0)
+                nR("累计出库") = DC.Isnull(DTIO.Compute("Sum(SetOut)", sYTD), 0) + DC.Isnull(vSUMQC, 0)
             End If
 
             If IsDBNull(nR("备品出库")) Then
@@ -182,8 +182,8 @@ Public Class frmSaleMR_Product
                 nR("本月出库金额") = DC.FormatDot4(DC.Isnull(nR("配套出库"), 0) * DC.Isnull(nR("单价含税"), 0) + DC.Isnull(nR("备品出库"), 0) * iPackUp)
             End If
 
-            ' As with 累计入库, this is the sum over every DT_Iv row of year Ye up to ED.
-            nR("累计结算数量") = DC.Find_In_Table_Compute(DT_Iv, "Y", New Object() {Ye}, "Sum(InvoicedQty)")
+            ' As with 累计入库, this is the sum over the DT_Iv rows of year Ye up to month Mo.
+            nR("累计结算数量") = DT_Iv.Compute("Sum(InvoicedQty)", sYTD)
 
             tDT.Rows.Add(nR)
         Next
@@ -199,7 +199,7 @@ Public Class frmSaleMR_Product
         ' for every month of the range.
         Dim XCR As DataRow() = dtPrice.Select("Y*100+M<=" & Y * 100 + M, "Y Desc, M Desc")
         If XCR.Length >= 1 Then
-            Return CDec(XCR(0)("批量含税价"))
+            Return DC.Isnull(XCR(0)("批量含税价"), 0)
         Else
             ' No price on record gives 0, which makes every value column built from it 0.
             Return 0
@@ -242,10 +242,10 @@ Public Class frmSaleMR_Product
         Dim iCD As DateTime
         Dim iY, iM As Integer
         Dim Info_Add As String = ""
-        ' The loop runs from SD's month through ED's month. Months with no movement get a zero row
-        ' so their running totals still appear.
+        ' The loop runs from the month before SD through ED's month. Months with no movement get a
+        ' zero row so their running totals still appear.
         Dim nM As Integer = DateDiff(DateInterval.Month, SD, ED)
-        For X = 0 To nM
+        For X = -1 To nM
             iCD = DateAdd(DateInterval.Month, X, SD)
             iY = iCD.Year
             iM = iCD.Month
@@ -399,9 +399,9 @@ Public Class frmSaleMR_Product
         Dim iCD_NCrt As DateTime
         Dim iY_NCrt, iM_NCrt As Integer
         Dim Info_Add_NCrt As String = ""
-        ' Months from SD's month through ED's month that have no flow get a zero row, so each of
-        ' them still gets an OnWay line.
-        For X = 0 To DateDiff(DateInterval.Month, SD, ED)
+        ' Months from the month before SD through ED's month that have no flow get a zero row, so
+        ' each of them still gets an OnWay line.
+        For X = -1 To DateDiff(DateInterval.Month, SD, ED)
             iCD_NCrt = DateAdd(DateInterval.Month, X, SD)
             iY_NCrt = iCD_NCrt.Year
             iM_NCrt = iCD_NCrt.Month
@@ -520,7 +520,7 @@ Public Class frmSaleMR_Product
 
         Dim iY_NCrt, iM_NCrt As Integer
         Dim Info_Add_NCrt As String = ""
-        For X = 0 To DateDiff(DateInterval.Month, SD, ED)
+        For X = -1 To DateDiff(DateInterval.Month, SD, ED)
             iCD_NCrt = DateAdd(DateInterval.Month, X, SD)
             iY_NCrt = iCD_NCrt.Year
             iM_NCrt = iCD_NCrt.Month
@@ -729,8 +729,8 @@ Public Class frmSaleMR_Product
         If fgMR.DataSource Is Nothing Then Exit Sub
         If fgMR.Rows.Count <= fgMR.Row Then Exit Sub
 
-        ' Any error in a detail query is swallowed. The chart below is still redrawn for the
-        ' selected column.
+        ' Any error in a detail query clears the detail grid and is shown. The chart below is still
+        ' redrawn for the selected column.
         Try
             ' A row whose 年 is empty or 0 is not a month row and is ignored.
             If IsDBNull(fgMR.Item(fgMR.Row, "年")) OrElse fgMR.Item(fgMR.Row, "年") = 0 Then
@@ -843,7 +843,8 @@ Public Class frmSaleMR_Product
 
             End Select
         Catch ex As Exception
-
+            dgvRDetail.DataSource = Nothing
+            MsgBox(ex.Message)
         End Try
 
         Try
@@ -1178,8 +1179,9 @@ Public Class frmSaleMR_Product
         sSQL = "Select Ac_Date As 日期,"
         sSQL &= " Ac_Quantity As 数量 "
         sSQL &= "  From [" & iBook.Ac_Table & "] "
+        sSQL &= DC.Join(iBook.Ac_Table, iBook.Bu.Lot_Table, "LotID")
         sSQL &= " Where Ac_Date>='" & Get_SD(Y, M) & "' And Ac_Date< '" & Get_ED(Y, M) & "'"
-        sSQL &= " And PS_ID=" & PS_ID & vbCrLf
+        sSQL &= " And Des_ID = " & CF_ID & " And " & iBook.Ac_Table & ".PS_ID=" & PS_ID & vbCrLf
         sSQL &= " And Ac_Title_ID In (830) "
 
         Dim DT As DataTable = DC.GetTable(sSQL, True)
@@ -1361,7 +1363,7 @@ Public Class frmSaleMR_Product
         sSQL &= " And S_Date <'" & TD_ED & "' "
         sSQL &= " And Sale_Value.CF_ID=" & CF_ID & " And Sale_Value.PS_ID=" & PS_ID
         ' Only rows with a remaining quantity are kept.
-        sSQL &= " And (Sale_Value.S_Qty - Isnull(Invoiced_Qty,0)) <>0 "
+        sSQL &= " And (Sale_Value.Ac_IO*Sale_Value.S_Qty - Isnull(Invoiced_Qty,0)) <>0 "
 
         Return sSQL
 
