@@ -294,6 +294,8 @@ Public Class frmSelectDelivery
             & " Left Join Customer_Facility As CF On CF.CF_ID=AD.CF_ID " _
             & " Where " _
             & " AD.Bu_ID=" & B.ID _
+            & " And ADS.Ac_Title_ID <>" & 665 _
+            & " And ADS.Ac_Title_ID <>" & 830 _
             & " And  Ads.CF_ID In (Select CF_ID From CF_AW Inner Join Awarehouse On CF_AW.AW_ID=Awarehouse.AW_ID Where Awarehouse.AW_ID=" & Bui & ")  And " _
             & DC.SQL_MakeUp_Multi_Filter("CF.CF_Chinese_Name,Lc.Lc_Name,TrackNo,CF.NameHelperPY", "", "", txtFilter.Text) _
             & SWhere1
