@@ -67,8 +67,8 @@ Module modSaleOffice
         Dim str As String = ""
         str &= "USE [RALDATEC];" & vbCrLf
         str &= "" & vbCrLf
-        ' The OBJECT_ID test guards only the CREATE. The ALTER that adds the Audit default below
-        ' runs whether or not the table already existed.
+        ' This OBJECT_ID test guards the CREATE. The ALTER that adds the Audit default below
+        ' has its own test on the constraint name.
         str &= "IF  OBJECT_ID('Account_Sheet_" & Bu_ID & "') is null "
         str &= "CREATE TABLE [dbo].[Account_Sheet_" & Bu_ID & "](" & vbCrLf
         str &= "[SID] [bigint] IDENTITY(1,1) NOT NULL," & vbCrLf
@@ -109,6 +109,7 @@ Module modSaleOffice
         str &= ") ON [PRIMARY] TEXTIMAGE_ON [PRIMARY];" & vbCrLf
         str &= "" & vbCrLf
         str &= "" & vbCrLf
+        str &= "IF  OBJECT_ID('DF_Account_Sheet_Audit_" & Bu_ID & "') is null "
         str &= "ALTER TABLE [dbo].[Account_Sheet_" & Bu_ID & "] ADD  CONSTRAINT [DF_Account_Sheet_Audit_" & Bu_ID & "]  DEFAULT ((0)) FOR [Audit];" & vbCrLf
         str &= "" & vbCrLf
         str &= "" & vbCrLf
@@ -154,6 +155,7 @@ Module modSaleOffice
         str &= "" & vbCrLf
         str &= "" & vbCrLf
         ' New lot rows inserted without a status get 101.
+        str &= "IF  OBJECT_ID('DF_Lot_LotStatus_ID_" & Bu_ID & "') is null "
         str &= "ALTER TABLE [dbo].[Lot_" & Bu_ID & "] ADD  CONSTRAINT [DF_Lot_LotStatus_ID_" & Bu_ID & "]  DEFAULT ((101)) FOR [LotStatus_ID]" & vbCrLf
         str &= "" & vbCrLf
         str &= "" & vbCrLf
@@ -278,7 +280,7 @@ Module modSaleOffice
 
         ' Each distinct Account value is taken as the name of a detail table, and that table's
         ' rows for the same titles are flipped first.
-        Dim Table As DataTable = DC.GetTable("Select distinct Account  From " & Sheet_Table & " Where title IN (817,820,821,830) ", True)
+        Dim Table As DataTable = DC.GetTable("Select distinct Account  From " & Sheet_Table & " Where Account is not null and title IN (817,820,821,830) ", True)
 
         For i As Integer = 0 To Table.Rows.Count - 1
 
