@@ -640,8 +640,8 @@ Public Class ucSaleReport
 
         If ExcelD.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' Setting Row moves the fgMR selection to each customer in turn. Rows with a CF_ID of
-            ' 0 or less are skipped. A failure on one customer is swallowed, so the loop goes on
-            ' to the next.
+            ' 0 or less are skipped. A failure on one customer is shown to the user, and the loop
+            ' goes on to the next.
             For i As Integer = Me.fgMR.Rows.Fixed To Me.fgMR.Rows.Count - 1
                 Me.fgMR.Row = i
                 Dim iCF_ID As Long = C1_Common.CCommon.Get_Current_Row_ID(Me.fgMR, "CF_ID")
@@ -652,7 +652,7 @@ Public Class ucSaleReport
                         If sheetName.Length > 15 Then sheetName = sheetName.Substring(0, 15)
                         Call C1_Common.CCommon.SaveExcel(Me.fgMrP, ExcelD.FileName, sheetName, C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells Or C1.Win.C1FlexGrid.FileFlags.VisibleOnly Or C1.Win.C1FlexGrid.FileFlags.IncludeMergedRanges)
                     Catch ex As Exception
-
+                        MsgBox("CF_ID " & iCF_ID & ": " & ex.Message)
                     End Try
 
                 End If
@@ -794,7 +794,7 @@ Public Class ucSaleReport
             ' A row is skipped only when it has no customer ID (null or 0) and its 本月结余 is not
             ' numeric. And evaluates both sides.
             If Not ((IsDBNull(fg.Item(Ri, "Cf_ID")) OrElse fg.Item(Ri, "CF_ID") = 0) And Not IsNumeric(fg.Item(Ri, "本月结余"))) Then
-                Dim CustomerFacilityID As Integer = CInt(fg.Item(Ri, "CF_ID"))   '客户帐号
+                Dim CustomerFacilityID As Integer = CInt(DC.Isnull(fg.Item(Ri, "CF_ID"), 0))   '客户帐号
                 Me.tssCompareShowInfo.Text = "第" & Ri & "行"
                 ' DoEvents lets the row counter repaint while the loop walks the whole grid.
                 System.Windows.Forms.Application.DoEvents()
