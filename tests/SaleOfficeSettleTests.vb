@@ -746,4 +746,37 @@ Public Class SaleOfficeSettleTests
         End Using
         Assert.Equal(20D, Math.Round(New t_sale_value(SV.IDValue).f_S_Price, 4))
     End Sub
+
+    ''' <summary>
+    ''' J56 新的发票, 输入开票数量 on a registered line of 10: 12.5 typed takes the product's next sale in
+    ''' part, so the line invoices 12.5, not a rounded 12.
+    ''' </summary>
+    <Fact>
+    Public Sub J56_a_typed_invoice_quantity_keeps_its_fraction()
+        Dim S As Site = NewSite()
+        Dim First As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-3))
+        Dim Second As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {First.IDValue, Second.IDValue})
+        Dim Qty As Decimal
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpInvoice")
+            Click(F, "btnNewInvoice",
+                  Sub(D)
+                      If Not TypeOf D Is SaleOffice.frmCustomer_Invoice Then
+                          D.Controls.OfType(Of TextBox).First.Text = "12.5"
+                          D.DialogResult = DialogResult.OK
+                          Return
+                      End If
+                      Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(D, "cfgSV")
+                      Pick(fg, Row_Of(fg, "SV_ID", First.IDValue))
+                      Member(Of ToolStripMenuItem)(D, "登记ToolStripMenuItem").PerformClick()
+                      Dim Lines As DataGridView = Member(Of DataGridView)(D, "dgvSII")
+                      Lines.CurrentCell = Lines.Rows(0).Cells("货物")
+                      Member(Of ToolStripMenuItem)(D, "tsmCII_Input_Qty_To_Select_PV").PerformClick()
+                      Qty = CDec(Lines.Rows(0).Cells("数量").Value)
+                      D.DialogResult = DialogResult.Cancel
+                  End Sub)
+        End Using
+        Assert.Equal(12.5D, Qty)
+    End Sub
 End Class
