@@ -779,4 +779,22 @@ Public Class SaleOfficeSettleTests
         End Using
         Assert.Equal(12.5D, Qty)
     End Sub
+
+    ''' <summary>
+    ''' J63 at a price of four decimals (1234.5678): the new invoice dialog still finds the over-invoiced
+    ''' sale beside an open one of the same price and warns of it.
+    ''' </summary>
+    <Fact>
+    Public Sub J63_an_over_invoiced_sale_at_a_four_decimal_price_is_warned_of()
+        Dim S As Site = NewSite()
+        Dim Over As t_sale_value = NewSale(S, 10, 1234.5678D, Today.AddDays(-3))
+        Dim Open_SV As t_sale_value = NewSale(S, 10, 1234.5678D, Today.AddDays(-2))
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {Over.IDValue, Open_SV.IDValue})
+        NewInvoice(S, Over, 12D, Today, Today.AddDays(30))
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpInvoice")
+            Dim Said As List(Of String) = Click(F, "btnNewInvoice", Sub(D) D.DialogResult = DialogResult.Cancel)
+            Assert.Equal({"存在过量开票未调整的销售项，请先处理。"}, Said.ToArray)
+        End Using
+    End Sub
 End Class
