@@ -320,6 +320,7 @@ Partial Public Class frmCustomer_Invoice
                 Next
             End With
         End If
+        f.Dispose()
     End Sub
 
 #End Region
