@@ -275,6 +275,7 @@ Partial Public Class frmSO
         If AB Is Nothing Then Exit Sub
         Dim frm As New frmSOSheet(OP_Mode.New_Mode, Wa, AB, New Ac_Title(Ac_Title.Title_No.盘点收货), DL)
         frm.ShowDialog()
+        frm.Dispose()
         ShowRecent50()
     End Sub
 
@@ -328,6 +329,7 @@ Partial Public Class frmSO
     Private Sub btnGenerateReport_Click(sender As Object, e As EventArgs) Handles rbGenerateSOMR.Click
         Dim frm As New frmGenerateSOMR(Wa, iBook, iBook.Bu, 4)
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
     Private Sub btnLoad_InvMR_Click(sender As Object, e As EventArgs) Handles rbLoad_InvMR.Click
         Dim MR As t_WMR_SO = t_WMR_SO.Get_Lastest_MR(Wa.AW_ID, iBook.Bu.ID)
