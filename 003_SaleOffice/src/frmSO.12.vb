@@ -82,6 +82,7 @@ Partial Public Class frmSO
             '更新在途表格
             Update_OnWay_NewArrive(ArriveAcSheet.Entity, Delivery_ID)
         End If
+        frmSheet.Dispose()
     End Sub
 
     '更新在途表格
