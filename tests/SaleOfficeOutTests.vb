@@ -681,4 +681,34 @@ Public Class SaleOfficeOutTests
         Assert.Equal(106, CInt(Out("Status_ID")))
     End Sub
 
+    ''' <summary>
+    ''' J75 简单组装设置, 修改 of a stored composite: the user removes its only part and confirms; the
+    ''' dialog closes and the composite's BOM row is deleted.
+    ''' </summary>
+    <Fact>
+    Public Sub J75_the_last_part_removed_in_edit_is_deleted()
+        Dim S As Site = NewSite()
+        Dim C_PS As Integer
+        NewProduct(S, "电机", C_PS)
+        DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Press(Main, "rb_AssembleSetup")
+            Application.DoEvents()
+            Dim BOM As SaleOffice.frmProductBOM = Application.OpenForms.OfType(Of SaleOffice.frmProductBOM).Single
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmProductBomEdit)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnDeleteBom").PerformClick()
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                    End Sub)
+                Member(Of ToolStripButton)(BOM, "tsbUpdateBigProduct").PerformClick()
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            BOM.Close()
+            Main.Close()
+        End Using
+        Assert.Equal(0, DC.GetTable("Select * From AW_Product_Bom Where AW_ID=" & S.AW.IDValue, True).Rows.Count)
+    End Sub
+
 End Class
