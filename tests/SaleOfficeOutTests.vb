@@ -711,4 +711,29 @@ Public Class SaleOfficeOutTests
         Assert.Equal(0, DC.GetTable("Select * From AW_Product_Bom Where AW_ID=" & S.AW.IDValue, True).Rows.Count)
     End Sub
 
+    ''' <summary>
+    ''' 简单组装 and 分拆: 计算 pressed with a quantity before the product is chosen lists nothing and
+    ''' leaves the sheet open to choose it.
+    ''' </summary>
+    <Theory>
+    <InlineData("rb_Assemble")>
+    <InlineData("rb_Deassemble")>
+    Public Sub Calculating_the_parts_before_the_product_is_chosen_is_no_error(ByVal Button As String)
+        Dim S As Site = NewSite()
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of Form)(
+                    Sub(F)
+                        Find(Of TextBox)(F, "txtQty").Text = "2"
+                        Find(Of Button)(F, "btnCalItems").PerformClick()
+                        Find(Of Button)(F, "btnCancel").PerformClick()
+                    End Sub)
+                Press(Main, Button)
+                Assert.Empty(U.Errors)
+                Assert.Empty(U.Messages)
+            End Using
+            Main.Close()
+        End Using
+    End Sub
+
 End Class
