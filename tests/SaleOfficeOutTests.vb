@@ -736,4 +736,38 @@ Public Class SaleOfficeOutTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' 分拆 of a set whose only lot at the facility is a 三包 lot, which the lot list leaves out: the sheet
+    ''' is refused for want of a lot, and nothing is written.
+    ''' </summary>
+    <Fact>
+    Public Sub Disassembly_with_no_lot_to_take_the_set_from_is_refused()
+        Dim S As Site = NewSite()
+        Dim C_PS As Integer
+        NewProduct(S, "电机", C_PS)
+        DC.Insert("AW_Product_Bom", "AW_ID,P_PS_ID,C_PS_ID,C_Qty,Remark", New Object() {S.AW.IDValue, S.PS_ID, C_PS, 2D, ""}, "WPS_ID")
+        NewLot(S, S.PS_ID, "Z", #3/1/2026#, 108, 3D)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using U As New Dialogs
+                U.On(Of SaleOffice.frmSOSheet_ProductDesembly)(
+                    Sub(F)
+                        Find(Of Button)(F, "btnEntity").PerformClick()
+                        Find(Of Button)(F, "btnSelectCombined").PerformClick()
+                        Find(Of TextBox)(F, "txtQty").Text = "2"
+                        Find(Of Button)(F, "btnCalItems").PerformClick()
+                        Find(Of TextBox)(F, "txtRecord").Text = "FC" & S.T
+                        Find(Of Button)(F, "btnOK").PerformClick()
+                        If F.DialogResult = DialogResult.None Then Find(Of Button)(F, "btnCancel").PerformClick()
+                    End Sub).On(Of frmSelectAnything)(Sub(F) Pick(F, "CF_ID", S.CF_ID)) _
+                          .On(Of frmSelectProduct)(Sub(F) Choose(F, S.PS_ID))
+                Press(Main, "rb_Deassemble")
+                Assert.Empty(U.Errors)
+                Assert.Equal("尚未选择出库的分解产品的批次。", Assert.Single(U.Messages))
+            End Using
+            Main.Close()
+        End Using
+        Assert.Equal(0, Ledger(S, 840).Rows.Count)
+        Assert.Equal(0, Ledger(S, 841).Rows.Count)
+    End Sub
+
 End Class
