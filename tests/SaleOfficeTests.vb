@@ -195,4 +195,37 @@ Public Class SaleOfficeTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' J40 与工厂对账 › 发货汇总对比 for a facility whose name holds an apostrophe: its receipt that no
+    ''' shipment matches is marked red.
+    ''' </summary>
+    <Fact>
+    Public Sub Account_check_marks_the_receipt_of_a_facility_named_with_an_apostrophe()
+        Dim Pm As Long
+        Dim S As SaleSite = OutSite(Pm)
+        Dim PS_ID As Integer = NewVersion(S, Pm, "甲")
+        Dim Name As String = "O'Neil工厂" & S.T
+        DC.Update("Customer_Facility", "CF_Chinese_Name", New Object() {Name}, "CF_ID", S.CF_ID)
+        Dim D As Long = DC.Insert("Account_Delivery", "Bu_ID,Company_ID,CF_ID,Delivery_Date,AWarehouse,AW_ID,IsReturn", New Object() {S.B.ID, S.C, S.CF_ID, #3/2/2026#, True, S.AW.f_AW_ID, False}, "Delivery_ID")
+        DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Entity,Ac_Quantity,PS_ID,Delivery_ID", New Object() {#3/5/2026#, 1, 801, S.CF_ID, 40D, PS_ID, D}, "Ac_ID")
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Member(Of TabControl)(Main, "cdtSO").SelectedTab = Member(Of TabPage)(Main, "tpCheckSHB")
+            Member(Of C1.Win.C1Command.C1DockingTab)(Main, "cdCheckSHB").SelectedTab = Member(Of C1.Win.C1Command.C1DockingTabPage)(Main, "tpCheckBySum")
+            Application.DoEvents()
+            For Each P As String In {"dtpCheckSumSHBStart", "dtpCheckSumSOStart"}
+                Find(Of DateTimePicker)(Main, P).Value = #3/1/2026#
+            Next
+            For Each P As String In {"dtpCheckSumSHBEnd", "dtpCheckSumSOEnd"}
+                Find(Of DateTimePicker)(Main, P).Value = #3/31/2026#
+            Next
+            Find(Of ComboBox)(Main, "cboCheckSHBSum").Text = Name
+            Find(Of Button)(Main, "btnLoadAcx").PerformClick()
+            Find(Of Button)(Main, "btnCheckAcx").PerformClick()
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(Main, "fgCheckSumSO")
+            Assert.Equal(1, fg.Rows.Count - fg.Rows.Fixed)
+            Assert.Equal("Red", fg.Rows(fg.Rows.Fixed).Style?.Name)
+            Main.Close()
+        End Using
+    End Sub
+
 End Class
