@@ -319,9 +319,7 @@ Partial Public Class frmSO
 
                 T_Prds.Rows(R).Item("入库合计") = DC.Find_In_Table_Compute(TblInOut_I2, "Product_ID", New Object() {Product_ID}, "Sum(InQ)")
 
-                ' This total matches on Product_ID only. It can include shipments tagged with
-                ' other programs that the daily cells of this row leave out.
-                T_Prds.Rows(R).Item("出库合计") = DC.Find_In_Table_Compute(TblInOut_O, "Product_ID", New Object() {Product_ID}, "Sum(OutQ)")
+                T_Prds.Rows(R).Item("出库合计") = DC.Find_In_Table_Compute(TblInOut_O, "Program_ID,Product_ID", New Object() {Program_ID, Product_ID}, "Sum(OutQ)")
                 '*************************************************************************************************
 
             Next
