@@ -1280,4 +1280,39 @@ Public Class SaleOfficeStockTests
         End Using
         Assert.Equal(40D, Again)
     End Sub
+
+    ''' <summary>
+    ''' 接收工厂到货(按发货)'s shipment picker leaves out shipments of 发回工厂 (830) the way its first list does, also when
+    ''' 含已完成 is ticked and the list is read again.
+    ''' </summary>
+    <Fact>
+    Public Sub J17_the_shipment_picker_leaves_out_returns_to_the_factory_when_read_again()
+        Dim S As Site = NewSite()
+        Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
+        Dim Ret As Long = NewShipment(S, #3/3/2026#, 10D)
+        DC.ExecuteNonQuery("Update Account_Delivery_Sheet Set Ac_Title_ID=830 Where Delivery_ID=" & Ret)
+        DC.ExecuteNonQuery("Update Account_Delivery Set IsReturn=1, Ac_Title_ID=830 Where Delivery_ID=" & Ret)
+        Load(S)
+        Dim Listed As Long() = Nothing
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Using M As New Dialogs
+                M.On(Of SaleOffice.frmSOSheet)(Sub(F)
+                                                   Using M2 As New Dialogs
+                                                       M2.On(Of SaleOffice.frmSelectDelivery)(Sub(P)
+                                                                                                  Find(Of CheckBox)(P, "cbIncludeDone").Checked = True
+                                                                                                  Dim G As DataGridView = CType(Member(P, "dgv"), DataGridView)
+                                                                                                  Listed = G.Rows.Cast(Of DataGridViewRow).Select(Function(r) CLng(r.Cells("Delivery_ID").Value)).ToArray
+                                                                                                  P.DialogResult = DialogResult.Cancel
+                                                                                              End Sub)
+                                                       Find(Of Button)(F, "btnEntity").PerformClick()
+                                                   End Using
+                                                   F.DialogResult = DialogResult.Cancel
+                                               End Sub)
+                Press(SO, "rb_Arrive_801")
+            End Using
+        End Using
+        Assert.Contains(D, Listed)
+        Assert.DoesNotContain(Ret, Listed)
+    End Sub
+
 End Class
