@@ -1315,4 +1315,38 @@ Public Class SaleOfficeStockTests
         Assert.DoesNotContain(Ret, Listed)
     End Sub
 
+    ''' <summary>
+    ''' J33 入库产品错误 for several lots typed with a space after each comma: 更新出入库数据 moves every one of them to
+    ''' the product picked.
+    ''' </summary>
+    <Fact>
+    Public Sub J33_lots_typed_with_spaces_after_the_commas_are_all_moved()
+        Dim S As Site = NewSite()
+        Dim A1 As DataRow = Entry(S, #3/2/2026#, 800, 1, 50D, 101)
+        Dim A2 As DataRow = Entry(S, #3/3/2026#, 809, 1, 20D, 101)
+        Dim Item2 As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_Spec2,Item_Type_ID,Item_Unit", New Object() {"IT2" & S.T, "刮片" & S.T, "规格", DBNull.Value, "个"}, "Item_ID"))
+        Dim IV2 As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version", New Object() {Item2, "A"}, "IV_ID"))
+        Dim Program_ID As Long = CLng(DC.GetRow("Select Program_ID From Product Where Product_ID=" & S.Product_ID)("Program_ID"))
+        Dim P2 As Integer = CInt(DC.Insert("Product", "Program_ID,Bu_ID,Item_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb",
+                                           New Object() {Program_ID, S.B.ID, Item2, "刮片" & S.T, "PN2" & S.T, "A", "GP" & S.T}, "Product_ID"))
+        Dim PS2 As Integer = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active,IV_ID", New Object() {P2, "A", "PS_" & P2 & "_A", #1/1/2026#, True, IV2}, "PS_ID"))
+        DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {Program_ID, P2, 2, True}, "PM_PD_ID")
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            Press(SO, "rbUpdate_AcSO_PS_Err")
+            Using F As SaleOffice.frmSO_Product_Err = Opened(Of SaleOffice.frmSO_Product_Err)()
+                Find(Of TextBox)(F, "txtPS_ID").Text = CStr(S.PS_ID)
+                Find(Of TextBox)(F, "txtLotNo").Text = CStr(A1("AcLotNo")) & ", " & CStr(A2("AcLotNo"))
+                Using M As New Dialogs
+                    M.On(Of ERP.frmSelectProduct)(Sub(P)
+                                                      Dim G As DataGridView = P.dgv
+                                                      G.CurrentCell = G.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("PS_ID").Value) = PS2).Cells("产品通称")
+                                                      P.DialogResult = DialogResult.OK
+                                                  End Sub)
+                    Find(Of Button)(F, "btnSelectNew").PerformClick()
+                End Using
+                Find(Of Button)(F, "btnUpdate").PerformClick()
+            End Using
+        End Using
+        Assert.Equal(New Integer() {PS2, PS2}, Ledger(S).Rows.Cast(Of DataRow).Select(Function(r) CInt(r("PS_ID"))).ToArray)
+    End Sub
 End Class
