@@ -884,4 +884,36 @@ Public Class SaleReportTests
             Main.Close()
         End Using
     End Sub
+
+    ''' <summary>
+    ''' J69 按产品统计 over May to June, after February's 30 and March's 100 received and 52 taken out and sold
+    ''' (nothing in April, 10 received in June): May's row opens with March's 78 in stock and 52 not invoiced,
+    ''' its 累计入库 stops at May (130), and its 0公里 detail lists only this facility's 2 (not another's 3).
+    ''' </summary>
+    <Fact>
+    Public Sub J69_product_report_opens_May_on_Marchs_balances_and_counts_the_year_to_May()
+        Dim S As MainSite = NewMainSite()
+        Dim L As Long = Feb_And_March(S)
+        Sale(S, #3/20/2026#, 52)
+        Entry(S, #5/10/2026#, 830, -1, 2D, L)
+        Dim L2 As Long = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {"L2" & S.T, #5/1/2026#, 101, 3D, S.CF_ID + 1}, "LotID")
+        DC.Insert(S.Book.Ac_Table, "Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity,LotID,Ac_Entity,Product_ID,PS_ID,Status_ID,Y,M,D",
+                  New Object() {#5/11/2026#, -1, 830, 3D, L2, S.CF_ID + 1, S.Product_ID, S.PS_ID, 101, 2026, 5, 11}, "Ac_ID")
+        Entry(S, #6/10/2026#, 801, 1, 10D, 0)
+        Using P As New frmSaleMR_Product(S.AW, S.Book, S.CF_ID, S.PS_ID)
+            P.Show()
+            Member(Of System.Windows.Forms.DateTimePicker)(P, "dtpFromMonth").Value = #5/1/2026#
+            Member(Of System.Windows.Forms.DateTimePicker)(P, "dtpToMonth").Value = #6/30/2026#
+            Press(P, "btnQuery")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(P, "fgMR")
+            Dim May As Integer = Report_Row(fg, "月", 5)
+            Assert.Equal(78D, CDec(fg(May, "上月结余")))
+            Assert.Equal(52D, CDec(fg(May, "结算上月结余")))
+            Assert.Equal(130D, CDec(fg(May, "累计入库")))
+            Assert.Empty(Answering(System.Windows.Forms.DialogResult.OK, Sub() fg.Select(May, fg.Cols("0公里").Index)))
+            Dim D As DataTable = CType(Member(Of System.Windows.Forms.DataGridView)(P, "dgvRDetail").DataSource, DataTable)
+            Assert.Equal(New Decimal() {2D}, D.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("数量"))).ToArray)
+            P.Close()
+        End Using
+    End Sub
 End Class
