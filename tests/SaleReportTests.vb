@@ -916,4 +916,20 @@ Public Class SaleReportTests
             P.Close()
         End Using
     End Sub
+
+    ''' <summary>
+    ''' J69 按产品统计 for a facility whose price record holds only the backup price (批量含税价 left empty): the
+    ''' report opens and prices the months at 0.
+    ''' </summary>
+    <Fact>
+    Public Sub J69_product_report_opens_on_a_price_with_only_a_backup_price()
+        Dim S As MainSite = NewMainSite()
+        DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
+                  New Object() {S.CF_ID, S.Product_ID, S.PS_ID, DBNull.Value, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")
+        Feb_And_March(S)
+        Using P As New frmSaleMR_Product(S.AW, S.Book, S.CF_ID, S.PS_ID)
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(P, "fgMR")
+            Assert.Equal(0D, CDec(fg(fg.Rows.Fixed, "单价含税")))
+        End Using
+    End Sub
 End Class
