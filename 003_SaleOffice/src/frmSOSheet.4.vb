@@ -34,6 +34,7 @@ Partial Public Class frmSOSheet
             If frmS.ShowDialog = DialogResult.OK Then
                 Me.Add_PS(frmS.Select_PS_List)
             End If
+            frmS.Dispose()
         End If
 
         '出库单 暂估入库  寄售入库 寄售出库  
@@ -52,6 +53,7 @@ Partial Public Class frmSOSheet
             If frmS.ShowDialog = DialogResult.OK Then
                 Me.Add_PS_802(frmS.Select_PS_List)
             End If
+            frmS.Dispose()
         End If
         '寄售入库拒收入库
         If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.入库_寄售发出, CType(810, Title_No_SaleOffice)) Then
@@ -65,6 +67,7 @@ Partial Public Class frmSOSheet
             If frmS.ShowDialog = DialogResult.OK Then
                 Me.Add_PS_810(frmS.Select_PS_List)
             End If
+            frmS.Dispose()
         End If
         '寄售拒收
         If DC.Equals_Any(Ti.ID_SO, Title_No_SaleOffice.出库_寄售拒收, CType(830, Title_No_SaleOffice)) Then
@@ -80,6 +83,7 @@ Partial Public Class frmSOSheet
             If frmS.ShowDialog = DialogResult.OK Then
                 Me.Add_PS_830(frmS.Select_PS_List)
             End If
+            frmS.Dispose()
         End If
 
 
@@ -95,6 +99,7 @@ Partial Public Class frmSOSheet
             If frmS.ShowDialog = DialogResult.OK Then
                 Me.Add_PS_825(frmS.Select_PS_List)
             End If
+            frmS.Dispose()
         End If
 
         ' This runs even when no branch matched or the dialog was cancelled, but an Exit Sub above
