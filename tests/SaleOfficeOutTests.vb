@@ -10,13 +10,13 @@ Public Class SaleOfficeOutTests
 
 #Region " Site "
 
-    Private Class Site
+    Friend Class Site
         Inherits SaleSite
         Public CF_Name As String
         Public Program_ID As Long
     End Class
 
-    Private Shared Function NewSite() As Site
+    Friend Shared Function NewSite() As Site
         DC.Ini(True)
         Dim S As New Site With {.T = Tag()}
         Dim T As String = S.T
@@ -55,7 +55,7 @@ Public Class SaleOfficeOutTests
         Return P
     End Function
 
-    Private Shared Function NewLot(ByVal S As Site, ByVal PS_ID As Integer, ByVal No As String, ByVal D As Date, ByVal Status As Integer, ByVal Qty As Decimal) As Long
+    Friend Shared Function NewLot(ByVal S As Site, ByVal PS_ID As Integer, ByVal No As String, ByVal D As Date, ByVal Status As Integer, ByVal Qty As Decimal) As Long
         Dim LotID As Long = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {No & S.T, D, Status, Qty, S.CF_ID}, "LotID")
         Dim Pr As DataRow = DC.GetRow("Select PS_Version.Product_ID, Product.Item_ID, PS_Version.IV_ID From PS_Version Inner Join Product On Product.Product_ID=PS_Version.Product_ID Where PS_ID=" & PS_ID, Nothing)
         DC.Insert(S.Book.Inv_Table, "LotID,Product_ID,PS_ID,Item_ID,IV_ID,Status_ID,Inv_Qty", New Object() {LotID, Pr("Product_ID"), PS_ID, Pr("Item_ID"), Pr("IV_ID"), Status, Qty}, "Inv_ID")

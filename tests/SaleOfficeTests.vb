@@ -128,55 +128,18 @@ Public Class SaleOfficeTests
         End Using
     End Sub
 
-    ''' <summary>A unit with a book in an outside warehouse and a facility of it with a program (Cu_Pm).</summary>
-    Private Shared Function OutSite(ByRef Program_ID As Long) As SaleSite
-        DC.Ini(True)
-        Dim S As New SaleSite With {.T = Tag()}
-        S.C = AddCompany("外库", S.T)
-        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,IO", New Object() {"外库" & S.T, S.C, True, -1}, "Bu_ID"))
-        Dim W As Integer, AW_ID As Integer = AddOutsideWarehouse(S.C, "仓库" & S.T, "外库" & S.T, W)
-        AddUnitTables(Bu_ID)
-        Dim Book_ID As Long = AddOutsideBook(S.C, Bu_ID, W, S.T)
-        S.CF_ID = AddFacility(S.C, Bu_ID, AW_ID, S.T, 30)
-        Program_ID = DC.Insert("Program", "Program_Name,Start_Date,Company_ID,Bu_ID", New Object() {"项目" & S.T, Today, S.C, Bu_ID}, "Program_ID")
-        DC.Insert("Cu_Pm", "CF_PM_NO,CF_ID,Program_ID", New Object() {1, S.CF_ID, Program_ID}, "Cu_PM_ID")
-        LoadGroup(S.C)
-        ERP_RALDATEC.theRole = New Role With {.HR_ID = 1, .HR_Name = "外库测试"}
-        S.B = ERP_RALDATEC.RALDATECGroup.GetBu(CLng(Bu_ID))
-        ERP_RALDATEC.theBu = S.B
-        S.AW = New t_Awarehouse(AW_ID)
-        S.Wa = ERP_RALDATEC.RALDATEC.GetWarehouse(S.AW.f_Warehouse_ID)
-        S.Book = New Ac_Book(Book_ID)
-        Return S
-    End Function
-
-    ''' <summary>A product of the program with its version; returns the version's PS_ID.</summary>
-    Private Shared Function NewVersion(ByVal S As SaleSite, ByVal Program_ID As Long, ByVal Name As String) As Integer
-        Dim Item As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_Unit", New Object() {"I" & S.T & Name, Name & S.T, "PCS"}, "Item_ID"))
-        Dim P As Integer = CInt(DC.Insert("Product", "Program_ID,Product_Chinese_Name,Product_PartNo,Product_Version,Abb,Item_ID",
-                                          New Object() {Program_ID, Name & S.T, "PN" & Name & S.T, "A", Name & S.T, Item}, "Product_ID"))
-        Dim IV As Integer = CInt(DC.Insert("Item_Version", "Item_ID,Item_Version,IV_EffectiveDate", New Object() {Item, "A", #1/1/2026#}, "IV_ID"))
-        Dim PS_ID As Integer = CInt(DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active,IV_ID", New Object() {P, "A", "PS_" & P & "_A", #1/1/2026#, True, IV}, "PS_ID"))
-        DC.Update("Product", "Current_PS", New Object() {PS_ID}, "Product_ID", P)
-        DC.Insert("PM_PD", "Program_ID,Product_ID,No,Plan_Include", New Object() {Program_ID, P, 1, True}, "PM_PD_ID")
-        Return PS_ID
-    End Function
-
     ''' <summary>
     ''' J09 便捷出库 of a facility of the group with one of its sites picked and no program chosen: the
     ''' site's program products in stock are listed.
     ''' </summary>
     <Fact>
     Public Sub Fast_take_out_of_a_site_lists_the_sites_products()
-        Dim Pm As Long
-        Dim S As SaleSite = OutSite(Pm)
-        Dim PS_ID As Integer = NewVersion(S, Pm, "甲")
+        Dim S As SaleOfficeOutTests.Site = SaleOfficeOutTests.NewSite()
+        Dim PS_ID As Integer = S.PS_ID
         DC.Update("Customer_Facility", "BelongToRaldatec", New Object() {True}, "CF_ID", S.CF_ID)
         Dim CFB As Long = DC.Insert("CF_Base", "CF_Base_Name,CF_ID", New Object() {"基地" & S.T, S.CF_ID}, "CFB_ID")
-        DC.Insert("CF_Base_Program", "CFB_ID,Program_ID", New Object() {CFB, Pm}, "CFBP_ID")
-        Dim Pr As DataRow = DC.GetRow("Select PS_Version.Product_ID, Product.Item_ID, PS_Version.IV_ID From PS_Version Inner Join Product On Product.Product_ID=PS_Version.Product_ID Where PS_ID=" & PS_ID)
-        Dim LotID As Long = DC.Insert(S.B.Lot_Table, "LotNo,LotDate,LotStatus_ID,LotQty,Des_ID", New Object() {"L" & S.T, #3/1/2026#, 101, 10D, S.CF_ID}, "LotID")
-        DC.Insert(S.Book.Inv_Table, "LotID,Product_ID,PS_ID,Item_ID,IV_ID,Status_ID,Inv_Qty", New Object() {LotID, Pr("Product_ID"), PS_ID, Pr("Item_ID"), Pr("IV_ID"), 101, 10D}, "Inv_ID")
+        DC.Insert("CF_Base_Program", "CFB_ID,Program_ID", New Object() {CFB, S.Program_ID}, "CFBP_ID")
+        SaleOfficeOutTests.NewLot(S, PS_ID, "L", #3/1/2026#, 101, 10D)
 
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Member(Of TabControl)(Main, "cdtSO").SelectedTab = Member(Of TabPage)(Main, "tpFastOut")
@@ -201,9 +164,8 @@ Public Class SaleOfficeTests
     ''' </summary>
     <Fact>
     Public Sub Account_check_marks_the_receipt_of_a_facility_named_with_an_apostrophe()
-        Dim Pm As Long
-        Dim S As SaleSite = OutSite(Pm)
-        Dim PS_ID As Integer = NewVersion(S, Pm, "甲")
+        Dim S As SaleOfficeOutTests.Site = SaleOfficeOutTests.NewSite()
+        Dim PS_ID As Integer = S.PS_ID
         Dim Name As String = "O'Neil工厂" & S.T
         DC.Update("Customer_Facility", "CF_Chinese_Name", New Object() {Name}, "CF_ID", S.CF_ID)
         Dim D As Long = DC.Insert("Account_Delivery", "Bu_ID,Company_ID,CF_ID,Delivery_Date,AWarehouse,AW_ID,IsReturn", New Object() {S.B.ID, S.C, S.CF_ID, #3/2/2026#, True, S.AW.f_AW_ID, False}, "Delivery_ID")
