@@ -1,8 +1,8 @@
 ''' <summary>
-''' Ac_Title_IDs of the parts and finished goods books that the slow-moving stock report (Ac_Book.18)
+''' Ac_Title_IDs of the parts and finished goods books that the slow-moving stock report (Ac_Book.Get_Inv_Of_LongTimeNoUse_ByEndDate)
 ''' lists in its "Ac_Title_ID In (...)" filters: the first group are the titles that take material
 ''' out of stock, the second the titles that bring it in. Title 1 is the parts book's purchase receipt
-''' (采购零部件入库), which Ac_Book.17 counts among the receipts (1, 2, 4, 5, 8, 11, 13, 25, 27, 28) and a put-away
+''' (采购零部件入库), which Ac_Book.Get_Inv_Of_LongTimeNoUse counts among the receipts (1, 2, 4, 5, 8, 11, 13, 25, 27, 28) and a put-away
 ''' books its entry under, so 采购收货 is 1. Titles no literal shows get numbers of their own.
 ''' </summary>
 Public Enum Para_IDs

@@ -619,7 +619,7 @@ Public Partial Class t_PartScanOut
         P.Insert(mop)
     End Sub
     ''' <summary>
-    ''' The signed-in user who issues; given by t_PartScanOut.2.vb, which knows the session
+    ''' The signed-in user who issues; given by t_PartScanOut.Issuer.vb, which knows the session
     ''' (ERP_RALDATEC.theRole). Without it the issuer stays 0.
     ''' </summary>
     Partial Private Sub Get_Issuer(ByRef HR_ID As Integer, ByRef HR_Name As String)
