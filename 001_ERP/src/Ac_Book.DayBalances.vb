@@ -23,7 +23,7 @@ Partial Public Class Ac_Book
             For I As Integer = 0 To AcBooks.Count - 1
                 Dim tb As String = AcBooks(I).Ac_Table
                 ' Only movements whose lot has status 101 count. Both date bounds are inclusive.
-                SQL = SQL & "Insert Into #AcItemX (Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity) Select Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity From [" & tb & "] " & DC.Join(tb, "Lot", "LotID") & " And Lot.LotStatus_ID=" & 101 & " And [" & tb & "].Item_ID=" & Item_ID & " And Ac_Date>='" & SD & "' And Ac_Date<='" & ED & "'" & vbCrLf
+                SQL = SQL & "Insert Into #AcItemX (Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity) Select Ac_Date,Ac_IO,Ac_Title_ID,Ac_Quantity From [" & tb & "] " & DC.Join(tb, "Lot", "LotID") & " And Lot.LotStatus_ID=" & LotStatus.正常使用 & " And [" & tb & "].Item_ID=" & Item_ID & " And Ac_Date>='" & SD & "' And Ac_Date<='" & ED & "'" & vbCrLf
             Next
 
             ' Ac_IO is 1 for receipts and -1 for issues. The in and out columns are gross totals
@@ -100,9 +100,9 @@ Partial Public Class Ac_Book
         For I As Integer = 0 To AcBooks.Count - 1
             Dim tb As String = AcBooks(I).Ac_Table
             If SQLX = "" Then
-                SQLX = "Select Ac_IO, Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where [" & tb & "].IV_ID=" & IV_ID & " And Lot.LotStatus_ID=" & 101 & " And Ac_Date < '" & DX & "'" & vbCrLf
+                SQLX = "Select Ac_IO, Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where [" & tb & "].IV_ID=" & IV_ID & " And Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date < '" & DX & "'" & vbCrLf
             Else
-                SQLX = SQLX & " Union All Select Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where [" & tb & "].IV_ID=" & IV_ID & " And Lot.LotStatus_ID=" & 101 & " And Ac_Date < '" & DX & "'" & vbCrLf
+                SQLX = SQLX & " Union All Select Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where [" & tb & "].IV_ID=" & IV_ID & " And Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date < '" & DX & "'" & vbCrLf
             End If
         Next
         SQL = SQL & "(" & SQLX & ") As Data"
@@ -119,9 +119,9 @@ Partial Public Class Ac_Book
         For I As Integer = 0 To AcBooks.Count - 1
             Dim tb As String = AcBooks(I).Ac_Table
             If SQLX = "" Then
-                SQLX = "Select Ac_IO, Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where [" & tb & "].Item_ID=" & Item_ID & " And Lot.LotStatus_ID=" & 101 & " And Ac_Date < '" & DX & "'" & vbCrLf
+                SQLX = "Select Ac_IO, Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where [" & tb & "].Item_ID=" & Item_ID & " And Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date < '" & DX & "'" & vbCrLf
             Else
-                SQLX = SQLX & " Union All Select Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where [" & tb & "].Item_ID=" & Item_ID & " And Lot.LotStatus_ID=" & 101 & " And Ac_Date < '" & DX & "'" & vbCrLf
+                SQLX = SQLX & " Union All Select Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where [" & tb & "].Item_ID=" & Item_ID & " And Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date < '" & DX & "'" & vbCrLf
             End If
         Next
         SQL = SQL & "(" & SQLX & ") As Data"
@@ -140,9 +140,9 @@ Partial Public Class Ac_Book
         For I As Integer = 0 To AcBooks.Count - 1
             Dim tb As String = AcBooks(I).Ac_Table
             If SQLX = "" Then
-                SQLX = "Select Item_ID, Ac_IO, Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date < '" & DX & "'" & vbCrLf
+                SQLX = "Select Item_ID, Ac_IO, Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date < '" & DX & "'" & vbCrLf
             Else
-                SQLX = SQLX & " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date < '" & DX & "'" & vbCrLf
+                SQLX = SQLX & " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date < '" & DX & "'" & vbCrLf
             End If
         Next
         SQL = SQL & "(" & SQLX & ") As Acx Group By Item_ID " & vbCrLf

@@ -16,7 +16,7 @@ Partial Public Class Ac_Book
                 Dim SumStr As String = ""
                 For L As Integer = 0 To Ac_Books.Count - 1
                     Dim SS As String = ""
-                    SS = "Select Item_ID, Sum(Ac_Quantity*Ac_IO) As DQ From " & Ac_Books(L).Ac_Table & " Where (Status_ID=" & CInt(101) & " Or Status_ID=" & CInt(106) & ") " & vbCrLf &
+                    SS = "Select Item_ID, Sum(Ac_Quantity*Ac_IO) As DQ From " & Ac_Books(L).Ac_Table & " Where (Status_ID=" & CInt(LotStatus.正常使用) & " Or Status_ID=" & CInt(LotStatus.成品备货) & ") " & vbCrLf &
                 "                And Ac_Date>" & Date_Y(ByDate) & " Group By Item_ID "
                     If L = 0 Then
                         SumStr = SS
@@ -30,7 +30,7 @@ Partial Public Class Ac_Book
                 Str &= AfterByDate
 
                 Str &= GetTempTable("#InvNow")
-                Dim InvNow As String = "Select Item_ID, Sum(Inv_Qty) As InvQty Into #InvNow From " & InvTable & " Where  (Status_ID=" & CInt(101) & " Or Status_ID=" & CInt(106) & ") " & " Group By Item_ID; "
+                Dim InvNow As String = "Select Item_ID, Sum(Inv_Qty) As InvQty Into #InvNow From " & InvTable & " Where  (Status_ID=" & CInt(LotStatus.正常使用) & " Or Status_ID=" & CInt(LotStatus.成品备货) & ") " & " Group By Item_ID; "
                 Str &= InvNow
 
 
@@ -101,7 +101,7 @@ Partial Public Class Ac_Book
                 Dim SumStr As String = ""
                 For L As Integer = 0 To Ac_Books.Count - 1
                     Dim SS As String = ""
-                    SS = "Select Product_ID, Item_ID, Sum(Ac_Quantity*Ac_IO) As DQ From " & Ac_Books(L).Ac_Table & " Where (Status_ID=" & CInt(101) & " Or Status_ID=" & CInt(106) & ") " & vbCrLf &
+                    SS = "Select Product_ID, Item_ID, Sum(Ac_Quantity*Ac_IO) As DQ From " & Ac_Books(L).Ac_Table & " Where (Status_ID=" & CInt(LotStatus.正常使用) & " Or Status_ID=" & CInt(LotStatus.成品备货) & ") " & vbCrLf &
                 "                And Ac_Date>" & Date_Y(ByDate) & " Group By Product_ID, Item_ID "
                     If L = 0 Then
                         SumStr = SS
@@ -115,7 +115,7 @@ Partial Public Class Ac_Book
                 Str &= AfterByDate
 
                 Str &= GetTempTable("#InvNow")
-                Dim InvNow As String = "Select Product_ID, Item_ID, Sum(Inv_Qty) As InvQty Into #InvNow From " & InvTable & " Where  (Status_ID=" & CInt(101) & " Or Status_ID=" & CInt(106) & ") " & " Group By Product_ID, Item_ID; "
+                Dim InvNow As String = "Select Product_ID, Item_ID, Sum(Inv_Qty) As InvQty Into #InvNow From " & InvTable & " Where  (Status_ID=" & CInt(LotStatus.正常使用) & " Or Status_ID=" & CInt(LotStatus.成品备货) & ") " & " Group By Product_ID, Item_ID; "
                 Str &= InvNow
 
                 Str &= GetTempTable("#InvThen")

@@ -169,7 +169,7 @@ Partial Public Class Ac_Book
         Dim SQL As String
         SQL = "Select Top 1 * From Bu_Ac " &
              " Where Active=1 And Bu_ID=" & Bu_ID &
-             " And Ac_Type=" & 1 &
+             " And Ac_Type=" & Ac_Book_Type.零部件帐 &
              " Order By Ac_Book_ID Desc "
 
         If mop Is Nothing Then
@@ -193,7 +193,7 @@ Partial Public Class Ac_Book
         Dim SQL As String
         SQL = "Select Top 1 * From Bu_Ac " &
              " Where Active=1 And Bu_ID=" & Bu_ID &
-             " And Ac_Type=" & 2 &
+             " And Ac_Type=" & Ac_Book_Type.成品帐 &
              " Order By Ac_Book_ID Desc "
 
         If mop Is Nothing Then

@@ -22,9 +22,9 @@ Partial Public Class Ac_Book
         For m As Integer = 0 To l1.Count - 1
             Dim tb As String = l1(m).Ac_Table
             If Tinvx = "" Then
-                Tinvx = "Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date<'" & Pre_date & "'" & vbCrLf
+                Tinvx = "Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date<'" & Pre_date & "'" & vbCrLf
             Else
-                Tinvx &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date<'" & Pre_date & "'" & vbCrLf
+                Tinvx &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date<'" & Pre_date & "'" & vbCrLf
             End If
         Next
         Sx &= "(" & Tinvx & ") As Acx Group By Item_ID; " & vbCrLf
@@ -34,9 +34,9 @@ Partial Public Class Ac_Book
         For m As Integer = 0 To l1.Count - 1
             Dim tb As String = l1(m).Ac_Table
             If Tinvy = "" Then
-                Tinvy = "Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date<='" & ED1 & "'" & vbCrLf
+                Tinvy = "Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date<='" & ED1 & "'" & vbCrLf
             Else
-                Tinvy &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date<='" & ED1 & "'" & vbCrLf
+                Tinvy &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date<='" & ED1 & "'" & vbCrLf
             End If
         Next
         Sy &= "(" & Tinvy & ") As Acy Group By Item_ID; " & vbCrLf
@@ -46,9 +46,9 @@ Partial Public Class Ac_Book
         For m As Integer = 0 To l.Count - 1
             Dim tb As String = l(m).Ac_Table
             If TSIn = "" Then
-                TSIn = "Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
+                TSIn = "Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
             Else
-                TSIn &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
+                TSIn &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
             End If
         Next
         S2 &= " ( " & Period_Rows(TSIn) & " ) As SIn Group By Item_ID,Ac_IO Having not (Case When Ac_IO=1 Then Sum(Ac_Quantity) Else Null end) is null;" & vbCrLf
@@ -58,9 +58,9 @@ Partial Public Class Ac_Book
         For m As Integer = 0 To l.Count - 1
             Dim tb As String = l(m).Ac_Table
             If TSOut = "" Then
-                TSOut = "Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
+                TSOut = "Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
             Else
-                TSOut &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & 101 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
+                TSOut &= " Union All Select Item_ID,Ac_IO,Ac_Quantity From [" & tb & "] Inner Join Lot On Lot.LotID=[" & tb & "].LotID Where Lot.LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date>='" & Pre_date & "' And Ac_Date<='" & ED1 & "'" & vbCrLf
             End If
         Next
         S3 &= " ( " & Period_Rows(TSOut) & " ) As SOut Group By Item_ID,Ac_IO Having not (Case When Ac_IO=-1 Then Sum(Ac_Quantity) Else Null end) is null;" & vbCrLf

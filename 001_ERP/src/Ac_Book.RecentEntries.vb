@@ -100,7 +100,7 @@ Partial Public Class Ac_Book
                 Deal_Pro_Ac_Two_Storage_Area(RR)
                 Return RR
             Case Ac_Book_Type.在外仓库帐
-                Return GetTable("Select Top 50 " & Ac_Pro_SO_Field() & Ac_Pro_SO_From_Table() & " Where (Status_ID=" & LotStatus.正常使用 & " Or Status_ID=" & 106 & ") Order By Ac_ID desc", True)
+                Return GetTable("Select Top 50 " & Ac_Pro_SO_Field() & Ac_Pro_SO_From_Table() & " Where (Status_ID=" & LotStatus.正常使用 & " Or Status_ID=" & LotStatus.成品备货 & ") Order By Ac_ID desc", True)
             Case Ac_Book_Type.成品寄存客户帐
                 Return GetTable("Select Top 50 " & Ac_Pro_Sale_Field() & Ac_Pro_Sale_From_Table() & " Order By Ac_ID desc", True)
 
@@ -115,7 +115,7 @@ Partial Public Class Ac_Book
     Public Function DB_Get_Recent_50_NG() As DataTable
         Select Case Ac_Type
             Case Ac_Book_Type.在外仓库帐
-                Return GetTable("Select Top 50 " & Ac_Pro_SO_Field() & Ac_Pro_SO_From_Table() & " Where Status_ID<>" & LotStatus.正常使用 & " And Status_ID<>" & 106 & " Order By Ac_ID desc", True)
+                Return GetTable("Select Top 50 " & Ac_Pro_SO_Field() & Ac_Pro_SO_From_Table() & " Where Status_ID<>" & LotStatus.正常使用 & " And Status_ID<>" & LotStatus.成品备货 & " Order By Ac_ID desc", True)
 
 
         End Select
@@ -124,7 +124,7 @@ Partial Public Class Ac_Book
     Public Function DB_Get_SO_Warehouse_Not_Imported_Sale() As DataTable
         Select Case Ac_Type
             Case Ac_Book_Type.在外仓库帐
-                Return GetTable("Select Top 50 " & Ac_Pro_SO_Field2() & Ac_Pro_SO_From_Table() & " Where " & Ac_Table & ".Ac_Title_ID In (" & 802 & "," & 811 & "," & 820 & ") And Isnull(" & Ac_Table & ".RID,0) = 0 ", True)
+                Return GetTable("Select Top 50 " & Ac_Pro_SO_Field2() & Ac_Pro_SO_From_Table() & " Where " & Ac_Table & ".Ac_Title_ID In (" & Ac_Title.Title_No.Title_802_Customer_Take & "," & Ac_Title.Title_No.Title_811_Customer_Backup & "," & Ac_Title.Title_No.Title_820_Stock_ZeroIn & ") And Isnull(" & Ac_Table & ".RID,0) = 0 ", True)
 
         End Select
 

@@ -332,13 +332,13 @@ Partial Public Class Ac_Book
     Public Function DB_Get_Inv_Good_Item(ByVal Item_ID As Integer) As DataTable
         Return DC.GetTable("Select I.Item_ID,Item,Item_Name,Item_Spec2,Item_Unit As 单位, Inv As 库存  From " _
                            & " (Select A.item_id, Sum(A.Inv_Qty) As Inv From " & Inv_Table & " As A " _
-                           & " Where status_id=" & 101 _
+                           & " Where status_id=" & LotStatus.正常使用 _
                            & " And A.Item_ID=" & Item_ID _
                            & " Group By a.Item_ID) As I " _
                            & " Inner Join Item On Item.Item_ID=I.Item_ID " _
                            & " Union " _
                            & " Select Item_ID,Item,Item_Name,Item_Spec2,Item_Unit As 单位, 0 As 库存 " _
-                           & " From  Item Where Item_ID=" & Item_ID & " And Item_ID Not In (Select Item_ID from " & Inv_Table & " Where status_id=" & 101 & ")", True)
+                           & " From  Item Where Item_ID=" & Item_ID & " And Item_ID Not In (Select Item_ID from " & Inv_Table & " Where status_id=" & LotStatus.正常使用 & ")", True)
     End Function
     Public Function DB_Get_Inv_Good_PS(ByVal PS_ID As Integer) As DataTable
 

@@ -711,7 +711,7 @@ Public Class t_Sale_Need_Plan_Month
             ' Net stock per product and PS_ID up to and including the cut-off day. Each quantity
             ' is multiplied by Ac_IO before summing.
             Dim SQL As String = "Select Product_ID,PS_ID, Sum(Ac_IO*Ac_Quantity) As InvQty From " & Table & vbCrLf _
-                 & " Where LotStatus_ID=" & 101 & " And Ac_Date<='" & Date_To_SQL_String(Y20) & "' " _
+                 & " Where LotStatus_ID=" & LotStatus.正常使用 & " And Ac_Date<='" & Date_To_SQL_String(Y20) & "' " _
                   & " Group By Product_ID,PS_ID "
             ' The first select has no leading Union All; every later one is appended with one.
             If i1 = 0 Then

@@ -286,7 +286,7 @@ Partial Public Class t_sale_value
                         ' negative one.
                         Case 657, Ac_Title.Title_No.返修_再销售_正常收费, Ac_Title.Title_No.销售折让_赔偿
                             S.f_Ac_IO = 1
-                            S.f_Ac_Title_ID = 2302
+                            S.f_Ac_Title_ID = Ac_Title_SV.主营业务收入
                         Case Ac_Title.Title_No.库存帐重估增加
                             S.f_Ac_IO = -1
                             S.f_Ac_Title_ID = Ac_Title.Title_No.库存帐重估减少

@@ -190,7 +190,7 @@ Partial Public Class t_sale_value
         tb = DC.GetTable("Select " & Ac_Pro_SO_Field_To_Settle(B) & _
             Ac_Pro_SO_From_Table_To_Settle(B) & _
             "Where 1=1 " & _
-            " And " & T & ".Ac_Title_ID=" & 2300 & " Order By Ac_ID Desc ", True)
+            " And " & T & ".Ac_Title_ID=" & Ac_Title_SV.销售初始化 & " Order By Ac_ID Desc ", True)
         Return tb
     End Function
     ''' <summary>
@@ -276,7 +276,7 @@ Partial Public Class t_sale_value
                                 SV.f_Ac_Title_ID = 2350
                             Case 657, 658, 662
                                 SV.f_Ac_IO = 1
-                                SV.f_Ac_Title_ID = 2302
+                                SV.f_Ac_Title_ID = Ac_Title_SV.主营业务收入
                         End Select
                         SV.f_Bu_ID = OutSheet.f_Bu_ID
 
