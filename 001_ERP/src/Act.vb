@@ -52,10 +52,7 @@ Public Class Act
         End Set
     End Property
     Private mACT As String
-    ''' <summary>
-    ''' Backed by mACT, not a field named after ac.
-    ''' </summary>
-    Public Property ac() As String
+    Public Property Act() As String
         Get
             Return mACT
         End Get

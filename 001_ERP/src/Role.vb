@@ -243,7 +243,7 @@ Public Class Role
     End Property
 
     Private mRole As String
-    Public Property af() As String
+    Public Property Role() As String
         Get
             Return mRole
         End Get
