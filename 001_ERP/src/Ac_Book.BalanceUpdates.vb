@@ -143,9 +143,9 @@ Partial Public Class Ac_Book
         ' Merged rows are ordered by date, then ID, across all tables. The balance therefore
         ' crosses table boundaries.
         Dim dt As DataTable = DC.GetTable("Select * From (" & PS_String & ") As Tables Order By Ac_Date Asc, Ac_ID Asc ", True)
-        Dim LotID As Integer = 101
+        Dim Good_Status As Integer = LotStatus.正常使用
         ' Rows with LotStatus_ID 101 get one running balance starting at 0.
-        Dim drs() As DataRow = dt.Select("PS_ID=" & PS_ID & " And LotStatus_ID=" & LotID, "Ac_Date Asc, Ac_ID Asc")
+        Dim drs() As DataRow = dt.Select("PS_ID=" & PS_ID & " And LotStatus_ID=" & Good_Status, "Ac_Date Asc, Ac_ID Asc")
         Dim OldLeft As Decimal = 0
         For k = 0 To drs.Length - 1
             Dim NewLeft As Decimal = OldLeft + drs(k)("Ac_IO") * drs(k)("Q")
@@ -161,7 +161,7 @@ Partial Public Class Ac_Book
 
         ' All other statuses share a second balance. Within one date, rows with larger Ac_IO come
         ' first, then rows are ordered by ID.
-        drs = dt.Select("PS_ID=" & PS_ID & " And LotStatus_ID<>" & LotID, "Ac_Date Asc, Ac_IO Desc, Ac_ID Asc")
+        drs = dt.Select("PS_ID=" & PS_ID & " And LotStatus_ID<>" & Good_Status, "Ac_Date Asc, Ac_IO Desc, Ac_ID Asc")
         OldLeft = 0
         For k = 0 To drs.Length - 1
             Dim NewLeft As Decimal = OldLeft + drs(k)("Ac_IO") * drs(k)("Q")
