@@ -72,7 +72,7 @@ Public Class frmDeliverySheet_ByDivide
         Dim s_CurYear As Integer = (Today.Year - 2000)
         Dim s_Year1 As String = s_CurYear.ToString
         Dim s_LastYear As Integer = DateAdd(DateInterval.Year, -1, Today).Year
-        Dim s_Year2 As String = CInt(s_LastYear - 2000)
+        Dim s_Year2 As String = s_LastYear - 2000
 
         ' Only the first five characters are checked for this year's two digits (2025 gives "25"),
         ' and Replace swaps only the "25" within those characters for last year's "24".

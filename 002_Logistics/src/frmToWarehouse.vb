@@ -137,7 +137,7 @@ Public Class frmToWarehouse
         Dim t As DataTable = CType(fgBOX.DataSource, DataTable)
         ' Falls back to the current workshop when the run has no items. Otherwise the last row's
         ' Bu_ID wins.
-        Dim iBu As Integer = CInt(ERP_SHB.theBu.ID)
+        Dim iBu As Integer = ERP_SHB.theBu.ID
         For j As Integer = 0 To dt.Rows.Count - 1
             Dim r As DataRow = dt.Rows(j)
             Dim L As New t_DS_Item_Income_Item(r)
@@ -350,7 +350,7 @@ Public Class frmToWarehouse
             xBu = ERP_SHB.SHB.GetBu(DIII.f_Bu_ID)
             xBu = xBu.Get_Possible_New_Bu
         Else
-            If CInt(xBu.ID) <> DIII.f_Bu_ID AndAlso xBu.Old_Bu_ID <> DIII.f_Bu_ID Then
+            If xBu.ID <> DIII.f_Bu_ID AndAlso xBu.Old_Bu_ID <> DIII.f_Bu_ID Then
                 MsgBox("不同车间的物料不可同时运送入库。", MsgBoxStyle.OkOnly, "物流入库")
                 Exit Sub
             End If
@@ -514,7 +514,7 @@ Public Class frmToWarehouse
                 Dim iv_id As Long = CLng(fgBOX.GetData(fgBOX.Row, "IV_ID"))
                 Dim r1 As List(Of Row) = cfg_Get_Rows(fgBOX, "IV_ID", iv_id)
                 For i As Integer = 0 To r1.Count - 1
-                    Dim r As Row = DirectCast(r1(i), Row)
+                    Dim r As Row = r1(i)
                     r("Ist_ID") = Ist.f_IST_ID
                     r("Sub_Ist_ID") = 0
                     r("仓库位置") = Ist.Get_Full_Name
@@ -538,7 +538,7 @@ Public Class frmToWarehouse
                 Dim iv_id As Long = CLng(fgBOX.GetData(fgBOX.Row, "IV_ID"))
                 Dim r1 As List(Of Row) = cfg_Get_Rows(fgBOX, "IV_ID", iv_id)
                 For i As Integer = 0 To r1.Count - 1
-                    Dim r As Row = DirectCast(r1(i), Row)
+                    Dim r As Row = r1(i)
                     r("Ist_ID") = Ist.f_Ist_ID
                     r("Sub_Ist_ID") = Ist.f_Sub_Ist_ID
                     r("仓库位置") = Ist.Get_Full_Name
