@@ -95,7 +95,7 @@ Partial Public Class frmLogisIncomeManage
             Exit Sub
         End If
 
-        If aDII.f_WSS_Case <> 7 Then
+        If aDII.f_WSS_Case <> t_DS_Item_Income_Case.enWSS_Case.Rework Then
             MsgBox("不在此处修改。")
             Exit Sub
         End If
@@ -179,7 +179,7 @@ Partial Public Class frmLogisIncomeManage
             Exit Sub
         End If
 
-        If aDII.f_WSS_Case <> 7 Then
+        If aDII.f_WSS_Case <> t_DS_Item_Income_Case.enWSS_Case.Rework Then
             MsgBox("不在此处操作。")
             Exit Sub
         End If
@@ -543,7 +543,7 @@ Partial Public Class frmLogisIncomeManage
             Exit Sub
         End If
 
-        If aDII.f_WSS_Case <> 7 Then
+        If aDII.f_WSS_Case <> t_DS_Item_Income_Case.enWSS_Case.Outer Then
             MsgBox("不在此处修改。")
             Exit Sub
         End If
@@ -578,7 +578,7 @@ Partial Public Class frmLogisIncomeManage
             Exit Sub
         End If
 
-        If aDII.f_WSS_Case <> 7 Then
+        If aDII.f_WSS_Case <> t_DS_Item_Income_Case.enWSS_Case.Outer Then
             MsgBox("不在此处操作。")
             Exit Sub
         End If

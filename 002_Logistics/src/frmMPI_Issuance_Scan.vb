@@ -290,7 +290,7 @@ Public Class frmMPI_Issuance_Scan
     ''' </summary>
     Private Function Check_Iss_Item(ByVal Item As t_Item) As Boolean
         Check_Iss_Item = True
-        If Item.f_Item_Type_ID = 1 AndAlso Not MW.Check_Bom_Have_Item(Item) Then
+        If Item.f_Item_Type_ID = Item_Type.生产物料 AndAlso Not MW.Check_Bom_Have_Item(Item) Then
             MsgBox("当前产品的投料单不含所选择的产品。", MsgBoxStyle.Critical, "选择投料")
             Return False
         End If

@@ -696,7 +696,7 @@ Public Class frmRealIssuanceV2
     Private Function Check_Iss_Item(Item As t_Item) As Boolean
         ' Only items with type ID 1 are checked against the plan's BOM; items of every other type
         ' pass.
-        If Item.f_Item_Type_ID = 1 AndAlso Not MW.Check_Bom_Have_Item(Item) Then '检查投料计划中是否存在此物料
+        If Item.f_Item_Type_ID = Item_Type.生产物料 AndAlso Not MW.Check_Bom_Have_Item(Item) Then '检查投料计划中是否存在此物料
             MsgBox("当前产品的投料单不含所选择的产品。", MsgBoxStyle.Critical, "选择投料")
             Return False
         End If

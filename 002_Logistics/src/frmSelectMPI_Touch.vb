@@ -201,7 +201,7 @@ Public Class frmSelectMPI_Touch
 
         ' Only Ac_Type 1 (parts) and 2 (products) load plans. For any other value the plan group
         ' is shown but gets no tiles.
-        If WCL.f_Ac_Type = 1 Then
+        If WCL.f_Ac_Type = Ac_Book_Type.零部件帐 Then
             Dim tb1 As DataTable = DC.GetTable("Select M.*, M.MPI_Date As 日期, PShift.Shift_Name As 班次, M.Shift_No As No, " _
                                                & " M.Item_ID, Item.Item As 物料编码, Item.Item_Name As 名称, Item.Item_Spec2 As 规格, Item_Version.Item_Version As 版本, " _
                                                & " M.MPI_Quantity As 计划数, M.MPI_Remark As 备注 " _
@@ -235,7 +235,7 @@ Public Class frmSelectMPI_Touch
             Next
         End If
 
-        If WCL.f_Ac_Type = 2 Then
+        If WCL.f_Ac_Type = Ac_Book_Type.成品帐 Then
             Dim tb2 As DataTable = DC.GetTable("Select M.*, M.MPI_Date As 日期, PShift.Shift_Name As 班次, M.Shift_No As No, " _
                                               & " M.PS_ID, Product.Product_Chinese_Name As 名称, Product.Abb as 通称, Product.Product_PartNo As 客户零件号, Product.Product_DrawNo As 图号, PS_Version.PS_Version As 版本, " _
                                               & " M.MPI_Quantity As 计划数, M.MPI_Remark As 备注" _

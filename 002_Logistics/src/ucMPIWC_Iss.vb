@@ -347,7 +347,7 @@ Public Class ucMPIWC_Iss
 
     Private Function Check_Iss_Item(ByVal Item As ERP.t_Item) As Boolean
         ' Only items of type 1 must be in the plan's BOM; items of other types pass unchecked.
-        If Item.f_Item_Type_ID = 1 Then
+        If Item.f_Item_Type_ID = Item_Type.生产物料 Then
             If MW.Check_Bom_Have_Item(Item) = False Then
                 MsgBox("当前产品的投料单不含所选择的产品。", MsgBoxStyle.Critical, "选择投料")
                 Return False
