@@ -231,7 +231,7 @@ Partial Public Class frmLogisIncomeManage
         Format_fgII(fgx)
     End Sub
 
-    Private Sub LoadProcessingDII_Reworded_Done(ByVal fgx As C1FlexGrid)
+    Private Sub LoadProcessingDII_Rework_Done(ByVal fgx As C1FlexGrid)
         Dim dtD As DataTable = t_DS_Item_Income.dtGetProcessingDII_Rework_Done()
         fgx.DataSource = dtD
         Format_fgII(fgx)

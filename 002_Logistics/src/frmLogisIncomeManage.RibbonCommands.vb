@@ -504,7 +504,7 @@ Partial Public Class frmLogisIncomeManage
     End Sub
 
     Private Sub rbQueryDSII_ReworkDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbQueryDSII_ReworkDone.Click
-        LoadProcessingDII_Reworded_Done(fgII_Rework)
+        LoadProcessingDII_Rework_Done(fgII_Rework)
     End Sub
 
     Private Sub rbItemIncomeNew_Outer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbItemIncomeNew_Outer.Click

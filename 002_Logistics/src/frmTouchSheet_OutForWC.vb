@@ -108,14 +108,14 @@ Public Class frmTouchSheet_OutForWC
         If Me.Check_To_Iss_OK() Then
             PSO.Exe_WC_Out(Me.fgIss)
             Dim dt As DataTable = Me.fgIss.DataSource
-            Dim Foottage As Boolean = True
+            Dim All_OK As Boolean = True
             ' The form closes only when every row's 签收 is True. An empty table also closes it.
             For i As Integer = 0 To dt.Rows.Count - 1
                 If dt.Rows(i).Item("签收") = False Then
-                    Foottage = False
+                    All_OK = False
                 End If
             Next
-            If Foottage = True Then
+            If All_OK = True Then
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
         End If
