@@ -9,7 +9,7 @@ Partial Public Class SaleReport2018_Company_ZenleVo
 
     Dim iBu As Bu
     Dim fgData As C1FlexGrid
-    ' Private WithEvents fgPro As C1FlexGrid  ' repeat; declared in SaleReport2018_Company_ZenleVo.7.vb
+    ' Private WithEvents fgPro As C1FlexGrid  ' repeat; declared in SaleReport2018_Company_ZenleVo.GridEvents.vb
     Private WithEvents fgCFTotals As C1FlexGrid
     Private WithEvents _txtColDes As TextBox
     Dim CheckDetailStop As Boolean = False
