@@ -47,8 +47,7 @@ Partial Public Class SaleReport2018_Company
             SS += " And Not Exists (" & ZenleVo_CP(CF_ID, PS_ID) & ")"
         End If
         SS += " Order By CII.CII_ID "
-        Dim tb As DataTable = DC.GetTable(SS, True)
-        Return tb
+        Return DC.GetTable(SS, True)
     End Function
 #End Region
 #Region "其中：数量未开票汇总到发票"
@@ -63,8 +62,7 @@ Partial Public Class SaleReport2018_Company
         FormatDetailCommon(fgData)
     End Sub
     Public Function GetDetail_NotInvoiced(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As t_Sale_Report.SettleScope = t_Sale_Report.SettleScope.全部) As DataTable
-        Dim tb As DataTable = DC.GetTable(SQL_Not_Invoiced_Qty_Detail(Ye, Mo, CF_ID, PS_ID, t_Sale_Report.SettleScope.全部), True)
-        Return tb
+        Return DC.GetTable(SQL_Not_Invoiced_Qty_Detail(Ye, Mo, CF_ID, PS_ID, t_Sale_Report.SettleScope.全部), True)
     End Function
 #End Region
 
@@ -117,8 +115,7 @@ Partial Public Class SaleReport2018_Company
         If SC = t_Sale_Report.SettleScope.非锐安 Then
             SR += " And Cu_Invoice.SubjectCompany_ID<>6 "
         End If
-        Dim tb As DataTable = DC.GetTable(SR, True)
-        Return tb
+        Return DC.GetTable(SR, True)
     End Function
 #End Region
 
@@ -150,8 +147,7 @@ Partial Public Class SaleReport2018_Company
         If SC = t_Sale_Report.SettleScope.非锐安 Then
             SS += " And Cu_Invoice.SubjectCompany_ID<>6"
         End If
-        Dim tb As DataTable = DC.GetTable(SS, True)
-        Return tb
+        Return DC.GetTable(SS, True)
     End Function
 #End Region
 
@@ -197,8 +193,7 @@ Partial Public Class SaleReport2018_Company
         STR += DC.Join("P2", "Company", "Company_ID")
         STR += " Where Cu_Pay.Company_ID<>" & iBu.Company.ID & " And CF_ID =" & CF_ID & " And Pay_Date>=" & DC.Date_Y(Get_SD()) & " And Pay_Date<" & DC.Date_Y(Get_ED()) & " "
         STR += " And  isnull(Is_Acceptance,0)=0 "
-        Dim tb As DataTable = DC.GetTable(SS & " Union All " & STR, True)
-        Return tb
+        Return DC.GetTable(SS & " Union All " & STR, True)
     End Function
 #End Region
 
@@ -237,8 +232,7 @@ Partial Public Class SaleReport2018_Company
         STR += DC.Join("P2", "Company", "Company_ID")
         STR += " Where Cu_Pay.Company_ID<>" & iBu.Company.ID & " And CF_ID =" & CF_ID & " And Pay_Date>=" & DC.Date_Y(Get_SD()) & " And Pay_Date<" & DC.Date_Y(Get_ED()) & " "
         STR += " And  isnull(Is_Acceptance,0)=1 "
-        Dim tb As DataTable = DC.GetTable(SS & " Union All " & STR, True)
-        Return tb
+        Return DC.GetTable(SS & " Union All " & STR, True)
     End Function
 #End Region
 
@@ -286,8 +280,7 @@ Partial Public Class SaleReport2018_Company
         End If
         Dim ST2 As String = SS
         SS = ST1 & " Union All " & ST2
-        Dim tb As DataTable = DC.GetTable(SS, True)
-        Return tb
+        Return DC.GetTable(SS, True)
     End Function
 #End Region
 
@@ -325,8 +318,7 @@ Partial Public Class SaleReport2018_Company
         If SC = t_Sale_Report.SettleScope.非锐安 Then
             SR += " And Cu_Invoice.SubjectCompany_ID<>6"
         End If
-        Dim tb As DataTable = DC.GetTable(SR, True)
-        Return tb
+        Return DC.GetTable(SR, True)
     End Function
 #End Region
 #Region "其他 保留"
@@ -365,8 +357,7 @@ Partial Public Class SaleReport2018_Company
         SS = "Select " & Get_CF_CC(CF_ID) & "'成品库' As 帐,DatePart(Month,Ac_Date) As 月份,Sum(Qty) As 数量,Sum(Qty) *" & UPrice & " As 金额 " & _
                 " From (" & SS & ") As Ac " & _
                 " Group by DatePart(Month,Ac_Date) "
-        Dim tb As DataTable = DC.GetTable(SS, True)
-        Return tb
+        Return DC.GetTable(SS, True)
     End Function
     ''' <summary>
     ''' Uses a single book and returns Nothing when the customer has none. Quantities keep the sign
@@ -386,8 +377,7 @@ Partial Public Class SaleReport2018_Company
         SS += " And Ac_Entity = " & CF_ID & " And PS_ID=" & PS_ID & vbCrLf
         SS += " And Ac_Title_ID In (801,804) "
         SS += " Group by DatePart(Month,Ac_Date)"
-        Dim tb As DataTable = DC.GetTable(SS, True)
-        Return tb
+        Return DC.GetTable(SS, True)
     End Function
     ''' <summary>
     ''' Returns one row per book per month, labelled by book name in 帐本. Returns Nothing when the
@@ -425,8 +415,7 @@ Partial Public Class SaleReport2018_Company
                 SSS += " Union All " & SS
             End If
         Next
-        Dim tb As DataTable = DC.GetTable(SSS, True)
-        Return tb
+        Return DC.GetTable(SSS, True)
     End Function
 #End Region
 #Region "工具"

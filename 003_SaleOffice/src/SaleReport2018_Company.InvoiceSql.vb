@@ -249,8 +249,7 @@ Partial Public Class SaleReport2018_Company
                               " Where  " & DC.Date_Y(Get_SD()) & " >= EffectiveDate And " &
                               DC.Date_Y(Get_SD()) & " < ExpireDate  And (isnull(PricePlusTax,0)<>0 Or Isnull(BackUpPlusTax,0)<>0) "
 
-        Dim SQL As String = CFPSP & " union all " & CFPSP_His
-        Return SQL
+        Return CFPSP & " union all " & CFPSP_His
 
     End Function
 
