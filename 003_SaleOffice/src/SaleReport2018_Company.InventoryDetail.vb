@@ -1,6 +1,6 @@
 Partial Public Class SaleReport2018_Company
 
-    Public Function GetDetail_ManuOut(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As DataTable
+    Public Function GetDetail_ManuOut(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As DataTable
         Dim SQL As String = ""
         Dim iBooks As List(Of ERP.Ac_Book) = ERP.Ac_Book.Get_Aw_AcBooks_By_CF_ID(iBu.ID, CF_ID)
 
@@ -44,7 +44,7 @@ Partial Public Class SaleReport2018_Company
 
     End Function
 
-    Public Function GetDetail_OtherOut(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As DataTable
+    Public Function GetDetail_OtherOut(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As DataTable
         Dim SQL As String = ""
         Dim iBooks As List(Of ERP.Ac_Book) = ERP.Ac_Book.Get_Aw_AcBooks_By_CF_ID(iBu.ID, CF_ID)
 
@@ -81,7 +81,7 @@ Partial Public Class SaleReport2018_Company
     End Function
 
 
-    Public Function GetDetail_Inv_M(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As DataTable
+    Public Function GetDetail_Inv_M(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As DataTable
         ' In-transit shipments are appended as extra rows to the stock table. The shipping date
         ' goes to the stock-in date, the shipped count to the original lot quantity, and the
         ' in-transit count to the remaining quantity. The tracking number goes to the description,
@@ -112,7 +112,7 @@ Partial Public Class SaleReport2018_Company
 
     End Function
 
-    Public Function GetDetail_Inv(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As DataTable
+    Public Function GetDetail_Inv(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As DataTable
 
         Dim SQL As String = ""
         Dim iBooks As List(Of ERP.Ac_Book) = ERP.Ac_Book.Get_Aw_AcBooks_By_CF_ID(iBu.ID, CF_ID)
@@ -150,7 +150,7 @@ Partial Public Class SaleReport2018_Company
 
     End Function
 
-    Public Function GetDetail_Inv_Good(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As DataTable
+    Public Function GetDetail_Inv_Good(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As DataTable
 
         Dim SQL As String = ""
         Dim iBooks As List(Of ERP.Ac_Book) = ERP.Ac_Book.Get_Aw_AcBooks_By_CF_ID(iBu.ID, CF_ID)
@@ -187,7 +187,7 @@ Partial Public Class SaleReport2018_Company
     End Function
 
 
-    Public Function GetDetail_Inv_NotGood(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As DataTable
+    Public Function GetDetail_Inv_NotGood(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As DataTable
 
         Dim SQL As String = ""
         Dim iBooks As List(Of ERP.Ac_Book) = ERP.Ac_Book.Get_Aw_AcBooks_By_CF_ID(iBu.ID, CF_ID)
@@ -223,7 +223,7 @@ Partial Public Class SaleReport2018_Company
 
     End Function
 
-    Public Function GetDetail_NotInvoicedLM(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As DataTable
+    Public Function GetDetail_NotInvoicedLM(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As DataTable
         ' The previous month is worked out from the report's Ye and Mo, so January goes back to
         ' December of the year before.
         Dim LM_Y As Integer = DataControl.DC.GetLM_Ye(New DateTime(Ye, Mo, 1))
@@ -232,7 +232,7 @@ Partial Public Class SaleReport2018_Company
         Return DataControl.DC.GetTable(SQL_Not_Invoiced_Qty_Detail_LM(LM_Y, LM_Mo, CF_ID, PS_ID, SC), True)
     End Function
 
-    Public Function GetDetail_NotInvoicedLY(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As DataTable
+    Public Function GetDetail_NotInvoicedLY(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As DataTable
         ' Last year means the position at the end of December of the year before Ye.
         Return DataControl.DC.GetTable(SQL_Not_Invoiced_Qty_Detail(Ye - 1, 12, CF_ID, PS_ID, SC), True)
     End Function
@@ -243,7 +243,7 @@ Partial Public Class SaleReport2018_Company
     ''' uninvoiced quantity. Example: 100 sold and 60 invoiced leaves 40. Invoices dated in the
     ''' month after Y/M are listed separately beside each sale.
     ''' </summary>
-    Public Function SQL_Not_Invoiced_Qty_Detail_LM(ByVal Y As Integer, ByVal M As Integer, ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As String
+    Public Function SQL_Not_Invoiced_Qty_Detail_LM(ByVal Y As Integer, ByVal M As Integer, ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As String
         Dim SD As DateTime = Get_SD(Y, M)
         Dim ED As DateTime = Get_ED(Y, M)
 
@@ -318,7 +318,7 @@ Partial Public Class SaleReport2018_Company
         Return iSQL
     End Function
 
-    Private Function SQL_Not_Invoiced_Qty_Detail(ByVal Y As Integer, ByVal M As Integer, ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As String
+    Private Function SQL_Not_Invoiced_Qty_Detail(ByVal Y As Integer, ByVal M As Integer, ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As String
         Dim SD As DateTime = Get_SD(Y, M)
         Dim ED As DateTime = Get_ED(Y, M)
 
@@ -412,7 +412,7 @@ Partial Public Class SaleReport2018_Company
     ''' Totals per customer and product for title 2350, as at the end of month Y/M. Each total is
     ''' all sales before ED minus all invoices before ED.
     ''' </summary>
-    Public Function SQL_Not_Invoiced_Refund_Qty(ByVal Y As Integer, ByVal M As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As String
+    Public Function SQL_Not_Invoiced_Refund_Qty(ByVal Y As Integer, ByVal M As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As String
         Dim SD As DateTime = Get_SD(Y, M)
         Dim ED As DateTime = Get_ED(Y, M)
 
@@ -454,7 +454,7 @@ Partial Public Class SaleReport2018_Company
         Return iSQL_All
     End Function
 
-    Public Function GetDetail_InvoicedNormalQty(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = 1) As DataTable
+    Public Function GetDetail_InvoicedNormalQty(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As ERP.t_Sale_Report.SettleScope = ERP.t_Sale_Report.SettleScope.全部) As DataTable
 
         ' A temp table is used so the invoice query below can join on it. It is dropped first so
         ' that a second run on the same connection does not fail at Select Into. Distinct keeps
