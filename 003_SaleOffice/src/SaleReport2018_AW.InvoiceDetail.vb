@@ -70,7 +70,7 @@ Partial Public Class SaleReport2018_AW
         Sql &= " Inner Join Cii On Cu_Invoice.CI_ID=CII.CI_ID "
         Sql &= " Left Join #temp_SVCII As X On X.CII_ID=CII.CII_ID "
         Sql &= " Where "
-        Sql &= " Cu_Invoice.Bu_ID=" & CInt(iBu.ID)
+        Sql &= " Cu_Invoice.Bu_ID=" & iBu.ID
         ' The period is half open: from Get_SD inclusive to Get_ED exclusive.
         Sql &= " And Cu_Invoice.CI_Date> = '" & Get_SD() & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
         Sql &= " And Cu_Invoice.CF_ID=" & CF_ID & " And CII.PS_ID=" & PS_ID
@@ -97,7 +97,7 @@ Partial Public Class SaleReport2018_AW
         Sql &= " Inner Join Cii On Cu_Invoice.CI_ID=CII.CI_ID "
         Sql &= " Inner Join #temp_SVCII As X On X.CII_ID=CII.CII_ID "
         Sql &= " Where "
-        Sql &= " Cu_Invoice.Bu_ID=" & CInt(iBu.ID)
+        Sql &= " Cu_Invoice.Bu_ID=" & iBu.ID
         Sql &= " And Cu_Invoice.CI_Date>= '" & Get_SD() & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
         Sql &= " And Cu_Invoice.CF_ID=" & CF_ID & " And CII.PS_ID=" & PS_ID
         Sql &= " And Not Cu_Invoice.CI_Type=4 "
@@ -165,7 +165,7 @@ Partial Public Class SaleReport2018_AW
         Sql &= " CI_Date As 发票日期, CI_No As 号码, CI_MoneyPlusTax As 金额 "
         Sql &= " From Cu_Invoice "
         Sql &= " Where "
-        Sql &= " Cu_Invoice.Bu_ID=" & CInt(iBu.ID)
+        Sql &= " Cu_Invoice.Bu_ID=" & iBu.ID
         Sql &= " And Cu_Invoice.CI_Date> = '" & Get_SD() & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
         Sql &= " And Cu_Invoice.CF_ID = " & CF_ID
         Sql &= " And Cu_Invoice.CI_Type<>4 "
@@ -196,7 +196,7 @@ Partial Public Class SaleReport2018_AW
         SQL &= DC.Join("Cu_Pay", "Bu", "Bu_ID")
         ' The inner join drops payments whose business unit has no delegate.
         SQL &= " Inner Join Bu As Delegate On Bu.Delegate_Bu_ID=Delegate.Bu_ID "
-        SQL &= " Where Cu_Invoice.Bu_ID=" & CInt(iBu.ID) & " And CU_Invoice.Company_ID=" & iBu.Company.ID
+        SQL &= " Where Cu_Invoice.Bu_ID=" & iBu.ID & " And CU_Invoice.Company_ID=" & iBu.Company.ID
         SQL &= " And CU_Pay.Company_ID<>" & iBu.Company.ID
         SQL &= " And  (Delegate.Company_ID=" & iBu.Company.ID & " Or Delegate.Company_ID=" & iBu.Company.Share_Company & ") "
         SQL &= " And CU_Pay.CF_ID=" & CF_ID
@@ -233,7 +233,7 @@ Partial Public Class SaleReport2018_AW
         SQL &= DC.Join("CU_Pay_Invoice", "Cu_Invoice", "CI_ID")
         SQL &= DC.Join("Cu_Pay", "Bu", "Bu_ID")
         SQL &= " Inner Join Bu As Delegate On Bu.Delegate_Bu_ID=Delegate.Bu_ID "
-        SQL &= " Where Cu_Invoice.Bu_ID=" & CInt(iBu.ID) & " And CU_Invoice.Company_ID=" & iBu.Company.ID
+        SQL &= " Where Cu_Invoice.Bu_ID=" & iBu.ID & " And CU_Invoice.Company_ID=" & iBu.Company.ID
         SQL &= " And CU_Pay.Company_ID<>" & iBu.Company.ID
         SQL &= " And (Delegate.Company_ID=" & iBu.Company.ID & " Or Delegate.Company_ID=" & iBu.Company.Share_Company & ") "
         SQL &= " And CU_Pay.CF_ID=" & CF_ID

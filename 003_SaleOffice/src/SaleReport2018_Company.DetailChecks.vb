@@ -50,7 +50,7 @@ Partial Public Class SaleReport2018_Company
             SQL = "Select " & Get_CF_CC(CF_ID) & "'成品库出库' As 帐,DatePart(Month,Ac_Date) As 月份, Sum(Ac_Quantity) As 数量,   Sum(Ac_Quantity*" & Price & ") As 金额  From (" & SQL & ") As P  Group By DatePart(Month,Ac_Date) "
         End If
         If Is_AW_CF(CF_ID) Then
-            Dim AwBooks As List(Of Ac_Book) = Ac_Book.Get_Aw_AcBooks_By_CF_ID(CInt(iBu.ID), CF_ID)
+            Dim AwBooks As List(Of Ac_Book) = Ac_Book.Get_Aw_AcBooks_By_CF_ID(iBu.ID, CF_ID)
             If AwBooks IsNot Nothing Then
                 For Bi As Integer = 0 To AwBooks.Count - 1
                     Dim AwBook As Ac_Book = AwBooks(Bi)
@@ -98,7 +98,7 @@ Partial Public Class SaleReport2018_Company
     ''' </summary>
     Public Function GetDetail_SetOut_Value_Accu(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As t_Sale_Report.SettleScope = t_Sale_Report.SettleScope.全部) As DataTable
         Dim StartDate As New Date(Ye, 1, 1)
-        Dim AwBook As Ac_Book = Ac_Book.Get_Aw_AcBook_By_CF_ID(CInt(iBu.ID), CF_ID)
+        Dim AwBook As Ac_Book = Ac_Book.Get_Aw_AcBook_By_CF_ID(iBu.ID, CF_ID)
         If AwBook Is Nothing Then Return Nothing
         Dim PsVersion As New t_Ps_Version(PS_ID)
         Dim Price As Decimal = Get_PS_Price(SharePrice, ShareOldPrice, ShareFuturePrice, CF_ID, PS_ID, PsVersion.f_Product_ID)
@@ -124,7 +124,7 @@ Partial Public Class SaleReport2018_Company
         SQL &= " From Cu_Invoice "
         SQL &= " Inner Join Cii On Cu_Invoice.CI_ID=CII.CI_ID "
         SQL &= " Where "
-        SQL &= " Cu_Invoice.Bu_ID=" & CInt(iBu.ID)
+        SQL &= " Cu_Invoice.Bu_ID=" & iBu.ID
         SQL &= " And Cu_Invoice.CI_Date> = " & DC.Date_Y(StartDate) & " And Cu_Invoice.CI_Date< " & DC.Date_Y(Get_ED()) & " "
         SQL &= " And Cu_Invoice.CF_ID=" & CF_ID & " And CII.PS_ID=" & PS_ID
         SQL &= " And Not Cu_Invoice.CI_Type=4 "
@@ -139,7 +139,7 @@ Partial Public Class SaleReport2018_Company
         SQL &= " From Cu_Invoice "
         SQL &= " Inner Join Cii On Cu_Invoice.CI_ID=CII.CI_ID "
         SQL &= " Where "
-        SQL &= " Cu_Invoice.Bu_ID=" & CInt(iBu.ID)
+        SQL &= " Cu_Invoice.Bu_ID=" & iBu.ID
         SQL &= " And Cu_Invoice.CI_Date> = " & DC.Date_Y(StartDate) & " And Cu_Invoice.CI_Date< " & DC.Date_Y(Get_ED()) & " "
         SQL &= " And Cu_Invoice.CF_ID=" & CF_ID
         SQL &= " And CII.PS_ID=" & PS_ID

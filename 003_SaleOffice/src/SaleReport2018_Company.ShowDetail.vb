@@ -216,7 +216,7 @@ Partial Public Class SaleReport2018_Company
     Function GetDetail_InvLm(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As t_Sale_Report.SettleScope = t_Sale_Report.SettleScope.Facility) As DataTable
 
         Dim d As Date = Get_SD()
-        Dim listACB = Ac_Book.Get_Aw_AcBooks_By_CF_ID(CInt(iBu.ID), CF_ID)
+        Dim listACB = Ac_Book.Get_Aw_AcBooks_By_CF_ID(iBu.ID, CF_ID)
         If listACB Is Nothing OrElse listACB.Count = 0 Then Return Nothing
         Dim SQL As String = ""
         Dim SQL1 As String = ""
@@ -289,7 +289,7 @@ Partial Public Class SaleReport2018_Company
         '1. 发货-收货 
         '2. 收货后回退 
         '发出本月库存数 本月发出在途表
-        Dim _Acb = Ac_Book.Get_Aw_AcBooks_By_CF_ID(CInt(iBu.ID), CF_ID)
+        Dim _Acb = Ac_Book.Get_Aw_AcBooks_By_CF_ID(iBu.ID, CF_ID)
         ' A query with no rows is returned instead of Nothing, so GetTable still yields an empty
         ' table.
         If _Acb Is Nothing OrElse _Acb.Count = 0 Then Return "Select Top 0 Bu_ID From Bu"
@@ -301,7 +301,7 @@ Partial Public Class SaleReport2018_Company
                                          " Where ADS.CF_ID=" & CF_ID & _
                                          " And Isnull(AD.Done,0)=0 " & _
                                          " And ADS.Ac_Title_ID In (657,658) " & _
-                                         " And AD.Bu_ID=" & CInt(iBu.ID)
+                                         " And AD.Bu_ID=" & iBu.ID
 
         Dim s_Rui_CF_PS_Delivery As String = ""
         Dim s_Rui_CF_PS_Delivery_1 As String = ""
@@ -327,7 +327,7 @@ Partial Public Class SaleReport2018_Company
                              " Where ADS.CF_ID=" & CF_ID & _
                              " And AD.Delivery_Date>='" & d & "'" & _
                              " And ADS.Ac_Title_ID In (657,658) " & _
-                             " And AD.Bu_ID=" & CInt(iBu.ID)
+                             " And AD.Bu_ID=" & iBu.ID
         ' A delivery is included if it is open, has book entries on or after d, or was shipped on
         ' or after d. Union removes repeats.
         Dim s_Delivery_Rui As String = s_CF_PS_Delivery & " Union " & vbCrLf & _
@@ -345,7 +345,7 @@ Partial Public Class SaleReport2018_Company
                                            " Inner Join Account_Delivery_Sheet As ADS On ADS.Delivery_ID=AD.Delivery_ID " & _
                                            " Where ADS.CF_ID=" & CF_ID & _
                                            " And ADS.Ac_Title_ID In (657,658) " & _
-                                           " And AD.Bu_ID=" & CInt(iBu.ID)
+                                           " And AD.Bu_ID=" & iBu.ID
 
         If SC = t_Sale_Report.SettleScope.Customer Then
             Idx_CF_PS_Delivery &= " And Exists (" & ZenleVo_CP(CF_ID, PS_ID) & ")"
