@@ -446,7 +446,7 @@ Partial Public Class SaleReport_ByCF
         S &= " From Cu_Invoice "
         S &= " Inner Join Cii On Cu_Invoice.CI_ID=CII.CI_ID "
         S &= " Where "
-        S &= " Cu_Invoice.Bu_ID=" & CInt(Bu.ID).ToString
+        S &= " Cu_Invoice.Bu_ID=" & Bu.ID.ToString
         S &= " And Cu_Invoice.CI_Date> = '" & Get_SD() & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
         S &= " And Cu_Invoice.CF_ID In (" & ss & ") "
         S &= " And Not Cu_Invoice.CI_Type=4 "
@@ -467,7 +467,7 @@ Partial Public Class SaleReport_ByCF
         S &= " From Cu_Invoice "
         S &= " Inner Join Cii On Cu_Invoice.CI_ID=CII.CI_ID "
         S &= " Where "
-        S &= " Cu_Invoice.Bu_ID=" & CInt(iBu.ID).ToString
+        S &= " Cu_Invoice.Bu_ID=" & iBu.ID.ToString
         S &= " And Cu_Invoice.CI_Date> = '" & Sd & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
         S &= " And Cu_Invoice.CF_ID In (" & ss & ") "
         S &= " And Not Cu_Invoice.CI_Type=4 "

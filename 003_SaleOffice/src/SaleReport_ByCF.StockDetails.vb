@@ -435,7 +435,7 @@ Partial Public Class SaleReport_ByCF
         SQL += " Where "
         ' Invoices are limited to the current business unit, unlike the unpaid list, which covers
         ' the whole company.
-        SQL += " Cu_Invoice.Bu_ID=" & CInt(iBu.ID)
+        SQL += " Cu_Invoice.Bu_ID=" & iBu.ID
         SQL += " And Cu_Invoice.CI_Date> = '" & Get_SD() & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
         SQL += " And Cu_Invoice.CF_ID=" & CF_ID & " And CII.PS_ID=" & PS_ID
         SQL += " And Not Cu_Invoice.CI_Type=4 "

@@ -97,8 +97,8 @@ Public Class SaleReport_ByCF_ManySHB_Product
     ''' drill-down and check query reads them, so run a stat call first or details come from the
     ''' current month.
     ''' </summary>
-    Dim Ye As Integer = Year(CDate(Today))
-    Dim Mo As Integer = Month(CDate(Today))
+    Dim Ye As Integer = Year(Today)
+    Dim Mo As Integer = Month(Today)
     ''' <summary>
     ''' Set by CheckReportWithDetailSum_Stop. It is polled between rows, so a stop takes effect only
     ''' after the current row finishes.
