@@ -1,4 +1,0 @@
-Partial Class frmSO
-    Inherits System.Windows.Forms.Form
-
-End Class
