@@ -424,7 +424,7 @@ Partial Public Class frmSOSheet
     ''' Ini_DicDrDataTable_* routine must use the same stock query and status list as the 库存 value
     ''' set for that row.
     ''' </summary>
-    ' Public Property dicOutTable As Dictionary(Of DataRow, DataTable) -- declared once, in frmSOSheet.2.vb
+    ' Public Property dicOutTable As Dictionary(Of DataRow, DataTable) -- declared once, in frmSOSheet.FormSetup.vb
 #End Region
 
 End Class
