@@ -341,7 +341,7 @@ Partial Public Class frmSOSheet
     End Sub
     Private Sub Ini_DicDrDataTable_810(ByVal dr As DataRow)
         ' The lots of the stock Add_PS_810 shows in 库存 (all owners): good, newly received and on hold.
-        Dim r As DataTable = Sheet.Ac_Book.dtGet_SO_Inv_ByStatus(dr("PS_ID"), New List(Of LotStatus) From {LotStatus.库存良品, LotStatus.新进暂收, CType(102, LotStatus)})
+        Dim r As DataTable = Sheet.Ac_Book.dtGet_SO_Inv_ByStatus(dr("PS_ID"), New List(Of LotStatus) From {LotStatus.库存良品, LotStatus.新进暂收, LotStatus.暂停待处理})
         dicOutTable.Add(dr, r)
     End Sub
     Private Sub Ini_DicDrDataTable_811(ByVal dr As DataRow)
@@ -361,7 +361,7 @@ Partial Public Class frmSOSheet
     Private Sub Ini_DicDrDataTable_830(ByVal dr As DataRow)
         ' Sheet.Entity is used here while the caller used CF_ID. They are equal because of the
         ' customer check in the 内部调拨换产品 branch.
-        Dim r As DataTable = Sheet.Ac_Book.dtGet_SO_Inv_ByStatus(Sheet.Entity, dr("PS_ID"), New List(Of LotStatus) From {CType(108, LotStatus), LotStatus.新进暂收, CType(102, LotStatus)})
+        Dim r As DataTable = Sheet.Ac_Book.dtGet_SO_Inv_ByStatus(Sheet.Entity, dr("PS_ID"), New List(Of LotStatus) From {LotStatus.三包退货, LotStatus.新进暂收, LotStatus.暂停待处理})
         dicOutTable.Add(dr, r)
     End Sub
     Private Sub Ini_DicDrDataTable_830Plus(ByVal dr As DataRow)

@@ -169,7 +169,7 @@ Partial Public Class frmSOSheet
             ' Stock here is read only for the listed lot statuses. The 830 and 825 variants use
             ' different status lists, so each sheet type compares against its own stock.
             dr("库存") = Sheet.Ac_Book.Get_SO_Inv_ByStatus(SelectedPS(i).f_PS_ID, New List(Of LotStatus) From {
-                 LotStatus.库存良品, LotStatus.新进暂收, CType(102, LotStatus)})
+                 LotStatus.库存良品, LotStatus.新进暂收, LotStatus.暂停待处理})
             dt.Rows.Add(dr)
             ' Each row is registered only after it has been added to the table.
             Ini_DicDrDataTable_810(dr)
@@ -185,7 +185,7 @@ Partial Public Class frmSOSheet
 
             Me.Fill_Product_Info(dr, SelectedPS(i))
             dr("库存") = Sheet.Ac_Book.Get_SO_Inv_ByStatus(SelectedPS(i).f_PS_ID, New List(Of LotStatus) From {
-                    CType(108, LotStatus), LotStatus.新进暂收, CType(102, LotStatus)})
+                    LotStatus.三包退货, LotStatus.新进暂收, LotStatus.暂停待处理})
             dt.Rows.Add(dr)
             Ini_DicDrDataTable_830(dr)
         Next
@@ -204,7 +204,7 @@ Partial Public Class frmSOSheet
             '只有入库_发出商品     库存里面除去 发出 代客加工赠送 借出试用
             dr("库存") = Sheet.Ac_Book.Get_SO_Inv_ByStatus(SelectedPS(i).f_PS_ID, New List(Of LotStatus) From {
                 LotStatus.库存良品, CType(106, LotStatus), LotStatus.新进暂收,
-                    CType(102, LotStatus), CType(108, LotStatus)})
+                    LotStatus.暂停待处理, LotStatus.三包退货})
             dt.Rows.Add(dr)
             Ini_DicDrDataTable_825(dr)
         Next
@@ -368,7 +368,7 @@ Partial Public Class frmSOSheet
         For i As Integer = 0 To dt_.Rows.Count - 1
             'LotID 和  LotStatus_ID
             dt_.Rows(i).Item("LotID") = 0
-            dt_.Rows(i).Item("LotStatus_ID") = CType(102, LotStatus)
+            dt_.Rows(i).Item("LotStatus_ID") = LotStatus.暂停待处理
         Next
 
         Asc.Ac_Sheets(1).dtSheet = dt_
