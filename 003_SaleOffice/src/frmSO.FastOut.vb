@@ -23,8 +23,8 @@ Partial Public Class frmSO
 
             ' Only titles 802 and 811 set OutStatus. Any other title keeps whatever value
             ' OutStatus already had.
-            If OutAc_Title = 802 Then OutStatus = LotStatus.良品在库
-            If OutAc_Title = 811 Then OutStatus = LotStatus.不良在库
+            If OutAc_Title = ERP.Ac_Title.Title_No.Title_802_Customer_Take Then OutStatus = LotStatus.良品在库
+            If OutAc_Title = ERP.Ac_Title.Title_No.Title_811_Customer_Backup Then OutStatus = LotStatus.不良在库
 
             Dim blnIs_CF_Base As Boolean = False
             If IsNumeric(cboFastOut_CF_Base.SelectedValue) Then

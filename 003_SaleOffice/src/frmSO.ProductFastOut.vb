@@ -17,8 +17,8 @@ Partial Public Class frmSO
             OutCF_ID = CInt(cboOutCF.SelectedValue) : OutCF_Name = cboOutCF.Text : OutProgram_ID = CInt(cboOutProgram.SelectedValue) : OutAc_Title = CInt(cboOutTitle.SelectedValue) : OutCF_Base_ID = 0 : Out_SD = dtpOutSD.Value.Date : Out_ED = dtpOutED.Value.Date
             ' OutStatus is assigned only for titles 802 and 811. Any other title leaves OutStatus
             ' at whatever value it already had, and every query below filters on it.
-            If OutAc_Title = 802 Then OutStatus = LotStatus.OutSource_In
-            If OutAc_Title = 811 Then OutStatus = LotStatus.Machining_In
+            If OutAc_Title = ERP.Ac_Title.Title_No.Title_802_Customer_Take Then OutStatus = LotStatus.OutSource_In
+            If OutAc_Title = ERP.Ac_Title.Title_No.Title_811_Customer_Backup Then OutStatus = LotStatus.Machining_In
 
             '**************************************************************************************************************************************************************
             '试单进出快捷 

@@ -21,11 +21,11 @@ Partial Public Class frmSO
 
             ' Only titles 802 and 811 set OutStatus. For any other title, OutStatus keeps the
             ' value it held before this call.
-            If OutAc_Title = 802 Then
-                OutStatus = CType(101, LotStatus)
+            If OutAc_Title = ERP.Ac_Title.Title_No.Title_802_Customer_Take Then
+                OutStatus = LotStatus.良品在库
             End If
-            If OutAc_Title = 811 Then
-                OutStatus = CType(106, LotStatus)
+            If OutAc_Title = ERP.Ac_Title.Title_No.Title_811_Customer_Backup Then
+                OutStatus = LotStatus.不良在库
             End If
 
             Dim bExist As Boolean = False
