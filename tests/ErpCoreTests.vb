@@ -1,7 +1,7 @@
 ''' <summary>
-''' The ERP library's core jobs of organisation, accounting and warehouses: load the company group
-''' (A2), sign in and register the user (A5, A6), open an account book and query its ledger (C1, C5,
-''' C6), stock and lots of a product at a customer in an outside warehouse (D1, D2). Each test makes its
+''' The ERP library's core jobs of organisation, accounting and warehouses: load the company group,
+''' sign in and register the user, open an account book and query its ledger, stock and lots of a
+''' product at a customer in an outside warehouse. Each test makes its
 ''' own company, unit, people and ledger tables in the stand-in database and loads the group the way the
 ''' programs do (RALDATECGroup.Load_V2).
 ''' </summary>
@@ -14,7 +14,7 @@ Public Class ErpCoreTests
     End Function
 
     <Fact>
-    Public Sub A2_the_group_loads_its_companies_with_their_units_and_warehouses()
+    Public Sub the_group_loads_its_companies_with_their_units_and_warehouses()
         Dim T As String = Tag()
         Dim Bu_ID As Integer
         Dim C As Integer = NewCompany("集团测试" & T, Bu_ID)
@@ -57,7 +57,7 @@ Public Class ErpCoreTests
     End Sub
 
     <Fact>
-    Public Sub A5_A6_sign_in_through_Company_Login_registers_the_user_and_the_PC()
+    Public Sub sign_in_through_Company_Login_registers_the_user_and_the_PC()
         Dim Bu_ID As Integer
         Dim C As Integer = NewCompany("登录测试" & Tag(), Bu_ID)
         Dim Dep, Role_ID, HR_ID, Login_ID As Integer
@@ -79,7 +79,7 @@ Public Class ErpCoreTests
         Assert.Equal(CLng(Login_ID), CLng(R.Login_ID))
         Assert.Equal(CLng(Dep), CLng(R.Department_ID))
 
-        ' A6: the sign-in is logged for the company, the user is marked active from this PC and the
+        ' The sign-in is logged for the company, the user is marked active from this PC and the
         ' account is bound to this PC's address.
         Dim Log As DataTable = DC.GetTable("Select * From LoginLog Where HR_ID=" & HR_ID, True)
         Assert.Equal(1, Log.Rows.Count)
@@ -114,14 +114,14 @@ Public Class ErpCoreTests
     End Function
 
     <Fact>
-    Public Sub C1_D1_D2_outside_warehouse_book_opens_and_gives_a_customers_good_stock_and_lots()
+    Public Sub outside_warehouse_book_opens_and_gives_a_customers_good_stock_and_lots()
         Dim T As String = Tag()
         Dim Bu_ID As Integer
         Dim C As Integer = NewCompany("外库测试" & T, Bu_ID)
         Dim Book_ID As Integer = NewOutsideBook(C, Bu_ID, T)
         Dim Co As Company = LoadGroup(C)
 
-        ' C1: the book by its ID, with the unit the group holds.
+        ' The book by its ID, with the unit the group holds.
         Dim B As New Ac_Book(CLng(Book_ID))
         Assert.Equal("外库帐" & T, B.Name)
         Assert.Equal(Ac_Book_Type.在外仓库帐, B.Ac_Type)
@@ -147,13 +147,13 @@ Public Class ErpCoreTests
             DC.Insert("Inv_SO_" & T, "LotID,PS_ID,Inv_Qty", R, "Inv_ID")
         Next
 
-        ' D1: the good stock of the version at the facility.
+        ' The good stock of the version at the facility.
         Assert.Equal(15D, B.Get_SO_Inv_Good(CF, PS))
         Assert.Equal(3D, B.Get_SO_Inv_Good(CF, PS + 1))
         Assert.Equal(100D, B.Get_SO_Inv_Good(CF + 1, PS))
         Assert.Equal(0D, B.Get_SO_Inv_Good(CF + 2, PS))
 
-        ' D2: the good lots to pick from, oldest first, nothing picked yet; the picked lots as text.
+        ' The good lots to pick from, oldest first, nothing picked yet; the picked lots as text.
         Dim dt As DataTable = B.dtGet_SO_Inv_Good(CF, PS)
         Assert.Equal(New Long() {LB, LA}, dt.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("LotID"))).ToArray)
         Assert.Equal(New Decimal() {5D, 10D}, dt.Rows.Cast(Of DataRow).Select(Function(x) CDec(x("库存数量"))).ToArray)
@@ -164,7 +164,7 @@ Public Class ErpCoreTests
         Assert.Equal("A" & T & " 4", B.dtGet_SO_Inv_String(dt))
     End Sub
     <Fact>
-    Public Sub C5_C6_parts_book_shows_its_recent_good_entries_and_finds_them_by_text_and_date()
+    Public Sub parts_book_shows_its_recent_good_entries_and_finds_them_by_text_and_date()
         Dim T As String = Tag()
         Dim Bu_ID As Integer
         Dim C As Integer = NewCompany("零件帐测试" & T, Bu_ID)
@@ -197,7 +197,7 @@ Public Class ErpCoreTests
         Assert.Equal(Ac_Book_Type.零部件帐, B.Ac_Type)
         Assert.False(B.Wujin)
 
-        ' C5: the newest good entries first; the entry of another status is left out.
+        ' The newest good entries first; the entry of another status is left out.
         Dim Recent As DataTable = B.DB_Get_Recent_50_With_SA()
         Assert.Equal(New Long() {R4, R2, R1}, Recent.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("Ac_ID"))).ToArray)
         Assert.Equal("PA" & T, CStr(Recent.Rows(1)("物料编码")))
@@ -205,7 +205,7 @@ Public Class ErpCoreTests
         Assert.True(IsDBNull(Recent.Rows(1)("入库")))
         Assert.Equal("仓管" & T, CStr(Recent.Rows(2)("仓管员")))
 
-        ' C6: by text (item code, record number) and by a date range, in date order.
+        ' By text (item code, record number) and by a date range, in date order.
         Dim ByItem As DataTable = B.Get_Ac_Good_For_Warehouse("PA" & T, DateOption.不限)
         Assert.Equal(New Long() {R1, R2}, ByItem.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("Ac_ID"))).ToArray)
         Dim ByNo As DataTable = B.Get_Ac_Good_For_Warehouse("R4" & T, DateOption.不限)
@@ -214,7 +214,7 @@ Public Class ErpCoreTests
         Assert.Equal(New Long() {R2}, March.Rows.Cast(Of DataRow).Select(Function(x) CLng(x("Ac_ID"))).ToArray)
     End Sub
     <Fact>
-    Public Sub I5_part_stock_report_edits_are_saved_with_their_log_and_only_to_a_report_of_that_book_type()
+    Public Sub part_stock_report_edits_are_saved_with_their_log_and_only_to_a_report_of_that_book_type()
         Dim T As String = Tag()
         Dim Bu_ID As Integer
         Dim C As Integer = NewCompany("月报测试" & T, Bu_ID)
@@ -276,7 +276,7 @@ Public Class ErpCoreTests
     End Sub
 
     <Fact>
-    Public Sub I5_part_stock_figures_are_recalculated_month_by_month_from_the_parts_ledger()
+    Public Sub part_stock_figures_are_recalculated_month_by_month_from_the_parts_ledger()
         Dim T As String = Tag()
         Dim Bu_ID As Integer
         Dim C As Integer = NewCompany("重算测试" & T, Bu_ID)

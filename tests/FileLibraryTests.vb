@@ -3,10 +3,10 @@ Imports System.IO
 Imports System.Runtime.CompilerServices
 
 ''' <summary>
-''' The ERP file library: file hosts and libraries loaded at start (G1), entries opened and
-''' browsed (G2), access decided (G3), uploads and synchronising (G4), renaming, properties, versions and
-''' deletion (G5), search (G6), thumbnails and image scaling (G7), new file versions (G8), the generic
-''' table helpers (G9) and the two image tools (I7, I8). Each test makes a library database of its own in
+''' The ERP file library: file hosts and libraries loaded at start, entries opened and
+''' browsed, access decided, uploads and synchronising, renaming, properties, versions and
+''' deletion, search, thumbnails and image scaling, new file versions, the generic
+''' table helpers and the two image tools. Each test makes a library database of its own in
 ''' the stand-in (from db/05_filelib.sql, under a new name), its library rows, people and local files under
 ''' /tmp, and works through t_PFT, t_FV, t_File_Lib and ERP_RALDATEC as their callers do.
 ''' </summary>
@@ -62,7 +62,7 @@ Public Class FileLibraryTests
     End Function
 
     <Fact>
-    Public Sub G1_start_loads_file_hosts_and_libraries_in_use()
+    Public Sub start_loads_file_hosts_and_libraries_in_use()
         Dim Db As String = NewLibDb()
         Dim Host As Integer = CInt(DC.Insert("FileHost", "FileHostIP,FileHostPort,FileHostPW", New Object() {"127.0.0.1", "1433", ""}, "FileHost_ID"))
         Dim Boss As Integer = NewHR("经理" & Tag())
@@ -85,7 +85,7 @@ Public Class FileLibraryTests
     End Sub
 
     <Fact>
-    Public Sub G2_an_entry_opens_in_its_library_with_its_folder_path_version_and_contents()
+    Public Sub an_entry_opens_in_its_library_with_its_folder_path_version_and_contents()
         Dim Db As String = NewLibDb()
         Dim Me_ As Integer = NewHR("甲" & Tag())
         Dim FL As t_File_Lib = NewLib(Db, t_File_Lib_Type.File_Lib_Type.FHR, Me_)
@@ -129,13 +129,13 @@ Public Class FileLibraryTests
     End Sub
 
     ''' <summary>
-    ''' G3 in a department's library: the department's people read and write but do not delete, a
+    ''' Access in a department's library: the department's people read and write but do not delete, a
     ''' limited folder admits only the people of its rows (also to the files in it) whatever the library
     ''' gives, a shared folder opens what lies in it to everyone it names, the creator of a folder may do
     ''' anything with it, and a countersigning reader may read the file.
     ''' </summary>
     <Fact>
-    Public Sub G3_access_follows_library_limited_and_shared_folders_creator_and_readers()
+    Public Sub access_follows_library_limited_and_shared_folders_creator_and_readers()
         Dim Db As String = NewLibDb()
         Dim Dep As Integer = CInt(DC.Insert("Department", "Department_Name", New Object() {"部门" & Tag()}, "Department_ID"))
         Dim Member As Integer = NewHR("成员" & Tag()), Guest As Integer = NewHR("客" & Tag())
@@ -189,12 +189,12 @@ Public Class FileLibraryTests
     End Function
 
     ''' <summary>
-    ''' G4: local files and folders dropped on a library folder (op_Upload_MixFiles) are written whole,
+    ''' Local files and folders dropped on a library folder (op_Upload_MixFiles) are written whole,
     ''' with their bytes and the local path; later the local folder's changes (a newer file, a new file, a
     ''' new subfolder) are found and carried over in one synchronising upload.
     ''' </summary>
     <Fact>
-    Public Sub G4_local_files_and_folders_upload_and_later_changes_synchronise()
+    Public Sub local_files_and_folders_upload_and_later_changes_synchronise()
         Dim Db As String = NewLibDb()
         Dim Me_ As Integer = NewHR("甲" & Tag())
         Dim FL As t_File_Lib = NewLib(Db, t_File_Lib_Type.File_Lib_Type.FHR, Me_)
@@ -240,12 +240,12 @@ Public Class FileLibraryTests
     End Sub
 
     ''' <summary>
-    ''' G5: an uploaded file is renamed (keeping its extension), gets a remark and key words, is covered
+    ''' An uploaded file is renamed (keeping its extension), gets a remark and key words, is covered
     ''' by a second version and switched back to the first; a folder goes to the recycle bin with what
     ''' is in it.
     ''' </summary>
     <Fact>
-    Public Sub G5_rename_properties_active_version_and_delete_write_the_library()
+    Public Sub rename_properties_active_version_and_delete_write_the_library()
         Dim Db As String = NewLibDb()
         Dim Me_ As Integer = NewHR("甲" & Tag())
         Dim FL As t_File_Lib = NewLib(Db, t_File_Lib_Type.File_Lib_Type.FHR, Me_)
@@ -283,12 +283,12 @@ Public Class FileLibraryTests
     End Sub
 
     ''' <summary>
-    ''' G6: a search below a folder finds the entries whose names hold the text, at every level, with
+    ''' A search below a folder finds the entries whose names hold the text, at every level, with
     ''' their path; not the folder's neighbours nor entries removed for good. A content search finds
     ''' the file whose active version's abstract holds the text.
     ''' </summary>
     <Fact>
-    Public Sub G6_search_finds_names_below_a_folder_with_their_paths()
+    Public Sub search_finds_names_below_a_folder_with_their_paths()
         Dim Db As String = NewLibDb()
         Dim Me_ As Integer = NewHR("甲" & Tag())
         Dim FL As t_File_Lib = NewLib(Db, t_File_Lib_Type.File_Lib_Type.FHR, Me_)
@@ -324,11 +324,11 @@ Public Class FileLibraryTests
     End Function
 
     ''' <summary>
-    ''' G7: a version's thumbnails (128 and 256) come from its Thumbnail row, a version without one has
+    ''' A version's thumbnails (128 and 256) come from its Thumbnail row, a version without one has
     ''' none; pictures are scaled to icon sizes.
     ''' </summary>
     <Fact>
-    Public Sub G7_thumbnails_of_a_version_and_images_scaled_to_icon_sizes()
+    Public Sub thumbnails_of_a_version_and_images_scaled_to_icon_sizes()
         Dim Db As String = NewLibDb()
         Dim Me_ As Integer = NewHR("甲" & Tag())
         Dim FL As t_File_Lib = NewLib(Db, t_File_Lib_Type.File_Lib_Type.FHR, Me_)
@@ -348,12 +348,12 @@ Public Class FileLibraryTests
     End Sub
 
     ''' <summary>
-    ''' G8: a new version of a file records the local file (length, path, times, uploader) and the
+    ''' A new version of a file records the local file (length, path, times, uploader) and the
     ''' storage on the uploader's own network, is small under 1 MB, becomes the entry's FV and is
     ''' written in the caller's operation; a version made from another copies the file's facts.
     ''' </summary>
     <Fact>
-    Public Sub G8_a_new_version_records_the_local_file_and_the_storage_of_the_uploaders_network()
+    Public Sub a_new_version_records_the_local_file_and_the_storage_of_the_uploaders_network()
         Dim Db As String = NewLibDb()
         Dim Me_ As Integer = NewHR("甲" & Tag())
         Dim FL As t_File_Lib = NewLib(Db, t_File_Lib_Type.File_Lib_Type.FHR, Me_)
@@ -396,11 +396,11 @@ Public Class FileLibraryTests
     End Sub
 
     ''' <summary>
-    ''' G9: the table class of a table is found by its name, and a query's bare field names are put
+    ''' The table class of a table is found by its name, and a query's bare field names are put
     ''' with their table so that the query still runs.
     ''' </summary>
     <Fact>
-    Public Sub G9_table_class_by_name_and_fields_put_with_their_table()
+    Public Sub table_class_by_name_and_fields_put_with_their_table()
         Dim Db As String = NewLibDb()
         Dim Me_ As Integer = NewHR("甲" & Tag())
         Dim FL As t_File_Lib = NewLib(Db, t_File_Lib_Type.File_Lib_Type.FHR, Me_)
@@ -431,10 +431,10 @@ Public Class FileLibraryTests
     End Function
 
     ''' <summary>
-    ''' I7: with a folder named in frmIcon_Image, 转换 writes every .ico of it as a picture under jpg\.
+    ''' With a folder named in frmIcon_Image, 转换 writes every .ico of it as a picture under jpg\.
     ''' </summary>
     <Fact>
-    Public Sub I7_icons_of_a_folder_are_saved_as_pictures_under_jpg()
+    Public Sub icons_of_a_folder_are_saved_as_pictures_under_jpg()
         Dim D As DirectoryInfo = LocalDir()
         D.CreateSubdirectory("jpg")
         File.WriteAllBytes(Path.Combine(D.FullName, "红.ico"), Ico(Color.Red))

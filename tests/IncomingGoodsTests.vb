@@ -127,10 +127,10 @@ Public Class IncomingGoodsTests
         Next
     End Sub
 
-#Region "New lots and deliveries (E5, frmInFromWc_PrintLabel; A4)"
+#Region "New lots and deliveries (frmInFromWc_PrintLabel)"
 
     <Fact>
-    Public Sub E5_a_line_return_lot_gets_numbered_labelled_packages_and_a_delivery_waiting_for_stock()
+    Public Sub a_line_return_lot_gets_numbered_labelled_packages_and_a_delivery_waiting_for_stock()
         Dim U = NewUnit()
         Dim WC As New t_P_WC With {.f_WC_Name = "线" & U.Bu, .f_Bu_ID = U.Bu}
         WC.Insert()
@@ -178,7 +178,7 @@ Public Class IncomingGoodsTests
     End Sub
 #End Region
 
-#Region "Delivery lists and steps (A2, A7, A8, A12)"
+#Region "Delivery lists and steps"
 
     Private Shared Function Sent(ByVal U As Unit, ByVal Days As Integer) As t_DS_Item_Income
         Dim M As New t_DS_Item_Income_Manifest With {.f_DSIM_No = "SN" & U.Bu, .f_Logis_Company = "快运" & U.Bu, .f_Logis_Hours = 48, .f_Logis_Send_Time = Now.AddDays(-Days)}
@@ -193,7 +193,7 @@ Public Class IncomingGoodsTests
     End Function
 
     <Fact>
-    Public Sub A2_A7_deliveries_on_the_way_are_listed_with_their_carrier_and_leave_the_list_once_handed_to_inspection()
+    Public Sub deliveries_on_the_way_are_listed_with_their_carrier_and_leave_the_list_once_handed_to_inspection()
         Dim U = NewUnit()
         Dim Fresh = Sent(U, 1), Old = Sent(U, 70)
 
@@ -218,7 +218,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub A12_a_filter_needs_every_word_and_a_number_also_finds_the_delivery_by_its_ID()
+    Public Sub a_filter_needs_every_word_and_a_number_also_finds_the_delivery_by_its_ID()
         Dim U = NewUnit()
         Dim D = Sent(U, 1)
         Dim Ids = Function(F As String) DC.Column_To_ListOfLong(Inc.dtGetProcessingDII_Supplier(F), "DII_ID")
@@ -231,7 +231,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub A8_deleting_a_logistics_registered_delivery_marks_it_deleted_by_the_user_and_drops_its_boxes()
+    Public Sub deleting_a_logistics_registered_delivery_marks_it_deleted_by_the_user_and_drops_its_boxes()
         Dim U = NewUnit()
         Dim D = NewDelivery(U, 0, 4D, 6D)
         Dim X As New t_DS_Item_Income(D.DII)
@@ -246,7 +246,7 @@ Public Class IncomingGoodsTests
     End Sub
 #End Region
 
-#Region "Inspection and NG review (C1, C2)"
+#Region "Inspection and NG review"
 
     Private Shared Function ToInspect(ByVal U As Unit) As t_DS_Item_Income
         Dim D = Sent(U, 1)
@@ -264,7 +264,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub C1_C2_an_inspection_and_the_NG_review_are_recorded_with_who_did_them()
+    Public Sub an_inspection_and_the_NG_review_are_recorded_with_who_did_them()
         Dim U = NewUnit()
         Dim Good = ToInspect(U), Bad = ToInspect(U)
         Inspect(Good, True)
@@ -300,7 +300,7 @@ Public Class IncomingGoodsTests
     ''' with, and OK again keeps them.
     ''' </summary>
     <Fact>
-    Public Sub C1_a_reopened_inspection_shows_and_keeps_its_inspector_time_and_remark()
+    Public Sub a_reopened_inspection_shows_and_keeps_its_inspector_time_and_remark()
         Dim U = NewUnit()
         Dim D = ToInspect(U)
         Dim Man As String = "检验员" & U.Bu
@@ -355,10 +355,10 @@ Public Class IncomingGoodsTests
 
 #End Region
 
-#Region "Sorting blacklist (C3)"
+#Region "Sorting blacklist"
 
     <Fact>
-    Public Sub C3_an_item_enters_the_rework_list_once_and_leaves_it_when_removed()
+    Public Sub an_item_enters_the_rework_list_once_and_leaves_it_when_removed()
         Dim U = NewUnit()
         Dim R = t_Item_Rework.Item_Rework_Insert(1, U.Bu, U.Item)
         Assert.NotNull(R)
@@ -369,10 +369,10 @@ Public Class IncomingGoodsTests
     End Sub
 #End Region
 
-#Region "Put-away (E4, frmToWarehouse)"
+#Region "Put-away (frmToWarehouse)"
 
     <Fact>
-    Public Sub E4_a_run_puts_a_pallet_then_a_loose_package_into_stock_under_one_lot()
+    Public Sub a_run_puts_a_pallet_then_a_loose_package_into_stock_under_one_lot()
         Dim U = NewUnit(WithBook:=False)
         Dim D = NewDelivery(U, 2, 10D, 20D, 5D)
         Dim Run As New t_DS_Item_Income_Send
@@ -415,7 +415,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub E2_each_put_away_screen_lists_the_deliveries_of_its_source_until_all_is_in()
+    Public Sub each_put_away_screen_lists_the_deliveries_of_its_source_until_all_is_in()
         Dim U = NewUnit()
         Dim Mk = Function(Way As Cs, S As St, AllSent As Boolean) As Long
                      Dim D As New t_DS_Item_Income With {.f_Bu_ID = U.Bu, .f_Item_ID = U.Item, .f_IV_ID = U.IV, .f_DII_Qty = 5, .f_DII_Date = Today,
@@ -441,7 +441,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub E4_a_delivery_is_spread_over_its_order_lines_earliest_due_first()
+    Public Sub a_delivery_is_spread_over_its_order_lines_earliest_due_first()
         Dim U = NewUnit()
         Dim D As New t_DS_Item_Income With {.f_Bu_ID = U.Bu, .f_Item_ID = U.Item, .f_IV_ID = U.IV, .f_DII_Qty = 30, .f_DII_Date = Today}
         D.Insert()
@@ -457,7 +457,7 @@ Public Class IncomingGoodsTests
     ''' that already hold its item.
     ''' </summary>
     <Fact>
-    Public Sub E4_a_package_on_a_run_is_offered_the_places_that_hold_its_item()
+    Public Sub a_package_on_a_run_is_offered_the_places_that_hold_its_item()
         Dim U = NewUnit(Bu:=CInt(LogisticsTests.NewSession().ID))
         ' A second version: the places are found by the item, whose ID is not this version's. The place is numbered after the
         ' item, so that no other unit's place reads the same.
@@ -479,10 +479,10 @@ Public Class IncomingGoodsTests
     End Sub
 #End Region
 
-#Region "Stock of boxes: hold, adjust, move (C6, C7, G6, G8)"
+#Region "Stock of boxes: hold, adjust, move"
 
     <Fact>
-    Public Sub C6_C7_a_pallet_hold_freezes_everything_in_it_and_its_release_frees_it_again()
+    Public Sub a_pallet_hold_freezes_everything_in_it_and_its_release_frees_it_again()
         Dim U = NewUnit()
         Dim D = Stocked(U, 10D, 20D)
         Dim T = U.Def.Get_Box_Inv_Info(D.Top)
@@ -527,7 +527,7 @@ Public Class IncomingGoodsTests
     ''' frmBox_Quality_Issue_Undo (封存 / 封存解除), freezes and frees the box and its packages.
     ''' </summary>
     <Fact>
-    Public Sub C6_C7_a_middle_box_held_and_released_through_the_hold_screens_freezes_and_frees_it_and_its_packages()
+    Public Sub a_middle_box_held_and_released_through_the_hold_screens_freezes_and_frees_it_and_its_packages()
         Dim U As Unit = Nothing, Pk As List(Of Long) = Nothing
         Dim M = StockedMiddle(U, Pk)
         Dim MB As New t_Supplier_Manu_Middle_Box With {.f_SMM_ID = M.IDValue}
@@ -546,7 +546,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub G6_a_pallet_is_taken_out_in_label_order_and_its_outgoing_movements_can_be_undone()
+    Public Sub a_pallet_is_taken_out_in_label_order_and_its_outgoing_movements_can_be_undone()
         Dim U = NewUnit()
         Dim D = Stocked(U, 10D, 20D)
         ' 部分出库 of frmAdjustBoxTop: 15.
@@ -576,7 +576,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub G8_moving_a_pallet_moves_its_packages_and_their_stock_to_the_new_place()
+    Public Sub moving_a_pallet_moves_its_packages_and_their_stock_to_the_new_place()
         Dim U = NewUnit()
         Dim D = Stocked(U, 10D, 20D)
         Dim Lot As Long = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_LotID
@@ -597,7 +597,7 @@ Public Class IncomingGoodsTests
     ''' with its packages and their stock to the new place.
     ''' </summary>
     <Fact>
-    Public Sub G8_moving_a_middle_box_through_the_move_screen_moves_its_packages_and_their_stock()
+    Public Sub moving_a_middle_box_through_the_move_screen_moves_its_packages_and_their_stock()
         Dim U As Unit = Nothing, Pk As List(Of Long) = Nothing
         Dim M = StockedMiddle(U, Pk)
         Dim Lot As Long = U.Def.Get_Box_Inv_Info(Pkg(Pk(0))).f_LotID
@@ -620,7 +620,7 @@ Public Class IncomingGoodsTests
     End Sub
 #End Region
 
-#Region "Issue to production (F1, F2)"
+#Region "Issue to production"
 
     Private Shared Function NewPlan(ByVal U As Unit) As t_MPI_WC
         Dim WC As New t_P_WC With {.f_WC_Name = "线" & U.Bu, .f_Bu_ID = U.Bu}
@@ -641,7 +641,7 @@ Public Class IncomingGoodsTests
     End Function
 
     <Fact>
-    Public Sub F1_an_issue_from_a_package_to_a_plan_is_booked_out_of_package_pallet_and_place()
+    Public Sub an_issue_from_a_package_to_a_plan_is_booked_out_of_package_pallet_and_place()
         Dim U = NewUnit()
         Dim D = Stocked(U, 10D, 20D)
         Dim MW = NewPlan(U)
@@ -667,7 +667,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub F1_a_refused_issue_stores_nothing_and_the_sheet_still_serves_the_next_line()
+    Public Sub a_refused_issue_stores_nothing_and_the_sheet_still_serves_the_next_line()
         Dim U = NewUnit()
         Dim D = Stocked(U, 10D)
         Dim MW = NewPlan(U)
@@ -688,7 +688,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub F2_picking_by_plan_issues_the_scanned_package_once_the_line_has_signed()
+    Public Sub picking_by_plan_issues_the_scanned_package_once_the_line_has_signed()
         Dim U = NewUnit()
         Dim D = Stocked(U, 10D, 20D)
         Dim MW = NewPlan(U)
@@ -719,7 +719,7 @@ Public Class IncomingGoodsTests
     End Sub
 
     <Fact>
-    Public Sub F3_stock_without_boxes_is_issued_to_a_department_by_its_stock_label()
+    Public Sub stock_without_boxes_is_issued_to_a_department_by_its_stock_label()
         Dim U = NewUnit()
         Dim Lot As Long = DC.Insert("Lot", "LotNo,LotDate,LotStatus_ID,IV_ID", New Object() {"K" & U.Bu, Today, CInt(LotStatus.良品), U.IV}, "LotID")
         Dim IO As New t_Account_Storage_Part2_IO(U.S2.f_Table_Storage_Account)
@@ -750,7 +750,7 @@ Public Class IncomingGoodsTests
     ''' of the parts book and frmShowToWarehouseResult lists the two lines.
     ''' </summary>
     <Fact>
-    Public Sub F1_issuing_a_plans_packages_books_the_line_ledger_and_the_parts_book_and_lists_the_lines()
+    Public Sub issuing_a_plans_packages_books_the_line_ledger_and_the_parts_book_and_lists_the_lines()
         ' The unit as a Bu of a company of its own: 确定出库 finds it there (RALDATEC.GetBu).
         Dim CID As Long = LogisticsTests.NewSession().Company.ID
         Dim U = NewUnit(Bu:=CInt(ERP_RALDATEC.theBu.ID))
@@ -808,7 +808,7 @@ Public Class IncomingGoodsTests
     ''' title 1 采购零部件入库 (db/06_reference.sql).
     ''' </summary>
     <Fact>
-    Public Sub E2_the_put_away_result_screen_lists_the_boxes_the_run_booked()
+    Public Sub the_put_away_result_screen_lists_the_boxes_the_run_booked()
         Dim B As Bu = LogisticsTests.NewSession()
         Dim Tag As String = NewName()
         Dim TypeID As Long = DC.Insert("Item_Type", "Item_Type_Name,Is_Equip_Type,Is_WuJin_Type", New Object() {Tag, False, False}, "Item_Type_ID")
@@ -847,7 +847,7 @@ Public Class IncomingGoodsTests
 
     ''' <summary>领料 by plan (frmRealIssuanceV2): a package scanned for a plan's line queues under the lot it was put away with.</summary>
     <Fact>
-    Public Sub F2_a_package_scanned_for_a_plan_queues_under_its_stored_lot()
+    Public Sub a_package_scanned_for_a_plan_queues_under_its_stored_lot()
         Dim U = NewUnit()
         Dim D = Stocked(U, 10D)
         Dim MW = NewPlan(U)
@@ -869,7 +869,7 @@ Public Class IncomingGoodsTests
     ''' triggers (laid by Ac_Book.Update_WuJin_Trigger) keep from its ledger.
     ''' </summary>
     <Fact>
-    Public Sub G1_the_stock_window_lists_the_lots_the_parts_books_triggers_keep()
+    Public Sub the_stock_window_lists_the_lots_the_parts_books_triggers_keep()
         Dim U = NewUnit(WithBook:=False)
         ' The unit as a 五金 Bu row of its own, whose books the triggers are laid for.
         Dim Real As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled,Is_Wujin", New Object() {"车间", 1, True, True}, "Bu_ID"))
@@ -916,7 +916,7 @@ Public Class IncomingGoodsTests
     ''' not one whose three agree.
     ''' </summary>
     <Fact>
-    Public Sub G1_the_stock_check_lists_a_version_whose_boxes_lie_elsewhere_than_its_stock()
+    Public Sub the_stock_check_lists_a_version_whose_boxes_lie_elsewhere_than_its_stock()
         Dim U = StockWindowUnit()
         Dim Old As String = ERP_RALDATEC.theBu.Storage_Part_Definition.f_Table_Storage_Inv
         Dim Good = Stocked(U, 10D)
@@ -940,7 +940,7 @@ Public Class IncomingGoodsTests
     ''' 输入批次明细数量 (frmRealIssuanceV2, HR 249): the figure entered for a lot row becomes the place's stock of that lot.
     ''' </summary>
     <Fact>
-    Public Sub G1_a_lot_rows_stock_is_set_to_the_figure_entered()
+    Public Sub a_lot_rows_stock_is_set_to_the_figure_entered()
         Dim U = StockWindowUnit()
         Dim D = Stocked(U, 10D, 20D)
         Dim Lot As Long = U.Def.Get_Box_Inv_Info(Pkg(D.Pk(0))).f_LotID

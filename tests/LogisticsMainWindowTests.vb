@@ -59,7 +59,7 @@ Public Class LogisticsMainWindowTests
 
     ''' <summary>
     ''' The delivery list (frmLogis_Main) shows the pallets of the delivery it enters, each with its own
-    ''' product; a freight line changed for it (H4) is stored with its subtotal and the delivery's fee.
+    ''' product; a freight line changed for it is stored with its subtotal and the delivery's fee.
     ''' </summary>
     <Fact>
     Public Sub The_delivery_list_shows_the_pallets_of_the_delivery_it_enters_and_stores_its_freight()
@@ -89,7 +89,7 @@ Public Class LogisticsMainWindowTests
                 Assert.Equal(10D + No, CDec(R.Cells("数量").Value))
             Next
 
-            ' H4 输入物流费用明细: the stored line's quantity changed from 2 to 3 at 12.5 is saved with its
+            ' 输入物流费用明细: the stored line's quantity changed from 2 to 3 at 12.5 is saved with its
             ' subtotal, and the lines' total is the delivery's fee.
             Dim PT As Long = DC.Insert("Logistics_Fee_Price_Type", "CLO_Price_Type", New Object() {"按趟"}, "CLO_PT_ID")
             Dim L As Long = DC.Insert("Logistics_Sheet_Item", "Delivery_ID,Title,CLO_PT_ID,Price,Qty,Item_Value", New Object() {DID, "运费", PT, 12.5D, 2, 25D}, "CLOD_ID")

@@ -108,7 +108,7 @@ Public Class ProductBomTests
         Assert.True(DC.Check_Table_Exist(CStr(V("PS_Table"))))
     End Sub
 
-    ' B5: the parts-list table of a version
+    ' The parts-list table of a version
     <Fact>
     Public Sub A_versions_parts_list_table_marks_the_version_when_its_lines_change()
         Dim P As Product = NewProduct()

@@ -176,12 +176,12 @@ Public Class SaleOfficeOutTests
 #End Region
 
     ''' <summary>
-    ''' J05 配套出库 (802): on the main window the user presses 配套出库, chooses the customer
+    ''' 配套出库 (802): on the main window the user presses 配套出库, chooses the customer
     ''' facility, fills the rows from the facility's pick-up template, types 25 and confirms with
     ''' 自动批次: one sheet, and 25 taken from the two good lots oldest first (10 + 15).
     ''' </summary>
     <Fact>
-    Public Sub J05_customer_take_out_takes_the_oldest_lots_first()
+    Public Sub customer_take_out_takes_the_oldest_lots_first()
         Dim S As Site = NewSite()
         Dim L1 As Long = NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
         Dim L2 As Long = NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
@@ -220,11 +220,11 @@ Public Class SaleOfficeOutTests
         Assert.All(R.Rows.Cast(Of DataRow), Sub(x) Assert.Equal(CLng(H.Rows(0)("SID")), CLng(x("SID"))))
     End Sub
     ''' <summary>
-    ''' J06 备品出库 (811): the user picks the facility, 新增行 lists the facility's stock to choose the
+    ''' 备品出库 (811): the user picks the facility, 新增行 lists the facility's stock to choose the
     ''' version from, and the row takes from the spare-part lots (成品备货) only, not from the good lot.
     ''' </summary>
     <Fact>
-    Public Sub J06_spare_part_issue_takes_from_the_spare_part_lots()
+    Public Sub spare_part_issue_takes_from_the_spare_part_lots()
         Dim S As Site = NewSite()
         NewLot(S, S.PS_ID, "G", #3/1/2026#, 101, 50D)
         Dim Bak As Long = NewLot(S, S.PS_ID, "K", #3/2/2026#, 106, 8D)
@@ -257,13 +257,13 @@ Public Class SaleOfficeOutTests
     End Sub
 
     ''' <summary>
-    ''' J07 卖售后市场 (810) and J08 补货 (805): 新增多行 lists the facility's program, the version is
+    ''' 卖售后市场 (810) and 补货 (805): 新增多行 lists the facility's program, the version is
     ''' ticked, 自动批次 is checked and the quantity typed; the sheet takes it from the good lot.
     ''' </summary>
     <Theory>
     <InlineData(810, "rb_AfterMarket_810")>
     <InlineData(805, "rb_Replinish")>
-    Public Sub J07_J08_aftermarket_sale_and_replenishment_take_from_the_good_lot(ByVal Title As Integer, ByVal Button As String)
+    Public Sub aftermarket_sale_and_replenishment_take_from_the_good_lot(ByVal Title As Integer, ByVal Button As String)
         Dim S As Site = NewSite()
         Dim L As Long = NewLot(S, S.PS_ID, "G", #3/1/2026#, 101, 50D)
         Assert.Empty(By_Program(S, Button, 12D, True))
@@ -279,7 +279,7 @@ Public Class SaleOfficeOutTests
     End Sub
 
     ''' <summary>
-    ''' J13 客户零公里退件 (820), J14 三包退货 (817), J15 客户退回(合格) (821): the returned goods come in
+    ''' 客户零公里退件 (820), 三包退货 (817), 客户退回(合格) (821): the returned goods come in
     ''' on a new lot of the facility under the title's status; a lot that is not good carries its
     ''' remark.
     ''' </summary>
@@ -287,7 +287,7 @@ Public Class SaleOfficeOutTests
     <InlineData(820, "rb_ZeroIn_820", 107)>
     <InlineData(817, "rb_Warrant_817", 108)>
     <InlineData(821, "rbCustomerReturnGoodStatus", 101)>
-    Public Sub J13_J14_J15_customer_returns_come_in_on_a_new_lot_of_the_facility(ByVal Title As Integer, ByVal Button As String, ByVal Status As Integer)
+    Public Sub customer_returns_come_in_on_a_new_lot_of_the_facility(ByVal Title As Integer, ByVal Button As String, ByVal Status As Integer)
         Dim S As Site = NewSite()
         Assert.Empty(By_Program(S, Button, 3D, Nothing, "外壳开裂"))
 
@@ -323,11 +323,11 @@ Public Class SaleOfficeOutTests
     End Sub
 
     ''' <summary>
-    ''' J10 新建出库模板: the user names a pick-up template of the facility and adds the version; the
+    ''' 新建出库模板: the user names a pick-up template of the facility and adds the version; the
     ''' template and its line are stored for the unit, and the main window lists it.
     ''' </summary>
     <Fact>
-    Public Sub J10_a_new_pick_up_template_is_stored_with_its_products()
+    Public Sub a_new_pick_up_template_is_stored_with_its_products()
         Dim S As Site = NewSite()
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Using U As New Dialogs
@@ -355,11 +355,11 @@ Public Class SaleOfficeOutTests
     End Sub
 
     ''' <summary>
-    ''' J75 简单组装设置: in the BOM window the user adds a composite product and a component, 2 a set;
+    ''' 简单组装设置: in the BOM window the user adds a composite product and a component, 2 a set;
     ''' the warehouse's BOM row is stored.
     ''' </summary>
     <Fact>
-    Public Sub J75_a_simple_assembly_BOM_is_stored_for_the_warehouse()
+    Public Sub a_simple_assembly_BOM_is_stored_for_the_warehouse()
         Dim S As Site = NewSite()
         Dim C_PS As Integer
         NewProduct(S, "电机", C_PS)
@@ -394,12 +394,12 @@ Public Class SaleOfficeOutTests
     End Sub
 
     ''' <summary>
-    ''' J11 配套出库->备品出库 and back: the user selects a set-out entry (802) in the good-stock journal
+    ''' 配套出库->备品出库 and back: the user selects a set-out entry (802) in the good-stock journal
     ''' and presses the button; the entry is booked as a spare-part issue (811). 备品出库->配套出库 on the
     ''' same entry books it as 802 again; an entry of another title is left alone.
     ''' </summary>
     <Fact>
-    Public Sub J11_a_selected_set_out_entry_becomes_a_spare_part_issue_and_back()
+    Public Sub a_selected_set_out_entry_becomes_a_spare_part_issue_and_back()
         Dim S As Site = NewSite()
         Dim L As Long = NewLot(S, S.PS_ID, "L", #3/1/2026#, 101, 10D)
         Dim PS As New t_Ps_Version(S.PS_ID)
@@ -424,13 +424,13 @@ Public Class SaleOfficeOutTests
     End Sub
 
     ''' <summary>
-    ''' J76 简单组装: the warehouse's BOM says a set takes 2 of a part; the user picks the facility and
+    ''' 简单组装: the warehouse's BOM says a set takes 2 of a part; the user picks the facility and
     ''' the assembled product, types 3 and 计算构成物料, fills the lot number and confirms. The parts
     ''' sheet takes 6 from the part's lots oldest first (4 + 2), the product sheet brings 3 in on a new
     ''' lot of the facility under the number filled in.
     ''' </summary>
     <Fact>
-    Public Sub J76_simple_assembly_takes_the_parts_out_and_brings_the_set_in()
+    Public Sub simple_assembly_takes_the_parts_out_and_brings_the_set_in()
         Dim S As Site = NewSite()
         Dim T() As Integer = {807, 808}
         Dim C_PS As Integer
@@ -463,12 +463,12 @@ Public Class SaleOfficeOutTests
     End Sub
 
     ''' <summary>
-    ''' J09 便捷出库: on the fast take-out tab the user picks the facility and 配套出库, queries, and types
+    ''' 便捷出库: on the fast take-out tab the user picks the facility and 配套出库, queries, and types
     ''' 25 into a day's 出库 cell of the product. The day's 802 sheet takes 25 from the facility's good
     ''' lots oldest first (10 + 15); the spare-part lot is not touched.
     ''' </summary>
     <Fact>
-    Public Sub J09_fast_take_out_books_the_day_from_the_good_lots()
+    Public Sub fast_take_out_books_the_day_from_the_good_lots()
         Dim S As Site = NewSite()
         Dim L1 As Long = NewLot(S, S.PS_ID, "L1", #3/1/2026#, 101, 10D)
         Dim L2 As Long = NewLot(S, S.PS_ID, "L2", #3/3/2026#, 101, 20D)
@@ -516,11 +516,11 @@ Public Class SaleOfficeOutTests
     End Sub
 
     ''' <summary>
-    ''' J04 帐本: the warehouse keeps two books; the main window opens on the last one, and choosing the
+    ''' 帐本: the warehouse keeps two books; the main window opens on the last one, and choosing the
     ''' other in the 帐本 menu shows that book's name and its own entries in the good-stock journal.
     ''' </summary>
     <Fact>
-    Public Sub J04_choosing_another_book_shows_its_entries()
+    Public Sub choosing_another_book_shows_its_entries()
         Dim S As Site = NewSite()
         Dim Ac2 As String = "Ac_SO2_" & S.T
         DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac2))
@@ -682,11 +682,11 @@ Public Class SaleOfficeOutTests
     End Sub
 
     ''' <summary>
-    ''' J75 简单组装设置, 修改 of a stored composite: the user removes its only part and confirms; the
+    ''' 简单组装设置, 修改 of a stored composite: the user removes its only part and confirms; the
     ''' dialog closes and the composite's BOM row is deleted.
     ''' </summary>
     <Fact>
-    Public Sub J75_the_last_part_removed_in_edit_is_deleted()
+    Public Sub the_last_part_removed_in_edit_is_deleted()
         Dim S As Site = NewSite()
         Dim C_PS As Integer
         NewProduct(S, "电机", C_PS)

@@ -1,7 +1,7 @@
 Imports C1.Win.C1FlexGrid
 
 ''' <summary>
-''' SaleOffice customer settlement, invoices and payments (jobs J47–J63) through frmSO as the user runs
+''' SaleOffice customer settlement, invoices and payments through frmSO as the user runs
 ''' them: the 客户结算 tab's buttons and ribbon buttons on the facility current in the factory list, on
 ''' an outside warehouse each test makes in the stand-in database (a company with one unit and an SO
 ''' book kept in the warehouse, a customer facility served from it, one product version, and a person
@@ -133,10 +133,10 @@ Public Class SaleOfficeSettleTests
     End Function
 
     ''' <summary>
-    ''' J47 销售合同(定价) › 查询: the facility's contract prices of the unit's products are listed.
+    ''' 销售合同(定价) › 查询: the facility's contract prices of the unit's products are listed.
     ''' </summary>
     <Fact>
-    Public Sub J47_contract_prices_of_the_current_facility_are_listed()
+    Public Sub contract_prices_of_the_current_facility_are_listed()
         Dim S As Site = NewSite()
         DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,Price,SamplePrice,BackupPlusTax,TaxRate,EffectiveDate,ExpireDate",
                   New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 12.5D, 20D, 15D, 0.13D, #1/1/2025#, #1/1/2030#}, "CPR_ID")
@@ -151,11 +151,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J48 销售款发生项 › 查询 and 合并查询: the facility's sales are listed with their signed quantity,
+    ''' 销售款发生项 › 查询 and 合并查询: the facility's sales are listed with their signed quantity,
     ''' price and reconciled flag; another facility's sale is not.
     ''' </summary>
     <Fact>
-    Public Sub J48_the_facility_sales_are_listed_alone_and_over_the_warehouse_units()
+    Public Sub the_facility_sales_are_listed_alone_and_over_the_warehouse_units()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
         Dim Other As Integer = CInt(DC.Insert("Customer_Facility", "Customer_ID,CF_Chinese_Name", New Object() {S.Cu, "二厂" & S.T}, "CF_ID"))
@@ -176,11 +176,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J49 输入价格和金额: the selected sale line gets the price typed into the dialog, with its amounts
+    ''' 输入价格和金额: the selected sale line gets the price typed into the dialog, with its amounts
     ''' recomputed, and the list shows it.
     ''' </summary>
     <Fact>
-    Public Sub J49_the_price_typed_for_a_sale_line_is_saved_with_its_amounts()
+    Public Sub the_price_typed_for_a_sale_line_is_saved_with_its_amounts()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
         Using F As SaleOffice.frmSO = Open(S)
@@ -201,11 +201,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J50 按合同结算: every listed sale takes the price of its facility's contract (tax included there,
+    ''' 按合同结算: every listed sale takes the price of its facility's contract (tax included there,
     ''' so 11.3 at 13% is 10 without tax).
     ''' </summary>
     <Fact>
-    Public Sub J50_listed_sales_are_priced_from_the_facility_contract()
+    Public Sub listed_sales_are_priced_from_the_facility_contract()
         Dim S As Site = NewSite()
         DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,Price,TaxRate,ContractPriceIncludeTax,EffectiveDate,ExpireDate",
                   New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 11.3D, 0.13D, 1, #1/1/2025#, #1/1/2030#}, "CPR_ID")
@@ -220,11 +220,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J51 销售明细账目可编辑: with editing on, a typed invoice name and a typed price are saved at once,
+    ''' 销售明细账目可编辑: with editing on, a typed invoice name and a typed price are saved at once,
     ''' the price with its amounts.
     ''' </summary>
     <Fact>
-    Public Sub J51_inline_edits_of_invoice_name_and_price_are_saved()
+    Public Sub inline_edits_of_invoice_name_and_price_are_saved()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
         Using F As SaleOffice.frmSO = Open(S)
@@ -242,11 +242,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J52 模具费: a tooling charge entered in the dialog is a new sale line of title 2305 for the
+    ''' 模具费: a tooling charge entered in the dialog is a new sale line of title 2305 for the
     ''' facility, listed on the open sale page.
     ''' </summary>
     <Fact>
-    Public Sub J52_a_tooling_charge_is_a_new_sale_line_of_the_facility()
+    Public Sub a_tooling_charge_is_a_new_sale_line_of_the_facility()
         Dim S As Site = NewSite()
         Using F As SaleOffice.frmSO = Open(S)
             Dim fg As C1FlexGrid = Query_Sales(F)
@@ -267,11 +267,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J53 复制销售发生项 / 其它款项修改 / 其它款项删除 on a quality fee line: the copy is a second line,
+    ''' 复制销售发生项 / 其它款项修改 / 其它款项删除 on a quality fee line: the copy is a second line,
     ''' the modify saves the new amount, the delete (confirmed) removes the line.
     ''' </summary>
     <Fact>
-    Public Sub J53_an_other_charge_is_copied_modified_and_deleted()
+    Public Sub an_other_charge_is_copied_modified_and_deleted()
         Dim S As Site = NewSite()
         Dim Fee As t_sale_value = NewSale(S, 1, 300D, Today, 2351)
         Using F As SaleOffice.frmSO = Open(S)
@@ -297,11 +297,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J54 与客户对帐: the selected open line is reconciled (与客户对帐核实) and moves to the checked
+    ''' 与客户对帐: the selected open line is reconciled (与客户对帐核实) and moves to the checked
     ''' list; 恢复为未核对 puts it back.
     ''' </summary>
     <Fact>
-    Public Sub J54_a_sale_line_is_reconciled_and_restored_from_the_lists()
+    Public Sub a_sale_line_is_reconciled_and_restored_from_the_lists()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
         Using F As SaleOffice.frmSO = Open(S)
@@ -325,11 +325,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J55 发票 › 查询: the facility's invoice is listed; entering its row shows its line, the sale it
+    ''' 发票 › 查询: the facility's invoice is listed; entering its row shows its line, the sale it
     ''' invoices and no payment.
     ''' </summary>
     <Fact>
-    Public Sub J55_an_invoice_is_listed_with_its_lines_and_linked_sales()
+    Public Sub an_invoice_is_listed_with_its_lines_and_linked_sales()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today)
         Dim CI As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
@@ -355,11 +355,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J56 新的发票: in the invoice dialog the reconciled sale is registered (登记) and the invoice saved;
+    ''' 新的发票: in the invoice dialog the reconciled sale is registered (登记) and the invoice saved;
     ''' the invoice, its line and link are stored, the sale is fully invoiced and the list shows it.
     ''' </summary>
     <Fact>
-    Public Sub J56_a_new_invoice_of_a_registered_sale_is_saved()
+    Public Sub a_new_invoice_of_a_registered_sale_is_saved()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
         t_sale_value.Check_Sale_Value(New List(Of Long) From {SV.IDValue})
@@ -387,11 +387,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J56 新的发票, the amount typed with tax (含税金额) of a registered line: 12,345,678.91 is split into
+    ''' 新的发票, the amount typed with tax (含税金额) of a registered line: 12,345,678.91 is split into
     ''' 金额 and 税额 to the cent, and a line whose 数量 is 0 is split too, without failing.
     ''' </summary>
     <Fact>
-    Public Sub J56_an_amount_typed_with_tax_is_split_to_the_cent()
+    Public Sub an_amount_typed_with_tax_is_split_to_the_cent()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
         t_sale_value.Check_Sale_Value(New List(Of Long) From {SV.IDValue})
@@ -416,10 +416,10 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J57 修改发票: the number and remark changed in the dialog opened on the listed invoice are saved.
+    ''' 修改发票: the number and remark changed in the dialog opened on the listed invoice are saved.
     ''' </summary>
     <Fact>
-    Public Sub J57_a_changed_invoice_number_is_saved()
+    Public Sub a_changed_invoice_number_is_saved()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
         Dim CI As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
@@ -440,11 +440,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J57 修改发票 with a sale registered as a new line: a sale with no product (its line has no
+    ''' 修改发票 with a sale registered as a new line: a sale with no product (its line has no
     ''' Abstract) is added to the listed invoice and saved with it.
     ''' </summary>
     <Fact>
-    Public Sub J57_a_sale_without_a_product_registered_on_a_listed_invoice_is_saved()
+    Public Sub a_sale_without_a_product_registered_on_a_listed_invoice_is_saved()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
         Dim CI As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
@@ -474,11 +474,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J58 删除发票, confirmed: the invoice with its lines and links is gone and its sale is no longer
+    ''' 删除发票, confirmed: the invoice with its lines and links is gone and its sale is no longer
     ''' invoiced.
     ''' </summary>
     <Fact>
-    Public Sub J58_a_deleted_invoice_clears_the_invoiced_quantity_of_its_sale()
+    Public Sub a_deleted_invoice_clears_the_invoiced_quantity_of_its_sale()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
         Dim CI As t_Cu_Invoice = NewInvoice(S, SV, 10D, Today, Today.AddDays(30))
@@ -496,11 +496,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J59 查询过期仍未支付的发票: the unpaid invoice whose payment date has passed is listed, the one
+    ''' 查询过期仍未支付的发票: the unpaid invoice whose payment date has passed is listed, the one
     ''' not yet due is not.
     ''' </summary>
     <Fact>
-    Public Sub J59_overdue_unpaid_invoices_are_listed()
+    Public Sub overdue_unpaid_invoices_are_listed()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-60))
         Dim Late As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today.AddDays(-50), Today.AddDays(-20))
@@ -516,11 +516,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J60 查询发票-发票日期早于销售: an invoice dated before the sale it invoices is listed, one dated
+    ''' 查询发票-发票日期早于销售: an invoice dated before the sale it invoices is listed, one dated
     ''' after is not.
     ''' </summary>
     <Fact>
-    Public Sub J60_invoices_dated_before_their_sales_are_listed()
+    Public Sub invoices_dated_before_their_sales_are_listed()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-5))
         Dim Early As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today.AddDays(-9), Today.AddDays(20))
@@ -535,11 +535,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J61 刷新销售的已开票数量: a selected sale whose stored invoiced quantity went wrong gets it back
+    ''' 刷新销售的已开票数量: a selected sale whose stored invoiced quantity went wrong gets it back
     ''' from its invoice links.
     ''' </summary>
     <Fact>
-    Public Sub J61_refresh_restores_the_invoiced_quantity_of_the_selected_sale()
+    Public Sub refresh_restores_the_invoiced_quantity_of_the_selected_sale()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
         NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
@@ -554,11 +554,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J62 查询单笔销售的开票明细: the invoices of the selected sale are shown, one row each with the
+    ''' 查询单笔销售的开票明细: the invoices of the selected sale are shown, one row each with the
     ''' quantity it invoices.
     ''' </summary>
     <Fact>
-    Public Sub J62_the_invoices_of_one_sale_are_shown()
+    Public Sub the_invoices_of_one_sale_are_shown()
         Dim S As Site = NewSite()
         Dim SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
         Dim A As t_Cu_Invoice = NewInvoice(S, SV, 4D, Today, Today.AddDays(30))
@@ -578,12 +578,12 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J63 调整过量开票销售: 12 invoiced on a sale of 10 while a sale of the same price is open; the new
+    ''' 调整过量开票销售: 12 invoiced on a sale of 10 while a sale of the same price is open; the new
     ''' invoice dialog warns of the over-invoiced sale and offers only the adjust button, which on the
     ''' over-invoiced row opens the adjustment; 调整 there moves the 2 over onto the open sale.
     ''' </summary>
     <Fact>
-    Public Sub J63_over_invoiced_quantity_moves_to_an_open_sale_of_the_same_price()
+    Public Sub over_invoiced_quantity_moves_to_an_open_sale_of_the_same_price()
         Dim S As Site = NewSite()
         Dim Over As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-3))
         Dim Open_SV As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
@@ -731,11 +731,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J50 按合同结算 of a spare-part sale (title 2306): it takes the contract's spare price (22.6 with tax, 20
+    ''' 按合同结算 of a spare-part sale (title 2306): it takes the contract's spare price (22.6 with tax, 20
     ''' without), not the mass price.
     ''' </summary>
     <Fact>
-    Public Sub J50_a_spare_part_sale_is_priced_at_the_contracts_spare_price()
+    Public Sub a_spare_part_sale_is_priced_at_the_contracts_spare_price()
         Dim S As Site = NewSite()
         DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,Price,BackupPlusTax,TaxRate,ContractPriceIncludeTax,EffectiveDate,ExpireDate",
                   New Object() {S.CF_ID, S.Product_ID, S.PS_ID, 11.3D, 22.6D, 0.13D, 1, #1/1/2025#, #1/1/2030#}, "CPR_ID")
@@ -748,11 +748,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J56 新的发票, 输入开票数量 on a registered line of 10: 12.5 typed takes the product's next sale in
+    ''' 新的发票, 输入开票数量 on a registered line of 10: 12.5 typed takes the product's next sale in
     ''' part, so the line invoices 12.5, not a rounded 12.
     ''' </summary>
     <Fact>
-    Public Sub J56_a_typed_invoice_quantity_keeps_its_fraction()
+    Public Sub a_typed_invoice_quantity_keeps_its_fraction()
         Dim S As Site = NewSite()
         Dim First As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-3))
         Dim Second As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
@@ -781,11 +781,11 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
-    ''' J63 at a price of four decimals (1234.5678): the new invoice dialog still finds the over-invoiced
+    ''' 调整过量开票销售 at a price of four decimals (1234.5678): the new invoice dialog still finds the over-invoiced
     ''' sale beside an open one of the same price and warns of it.
     ''' </summary>
     <Fact>
-    Public Sub J63_an_over_invoiced_sale_at_a_four_decimal_price_is_warned_of()
+    Public Sub an_over_invoiced_sale_at_a_four_decimal_price_is_warned_of()
         Dim S As Site = NewSite()
         Dim Over As t_sale_value = NewSale(S, 10, 1234.5678D, Today.AddDays(-3))
         Dim Open_SV As t_sale_value = NewSale(S, 10, 1234.5678D, Today.AddDays(-2))

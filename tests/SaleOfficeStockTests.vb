@@ -1,5 +1,5 @@
 ''' <summary>
-''' SaleOffice's delivery and warehouse jobs J16-J46: each test opens frmSO the way
+''' SaleOffice's delivery and warehouse jobs: each test opens frmSO the way
 ''' frmSOLogin.Start_Specific_Program opens it (an outside warehouse and its Warehouse), presses the
 ''' ribbon button or tab button of the job, answers the dialogs the job opens as a user would (the
 ''' stock sheet, pickers, messages) and reads what the database or the grid holds afterwards. Each
@@ -226,15 +226,15 @@ Public Class SaleOfficeStockTests
 
 #End Region
 
-#Region " J16 "
+#Region " Jobs "
 
     ''' <summary>
-    ''' J16 初始化库存: the sheet for title 800, the facility chosen, its product added with 60:
+    ''' 初始化库存: the sheet for title 800, the facility chosen, its product added with 60:
     ''' the sheet header, one ledger row in with a new lot of status 正常使用 held for the facility,
     ''' 60 in stock; the journal shows it.
     ''' </summary>
     <Fact>
-    Public Sub J16_opening_stock_is_booked_with_a_new_lot_for_the_facility()
+    Public Sub opening_stock_is_booked_with_a_new_lot_for_the_facility()
         Dim S As Site = NewSite()
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Dim Msgs As List(Of String) = Nothing
@@ -311,13 +311,13 @@ Public Class SaleOfficeStockTests
     End Function
 
     ''' <summary>
-    ''' J17 接收工厂到货(按发货): the sheet for title 801, 选择 lists the open shipments to the
+    ''' 接收工厂到货(按发货): the sheet for title 801, 选择 lists the open shipments to the
     ''' warehouse's facilities, the shipment is taken with its sheet; the lines are what was shipped
     ''' and not yet received, the day is the ship day plus the ETA. OK books them against the
     ''' shipment and marks its sheet and the shipment received.
     ''' </summary>
     <Fact>
-    Public Sub J17_a_factory_shipment_is_received_with_what_it_carries_and_marked_received()
+    Public Sub a_factory_shipment_is_received_with_what_it_carries_and_marked_received()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
@@ -340,12 +340,12 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J17 接收入库 on the 发货在途 board: with 30 of a shipment of 40 in, the cursor on the
+    ''' 接收入库 on the 发货在途 board: with 30 of a shipment of 40 in, the cursor on the
     ''' shipment's column and 接收入库 pressed, the sheet for that shipment books the 10 still on the
     ''' way against it; the board's row and totals then show it all received, nothing on the way.
     ''' </summary>
     <Fact>
-    Public Sub J17_c_receiving_on_the_in_transit_board_books_the_rest_and_updates_the_board()
+    Public Sub receiving_on_the_in_transit_board_books_the_rest_and_updates_the_board()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Load(S)
@@ -381,11 +381,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J19 其它入库 (809) under status 客户库存 with its remark, then J20 其它出库 (825) of 15 with
+    ''' 其它入库 (809) under status 客户库存 with its remark, then 其它出库 (825) of 15 with
     ''' 自动批次: the out row takes the lot the in row made; 25 are left.
     ''' </summary>
     <Fact>
-    Public Sub J19_J20_other_inbound_then_other_outbound_takes_from_its_lot()
+    Public Sub other_inbound_then_other_outbound_takes_from_its_lot()
         Dim S As Site = NewSite()
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Assert.Empty(Book(SO, S, "rb_OtherIn_809", #3/2/2026#, "IN" & S.T, 40D, 106, "退回库存"))
@@ -405,11 +405,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J21 发回工厂 (830) of 10 from a lot of 三包退货: the out row, and a return shipment to the
+    ''' 发回工厂 (830) of 10 from a lot of 三包退货: the out row, and a return shipment to the
     ''' factory for the facility, not yet received, whose ID the sheet carries; the NG journal is shown.
     ''' </summary>
     <Fact>
-    Public Sub J21_return_to_factory_books_the_out_row_and_a_return_shipment()
+    Public Sub return_to_factory_books_the_out_row_and_a_return_shipment()
         Dim S As Site = NewSite()
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Assert.Empty(Book(SO, S, "rb_OtherIn_809", #3/2/2026#, "IN" & S.T, 30D, 108, "三包退回"))
@@ -478,11 +478,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J24 合格实物日记帐 查询: the facility's product by its part no. and 本年 lists this year's good
+    ''' 合格实物日记帐 查询: the facility's product by its part no. and 本年 lists this year's good
     ''' entries of it, the newest first; last year's entry and the NG entry are left out.
     ''' </summary>
     <Fact>
-    Public Sub J24_good_journal_lists_this_years_good_entries_of_the_product()
+    Public Sub good_journal_lists_this_years_good_entries_of_the_product()
         Dim S As Site = NewSite()
         Dim Y As Integer = Today.Year
         Dim A1 As DataRow = Entry(S, New Date(Y, 1, 5), 800, 1, 50D, 101)
@@ -502,10 +502,10 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J25 不合格品日记帐 查询: the NG journal lists the entries of the other statuses only.
+    ''' 不合格品日记帐 查询: the NG journal lists the entries of the other statuses only.
     ''' </summary>
     <Fact>
-    Public Sub J25_NG_journal_lists_only_entries_of_non_good_statuses()
+    Public Sub NG_journal_lists_only_entries_of_non_good_statuses()
         Dim S As Site = NewSite()
         Dim Y As Integer = Today.Year
         Entry(S, New Date(Y, 1, 5), 800, 1, 50D, 101)
@@ -522,11 +522,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J26 库存 查询: stock per facility and version by status (配套库存 the good lots, 零公里退货),
+    ''' 库存 查询: stock per facility and version by status (配套库存 the good lots, 零公里退货),
     ''' and entering the row lists its lots with their stock.
     ''' </summary>
     <Fact>
-    Public Sub J26_stock_on_hand_per_facility_and_its_lots()
+    Public Sub stock_on_hand_per_facility_and_its_lots()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, #2/5/2026#, 800, 1, 50D, 101)
         Entry(S, #2/9/2026#, 802, -1, 20D, 101, CLng(A1("LotID")))
@@ -550,11 +550,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J27 修改单据: on the good journal's row, 修改单据 opens the stored sheet; a new date, record
+    ''' 修改单据: on the good journal's row, 修改单据 opens the stored sheet; a new date, record
     ''' no. and remark go to the header and its rows, and the grid row shows them.
     ''' </summary>
     <Fact>
-    Public Sub J27_modifying_a_sheet_moves_its_header_and_rows_to_the_new_date_and_number()
+    Public Sub modifying_a_sheet_moves_its_header_and_rows_to_the_new_date_and_number()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
@@ -577,11 +577,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J28 删除单据: confirmed, the sheet's rows leave the ledger (their stock with them), the
+    ''' 删除单据: confirmed, the sheet's rows leave the ledger (their stock with them), the
     ''' header is kept marked deleted with who deleted it, and the grid drops the row.
     ''' </summary>
     <Fact>
-    Public Sub J28_deleting_a_sheet_removes_its_rows_and_marks_it_deleted()
+    Public Sub deleting_a_sheet_removes_its_rows_and_marks_it_deleted()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
         Dim A2 As DataRow = Entry(S, Today, 825, -1, 8D, 101, CLng(A1("LotID")))
@@ -598,11 +598,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J27 修改单据 on an out-sheet: the take-out of 20 lowered to 15 in the sheet opened from the journal row
+    ''' 修改单据 on an out-sheet: the take-out of 20 lowered to 15 in the sheet opened from the journal row
     ''' is saved; the ledger row holds 15 and 5 go back to stock.
     ''' </summary>
     <Fact>
-    Public Sub J27_a_take_out_lowered_in_its_sheet_is_saved_and_gives_back_the_difference()
+    Public Sub a_take_out_lowered_in_its_sheet_is_saved_and_gives_back_the_difference()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today.AddDays(-1), 809, 1, 50D, 101)
         Dim A2 As DataRow = Entry(S, Today, 802, -1, 20D, 101, CLng(A1("LotID")))
@@ -615,11 +615,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J28 删除单据 of a take-out whose sale was registered (对帐, t_sale_value.op_Sale_AW): the sale goes with
+    ''' 删除单据 of a take-out whose sale was registered (对帐, t_sale_value.op_Sale_AW): the sale goes with
     ''' the deleted row, as the fast take-out drops the sales of the rows it takes back.
     ''' </summary>
     <Fact>
-    Public Sub J28_a_deleted_take_out_takes_its_sale_with_it()
+    Public Sub a_deleted_take_out_takes_its_sale_with_it()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 50D, 101)
         Dim A2 As DataRow = Entry(S, Today, 802, -1, 8D, 101, CLng(A1("LotID")))
@@ -634,11 +634,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J30 检索出库日期早于入库日期(跨月): a set-out dated the month before its lot's receipt is
+    ''' 检索出库日期早于入库日期(跨月): a set-out dated the month before its lot's receipt is
     ''' listed; one after it is not.
     ''' </summary>
     <Fact>
-    Public Sub J30_out_entries_dated_a_month_before_their_lot_are_found()
+    Public Sub out_entries_dated_a_month_before_their_lot_are_found()
         Dim S As Site = NewSite()
         Dim Y As Integer = Today.Year
         Dim A1 As DataRow = Entry(S, New Date(Y, 3, 2), 800, 1, 50D, 101)
@@ -653,11 +653,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J31 更正单据时间(限于改错): on a set-out row of a lot received after it, the lot's receipt
+    ''' 更正单据时间(限于改错): on a set-out row of a lot received after it, the lot's receipt
     ''' moves to the set-out's day: its sheet, ledger row and lot date.
     ''' </summary>
     <Fact>
-    Public Sub J31_a_lots_receipt_date_moves_back_to_its_earliest_out()
+    Public Sub a_lots_receipt_date_moves_back_to_its_earliest_out()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 800, 1, 50D, 101)
         Dim Out1 As DataRow = Entry(S, Today.AddDays(-3), 802, -1, 5D, 101, CLng(A1("LotID")))
@@ -671,11 +671,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J35 更正结存: the running balance of every row is written again per facility and status, in
+    ''' 更正结存: the running balance of every row is written again per facility and status, in
     ''' date order: 50, 30, 42 for the good lots, 3 for the zero-km return.
     ''' </summary>
     <Fact>
-    Public Sub J35_running_balances_are_recalculated_in_date_order()
+    Public Sub running_balances_are_recalculated_in_date_order()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, #2/5/2026#, 800, 1, 50D, 101)
         Dim A2 As DataRow = Entry(S, #2/9/2026#, 802, -1, 20D, 101, CLng(A1("LotID")))
@@ -690,12 +690,12 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J37 工厂发货 查询: this year's shipments not fully delivered to the warehouse's facilities,
+    ''' 工厂发货 查询: this year's shipments not fully delivered to the warehouse's facilities,
     ''' with the facility, the expected arrival (ship day + ETA) and carrier; entering the row lists
     ''' its receipts in the book.
     ''' </summary>
     <Fact>
-    Public Sub J37_factory_shipments_list_with_expected_arrival_and_their_receipts()
+    Public Sub factory_shipments_list_with_expected_arrival_and_their_receipts()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, Today.AddDays(-10), 40D)
         Load(S)
@@ -720,11 +720,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J38 更改为已交付 / 更改为未完全交付: the selected shipment is marked fully delivered and leaves
+    ''' 更改为已交付 / 更改为未完全交付: the selected shipment is marked fully delivered and leaves
     ''' the list of open ones; marked back, it is open again.
     ''' </summary>
     <Fact>
-    Public Sub J38_a_shipment_is_marked_delivered_and_back()
+    Public Sub a_shipment_is_marked_delivered_and_back()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, Today.AddDays(-10), 40D)
         Load(S)
@@ -762,11 +762,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J40 与工厂对账 › 发货汇总对比: the factory's shipped entries against the book's receipts of
+    ''' 与工厂对账 › 发货汇总对比: the factory's shipped entries against the book's receipts of
     ''' the period; the shipment of 25 no receipt matches is painted red, the received 40 is not.
     ''' </summary>
     <Fact>
-    Public Sub J40_shipments_without_a_matching_receipt_are_marked()
+    Public Sub shipments_without_a_matching_receipt_are_marked()
         Dim S As Site = NewSite()
         Dim D1 As Long = NewShipment(S, #3/2/2026#, 40D)
         NewShipment(S, #3/4/2026#, 25D)
@@ -794,11 +794,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J42 凭空收货 and J43 收货日期早于发货日期: a receipt naming no existing shipment is listed by the
+    ''' 凭空收货 and 收货日期早于发货日期: a receipt naming no existing shipment is listed by the
     ''' first, one naming no shipment at all is not; a receipt booked the month before its shipment by the second.
     ''' </summary>
     <Fact>
-    Public Sub J42_J43_receipts_without_a_shipment_or_dated_before_it_are_listed()
+    Public Sub receipts_without_a_shipment_or_dated_before_it_are_listed()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #4/3/2026#, 40D)
         Load(S)
@@ -819,11 +819,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J44 退回工厂记录 加载日记帐: the book's returns to the factory in the period with their return
+    ''' 退回工厂记录 加载日记帐: the book's returns to the factory in the period with their return
     ''' shipment's receipt state, found by the text typed next to the button.
     ''' </summary>
     <Fact>
-    Public Sub J44_returns_to_the_factory_are_listed_by_the_filter_beside_the_button()
+    Public Sub returns_to_the_factory_are_listed_by_the_filter_beside_the_button()
         Dim S As Site = NewSite()
         Dim R As DataRow = Entry(S, #3/9/2026#, 830, -1, 10D, 108)
         Dim AD As Long = DC.Insert("Account_Delivery", "Ac_Book_ID,Ac_Title_ID,AWarehouse,AW_ID,CF_ID,Company_ID,Bu_ID,IsReturn,Delivery_Date,MixedCF,MixedCompany,SID",
@@ -847,10 +847,10 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J45 用量趋势 产品每周用量查询: one line per product of its weekly customer take-outs.
+    ''' 用量趋势 产品每周用量查询: one line per product of its weekly customer take-outs.
     ''' </summary>
     <Fact>
-    Public Sub J45_weekly_take_outs_are_charted_per_product()
+    Public Sub weekly_take_outs_are_charted_per_product()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, #3/2/2026#, 800, 1, 100D, 101)
         Entry(S, #3/3/2026#, 802, -1, 10D, 101, CLng(A1("LotID")))
@@ -867,11 +867,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J46 导出表格: the open journal is saved as an Excel workbook (the file named in the save
+    ''' 导出表格: the open journal is saved as an Excel workbook (the file named in the save
     ''' dialog) with its headers and rows.
     ''' </summary>
     <Fact>
-    Public Sub J46_the_open_journal_is_exported_to_an_Excel_file()
+    Public Sub the_open_journal_is_exported_to_an_Excel_file()
         Dim S As Site = NewSite()
         Entry(S, Today, 800, 1, 60D, 101, No:="EXP" & S.T)
         Dim File As String = "/tmp/so2_export_" & S.T & ".xls"
@@ -915,12 +915,12 @@ Public Class SaleOfficeStockTests
     End Function
 
     ''' <summary>
-    ''' J32 入库版本更正: for 王建国 the button opens the list of outside warehouses; the site's
+    ''' 入库版本更正: for 王建国 the button opens the list of outside warehouses; the site's
     ''' warehouse and book list the receipts still on the product's old version, and 更正为最新版本
     ''' moves the lot's ledger and stock rows to the current version. For anyone else nothing opens.
     ''' </summary>
     <Fact>
-    Public Sub J32_receipts_on_an_old_version_are_moved_to_the_current_one()
+    Public Sub receipts_on_an_old_version_are_moved_to_the_current_one()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, #3/2/2026#, 800, 1, 50D, 101)
         Entry(S, #3/9/2026#, 802, -1, 5D, 101, CLng(A1("LotID")))
@@ -951,11 +951,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J33 入库产品错误: a lot booked under the wrong product is found by its version and lot no.,
+    ''' 入库产品错误: a lot booked under the wrong product is found by its version and lot no.,
     ''' the right product is picked (选择) and 更新出入库数据 moves the lot's rows to it.
     ''' </summary>
     <Fact>
-    Public Sub J33_a_lot_booked_under_the_wrong_product_is_moved_to_the_right_one()
+    Public Sub a_lot_booked_under_the_wrong_product_is_moved_to_the_right_one()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, #3/2/2026#, 800, 1, 50D, 101)
         Dim Item2 As Integer = CInt(DC.Insert("Item", "Item,Item_Name,Item_Spec2,Item_Type_ID,Item_Unit", New Object() {"IT2" & S.T, "刮片" & S.T, "规格", DBNull.Value, "个"}, "Item_ID"))
@@ -1040,11 +1040,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J18 接收工厂到货(手工填): only the unit that receives from 瑞安 may enter arrivals by hand; any
+    ''' 接收工厂到货(手工填): only the unit that receives from 瑞安 may enter arrivals by hand; any
     ''' other unit's book gets the message and no sheet.
     ''' </summary>
     <Fact>
-    Public Sub J18_manual_arrival_is_refused_for_other_units()
+    Public Sub manual_arrival_is_refused_for_other_units()
         Dim S As Site = NewSite()
         ' A fresh database may number this unit as that one: then the next unit is another.
         If S.B.ID = CInt(en_Bu.Norbenix_Zenlevo) Then S = NewSite()
@@ -1077,11 +1077,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J36 批次溯源: a lot received from a shipment gets as its source the factory's lot of the
+    ''' 批次溯源: a lot received from a shipment gets as its source the factory's lot of the
     ''' shipment's largest out entry of that version.
     ''' </summary>
     <Fact>
-    Public Sub J36_received_lots_are_traced_to_the_factory_lot_they_came_from()
+    Public Sub received_lots_are_traced_to_the_factory_lot_they_came_from()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Load(S)
@@ -1094,11 +1094,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J39 发货在途: per version, each shipment to the facility in the period with what was shipped,
+    ''' 发货在途: per version, each shipment to the facility in the period with what was shipped,
     ''' received and is still on the way, and the totals.
     ''' </summary>
     <Fact>
-    Public Sub J39_the_in_transit_board_shows_shipped_received_and_on_the_way()
+    Public Sub the_in_transit_board_shows_shipped_received_and_on_the_way()
         Dim S As Site = NewSite()
         Dim D1 As Long = NewShipment(S, #3/2/2026#, 40D)
         NewShipment(S, #3/4/2026#, 25D)
@@ -1113,11 +1113,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J41 发货对比: the shipments of the period; entering one shows what it sent and what came in;
+    ''' 发货对比: the shipments of the period; entering one shows what it sent and what came in;
     ''' 检索不一致发货 paints the shipment received short red and leaves the one received in full.
     ''' </summary>
     <Fact>
-    Public Sub J41_shipments_received_short_are_painted_red()
+    Public Sub shipments_received_short_are_painted_red()
         Dim S As Site = NewSite()
         Dim Full As Long = NewShipment(S, Today.AddDays(-9), 40D)
         Dim Part As Long = NewShipment(S, Today.AddDays(-8), 25D)
@@ -1183,11 +1183,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J27 修改单据 on an in-sheet: the 其它入库 of 20 raised to 25 in the sheet opened from the journal row is
+    ''' 修改单据 on an in-sheet: the 其它入库 of 20 raised to 25 in the sheet opened from the journal row is
     ''' saved on the row's own lot, which now holds 25; 25 are in stock.
     ''' </summary>
     <Fact>
-    Public Sub J27_an_other_receipt_raised_in_its_sheet_is_saved_on_its_lot()
+    Public Sub an_other_receipt_raised_in_its_sheet_is_saved_on_its_lot()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, Today, 809, 1, 20D, 101)
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
@@ -1201,11 +1201,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J42 凭空收货: a 其它入库 booked through its sheet names no shipment (Delivery_ID stays empty), so the list
-    ''' of receipts without one (J42_J43) leaves it out.
+    ''' 凭空收货: a 其它入库 booked through its sheet names no shipment (Delivery_ID stays empty), so the list
+    ''' of receipts without one leaves it out.
     ''' </summary>
     <Fact>
-    Public Sub J42_an_other_receipt_booked_through_its_sheet_names_no_shipment()
+    Public Sub an_other_receipt_booked_through_its_sheet_names_no_shipment()
         Dim S As Site = NewSite()
         Using SO As SaleOffice.frmSO = Open_Main(S.AW)
             Assert.Empty(Book(SO, S, "rb_OtherIn_809", #3/2/2026#, "IN" & S.T, 40D))
@@ -1214,12 +1214,12 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J17 接收工厂到货(按发货) of a shipment of two sheets (40 and 30 of one version), the first sheet received into
+    ''' 接收工厂到货(按发货) of a shipment of two sheets (40 and 30 of one version), the first sheet received into
     ''' the warehouse's book 二号帐, the second into its other book: with the second the shipment is 完全交付, what
     ''' arrived in both books counted.
     ''' </summary>
     <Fact>
-    Public Sub J17_a_shipment_received_into_two_books_is_received_in_full()
+    Public Sub a_shipment_received_into_two_books_is_received_in_full()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Dim SID As Long = CLng(PRow("Select SID From Account_Delivery_Sheet Where Delivery_ID=@p0", D)("SID"))
@@ -1241,11 +1241,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J17 接收工厂到货(按发货) of 25 of a shipment of 40: the shipment is marked received in part, not 完全交付;
+    ''' 接收工厂到货(按发货) of 25 of a shipment of 40: the shipment is marked received in part, not 完全交付;
     ''' 按发货 again on it lists its sheet with the 15 still on the way, and with these it is 完全交付.
     ''' </summary>
     <Fact>
-    Public Sub J17_a_shipment_received_in_part_lists_the_rest_and_is_then_received_in_full()
+    Public Sub a_shipment_received_in_part_lists_the_rest_and_is_then_received_in_full()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Dim Rest As Decimal
@@ -1266,7 +1266,7 @@ Public Class SaleOfficeStockTests
     ''' again with all it carries.
     ''' </summary>
     <Fact>
-    Public Sub J17_deleting_a_receipt_gives_its_shipment_back_to_be_received()
+    Public Sub deleting_a_receipt_gives_its_shipment_back_to_be_received()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Dim Again As Decimal
@@ -1286,7 +1286,7 @@ Public Class SaleOfficeStockTests
     ''' 含已完成 is ticked and the list is read again.
     ''' </summary>
     <Fact>
-    Public Sub J17_the_shipment_picker_leaves_out_returns_to_the_factory_when_read_again()
+    Public Sub the_shipment_picker_leaves_out_returns_to_the_factory_when_read_again()
         Dim S As Site = NewSite()
         Dim D As Long = NewShipment(S, #3/2/2026#, 40D)
         Dim Ret As Long = NewShipment(S, #3/3/2026#, 10D)
@@ -1316,11 +1316,11 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
-    ''' J33 入库产品错误 for several lots typed with a space after each comma: 更新出入库数据 moves every one of them to
+    ''' 入库产品错误 for several lots typed with a space after each comma: 更新出入库数据 moves every one of them to
     ''' the product picked.
     ''' </summary>
     <Fact>
-    Public Sub J33_lots_typed_with_spaces_after_the_commas_are_all_moved()
+    Public Sub lots_typed_with_spaces_after_the_commas_are_all_moved()
         Dim S As Site = NewSite()
         Dim A1 As DataRow = Entry(S, #3/2/2026#, 800, 1, 50D, 101)
         Dim A2 As DataRow = Entry(S, #3/3/2026#, 809, 1, 20D, 101)

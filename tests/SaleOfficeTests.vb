@@ -5,7 +5,7 @@
 Public Class SaleOfficeTests
 
     ''' <summary>
-    ''' J02: at the first sign-in frmHR_Password takes the old password and the new one twice; OK stores
+    ''' At the first sign-in frmHR_Password takes the old password and the new one twice; OK stores
     ''' the new one and the account is no longer on its initial password.
     ''' </summary>
     <Fact>
@@ -33,7 +33,7 @@ Public Class SaleOfficeTests
     End Sub
 
     ''' <summary>
-    ''' J01, J03 (the form opened as modSaleOffice.main opens it): the sign-in form lists the people who
+    ''' The sign-in form, opened as modSaleOffice.main opens it, lists the people who
     ''' signed in on this PC, the latest first, and picks that one. Another person signing in who holds
     ''' no prime post gets the first post made prime with its department's first unit, and frmSO opens
     ''' on the department's one outside warehouse.
@@ -91,8 +91,8 @@ Public Class SaleOfficeTests
     End Sub
 
     ''' <summary>
-    ''' J05 (配套出库, 802): the stock-movement dialog opened for a new sheet in a mode other than Insert
-    ''' (frmSO.12 opens it with OP_Mode.Add) offers 自动批次 and the lot drop-down; unchecking
+    ''' 配套出库 (802): the stock-movement dialog opened for a new sheet in a mode other than Insert
+    ''' (frmSO's btnOnWayArrive_Click opens it with OP_Mode.Add) offers 自动批次 and the lot drop-down; unchecking
     ''' 自动批次 shows 批次 and lets 数量 follow the picked lots; 生成单号 takes the date.
     ''' </summary>
     <Fact>
@@ -129,7 +129,7 @@ Public Class SaleOfficeTests
     End Sub
 
     ''' <summary>
-    ''' J09 便捷出库 of a facility of the group with one of its sites picked and no program chosen: the
+    ''' 便捷出库 of a facility of the group with one of its sites picked and no program chosen: the
     ''' site's program products in stock are listed.
     ''' </summary>
     <Fact>
@@ -159,7 +159,7 @@ Public Class SaleOfficeTests
     End Sub
 
     ''' <summary>
-    ''' J40 与工厂对账 › 发货汇总对比 for a facility whose name holds an apostrophe: its receipt that no
+    ''' 与工厂对账 › 发货汇总对比 for a facility whose name holds an apostrophe: its receipt that no
     ''' shipment matches is marked red.
     ''' </summary>
     <Fact>

@@ -1,8 +1,8 @@
 Imports SaleOffice
 
 ''' <summary>
-''' SaleOffice: the report jobs (J64-J74) and the project, product-format and requirement-plan jobs
-''' (J78-J83) as the user runs them: frmSO opened as frmSOLogin.Start_Specific_Program opens it, its tab opened,
+''' SaleOffice: the report jobs and the project, product-format and requirement-plan jobs
+''' as the user runs them: frmSO opened as frmSOLogin.Start_Specific_Program opens it, its tab opened,
 ''' its button pressed (message boxes answered from a timer), then the grid and the database read back; and
 ''' the rules under the over-stock report through the report classes. Each test makes its own company, unit,
 ''' outside warehouse with its book, customer facility and product in the stand-in database.
@@ -68,12 +68,12 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J74 库存超标报表: the user with the month-report permit presses 统计库存超标报表 for March: 100 received
+    ''' 库存超标报表: the user with the month-report permit presses 统计库存超标报表 for March: 100 received
     ''' and 52 set out leave 48; 52/26 = 2 a day times 10 allowed days is 20 required, so 28 are over, worth
     ''' 28 × 5 = 140 with a 1% penalty of 1.4.
     ''' </summary>
     <Fact>
-    Public Sub J74_stock_over_the_allowed_days_is_reported_with_its_value_and_penalty()
+    Public Sub stock_over_the_allowed_days_is_reported_with_its_value_and_penalty()
         Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.月报表)
         DC.Update("Customer_Facility", "OutInvDays", New Object() {10}, "CF_ID", S.CF_ID)
         Price(S)
@@ -185,11 +185,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J64 统计报表客户公司: the user with the settlement permit presses 统计报表客户公司 for March: 30 left from
+    ''' 统计报表客户公司: the user with the settlement permit presses 统计报表客户公司 for March: 30 left from
     ''' February, 100 received, 52 set out and 5 sent out as spare parts leave 73, all good stock.
     ''' </summary>
     <Fact>
-    Public Sub J64_monthly_report_carries_last_month_stock_through_the_months_movements()
+    Public Sub monthly_report_carries_last_month_stock_through_the_months_movements()
         Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.SO_Invoice_Mark_AsKT)
         Price(S)
         Dim L As Long = Entry(S, New Date(Y, M - 1, 10), 801, 1, 30D, 0)
@@ -214,12 +214,12 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J64 with a second facility of the outside warehouse that has in the period only a February invoice
+    ''' 统计报表客户公司 with a second facility of the outside warehouse that has in the period only a February invoice
     ''' of 500 unpaid: it gets its own row (PS_ID 0) with the 500 owed at the start and end of March, and the
     ''' price marking after the report passes over that row.
     ''' </summary>
     <Fact>
-    Public Sub J64_monthly_report_shows_a_facility_with_only_a_receivable_balance()
+    Public Sub monthly_report_shows_a_facility_with_only_a_receivable_balance()
         Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.SO_Invoice_Mark_AsKT)
         Price(S)
         Entry(S, New Date(Y, M, 2), 801, 1, 100D, 0)
@@ -339,11 +339,11 @@ Public Class SaleReportTests
 #End Region
 
     ''' <summary>
-    ''' J66 合并生产主体: the month report over every book of the warehouse, for a user without the settlement
+    ''' 合并生产主体: the month report over every book of the warehouse, for a user without the settlement
     ''' permit (the reduced columns): March carries February's 30, receives 100 and takes out 52, leaving 78.
     ''' </summary>
     <Fact>
-    Public Sub J66_report_over_all_books_of_the_warehouse_counts_the_month()
+    Public Sub report_over_all_books_of_the_warehouse_counts_the_month()
         Dim S As MainSite = NewMainSite()
         Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
@@ -365,11 +365,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J68 报表与明细核对: after the merged report, the check compares each figure with the sum of its
+    ''' 报表与明细核对: after the merged report, the check compares each figure with the sum of its
     ''' detail rows and marks only the one that differs (配套出库 made 60 against the ledger's 52).
     ''' </summary>
     <Fact>
-    Public Sub J68_check_marks_only_the_figure_that_differs_from_its_detail()
+    Public Sub check_marks_only_the_figure_that_differs_from_its_detail()
         Dim S As MainSite = NewMainSite()
         Dim L As Long = Entry(S, #3/2/2026#, 801, 1, 100D, 0)
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
@@ -393,11 +393,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J67 导出Excel: the report on screen goes into a workbook from the 销售月报 template: the title in A1
+    ''' 导出Excel: the report on screen goes into a workbook from the 销售月报 template: the title in A1
     ''' and the rows from row 5, here the facility's row with its 100 received, 52 taken out and 48 left.
     ''' </summary>
     <Fact>
-    Public Sub J67_report_is_exported_into_the_monthly_report_workbook()
+    Public Sub report_is_exported_into_the_monthly_report_workbook()
         Dim S As MainSite = NewMainSite()
         Dim L As Long = Entry(S, #3/2/2026#, 801, 1, 100D, 0)
         Entry(S, #3/20/2026#, 802, -1, 52D, L)
@@ -428,12 +428,12 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J78 项目清单: 检索 lists the product of the facility's program with its number in the program; typing
+    ''' 项目清单: 检索 lists the product of the facility's program with its number in the program; typing
     ''' 3 into No stores it (PM_PD.No), 5 typed into 项目排序 is stored for the program (Cu_Pm) and the reloaded
     ''' list shows it, and unticking 计划 takes the product out of the plan (Plan_Include).
     ''' </summary>
     <Fact>
-    Public Sub J78_project_list_shows_the_programs_products_and_stores_their_order_and_plan_flag()
+    Public Sub project_list_shows_the_programs_products_and_stores_their_order_and_plan_flag()
         Dim S As MainSite = NewMainSite()
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
             Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Project_List(Main)
@@ -456,11 +456,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J79: on the project list the user ticks 字体加粗 and saves (保存更改): the warehouse keeps a bold format
+    ''' On the project list the user ticks 字体加粗 and saves (保存更改): the warehouse keeps a bold format
     ''' for the product; 删除格式 removes it.
     ''' </summary>
     <Fact>
-    Public Sub J79_product_format_is_saved_for_the_warehouse_and_removed()
+    Public Sub product_format_is_saved_for_the_warehouse_and_removed()
         Dim S As MainSite = NewMainSite()
         Dim Q As String = "Select * From AW_Product_Format Where AW_ID=" & S.AW.IDValue & " And Product_ID=" & S.Product_ID
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
@@ -480,12 +480,12 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J80 生成/加载计划: for a plan month the plan lists what the facility bought in the three months before,
+    ''' 生成/加载计划: for a plan month the plan lists what the facility bought in the three months before,
     ''' with the good stock held for it (30) and what it took from the 1st to the 20th of the month before
     ''' (40; the 25th's 7 is not counted); pressing again loads the same plan.
     ''' </summary>
     <Fact>
-    Public Sub J80_month_plan_is_made_from_the_sales_and_stock_and_loaded_again()
+    Public Sub month_plan_is_made_from_the_sales_and_stock_and_loaded_again()
         Dim S As MainSite = NewMainSite()
         Stock(S, 30D)
         Sale(S, #5/10/2026#, 40)
@@ -512,11 +512,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J81: the user types 25 into 21-30日预估提去 and 500 into 下月客户订单: they are stored and 当月客户用量
+    ''' The user types 25 into 21-30日预估提去 and 500 into 下月客户订单: they are stored and 当月客户用量
     ''' becomes 40 + 25; 移除产品 takes the selected row off the plan.
     ''' </summary>
     <Fact>
-    Public Sub J81_plan_edits_are_stored_and_a_removed_product_leaves_the_plan()
+    Public Sub plan_edits_are_stored_and_a_removed_product_leaves_the_plan()
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
@@ -539,7 +539,7 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' 重算统计列 (J81): stock received and sales made after the plan was made are taken in when the plan is
+    ''' 重算统计列: stock received and sales made after the plan was made are taken in when the plan is
     ''' recalculated: 30 + 20 in stock, 40 + 15 used from the 1st to the 20th.
     ''' </summary>
     <Fact>
@@ -563,11 +563,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J82 删除计划: a released plan can't be deleted (the button is off); once revoked and confirmed it is marked deleted
+    ''' 删除计划: a released plan can't be deleted (the button is off); once revoked and confirmed it is marked deleted
     ''' and the page is emptied, so the next 生成/加载计划 makes a new plan.
     ''' </summary>
     <Fact>
-    Public Sub J82_only_an_unreleased_plan_is_deleted()
+    Public Sub only_an_unreleased_plan_is_deleted()
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
@@ -588,11 +588,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J83 发布计划 / 撤销发布: releasing stores the flag and leaves only 备注 editable and 撤销发布 enabled;
+    ''' 发布计划 / 撤销发布: releasing stores the flag and leaves only 备注 editable and 撤销发布 enabled;
     ''' revoking clears it again.
     ''' </summary>
     <Fact>
-    Public Sub J83_release_locks_the_plan_and_revoke_opens_it()
+    Public Sub release_locks_the_plan_and_revoke_opens_it()
         Dim S As MainSite = NewMainSite()
         Sale(S, #5/10/2026#, 40)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
@@ -646,12 +646,12 @@ Public Class SaleReportTests
     End Function
 
     ''' <summary>
-    ''' J70 本外库单业务报表: the ribbon button opens frmSR on the warehouse's book; 统计报表 for March shows the
+    ''' 本外库单业务报表: the ribbon button opens frmSR on the warehouse's book; 统计报表 for March shows the
     ''' facility (fgMR) and its version (fgMrP) with February's 30 carried in, 100 received, 52 taken out,
     ''' 78 left worth 78 × 5 = 390, and the 52 taken out entering settlement.
     ''' </summary>
     <Fact>
-    Public Sub J70_single_book_sales_report_counts_the_month()
+    Public Sub single_book_sales_report_counts_the_month()
         Dim S As MainSite = NewMainSite()
         Price(S)
         Feb_And_March(S)
@@ -677,11 +677,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J71 本外库多个业务账本合并: the warehouse keeps a second book of the unit; the ribbon button opens frmSR over
+    ''' 本外库多个业务账本合并: the warehouse keeps a second book of the unit; the ribbon button opens frmSR over
     ''' both books, and 统计报表 for March adds the second book's 20 received to the first book's 100.
     ''' </summary>
     <Fact>
-    Public Sub J71_report_over_the_warehouses_books_adds_their_movements()
+    Public Sub report_over_the_warehouses_books_adds_their_movements()
         Dim S As MainSite = NewMainSite()
         Price(S)
         Dim L As Long = Feb_And_March(S)
@@ -709,12 +709,12 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J73 按产品统计: on the version's row of J70's report the button opens the product history; 统计报表 over
+    ''' 按产品统计: on the version's row of 本外库单业务报表's report the button opens the product history; 统计报表 over
     ''' February to March lists one row a month: February receives 30, March carries 30, receives 100,
     ''' takes out 52 and leaves 78 (130 received and 52 taken out in all).
     ''' </summary>
     <Fact>
-    Public Sub J73_product_history_lists_the_months_of_the_version()
+    Public Sub product_history_lists_the_months_of_the_version()
         Dim S As MainSite = NewMainSite()
         Price(S)
         Feb_And_March(S)
@@ -748,13 +748,13 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J70 in a second currency: the facility's version is priced in RMB and another of its products in a foreign
+    ''' 本外库单业务报表 in a second currency: the facility's version is priced in RMB and another of its products in a foreign
     ''' currency, so the report offers both currencies (币种). Picking the foreign one, in which nothing moved, shows
     ''' an empty report: the conversion to RMB (SaleReport2018_AW.Add_Or_Update_MoneyExchange_Row) converts only
     ''' figures and leaves the header captions such as 上月结余金额 alone.
     ''' </summary>
     <Fact>
-    Public Sub J70_report_in_a_currency_without_figures_is_empty()
+    Public Sub report_in_a_currency_without_figures_is_empty()
         Dim S As MainSite = NewMainSite()
         Dim CID As Integer = CInt(DC.Insert("Currency", "Currency,Symbol,RMB_Rate", New Object() {"美元" & S.T, "$", 7D}, "CID"))
         Price(S)
@@ -776,12 +776,12 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J70 for a facility priced in a foreign currency (rate 7): the report is in that currency, and picking it in
+    ''' 本外库单业务报表 for a facility priced in a foreign currency (rate 7): the report is in that currency, and picking it in
     ''' 币种 shows the facility's report again with the RMB row below the total: 上月结余金额 30 × 5 = 150 becomes
     ''' 1050 and 库存金额 390 becomes 2730.
     ''' </summary>
     <Fact>
-    Public Sub J70_report_in_a_foreign_currency_shows_the_RMB_row()
+    Public Sub report_in_a_foreign_currency_shows_the_RMB_row()
         Dim S As MainSite = NewMainSite()
         Dim CID As Integer = CInt(DC.Insert("Currency", "Currency,Symbol,RMB_Rate", New Object() {"美元" & S.T, "$", 7D}, "CID"))
         Price(S, CID)
@@ -804,11 +804,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J70 in a foreign currency, totals laid again on the same grid (SaleReport2018_AW.MainSubTotal a second
+    ''' 本外库单业务报表 in a foreign currency, totals laid again on the same grid (SaleReport2018_AW.MainSubTotal a second
     ''' time): the RMB row below the total is not summed into the new total and stays the only RMB row, 150 × 7.
     ''' </summary>
     <Fact>
-    Public Sub J70_totals_laid_again_keep_one_RMB_row()
+    Public Sub totals_laid_again_keep_one_RMB_row()
         Dim S As MainSite = NewMainSite()
         Dim CID As Integer = CInt(DC.Insert("Currency", "Currency,Symbol,RMB_Rate", New Object() {"美元" & S.T, "$", 7D}, "CID"))
         Price(S, CID)
@@ -830,11 +830,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J69 按产品统计: on March's 统计报表客户公司 the cursor on the version's row (the first) opens frmSaleMR_Product
+    ''' 按产品统计: on March's 统计报表客户公司 the cursor on the version's row (the first) opens frmSaleMR_Product
     ''' for that facility and version.
     ''' </summary>
     <Fact>
-    Public Sub J69_product_report_opens_for_the_row_of_the_monthly_report()
+    Public Sub product_report_opens_for_the_row_of_the_monthly_report()
         Dim S As MainSite = NewMainSite(t_FM_Fun.en_Fun.月报表)
         Feb_And_March(S)
         Using Main As SaleOffice.frmSO = Open_Main(S.AW)
@@ -886,12 +886,12 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J69 按产品统计 over May to June, after February's 30 and March's 100 received and 52 taken out and sold
+    ''' 按产品统计 over May to June, after February's 30 and March's 100 received and 52 taken out and sold
     ''' (nothing in April, 10 received in June): May's row opens with March's 78 in stock and 52 not invoiced,
     ''' its 累计入库 stops at May (130), and its 0公里 detail lists only this facility's 2 (not another's 3).
     ''' </summary>
     <Fact>
-    Public Sub J69_product_report_opens_May_on_Marchs_balances_and_counts_the_year_to_May()
+    Public Sub product_report_opens_May_on_Marchs_balances_and_counts_the_year_to_May()
         Dim S As MainSite = NewMainSite()
         Dim L As Long = Feb_And_March(S)
         Sale(S, #3/20/2026#, 52)
@@ -918,11 +918,11 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
-    ''' J69 按产品统计 for a facility whose price record holds only the backup price (批量含税价 left empty): the
+    ''' 按产品统计 for a facility whose price record holds only the backup price (批量含税价 left empty): the
     ''' report opens and prices the months at 0.
     ''' </summary>
     <Fact>
-    Public Sub J69_product_report_opens_on_a_price_with_only_a_backup_price()
+    Public Sub product_report_opens_on_a_price_with_only_a_backup_price()
         Dim S As MainSite = NewMainSite()
         DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,PricePlusTax,BackupPlusTax,EffectiveDate,ExpireDate,Currency",
                   New Object() {S.CF_ID, S.Product_ID, S.PS_ID, DBNull.Value, 4D, #1/1/2025#, #1/1/2028#, 1}, "CPR_ID")

@@ -1,9 +1,9 @@
 ''' <summary>
-''' The library's sales jobs that SalesTests does not take: a new customer with its logo (B1),
+''' The library's sales jobs that SalesTests does not take: a new customer with its logo,
 ''' sales made from ledger entries of outside warehouses, shipments, transfers and consignment and their
-''' undoing and deletion (E2-E5), the settlement list (E7), old sales marked invoiced (E10), sales open for
-''' payment (E11), the yearly summaries (E12), sales whose ledger row has gone (E13), the sales need plan
-''' tables and goods on the way (F1, F3) and linking a payment to sale lines in frmCU_SVP (I2), each on a
+''' undoing and deletion, the settlement list, old sales marked invoiced, sales open for
+''' payment, the yearly summaries, sales whose ledger row has gone, the sales need plan
+''' tables and goods on the way and linking a payment to sale lines in frmCU_SVP, each on a
 ''' company, unit, customer facility, product and books the test makes in the stand-in database.
 ''' </summary>
 Public Class SalesJobsTests
@@ -76,12 +76,12 @@ Public Class SalesJobsTests
     End Function
 
     ''' <summary>
-    ''' E2: an 802 entry (customer takes goods) of an outside-warehouse book becomes a 2303 sale of the
+    ''' An 802 entry (customer takes goods) of an outside-warehouse book becomes a 2303 sale of the
     ''' facility's program, linked both ways; undoing it deletes the sale and frees the entry; a sale
     ''' already invoiced is not undone.
     ''' </summary>
     <Fact>
-    Public Sub E2_an_outside_warehouse_take_out_becomes_a_sale_and_is_undone()
+    Public Sub an_outside_warehouse_take_out_becomes_a_sale_and_is_undone()
         Dim S As Site = NewSite(Ac_Book_Type.在外仓库帐)
         Dim Bo As Ac_Book = S.Books(Ac_Book_Type.在外仓库帐)
         Dim A As Long = Entry(S, Bo, #3/5/2026#, 802, -1, -40D, 77)
@@ -149,11 +149,11 @@ Public Class SalesJobsTests
     End Function
 
     ''' <summary>
-    ''' B1: a new customer of the current company is stored with its names and logo (a JPEG read back as
+    ''' A new customer of the current company is stored with its names and logo (a JPEG read back as
     ''' an image), and joins the company's customers.
     ''' </summary>
     <Fact>
-    Public Sub B1_a_new_customer_is_stored_with_its_logo()
+    Public Sub a_new_customer_is_stored_with_its_logo()
         Dim S As Site = NewSite()
         Dim Logo As New Drawing.Bitmap(16, 8)
         Dim C As Customer = Nothing
@@ -171,11 +171,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' E3: the entries of a shipment sheet (657) become 2302 sales priced from the facility's contract
+    ''' The entries of a shipment sheet (657) become 2302 sales priced from the facility's contract
     ''' (price 10 without tax, rate 0.13), each linked to its entry; running the sheet again adds none.
     ''' </summary>
     <Fact>
-    Public Sub E3_a_shipment_becomes_sales_priced_from_the_contract()
+    Public Sub a_shipment_becomes_sales_priced_from_the_contract()
         Dim S As Site = NewSite(Ac_Book_Type.成品帐)
         Dim Bo As Ac_Book = S.Books(Ac_Book_Type.成品帐)
         DC.Insert("Cu_Pr", "CF_ID,Product_ID,PS_ID,Price,TaxRate,ContractPriceIncludeTax,Currency,EffectiveDate,ExpireDate",
@@ -232,11 +232,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' E4: goods issued to another unit (657) become 2301 sales, a revaluation increase (670) a negative
+    ''' Goods issued to another unit (657) become 2301 sales, a revaluation increase (670) a negative
     ''' 2349 line, other entries none; a consignment draw (671) becomes a 2304 sale.
     ''' </summary>
     <Fact>
-    Public Sub E4_transfers_and_consignment_draws_become_sales()
+    Public Sub transfers_and_consignment_draws_become_sales()
         Dim S As Site = NewSite(Ac_Book_Type.成品帐, Ac_Book_Type.成品寄存客户帐)
         Dim Bo As Ac_Book = S.Books(Ac_Book_Type.成品帐)
         Dim Out As Long = Entry(S, Bo, #3/5/2026#, 657, -1, -12D, 1)
@@ -264,11 +264,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' E5: deleting sales (after the user confirms) frees their ledger entries; a reconciled sale stops the
+    ''' Deleting sales (after the user confirms) frees their ledger entries; a reconciled sale stops the
     ''' whole request.
     ''' </summary>
     <Fact>
-    Public Sub E5_deleting_sales_frees_their_entries_and_spares_reconciled_ones()
+    Public Sub deleting_sales_frees_their_entries_and_spares_reconciled_ones()
         Dim S As Site = NewSite(Ac_Book_Type.在外仓库帐)
         Dim Bo As Ac_Book = S.Books(Ac_Book_Type.在外仓库帐)
         Dim A1 As Long = Entry(S, Bo, #3/5/2026#, 802, -1, -4D, 1)
@@ -292,11 +292,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' E5: deleting an invoiced sale moves its invoice links to the open sales of the same facility, version
+    ''' Deleting an invoiced sale moves its invoice links to the open sales of the same facility, version
     ''' and price, oldest first, and leaves their invoice status right.
     ''' </summary>
     <Fact>
-    Public Sub E5_an_invoiced_sale_hands_its_invoice_to_open_sales_before_it_goes()
+    Public Sub an_invoiced_sale_hands_its_invoice_to_open_sales_before_it_goes()
         Dim S As Site = NewSite()
         Dim Gone As t_sale_value = NewSale(S, 10, 5D, #3/1/2026#)
         Dim Old As t_sale_value = NewSale(S, 4, 5D, #3/2/2026#)
@@ -315,11 +315,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' E7: the settlement list of the unit holds the sale lines of the facility's products with their
+    ''' The settlement list of the unit holds the sale lines of the facility's products with their
     ''' program, part number, version and whether they are fully invoiced, narrowed by the filter words.
     ''' </summary>
     <Fact>
-    Public Sub E7_the_settlement_list_shows_sales_with_their_invoiced_flag()
+    Public Sub the_settlement_list_shows_sales_with_their_invoiced_flag()
         Dim S As Site = NewSite()
         DC.ExecuteNonQuery("CREATE TABLE [dbo].[" & S.B.Account_Sheet_Table & "] ([SID] [bigint] IDENTITY(1,1) NOT NULL, [Date] [datetime] NULL, [Title] [int] NULL, [Bu_ID] [int] NULL)")
         Dim SID As Long = DC.Insert(S.B.Account_Sheet_Table, "Date,Title,Bu_ID", New Object() {#3/5/2026#, 802, S.B.ID}, "SID")
@@ -347,11 +347,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' E10: old sales marked invoiced go from 0 to 2 and marking them not invoiced takes 2 back to 0;
+    ''' Old sales marked invoiced go from 0 to 2 and marking them not invoiced takes 2 back to 0;
     ''' partly invoiced ones are left alone both ways.
     ''' </summary>
     <Fact>
-    Public Sub E10_old_sales_are_marked_invoiced_and_back()
+    Public Sub old_sales_are_marked_invoiced_and_back()
         Dim S As Site = NewSite()
         Dim Fresh As t_sale_value = NewSale(S, 10, 5D)
         Dim Part As t_sale_value = NewSale(S, 10, 5D)
@@ -368,11 +368,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' E11: the sales of a facility open for payment in a currency show what is left to pay after the
+    ''' The sales of a facility open for payment in a currency show what is left to pay after the
     ''' payments linked to them; fully paid ones and other currencies are not listed.
     ''' </summary>
     <Fact>
-    Public Sub E11_sales_open_for_payment_show_what_is_left_to_pay()
+    Public Sub sales_open_for_payment_show_what_is_left_to_pay()
         Dim S As Site = NewSite()
         Dim A As t_sale_value = NewSale(S, 10, 5D)
         Dim Paid As t_sale_value = NewSale(S, 2, 5D)
@@ -393,11 +393,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' E12: the yearly summaries count the sales of programs the user manages: per facility and month, per
+    ''' The yearly summaries count the sales of programs the user manages: per facility and month, per
     ''' facility and product, and per program and month (amounts signed); someone else sees none.
     ''' </summary>
     <Fact>
-    Public Sub E12_yearly_summaries_cover_the_users_programs()
+    Public Sub yearly_summaries_cover_the_users_programs()
         Dim S As Site = NewSite()
         Dim HR As Integer = CInt(DC.Insert("HR", "HR_Name", New Object() {"经理" & S.T}, "HR_ID"))
         ERP_RALDATEC.theRole = New Role With {.HR_ID = HR, .HR_Name = "经理" & S.T}
@@ -428,11 +428,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' E13: a sale whose ledger entry has been deleted from its book is listed; one whose entry is there
+    ''' A sale whose ledger entry has been deleted from its book is listed; one whose entry is there
     ''' is not.
     ''' </summary>
     <Fact>
-    Public Sub E13_sales_whose_ledger_entry_is_gone_are_found()
+    Public Sub sales_whose_ledger_entry_is_gone_are_found()
         Dim S As Site = NewSite(Ac_Book_Type.在外仓库帐)
         Dim Bo As Ac_Book = S.Books(Ac_Book_Type.在外仓库帐)
         Dim Kept As Long = Entry(S, Bo, #3/5/2026#, 802, -1, -4D, 1)
@@ -447,11 +447,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' F1: a monthly plan header and its plan rows are stored and read back by header, a new row starting
+    ''' A monthly plan header and its plan rows are stored and read back by header, a new row starting
     ''' not deleted and stamped; an edit of one column is saved.
     ''' </summary>
     <Fact>
-    Public Sub F1_plan_rows_are_kept_under_their_monthly_header()
+    Public Sub plan_rows_are_kept_under_their_monthly_header()
         Dim S As Site = NewSite()
         Dim M As New t_Sale_Need_Plan_Month
         M.f_Company_ID = S.Company_ID
@@ -477,11 +477,11 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' F3: goods on the way to a facility at the end of a day: 100 shipped on an open delivery less 40
+    ''' Goods on the way to a facility at the end of a day: 100 shipped on an open delivery less 40
     ''' received by then is 60; a receipt and a new shipment after the day do not change that figure.
     ''' </summary>
     <Fact>
-    Public Sub F3_goods_on_the_way_at_a_date_are_rolled_back_from_today()
+    Public Sub goods_on_the_way_at_a_date_are_rolled_back_from_today()
         Dim S As Site = NewSite(Ac_Book_Type.成品帐, Ac_Book_Type.在外仓库帐)
         Dim Fg As Ac_Book = S.Books(Ac_Book_Type.成品帐)
         Dim SO As Ac_Book = S.Books(Ac_Book_Type.在外仓库帐)
@@ -508,13 +508,13 @@ Public Class SalesJobsTests
     End Sub
 
     ''' <summary>
-    ''' I2: frmCU_SVP opened for a payment lists the facility's unpaid sales in its currency and the
+    ''' frmCU_SVP opened for a payment lists the facility's unpaid sales in its currency and the
     ''' payment's links; ticking a sale links its unpaid amount (a line without product too), unticking a
     ''' linked one drops its link, an amount can be lowered, and saving (confirmed when the links do not add up
     ''' to the payment) stores the links and each sale's payment state.
     ''' </summary>
     <Fact>
-    Public Sub I2_a_payment_is_linked_to_the_sales_the_user_ticks()
+    Public Sub a_payment_is_linked_to_the_sales_the_user_ticks()
         Dim S As Site = NewSite()
         DC.Insert("Bu_Customer", "Bu_ID,Customer_ID", New Object() {S.B.ID, S.Cu}, "")
         Dim A As t_sale_value = NewSale(S, 10, 5D)

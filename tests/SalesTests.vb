@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Sales jobs through the library's own classes, on a company, unit, facility and sales each
-''' test makes in the stand-in database: reconcile sales (E6), the list of sales open for invoicing (E8),
-''' customer payments against invoices (t_Cu_pay), and the normal/non-normal sale titles (E14).
+''' test makes in the stand-in database: reconcile sales, the list of sales open for invoicing,
+''' customer payments against invoices (t_Cu_pay), and the normal/non-normal sale titles.
 ''' </summary>
 Public Class SalesTests
 
@@ -34,7 +34,7 @@ Public Class SalesTests
     End Function
 
     <Fact>
-    Public Sub E6_unreconciled_sales_are_listed_by_filter_and_move_to_the_checked_list()
+    Public Sub unreconciled_sales_are_listed_by_filter_and_move_to_the_checked_list()
         DC.Ini(True)
         Dim T As String = Tag()
         ' Names and remarks without digits, so that a number in the filter can only match an ID.
@@ -61,7 +61,7 @@ Public Class SalesTests
     End Sub
 
     <Fact>
-    Public Sub E8_a_partly_invoiced_sale_stays_open_for_invoicing()
+    Public Sub a_partly_invoiced_sale_stays_open_for_invoicing()
         DC.Ini(True)
         Dim T As String = Tag()
         Dim B As Bu = NewBu("待开" & T)
@@ -109,7 +109,7 @@ Public Class SalesTests
     End Sub
 
     <Fact>
-    Public Sub E14_allowances_tooling_other_receipts_and_opening_balances_are_not_normal_sales()
+    Public Sub allowances_tooling_other_receipts_and_opening_balances_are_not_normal_sales()
         Dim SV As New t_sale_value
         For Each Title As Integer In New Integer() {2305, 2349, 2351, 2399}
             SV.f_Ac_Title_ID = Title
