@@ -1,8 +1,9 @@
 ' Stand-in for Microsoft.Office.Interop.Excel (Excel can't run here). Only the Application,
 ' Workbooks, Workbook, Sheets, Worksheet and Range members that the sale report export
-' (frmSO.8.vb, frmSO.9.vb) calls. A workbook is opened from its template with NPOI, the cells,
-' merges, wrap and number formats are written into it, and it is written out as a real .xls file
-' when the application is made visible (where Excel would show it to the user).
+' (frmSO's Export_Sale_Report_Excel and the sheet writers it calls) calls. A workbook is opened
+' from its template with NPOI, the cells, merges, wrap and number formats are written into it,
+' and it is written out as a real .xls file when the application is made visible (where Excel
+' would show it to the user).
 Imports NPOI.HSSF.UserModel
 Imports NPOI.SS.UserModel
 Imports NPOI.SS.Util
