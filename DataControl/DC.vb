@@ -246,7 +246,7 @@ Public Module DC
     End Function
 
     Public Function Check_Table_Exist(T As SqlTransaction, Name As String) As Boolean
-        Dim n As String = CStr(Name)
+        Dim n As String = Name
         If n.StartsWith("#") Then n = "tempdb.." & n
         Dim P As New List(Of SqlParameter) From {New SqlParameter("@Name", n)}
         Dim dt = RunTableMain("Select Case When OBJECT_ID(@Name) Is Null Then 0 Else 1 End As E", T, P)
@@ -903,7 +903,7 @@ Public Module DC
     ''' </summary>
     Public Function Query_Alias(Table As String, Fields As String, JoinClause As String, Where As String, Optional OrderBy As String = "") As DataTable
         Dim Sql As String = "Select " & If(Fields Is Nothing OrElse Fields.Trim() = "", "*", Fields) & " From " & Table & " " & If(JoinClause, "")
-        Sql &= DC.WhereClause(CStr(Where))
+        Sql &= DC.WhereClause(Where)
         If OrderBy IsNot Nothing AndAlso OrderBy.Trim() <> "" Then Sql &= " Order By " & OrderBy
         Dim dt = GetTable(Sql, True)
         For Each c As DataColumn In dt.Columns
