@@ -353,15 +353,6 @@ Imports DataControl
             mMaterial = value
         End Set
     End Property
-    ''' <summary>Another name of Material, used by frmMaterial.</summary>
-    Property ae As String
-        Get
-            Return mMaterial
-        End Get
-        Set(ByVal value As String)
-            mMaterial = value
-        End Set
-    End Property
     Property Unit As String
         Get
             Return mUnit

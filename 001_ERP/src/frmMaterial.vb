@@ -469,7 +469,7 @@ Public Class frmMaterial
         M.Spec2 = Trim(txtSpec2.Text)
         M.Version = Trim(txtVersion.Text)
         M.Color = Trim(txtColor.Text)
-        M.ae = Trim(txtMaterial.Text)
+        M.Material = Trim(txtMaterial.Text)
 
         M.Unit = cboUnit.SelectedItem
         M.UnitInteger = Me.cboUnitInteger.Checked
@@ -533,7 +533,7 @@ Public Class frmMaterial
         M.Spec2 = Trim(txtSpec2.Text)
         M.Version = Trim(txtVersion.Text)
         M.Color = Trim(txtColor.Text)
-        M.ae = Trim(txtMaterial.Text)
+        M.Material = Trim(txtMaterial.Text)
 
         M.Unit = cboUnit.SelectedItem
         M.UnitInteger = Me.cboUnitInteger.Checked
@@ -605,7 +605,7 @@ Public Class frmMaterial
             Me.txtUnit2.Text = mMaterial.Unit2
             Me.txtUnitExchange.Text = mMaterial.UnitExchange
             Me.cboMB.SelectedIndex = IIf(mMaterial.MB = "M", 0, 1)
-            Me.txtMaterial.Text = mMaterial.ae
+            Me.txtMaterial.Text = mMaterial.Material
 
             Me.cboStore.Text = mMaterial.WareHouse.Name
 
