@@ -106,12 +106,10 @@ Partial Public Class Ac_Book
         Return SQL
     End Function
     Public Function Part_Filter(ByVal Filter As String) As String
-        Dim SQL As String = DC.SQL_MakeUp_Multi_Filter("Ac_RecordNo,Item.Item,Item.Item_Name,Item.Item_Spec2,Ac_Entity_Name,AcLotNo,Ac_Title.Ac_Title", "Item.Item_ID", Ac_Table & ".Ac_Date", Filter)
-        Return SQL
+        Return DC.SQL_MakeUp_Multi_Filter("Ac_RecordNo,Item.Item,Item.Item_Name,Item.Item_Spec2,Ac_Entity_Name,AcLotNo,Ac_Title.Ac_Title", "Item.Item_ID", Ac_Table & ".Ac_Date", Filter)
     End Function
     Public Function Part_Precise_Filter(ByVal Filter As String) As String
-        Dim SQL As String = DC.SQL_MakeUp_Multi_Filter_Precise("Ac_RecordNo,Item.Item,Item.Item_Name,Item.Item_Spec2,Ac_Entity_Name,AcLotNo,Ac_Title.Ac_Title", "Item.Item_ID", Filter)
-        Return SQL
+        Return DC.SQL_MakeUp_Multi_Filter_Precise("Ac_RecordNo,Item.Item,Item.Item_Name,Item.Item_Spec2,Ac_Entity_Name,AcLotNo,Ac_Title.Ac_Title", "Item.Item_ID", Filter)
     End Function
     Public Function Get_Ac(ByVal Filter As String, ByVal D As DateOption, Optional ByVal Precise As Boolean = False, Optional ByVal SD As Date = #1/1/1900#, Optional ByVal ED As Date = #1/1/1900#) As DataTable
         Select Case Ac_Type

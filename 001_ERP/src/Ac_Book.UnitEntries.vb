@@ -123,8 +123,7 @@ Partial Public Class Ac_Book
             End If
         Next
         If All = "" Then Return Nothing
-        Dim T As DataTable = DC.GetTable(All, True)
-        Return T
+        Return DC.GetTable(All, True)
     End Function
     Public Shared Function Get_Ac(ByVal C As Company, ByVal Filter As String, ByVal D As DateOption, Optional ByVal Precise As Boolean = False) As DataTable
         Dim AcBook As DataTable = DC.GetTable("Select * From Bu_AC inner join Bu on Bu_Ac.Bu_ID=Bu.Bu_ID  where Ac_Type in (1,2,5) and Bu_Ac.Company_ID=" & C.ID, True)
@@ -158,8 +157,7 @@ Partial Public Class Ac_Book
             End If
         Next
         If All = "" Then Return Nothing
-        Dim T As DataTable = DC.GetTable(All, True)
-        Return T
+        Return DC.GetTable(All, True)
     End Function
 
     Public Shared Function Get_Ac(ByVal iBu As Bu, ByVal BT As Ac_Book_Type, ByVal ID As Int64, ByVal D As DateOption) As DataTable

@@ -648,8 +648,7 @@ Partial Public Class t_PFT
 #Region "所有子层级文件夹和子直属文件"
     Public Function dtGetSubFolders_All_Levels() As DataTable
         Dim S As String = "Select * From PFT Where FF=1 And ShortCut=0 And Hide=0 And Real_Deleted=0 And NodeID.IsDescendantOf(CONVERT(HierarchyID,'" & NodeString & "'))=1 And FI_ID<>" & f_FI_ID
-        Dim DT As DataTable = File_Lib.GetTable(S)
-        Return DT
+        Return File_Lib.GetTable(S)
     End Function
     ''' <summary>
     ''' The column list must cover what New_PFT_With_FV and t_FV read. The left join keeps folders,

@@ -374,8 +374,7 @@ Partial Public Class t_sale_value
                 SQL1 = SQL1 & vbCrLf & " Union All " & vbCrLf & p
             End If
         Next
-        Dim tErr As DataTable = DataControl.DC.GetTable(SQL1, True)
-        Return tErr
+        Return DataControl.DC.GetTable(SQL1, True)
     End Function
     ''' <summary>
     ''' S_Invoice 0 with Checked set is refused. S_Invoice 0 without Checked is a plain delete, and

@@ -354,8 +354,7 @@ Partial Public Class SaleReport_ByCF_Product
         sSQL &= " And Cu_Invoice.CF_ID = " & CF_ID
 
         sSQL &= " And Cu_Invoice.CI_Type<>4 "
-        Dim dt As DataTable = GetTable(sSQL, True)
-        Return dt
+        Return GetTable(sSQL, True)
     End Function
 
 
@@ -399,8 +398,7 @@ Partial Public Class SaleReport_ByCF_Product
         ' The halves test Company_ID = and <> this company, so no payment is in both and UNION ALL
         ' adds none twice.
         Dim FullTable As String = sSQL & " Union All " & sSQL_Other
-        Dim dt As DataTable = GetTable(FullTable, True)
-        Return dt
+        Return GetTable(FullTable, True)
     End Function
 
     Public Sub ShowDetail_Acceptance(ByVal CF_ID As Integer)
@@ -438,8 +436,7 @@ Partial Public Class SaleReport_ByCF_Product
         sSQL_Other &= " And  isnull(Is_Acceptance,0)=1 "
 
         Dim FullTable As String = sSQL & " Union All " & sSQL_Other
-        Dim dt As DataTable = GetTable(FullTable, True)
-        Return dt
+        Return GetTable(FullTable, True)
     End Function
     Public Sub ShowDetail_Warrant_Money(ByVal CF_ID As Integer)
         Dim dt As DataTable = GetDetail_Warrant_Money(CF_ID)

@@ -184,8 +184,7 @@ Partial Public Class SaleReport_ByCF_Product
                 SACB1 &= " Union All " & SCMD
             End If
         Next
-        Dim Tbx As DataTable = DC.GetTable(SACB1, True)
-        Return Tbx
+        Return DC.GetTable(SACB1, True)
     End Function
 #End Region
 #Region "Good In"

@@ -844,8 +844,7 @@ Public Class SaleReport_Exw_CF
         Dim LM_Y As Integer = DC.GetLM_Ye(New Date(Ye, Mo, 1))
         Dim LM_M As Integer = DC.GetLM_Mo(New Date(Ye, Mo, 1))
         Dim SQL As String = SQL_Not_Invoiced_Qty_Detail_LM(LM_Y, LM_M, CF_ID, Program_ID, PS_ID)
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     ''' <summary>
     ''' Per-shipment view behind 结算上月结余. It lists every shipment still uninvoiced at the end of Y/M,
@@ -996,8 +995,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Sale_Value.Ac_Title_ID In (2302,2350) "
         SQL = SQL & " And Program_ID=" & Program_ID & " And PS_ID=" & PS_ID
         SQL = SQL & " Order By S_Date "
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub ShowDetail_Sale_Accu(ByVal CF_ID As Integer, ByVal Program_ID As Integer, ByVal PS_ID As Integer)
         Dim dt As DataTable = GetDetail_Sale_Accu(CF_ID, Program_ID, PS_ID)
@@ -1020,8 +1018,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Program_ID=" & Program_ID & " And PS_ID=" & PS_ID
         SQL = SQL & "Group By DatePart(month,S_Date) "
         SQL = SQL & " Order By DatePart(month,S_Date) "
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub ShowDetail_InvoicedQty(ByVal CF_ID As Integer, ByVal Program_ID As Integer, ByVal PS_ID As Integer)
         Dim dt As DataTable
@@ -1050,8 +1047,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Cu_Invoice.CF_ID=" & CF_ID & "And SV.Program_ID=" & Program_ID & " And CII.PS_ID=" & PS_ID
         SQL = SQL & " And Not Cu_Invoice.CI_Type=4 "
         SQL = SQL & " And Sv.Ac_Title_ID In (2302,2350) "
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub ShowDetail_NotInvoiced(ByVal CF_ID As Integer, ByVal Program_ID As Integer, ByVal PS_ID As Integer)
         Dim dt As DataTable
@@ -1064,8 +1060,7 @@ Public Class SaleReport_Exw_CF
     End Sub
     Public Function GetDetail_NotInvoiced(ByVal CF_ID As Integer, ByVal Program_ID As Integer, ByVal PS_ID As Integer) As DataTable
         Dim SQL As String = SQL_Not_Invoiced_Qty_Detail(Ye, Mo, CF_ID, Program_ID, PS_ID)
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub ShowDetail_NotPayLM(ByVal CF_ID As Integer)
         '-- 客户往年欠款
@@ -1124,8 +1119,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Sale_Value.Ac_Title_ID in (2302,2350) "
         SQL = SQL & " And Not Cu_Invoice.CI_Type=4 "
         SQL = SQL & " Group By Cu_Invoice.CI_ID, CI_Date,CI_No,CI_MoneyPlusTax"
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub ShowDetail_Invoiced_Plus(ByVal CF_ID As Integer, ByVal Program_ID As Integer)
         Dim dt As DataTable = GetDetail_Invoiced_Plus(CF_ID, Program_ID)
@@ -1151,8 +1145,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Sale_Value.Program_ID=" & Program_ID
         SQL = SQL & " And Sale_Value.Ac_Title_ID in (2300,2305,2349) "
         SQL = SQL & " Group By Cu_Invoice.CI_ID, CI_Date,CI_No,CI_MoneyPlusTax"
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub ShowDetail_Invoiced_Minus(ByVal CF_ID As Integer, ByVal Program_ID As Integer)
         Dim dt As DataTable = GetDetail_Invoiced_Minus(CF_ID, Program_ID)
@@ -1178,8 +1171,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Sale_Value.Program_ID=" & Program_ID
         SQL = SQL & " And Sale_Value.Ac_Title_ID in (2351,2399) "
         SQL = SQL & " Group By Cu_Invoice.CI_ID, CI_Date,CI_No,CI_MoneyPlusTax"
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub ShowDetail_Cash(ByVal CF_ID As Integer)
         Dim dt As DataTable = GetDetail_Cash(CF_ID)
@@ -1212,8 +1204,7 @@ Public Class SaleReport_Exw_CF
         SQLp = SQLp & " Where Company_ID<>" & iBu.Company.ID & " And CF_ID =" & CF_ID & " And Pay_Date>='" & Get_SD() & "' And Pay_Date<'" & Get_ED() & "' "
         SQLp = SQLp & " And  isnull(Is_Acceptance,0)=0 "
 
-        Dim dt As DataTable = DC.GetTable(SQL & " Union All " & SQLp, True)
-        Return dt
+        Return DC.GetTable(SQL & " Union All " & SQLp, True)
     End Function
     Public Sub ShowDetail_Acceptance(ByVal CF_ID As Integer)
         Dim dt As DataTable = GetDetail_Acceptance(CF_ID)
@@ -1244,8 +1235,7 @@ Public Class SaleReport_Exw_CF
         SQLp = SQLp & " Where Company_ID<>" & iBu.Company.ID & " And CF_ID =" & CF_ID & " And Pay_Date>='" & Get_SD() & "' And Pay_Date<'" & Get_ED() & "' "
         SQLp = SQLp & " And  isnull(Is_Acceptance,0)=1 "
 
-        Dim dt As DataTable = DC.GetTable(SQL & " Union All " & SQLp, True)
-        Return dt
+        Return DC.GetTable(SQL & " Union All " & SQLp, True)
     End Function
     Public Sub ShowDetail_NotPay(ByVal CF_ID As Integer)
         '截止本月结余欠款, CF_ID 客户
@@ -1310,8 +1300,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Sale_Value.Program_ID=" & Program_ID
         SQL = SQL & " And Sale_Value.Ac_Title_ID In (2302,2350) "
         SQL = SQL & " Group by DatePart(Month,CI_Date)"
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub ShowDetail_Invoiced_Value_Accu(ByVal CF_ID As Integer)
         Dim dt As DataTable
@@ -1336,8 +1325,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Cu_Invoice.CI_Date> = '" & Start_Date & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
         SQL = SQL & " And Cu_Invoice.CF_ID=" & CF_ID
         SQL = SQL & " Group by DatePart(Month,CI_Date)"
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub ShowDetail_Pay_Accu(ByVal CF_ID As Integer)
         Dim dt As DataTable = GetDetail_Pay_Accu(CF_ID)
@@ -1369,8 +1357,7 @@ Public Class SaleReport_Exw_CF
         SQL_Pay2 = SQL_Pay2 & " Inner Join (" & SQL_J & ") As P2 On P2.CP_ID=Cu_Pay.CP_ID "
         SQL_Pay2 = SQL_Pay2 & " Where Company_ID<>" & iBu.Company.ID & " And CF_ID =" & CF_ID & " And Pay_Date>='" & Start_Date & "' And Pay_Date<'" & Get_ED() & "' "
         SQL_Pay2 = SQL_Pay2 & "  Group by DatePart(Month,Pay_Date)"
-        Dim dt As DataTable = DC.GetTable("Select " & Get_CF_CC(CF_ID) & "月份, Sum(金额) As 金额 From (" & SQL_Pay & " Union All " & SQL_Pay2 & ") As Ux Group By 月份 Order By 月份 ", True)
-        Return dt
+        Return DC.GetTable("Select " & Get_CF_CC(CF_ID) & "月份, Sum(金额) As 金额 From (" & SQL_Pay & " Union All " & SQL_Pay2 & ") As Ux Group By 月份 Order By 月份 ", True)
     End Function
     Public Sub ShowDetail_Invoiced_Minus_Accu(ByVal CF_ID As Integer)
         Dim dt As DataTable = GetDetail_Invoiced_Minus_Accu(CF_ID)
@@ -1396,8 +1383,7 @@ Public Class SaleReport_Exw_CF
         SQL = SQL & " And Cu_Invoice.CF_ID = " & CF_ID
         SQL = SQL & " And Sale_Value.Ac_Title_ID in (2351,2399) "
         SQL = SQL & " Group By Cu_Invoice.CI_ID, CI_Date,CI_No,CI_MoneyPlusTax"
-        Dim dt As DataTable = DC.GetTable(SQL, True)
-        Return dt
+        Return DC.GetTable(SQL, True)
     End Function
     Public Sub Exe_SetupColumnHeader()
         ' Captions are shortened because the group label above each column gives the context;

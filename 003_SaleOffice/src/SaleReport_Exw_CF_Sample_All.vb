@@ -197,8 +197,7 @@ Public Class SaleReport_Exw_CF_Sample_All
     ''' Both an absent price and a zero price come back as 0, so callers cannot tell them apart.
     ''' </summary>
     Private Function Get_PS_Price(dtPrice As DataTable, CF_ID As Integer, Program_ID As Integer, PS_ID As Integer) As Decimal
-        Dim Price_Plus_Tax As Decimal = DataControl.DC.Isnull(DataControl.DC.Find_In_Table(dtPrice, "CF_ID,Program_ID,PS_ID", CF_ID, Program_ID, PS_ID, "批量含税价"), 0)
-        Return Price_Plus_Tax
+        Return DataControl.DC.Isnull(DataControl.DC.Find_In_Table(dtPrice, "CF_ID,Program_ID,PS_ID", CF_ID, Program_ID, PS_ID, "批量含税价"), 0)
     End Function
 
     ''' <summary>

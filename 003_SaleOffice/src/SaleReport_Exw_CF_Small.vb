@@ -766,8 +766,7 @@ Public Class SaleReport_Exw_CF_Small
         ' The Y/M passed on are the values GetLM_Ye and GetLM_Mo return for the report month.
         Dim TYe As Integer = GetLM_Ye(New Date(Ye, Mo, 1))
         Dim TMo As Integer = GetLM_Mo(New Date(Ye, Mo, 1))
-        Dim dt As DataTable = GetTable(SQL_Not_Invoiced_Qty_Detail_LM(TYe, TMo, CF_ID, Program_ID, PS_ID), True)
-        Return dt
+        Return GetTable(SQL_Not_Invoiced_Qty_Detail_LM(TYe, TMo, CF_ID, Program_ID, PS_ID), True)
     End Function
 
     Public Function SQL_Not_Invoiced_Qty_Detail_LM(Y As Integer, M As Integer, CF_ID As Integer, Program_ID As Integer, PS_ID As Integer) As String
@@ -917,8 +916,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " And Sale_Value.Ac_Title_ID In (2302,2350) "
         SQL &= " And Program_ID=" & Program_ID & " And PS_ID=" & PS_ID
         SQL &= " Order By S_Date "
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Sub ShowDetail_Sale_Accu(CF_ID As Integer, Program_ID As Integer, PS_ID As Integer)
@@ -941,8 +939,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " And Program_ID=" & Program_ID & " And PS_ID=" & PS_ID
         SQL &= "Group By DatePart(month,S_Date) "
         SQL &= " Order By DatePart(month,S_Date) "
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Sub ShowDetail_InvoicedQty(CF_ID As Integer, Program_ID As Integer, PS_ID As Integer)
@@ -970,8 +967,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " And Cu_Invoice.CF_ID=" & CF_ID & "And SV.Program_ID=" & Program_ID & " And CII.PS_ID=" & PS_ID
         SQL &= " And Not Cu_Invoice.CI_Type=4 "
         SQL &= " And Sv.Ac_Title_ID In (2302,2350) "
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Sub ShowDetail_NotInvoiced(CF_ID As Integer, Program_ID As Integer, PS_ID As Integer)
@@ -984,8 +980,7 @@ Public Class SaleReport_Exw_CF_Small
     End Sub
 
     Public Function GetDetail_NotInvoiced(CF_ID As Integer, Program_ID As Integer, PS_ID As Integer) As DataTable
-        Dim dt As DataTable = GetTable(SQL_Not_Invoiced_Qty_Detail(Ye, Mo, CF_ID, Program_ID, PS_ID), True)
-        Return dt
+        Return GetTable(SQL_Not_Invoiced_Qty_Detail(Ye, Mo, CF_ID, Program_ID, PS_ID), True)
     End Function
 
     Public Sub ShowDetail_NotPayLM(CF_ID As Integer)
@@ -1010,8 +1005,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " Left Join (" & SQL_CPI & ") As CPI On CPI.CI_ID=Cu_Invoice.CI_ID "
         SQL &= " Where Cu_Invoice.Company_ID=" & iBu.Company.ID & " And CF_ID = " & CF_ID & " And CI_Date<'" & SD & "' "
         SQL &= " And Not CI_MoneyPlusTax - Isnull(CPI_Money,0) = 0 "
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Sub ShowDetail_Invoiced(CF_ID As Integer, Program_ID As Integer)
@@ -1038,8 +1032,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " And Sale_Value.Program_ID=" & Program_ID
         SQL &= " And Sale_Value.Ac_Title_ID in (2302,2350) "
         SQL &= " Group By Cu_Invoice.CI_ID, CI_Date,CI_No,CI_MoneyPlusTax"
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Sub ShowDetail_Invoiced_Plus(CF_ID As Integer, Program_ID As Integer)
@@ -1064,8 +1057,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " And Sale_Value.Program_ID=" & Program_ID
         SQL &= " And Sale_Value.Ac_Title_ID in (2300,2305,2349) "
         SQL &= " Group By Cu_Invoice.CI_ID, CI_Date,CI_No,CI_MoneyPlusTax"
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
 
@@ -1091,8 +1083,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " And Sale_Value.Program_ID=" & Program_ID
         SQL &= " And Sale_Value.Ac_Title_ID in (2351,2399) "
         SQL &= " Group By Cu_Invoice.CI_ID, CI_Date,CI_No,CI_MoneyPlusTax"
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
 
@@ -1124,8 +1115,7 @@ Public Class SaleReport_Exw_CF_Small
 
         ' Both halves must keep the same columns in the same order for Union All. The second half
         ' adds this site's payments booked under another company against this company's invoices.
-        Dim dt As DataTable = GetTable(SQL & " Union All " & SQL_Cross, True)
-        Return dt
+        Return GetTable(SQL & " Union All " & SQL_Cross, True)
     End Function
 
     Public Sub ShowDetail_Acceptance(CF_ID As Integer)
@@ -1154,8 +1144,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL_Cross &= " Where Company_ID<>" & iBu.Company.ID & " And CF_ID =" & CF_ID & " And Pay_Date>='" & Get_SD() & "' And Pay_Date<'" & Get_ED() & "' "
         SQL_Cross &= " And  isnull(Is_Acceptance,0)=1 "
 
-        Dim dt As DataTable = GetTable(SQL & " Union All " & SQL_Cross, True)
-        Return dt
+        Return GetTable(SQL & " Union All " & SQL_Cross, True)
     End Function
 
     Public Sub ShowDetail_NotPay(CF_ID As Integer)
@@ -1180,8 +1169,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " Left Join (" & SQL_CPI & ") As CPI On CPI.CI_ID=Cu_Invoice.CI_ID "
         SQL &= " Where Cu_Invoice.Company_ID=" & iBu.Company.ID & " And CF_ID = " & CF_ID & " And CI_Date<'" & ED & "' "
         SQL &= " And Not CI_MoneyPlusTax - Isnull(CPI_Money,0) = 0 "
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Function Get_CF_CC(CF_ID As Integer) As String
@@ -1219,8 +1207,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " And Sale_Value.Program_ID=" & Program_ID
         SQL &= " And Sale_Value.Ac_Title_ID In (2302,2350) "
         SQL &= " Group by DatePart(Month,CI_Date)"
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Sub ShowDetail_Invoiced_Value_Accu(CF_ID As Integer)
@@ -1244,8 +1231,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " And Cu_Invoice.CI_Date> = '" & SD & "' And Cu_Invoice.CI_Date< '" & Get_ED() & "' "
         SQL &= " And Cu_Invoice.CF_ID=" & CF_ID
         SQL &= " Group by DatePart(Month,CI_Date)"
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Sub ShowDetail_Pay_Accu(CF_ID As Integer)
@@ -1280,8 +1266,7 @@ Public Class SaleReport_Exw_CF_Small
         Dim SQL As String = "Select " & Get_CF_CC(CF_ID) & "月份, Sum(金额) As 金额 " & _
                             "From (" & SQL_Pay & " Union All " & SQL_Pay_C_R & ") As Ux " & _
                             "Group By 月份 Order By 月份 "
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Sub ShowDetail_Invoiced_Minus_Accu(CF_ID As Integer)
@@ -1307,8 +1292,7 @@ Public Class SaleReport_Exw_CF_Small
         SQL &= " And Cu_Invoice.CF_ID = " & CF_ID
         SQL &= " And Sale_Value.Ac_Title_ID in (2351,2399) "
         SQL &= " Group By Cu_Invoice.CI_ID, CI_Date,CI_No,CI_MoneyPlusTax"
-        Dim dt As DataTable = GetTable(SQL, True)
-        Return dt
+        Return GetTable(SQL, True)
     End Function
 
     Public Sub Exe_SetupColumnHeader()

@@ -157,8 +157,7 @@ Public Class SaleReport_Exw_Cu
     Private Function Get_CF_List() As String
         ' Only facilities of this customer with CF_Country = 1 are included. The ORDER BY fixes
         ' the order in which facility sections appear.
-        Dim S As String = "Select * From Customer_Facility Where Customer_ID=" & Cu_ID & " And CF_Country=1  Order By CF_ID "
-        Return S
+        Return "Select * From Customer_Facility Where Customer_ID=" & Cu_ID & " And CF_Country=1  Order By CF_ID "
     End Function
 
     Private Function Get_PS_Price(ByVal dtPrice As DataTable, ByVal CF_ID As Integer, ByVal Program_ID As Integer, ByVal PS_ID As Integer) As Decimal

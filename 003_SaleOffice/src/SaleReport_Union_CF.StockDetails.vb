@@ -492,8 +492,7 @@ Partial Public Class SaleReport_Union_CF
              " Inner Join " & iBu.Lot_Table & " As L On Lx.LotID=L.LotID  " & _
              " Inner Join LotStatus On L.LotStatus_ID=LotStatus.LotStatus_ID " & _
              " Where L.Des_ID=" & CF_ID
-        Dim dt As DataTable = DataControl.DC.GetTable(sql, True)
-        Return dt
+        Return DataControl.DC.GetTable(sql, True)
     End Function
     Private Sub ShowDetail_Inv_NotGood(ByVal CF_ID As Integer, ByVal PS_ID As Integer)
         Dim dtDetail As DataTable = GetDetail_Inv_NotGood(CF_ID, PS_ID)

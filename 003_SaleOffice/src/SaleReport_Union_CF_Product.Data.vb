@@ -138,13 +138,11 @@ Partial Public Class SaleReport_Union_CF_Product
 
     Private Function Get_SD() As Date
         ' New Date throws if Mo is outside 1 to 12.
-        Dim SD As Date = New Date(Ye, Mo, 1)
-        Return SD
+        Return New Date(Ye, Mo, 1)
     End Function
 
     Private Function Get_SD(ByVal Ye As Integer, ByVal Mo As Integer) As Date
-        Dim SD As Date = New Date(Ye, Mo, 1)
-        Return SD
+        Return New Date(Ye, Mo, 1)
     End Function
 
 

@@ -27,8 +27,7 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " And Ac.Ac_Entity = " & CF_ID & " And Product_ID=" & Product_ID & vbCrLf
         ' Only these four title IDs are listed, and the 科目 column tells the rows apart.
         SQL &= " And Ac.Ac_Title_ID In (802,805,811,821) "
-        Dim TP As DataTable = DC.GetTable(SQL, True)
-        Return TP
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_RetailOut(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
@@ -52,8 +51,7 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " Where Ac_Date>='" & Get_SD() & "' And Ac_Date< '" & Get_ED() & "'"
         SQL &= " And L.Des_ID = " & CF_ID & " And Product_ID=" & Product_ID & vbCrLf
         SQL &= " And Ac_Title_ID In (810) "
-        Dim TP As DataTable = DC.GetTable(SQL, True)
-        Return TP
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_NGOut(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
@@ -75,8 +73,7 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " Where Ac_Date>='" & Get_SD() & "' And Ac_Date< '" & Get_ED() & "'"
         SQL &= " And Ac_Entity = " & CF_ID & " And Product_ID=" & Product_ID & vbCrLf
         SQL &= " And Ac_Title_ID In (830) "
-        Dim TP As DataTable = DC.GetTable(SQL, True)
-        Return TP
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_WarrantIn(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
@@ -94,8 +91,7 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " Where Ac_Date>='" & Get_SD() & "' And Ac_Date< '" & Get_ED() & "'"
         SQL &= " And Ac_Entity = " & CF_ID & " And Product_ID=" & Product_ID & vbCrLf
         SQL &= " And Ac_Title_ID In (817) "
-        Dim TP As DataTable = DC.GetTable(SQL, True)
-        Return TP
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_OtherOut(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
@@ -113,8 +109,7 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " Where Ac_Date>='" & Get_SD() & "' And Ac_Date< '" & Get_ED() & "'"
         SQL &= " And Ac_Entity = " & CF_ID & " And Product_ID=" & Product_ID & vbCrLf
         SQL &= " And Ac_Title_ID In (825) "
-        Dim TP As DataTable = DC.GetTable(SQL, True)
-        Return TP
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_OnWay(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
@@ -126,8 +121,7 @@ Partial Public Class SaleReport_Union_CF_Product
     Private Function GetDetail_Inv_OnWay(ByVal CF_ID As Integer, ByVal Product_ID As Integer) As DataTable
         ' The in-transit query text comes from ShowDetail_OnWay_Detail_V3 for the selected Ye and
         ' Mo, not from a date range built here.
-        Dim T As DataTable = DC.GetTable(ShowDetail_OnWay_Detail_V3(Ye, Mo, CF_ID, Product_ID), True)
-        Return T
+        Return DC.GetTable(ShowDetail_OnWay_Detail_V3(Ye, Mo, CF_ID, Product_ID), True)
     End Function
     Private Sub ShowDetail_Inv(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
         Dim T As DataTable = GetDetail_Inv_M(CF_ID, Product_ID)
@@ -201,8 +195,7 @@ Partial Public Class SaleReport_Union_CF_Product
                     & " Inner Join LotStatus On L.LotStatus_ID=LotStatus.LotStatus_ID " _
                     & " Where L.Des_ID=" & CF_ID
 
-        Dim T As DataTable = DC.GetTable(SQL, True)
-        Return T
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_Inv_NotGood(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
@@ -228,8 +221,7 @@ Partial Public Class SaleReport_Union_CF_Product
                     & " Inner Join LotStatus On L.LotStatus_ID=LotStatus.LotStatus_ID " _
                     & " Where L.Des_ID=" & CF_ID
 
-        Dim T As DataTable = DC.GetTable(SQL, True)
-        Return T
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_NotInvoicedLm(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
@@ -247,8 +239,7 @@ Partial Public Class SaleReport_Union_CF_Product
         If AB Is Nothing Then Return Nothing
 
         Dim SQL As String = SQL_Not_Invoiced_Qty_Detail(Y, M, CF_ID, Product_ID)
-        Dim T As DataTable = DC.GetTable(SQL, True)
-        Return T
+        Return DC.GetTable(SQL, True)
     End Function
 
     ''' <summary>
@@ -321,8 +312,7 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " And Cu_Invoice.CF_ID=" & CF_ID & " And CII.Product_ID=" & Product_ID
         ' Invoices of type 4 are excluded here and listed only by GetDetail_Warrant_Money.
         SQL &= " And Not Cu_Invoice.CI_Type=4 "
-        Dim T As DataTable = DC.GetTable(SQL, True)
-        Return T
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_NotInvoiced(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
@@ -334,8 +324,7 @@ Partial Public Class SaleReport_Union_CF_Product
         If AB Is Nothing Then Return Nothing
 
         Dim SQL As String = SQL_Not_Invoiced_Qty_Detail(Ye, Mo, CF_ID, Product_ID)
-        Dim T As DataTable = DC.GetTable(SQL, True)
-        Return T
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_NotPayLM(ByVal CF_ID As Integer)
@@ -371,8 +360,7 @@ Partial Public Class SaleReport_Union_CF_Product
         ' payment show the full amount, and fully paid ones are left out.
         SQL_Y &= " And Not CI_MoneyPlusTax - Isnull(CPI_Money,0) = 0 "
 
-        Dim T As DataTable = DC.GetTable(SQL_Y, True)
-        Return T
+        Return DC.GetTable(SQL_Y, True)
     End Function
 
     Private Sub ShowDetail_Invoiced(ByVal CF_ID As Integer)
@@ -390,8 +378,7 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " And Cu_Invoice.CF_ID = " & CF_ID
         ' Type 4 invoices are excluded, the same as in GetDetail_InvoicedQty.
         SQL &= " And Cu_Invoice.CI_Type<>4 "
-        Dim T As DataTable = DC.GetTable(SQL, True)
-        Return T
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_Cash(ByVal CF_ID As Integer)
@@ -407,8 +394,7 @@ Partial Public Class SaleReport_Union_CF_Product
         ' payment with any other value appears in neither list.
         SQL &= " And  isnull(Is_Acceptance,0)=0 "
         '===================
-        Dim T As DataTable = DC.GetTable(SQL, True)
-        Return T
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_Acceptance(ByVal CF_ID As Integer)
@@ -421,8 +407,7 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " From Cu_Pay "
         SQL &= " Where Company_ID=" & iBu.Company.ID & " And CF_ID =" & CF_ID & " And Pay_Date>='" & Get_SD() & "' And Pay_Date<'" & Get_ED() & "' "
         SQL &= " And  isnull(Is_Acceptance,0)=1 "
-        Dim T As DataTable = DC.GetTable(SQL, True)
-        Return T
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_Warrant_Money(ByVal CF_ID As Integer)
@@ -437,8 +422,7 @@ Partial Public Class SaleReport_Union_CF_Product
         SQL &= " And Cu_Invoice.CF_ID = " & CF_ID
         ' Only type 4 invoices, the ones left out of the invoiced lists.
         SQL &= " And Cu_Invoice.CI_Type=4 "
-        Dim T As DataTable = DC.GetTable(SQL, True)
-        Return T
+        Return DC.GetTable(SQL, True)
     End Function
 
     Private Sub ShowDetail_NotPay(ByVal CF_ID As Integer)

@@ -75,8 +75,7 @@ Partial Public Class SaleReport_Union_CF_Product
 
         ' UNION ALL needs both branches to keep the same column list, including the repeated
         ' Product_ID.
-        Dim SQL As String = SQLNow & " union all " & SQLHis
-        Return SQL
+        Return SQLNow & " union all " & SQLHis
     End Function
     Private Function SQL_Get_OldPrice() As String
         ' These are prices that had already expired by the month start.

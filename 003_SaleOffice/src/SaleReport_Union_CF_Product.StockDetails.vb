@@ -65,8 +65,7 @@ Partial Public Class SaleReport_Union_CF_Product
     Public Function Get_CF_CC(ByVal CF_ID As Integer) As String
         Dim iBuFacility As New ERP.t_Customer_Facility(CF_ID)
 
-        Dim s_Return = " '" & DC.Y(Me.iBu.CC.f_CC_Name) & "' As 事业部, '" & DC.Y(iBuFacility.f_CF_Chinese_Name) & "' As 客户, "
-        Return s_Return
+        Return " '" & DC.Y(Me.iBu.CC.f_CC_Name) & "' As 事业部, '" & DC.Y(iBuFacility.f_CF_Chinese_Name) & "' As 客户, "
     End Function
 
     ''' <summary>
@@ -311,8 +310,7 @@ Partial Public Class SaleReport_Union_CF_Product
             End If
         Next
 
-        Dim DT = DC.GetTable(Sql_LocalOut, True)
-        Return DT
+        Return DC.GetTable(Sql_LocalOut, True)
     End Function
 
 
@@ -336,8 +334,7 @@ Partial Public Class SaleReport_Union_CF_Product
         s_Sql &= " Where Ac_Date>='" & Me.Get_SD() & "' And Ac_Date< '" & Me.Get_ED() & "'"
         s_Sql &= " And Ac_Entity = " & CF_ID & " And Product_ID=" & Product_ID & vbCrLf
         s_Sql &= " And Ac_Title_ID In (800,801,804,807,808,809,840,841,843) "
-        Dim D_GoodIn = DC.GetTable(s_Sql, True)
-        Return D_GoodIn
+        Return DC.GetTable(s_Sql, True)
     End Function
 
 
@@ -361,8 +358,7 @@ Partial Public Class SaleReport_Union_CF_Product
         s_Sql &= " Where Ac_Date>='" & Me.Get_SD() & "' And Ac_Date< '" & Me.Get_ED() & "'"
         s_Sql &= " And Ac_Entity = " & CF_ID & " And Product_ID=" & Product_ID & vbCrLf
         s_Sql &= " And Ac_Title_ID In (820) "
-        Dim D_NotGoodIn = DC.GetTable(s_Sql, True)
-        Return D_NotGoodIn
+        Return DC.GetTable(s_Sql, True)
     End Function
 
     Private Sub ShowDetail_GoodOut(ByVal CF_ID As Integer, ByVal Product_ID As Integer)
@@ -385,8 +381,7 @@ Partial Public Class SaleReport_Union_CF_Product
         s_Sql &= " Where Ac_Date>='" & Me.Get_SD() & "' And Ac_Date< '" & Me.Get_ED() & "'"
         s_Sql &= " And Ac_Entity = " & CF_ID & " And Product_ID=" & Product_ID & vbCrLf
         s_Sql &= " And Ac_Title_ID In (802,805,821) "
-        Dim D_GoodOut = DC.GetTable(s_Sql, True)
-        Return D_GoodOut
+        Return DC.GetTable(s_Sql, True)
     End Function
 
     '备品出库
@@ -410,8 +405,7 @@ Partial Public Class SaleReport_Union_CF_Product
         s_Sql &= " And Ac_Entity = " & CF_ID & " And Product_ID=" & Product_ID & vbCrLf
         s_Sql &= " And Ac_Title_ID In (811) "
 
-        Dim D_BackOut = DC.GetTable(s_Sql, True)
-        Return D_BackOut
+        Return DC.GetTable(s_Sql, True)
     End Function
 
 End Class
