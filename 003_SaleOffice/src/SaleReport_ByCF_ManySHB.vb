@@ -402,47 +402,47 @@ Public Class SaleReport_ByCF_ManySHB
     ''' </summary>
     Public Sub SetupColumnHeader()
         With fgMR
-            CType(.Cols("配套出库"), Column).Caption = "配套"
-            CType(.Cols("备品出库"), Column).Caption = "备品"
-            CType(.Cols("零售出库"), Column).Caption = "零售"
+            .Cols("配套出库").Caption = "配套"
+            .Cols("备品出库").Caption = "备品"
+            .Cols("零售出库").Caption = "零售"
 
-            CType(.Cols("本月结余"), Column).Caption = "结余"
-            CType(.Cols("合格结余"), Column).Caption = "合格"
-            CType(.Cols("不合格结余"), Column).Caption = "不合格"
+            .Cols("本月结余").Caption = "结余"
+            .Cols("合格结余").Caption = "合格"
+            .Cols("不合格结余").Caption = "不合格"
 
-            CType(.Cols("结算上月结余"), Column).Caption = "上月结余"
-            CType(.Cols("结算本月入库"), Column).Caption = "本月入库"
+            .Cols("结算上月结余").Caption = "上月结余"
+            .Cols("结算本月入库").Caption = "本月入库"
 
-            CType(.Cols("结算数量"), Column).Caption = "数量"
-            CType(.Cols("结算本月结余"), Column).Caption = "本月结余"
+            .Cols("结算数量").Caption = "数量"
+            .Cols("结算本月结余").Caption = "本月结余"
 
-            CType(.Cols("结余金额"), Column).Caption = "客户处结余金额"
-            CType(.Cols("结余金额汇总"), Column).Caption = "客户处结余金额汇总"
+            .Cols("结余金额").Caption = "客户处结余金额"
+            .Cols("结余金额汇总").Caption = "客户处结余金额汇总"
 
-            CType(.Cols("应收款上月结余"), Column).Caption = "上月结余"
-            CType(.Cols("三包罚款"), Column).Caption = "三包"
-            CType(.Cols("应收款本月结余"), Column).Caption = "本月结余"
+            .Cols("应收款上月结余").Caption = "上月结余"
+            .Cols("三包罚款").Caption = "三包"
+            .Cols("应收款本月结余").Caption = "本月结余"
 
-            CType(.Cols("期初未结算数量"), Column).Caption = "数量"
-            CType(.Cols("期初未结算金额"), Column).Caption = "金额"
-            CType(.Cols("期初未结算金额汇总"), Column).Caption = "金额汇总"
+            .Cols("期初未结算数量").Caption = "数量"
+            .Cols("期初未结算金额").Caption = "金额"
+            .Cols("期初未结算金额汇总").Caption = "金额汇总"
 
-            CType(.Cols("累计入库"), Column).Caption = "入库"
-            CType(.Cols("累计出库"), Column).Caption = "数量"
+            .Cols("累计入库").Caption = "入库"
+            .Cols("累计出库").Caption = "数量"
 
-            CType(.Cols("本月出库金额"), Column).Caption = "本月销售金额"
-            CType(.Cols("本月出库金额汇总"), Column).Caption = "本月金额汇总"
+            .Cols("本月出库金额").Caption = "本月销售金额"
+            .Cols("本月出库金额汇总").Caption = "本月金额汇总"
 
-            CType(.Cols("累计出库金额"), Column).Caption = "累计金额"
-            CType(.Cols("累计结算数量"), Column).Caption = "数量"
-            CType(.Cols("累计结算金额汇总"), Column).Caption = "金额"
+            .Cols("累计出库金额").Caption = "累计金额"
+            .Cols("累计结算数量").Caption = "数量"
+            .Cols("累计结算金额汇总").Caption = "金额"
 
-            CType(.Cols("累计回款"), Column).Caption = "回款"
-            CType(.Cols("累计三包"), Column).Caption = "三包"
+            .Cols("累计回款").Caption = "回款"
+            .Cols("累计三包").Caption = "三包"
 
             ' Moves the bound caption row down to row 2, so rows 0 and 1 can hold the two header
             ' bands. The data then starts at row 3, which is the first row Merge_Data uses.
-            CType(.Rows(0), Row).Move(2)
+            .Rows(0).Move(2)
 
             Dim header1, header2 As List(Of String)
             header1 = New List(Of String)
@@ -489,16 +489,16 @@ Public Class SaleReport_ByCF_ManySHB
 
             ' Equal adjacent header texts merge into one spanning caption. For example, the six
             ' "应收款" entries form a single band over the receivables columns.
-            CType(.Rows(0), Row).AllowMerging = True
-            CType(.Rows(1), Row).AllowMerging = True
-            CType(.Rows(2), Row).AllowMerging = True
+            .Rows(0).AllowMerging = True
+            .Rows(1).AllowMerging = True
+            .Rows(2).AllowMerging = True
 
-            CType(.Rows(0), Row).TextAlign = TextAlignEnum.CenterCenter
-            CType(.Rows(1), Row).TextAlign = TextAlignEnum.CenterCenter
-            CType(.Rows(2), Row).TextAlign = TextAlignEnum.CenterCenter
+            .Rows(0).TextAlign = TextAlignEnum.CenterCenter
+            .Rows(1).TextAlign = TextAlignEnum.CenterCenter
+            .Rows(2).TextAlign = TextAlignEnum.CenterCenter
 
             For i As Integer = 0 To .Cols.Count - 1
-                CType(.Cols(i), Column).AllowMerging = True
+                .Cols(i).AllowMerging = True
             Next
 
             C1_Common.CCommon.cfg_Hide_Columns(fgMR, "CF_ID", False)
@@ -508,7 +508,7 @@ Public Class SaleReport_ByCF_ManySHB
             C1_Common.CCommon.cfg_AutoSize_Columns(fgMR, "PS_ID,版本", 0)
             ' Every column from "上月结余" to the last column gets the same fixed width.
             For Ci As Integer = fgMR.Cols("上月结余").Index To .Cols.Count - 1
-                CType(.Cols(Ci), Column).Width = 55
+                .Cols(Ci).Width = 55
             Next
 
             ' Set No Sort For All Columns
@@ -516,7 +516,7 @@ Public Class SaleReport_ByCF_ManySHB
             For i As Integer = 1 To .Cols.Count - 1
                 ' Sorting is turned off so rows stay in the order the merge produced. Customer
                 ' rows must stay adjacent for the merged cells to line up.
-                CType(.Cols(i), Column).AllowSorting = False
+                .Cols(i).AllowSorting = False
             Next
 
         End With

@@ -377,16 +377,16 @@ Public Class SaleReport_ByCF_ManySHB_Product
         Next
 
         '合并第三行，只合并
-        CType(fgMR.Rows(0), RowCol).AllowMerging = True
-        CType(fgMR.Rows(1), RowCol).AllowMerging = True
-        CType(fgMR.Rows(2), RowCol).AllowMerging = True
-        CType(fgMR.Rows(0), RowCol).TextAlign = TextAlignEnum.CenterCenter
-        CType(fgMR.Rows(1), RowCol).TextAlign = TextAlignEnum.CenterCenter
-        CType(fgMR.Rows(2), RowCol).TextAlign = TextAlignEnum.CenterCenter
+        fgMR.Rows(0).AllowMerging = True
+        fgMR.Rows(1).AllowMerging = True
+        fgMR.Rows(2).AllowMerging = True
+        fgMR.Rows(0).TextAlign = TextAlignEnum.CenterCenter
+        fgMR.Rows(1).TextAlign = TextAlignEnum.CenterCenter
+        fgMR.Rows(2).TextAlign = TextAlignEnum.CenterCenter
         ' Columns must allow merging as well as rows. Repeating the same text in all three header
         ' rows, as with 客户 and 项目, yields one tall merged cell.
         For i As Integer = 0 To fgMR.Cols.Count - 1
-            CType(fgMR.Cols(i), RowCol).AllowMerging = True
+            fgMR.Cols(i).AllowMerging = True
         Next
 
         cfg_Hide_Columns(fgMR, "CF_ID", False)

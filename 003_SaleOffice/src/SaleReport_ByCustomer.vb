@@ -1288,16 +1288,16 @@ Public Class SaleReport_ByCustomer
             fgMR(1, c) = TextLine6(c - 1)
         Next
 
-        CType(fgMR.Rows(0), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
-        CType(fgMR.Rows(1), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
-        CType(fgMR.Rows(2), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
+        fgMR.Rows(0).AllowMerging = True
+        fgMR.Rows(1).AllowMerging = True
+        fgMR.Rows(2).AllowMerging = True
 
 
-        CType(fgMR.Rows(0), C1.Win.C1FlexGrid.RowCol).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-        CType(fgMR.Rows(1), C1.Win.C1FlexGrid.RowCol).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-        CType(fgMR.Rows(2), C1.Win.C1FlexGrid.RowCol).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+        fgMR.Rows(0).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+        fgMR.Rows(1).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+        fgMR.Rows(2).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
         For i As Integer = 0 To fgMR.Cols.Count - 1
-            CType(fgMR.Cols(i), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
+            fgMR.Cols(i).AllowMerging = True
         Next
 
 

@@ -1421,13 +1421,13 @@ Public Class SaleReport_Exw_CF
         For i As Integer = 1 To fgMR.Cols.Count - 1
             fgMR(0, i) = t.Item(i - 1)
         Next
-        DirectCast(fgMR.Rows(0), RowCol).AllowMerging = True
-        DirectCast(fgMR.Rows(1), RowCol).AllowMerging = True
-        DirectCast(fgMR.Rows(0), RowCol).TextAlign = TextAlignEnum.CenterCenter
-        DirectCast(fgMR.Rows(1), RowCol).TextAlign = TextAlignEnum.CenterCenter
+        fgMR.Rows(0).AllowMerging = True
+        fgMR.Rows(1).AllowMerging = True
+        fgMR.Rows(0).TextAlign = TextAlignEnum.CenterCenter
+        fgMR.Rows(1).TextAlign = TextAlignEnum.CenterCenter
         ' Every column may merge, so equal cells in the two header rows combine vertically.
         For i As Integer = 0 To fgMR.Cols.Count - 1
-            DirectCast(fgMR.Cols(i), RowCol).AllowMerging = True
+            fgMR.Cols(i).AllowMerging = True
         Next
         CCommon.cfg_Hide_Columns(fgMR, "CF_ID", False)
         CCommon.cfg_Set_Col_Merging(fgMR, "CF_ID,客户", True)

@@ -1663,13 +1663,13 @@ Public Class SaleReport_Exw_CF_Sample
 
         ' Merging is allowed on both header rows and every column so equal labels can span cells
         ' both ways.
-        DirectCast(fgMR.Rows(0), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
-        DirectCast(fgMR.Rows(1), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
+        fgMR.Rows(0).AllowMerging = True
+        fgMR.Rows(1).AllowMerging = True
         ''For m1 Row
-        DirectCast(fgMR.Rows(0), C1.Win.C1FlexGrid.RowCol).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-        DirectCast(fgMR.Rows(1), C1.Win.C1FlexGrid.RowCol).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+        fgMR.Rows(0).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+        fgMR.Rows(1).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
         For j As Integer = 0 To fgMR.Cols.Count - 1
-            DirectCast(fgMR.Cols(j), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
+            fgMR.Cols(j).AllowMerging = True
         Next
         C1_Common.CCommon.cfg_Hide_Columns(fgMR, "CF_ID", False)
 

@@ -328,14 +328,14 @@ Public Class SaleReport_Union_CF_ManySHB_Product
             fgMR(0, i) = Str_1(i - 1)
             fgMR(1, i) = Str_2(i - 1)
         Next
-        CType(fgMR.Rows(0), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
-        CType(fgMR.Rows(1), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
-        CType(fgMR.Rows(2), C1.Win.C1FlexGrid.RowCol).AllowMerging = True
-        CType(fgMR.Rows(0), C1.Win.C1FlexGrid.RowCol).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-        CType(fgMR.Rows(1), C1.Win.C1FlexGrid.RowCol).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-        CType(fgMR.Rows(2), C1.Win.C1FlexGrid.RowCol).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+        fgMR.Rows(0).AllowMerging = True
+        fgMR.Rows(1).AllowMerging = True
+        fgMR.Rows(2).AllowMerging = True
+        fgMR.Rows(0).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+        fgMR.Rows(1).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+        fgMR.Rows(2).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
         For i As Integer = 0 To fgMR.Cols.Count - 1
-            CType(fgMR.Cols(i), C1.Win.C1FlexGrid.Column).AllowMerging = True
+            fgMR.Cols(i).AllowMerging = True
         Next
 
         CCommon.cfg_Hide_Columns(fgMR, "CF_ID")
