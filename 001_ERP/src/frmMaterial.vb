@@ -46,7 +46,7 @@ Public Class frmMaterial
         Me.cboItemType.ValueMember = "Item_Type_ID"
         Me.cboItemType.DisplayMember = "Item_Type_Name"
 
-        Dim DtProduct As DataTable = DC.GetTable("Select Product_ID,dbo.Get_Product_Info(Product_ID) As Product From Product Inner Join Program On Product.Program_ID=Program.Program_ID  Where Program.Company_ID=" & RALDATEC.ID & " And Program.Bu_ID=" & CInt(theBu.ID) & " Order By Customer_ID,Program.Program_ID", True)
+        Dim DtProduct As DataTable = DC.GetTable("Select Product_ID,dbo.Get_Product_Info(Product_ID) As Product From Product Inner Join Program On Product.Program_ID=Program.Program_ID  Where Program.Company_ID=" & RALDATEC.ID & " And Program.Bu_ID=" & theBu.ID & " Order By Customer_ID,Program.Program_ID", True)
         ' The (无) row with ID 0 is appended after the ordered rows, so selecting value 0 means no
         ' product.
         DtProduct.Rows.Add(New Object() {0, "(无)"})

@@ -167,7 +167,7 @@ Partial Public Class SaleReport_ByCF
                                         & " Inner Join Account_Delivery_Sheet As ADS On AD.Delivery_ID=ADS.Delivery_ID " _
                                         & " Where ADS.CF_ID=" & CF_ID & " And Isnull(AD.Done,0)=0 " _
                                         & " And ADS.Ac_Title_ID In (657,658) " _
-                                        & " And AD.Bu_ID=" & CInt(iBu.ID)
+                                        & " And AD.Bu_ID=" & iBu.ID
 
         Dim Sql_CF_Delivery_2 As String = "Select Distinct Ac.Delivery_ID,ADS.Ac_Book_ID From " & iBook.Ac_Table & " As AC" _
                                             & "  Inner Join Account_Delivery_Sheet As ADS On AC.Delivery_ID=ADS.Delivery_ID" _
@@ -179,7 +179,7 @@ Partial Public Class SaleReport_ByCF
                                         & " Where ADS.CF_ID=" & CF_ID _
                                         & " And AD.Delivery_Date>='" & DateStart & "'" _
                                         & " And ADS.Ac_Title_ID In (657,658) " _
-                                        & " And AD.Bu_ID=" & CInt(iBu.ID)
+                                        & " And AD.Bu_ID=" & iBu.ID
 
         Sql_CF_Delivery = Sql_CF_Delivery_1 & " Union " & vbCrLf _
                           & Sql_CF_Delivery_2 & " Union " & vbCrLf _
@@ -196,7 +196,7 @@ Partial Public Class SaleReport_ByCF
                                                 & "  Inner Join Account_Delivery_Sheet As ADS On ADS.Delivery_ID=AD.Delivery_ID" _
                                                 & "  Where ADS.CF_ID=" & CF_ID _
                                                 & " And ADS.Ac_Title_ID In (657,658) " _
-                                                & " And AD.Bu_ID=" & CInt(iBu.ID) & "; " & vbCrLf
+                                                & " And AD.Bu_ID=" & iBu.ID & "; " & vbCrLf
         'Ket hop them so luong nhap theo ms V3
 
         Dim Sql_tempRaldatec_Ac As String = ""

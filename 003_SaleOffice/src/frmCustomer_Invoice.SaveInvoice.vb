@@ -341,7 +341,7 @@ Partial Public Class frmCustomer_Invoice
         If t_Company_ID = Bu.Company.ID Then
             qrySubjectCC = "Select CC_ID,CC_Name From CC Where Company_ID=" & t_Company_ID & " And CC_Enabled=1 "
         Else
-            Dim qrySubjectCCbyBu As String = "Select Distinct CC.CC_ID From CC Inner Join CB On CC.CC_ID=CB.CC_ID Inner Join Bu On CB.BU_ID=Bu.Bu_ID Where Bu.Delegate_Bu_ID = " & CInt(Bu.ID)
+            Dim qrySubjectCCbyBu As String = "Select Distinct CC.CC_ID From CC Inner Join CB On CC.CC_ID=CB.CC_ID Inner Join Bu On CB.BU_ID=Bu.Bu_ID Where Bu.Delegate_Bu_ID = " & Bu.ID
             qrySubjectCC = "Select CC_ID,CC_Name From CC Where Company_ID=" & t_Company_ID & " And CC_ID In (" & qrySubjectCCbyBu & ") "
         End If
         Dim dtSubjectCC As DataTable = DC.GetTable(qrySubjectCC, True)
