@@ -201,9 +201,10 @@ Partial Public Class Ac_Book
                 "end"
     End Function
     ''' <summary>
-    ''' Returns the update trigger. It reads deleted and inserted into scalar variables, so each
-    ''' firing applies the change of one row. Ac_IO and Item_ID are taken from the old row only,
-    ''' which relies on the rule in the script's own comment that an update never changes them.
+    ''' Returns the update trigger. A cursor pairs each row of deleted with its row of inserted by
+    ''' Ac_ID, so the change of every row of one update reaches the stock. Ac_IO and Item_ID are
+    ''' taken from the old row only, which relies on the rule in the script's own comment that an
+    ''' update never changes them.
     ''' </summary>
     Public Shared Function Ac_Part_Wujin_Create_Trigger_Update() As String
         ' When the lot is unchanged, the lot moves by (new quantity - old quantity) * Ac_IO. For
@@ -236,8 +237,12 @@ Partial Public Class Ac_Book
                     "@NewD datetime," & vbCrLf & _
                     "    @OldTaxRate decimal(10,4)," & vbCrLf & _
                     "    @NewTaxRate decimal(10,4)" & vbCrLf & vbCrLf & _
-                    "select @OldD=Ac_Date,@Item_ID=Item_ID,@IV_ID=IV_ID,@OldLotID=LotID,@OldStatus_ID=Status_ID,@OldAcLotNo=AcLotNo,@IO=Ac_IO,@OldQty=Ac_Quantity,@OldPrice=Ac_Price,@OldValue=Ac_Value,@OldTaxRate=TaxRate From deleted" & vbCrLf & _
-                    "select @NewD=Ac_Date,@NewLotID = LotID,@NewStatus_ID=Status_ID,@NewAcLotNo=AcLotNo,@newqty=Ac_Quantity,@NewPrice=Ac_Price,@NewValue=Ac_Value,@NewTaxRate=TaxRate From inserted" & vbCrLf & vbCrLf & _
+                    "declare updated_cusor CURSOR FOR select d.Ac_Date,d.Item_ID,d.IV_ID,d.LotID,d.Status_ID,d.AcLotNo,d.Ac_IO,d.Ac_Quantity,d.Ac_Price,d.Ac_Value,d.TaxRate," & vbCrLf & _
+                    "    i.Ac_Date,i.LotID,i.Status_ID,i.AcLotNo,i.Ac_Quantity,i.Ac_Price,i.Ac_Value,i.TaxRate From deleted As d Inner Join inserted As i On i.Ac_ID=d.Ac_ID" & vbCrLf & _
+                    "open updated_cusor" & vbCrLf & _
+                    "fetch next from updated_cusor into @OldD,@Item_ID,@IV_ID,@OldLotID,@OldStatus_ID,@OldAcLotNo,@IO,@OldQty,@OldPrice,@OldValue,@OldTaxRate,@NewD,@NewLotID,@NewStatus_ID,@NewAcLotNo,@newqty,@NewPrice,@NewValue,@NewTaxRate" & vbCrLf & _
+                    "While @@fetch_status=0" & vbCrLf & _
+                    "begin" & vbCrLf & vbCrLf & _
                     "/*Update 可以分为两种情形，一种Update变更了批次号（同时还有其它字段），另一种没有改变批次号*/" & vbCrLf & _
                     "/*Update 不会改变Ac_Title_ID,Ac_IO,Item_ID*/" & vbCrLf & vbCrLf & _
                     "--更新#InvName" & vbCrLf & _
@@ -267,6 +272,10 @@ Partial Public Class Ac_Book
                                     "Update #InvName Set Inv_Qty=Inv_Qty + @newqty*@IO Where IV_ID=@IV_ID and LotID=@NewLotID /* 将Update施加于新的批次号上，更正后可能是0 */" & vbCrLf & vbCrLf & vbTab & _
                         "end" & vbCrLf & _
                     "End" & vbCrLf & _
+                    "fetch next from updated_cusor into @OldD,@Item_ID,@IV_ID,@OldLotID,@OldStatus_ID,@OldAcLotNo,@IO,@OldQty,@OldPrice,@OldValue,@OldTaxRate,@NewD,@NewLotID,@NewStatus_ID,@NewAcLotNo,@newqty,@NewPrice,@NewValue,@NewTaxRate" & vbCrLf & _
+                    "end" & vbCrLf & _
+                    "CLOSE updated_cusor" & vbCrLf & _
+                    "DEALLOCATE updated_cusor" & vbCrLf & _
                     "/*去掉数量＝0的行*/" & vbCrLf & _
                     "Delete from #InvName Where INv_Qty=0" & vbCrLf & _
                     "--更新当前库存价值信息" & vbCrLf & _
