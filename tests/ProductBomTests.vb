@@ -231,6 +231,18 @@ Public Class ProductBomTests
     End Sub
 
     <Fact>
+    Public Sub An_equipment_prototype_kept_in_another_table_leaves_the_next_prototypes_in_their_own()
+        Dim Other As String = "P_Equip_Prototype_" & Tag()
+        DC.ExecuteNonQuery("Select * Into [" & Other & "] From P_Equip_Prototype Where 1=0")
+        Dim O As New t_P_Equip_Prototype(Other)
+        Dim E As New t_P_Equip_Prototype
+        E.Fill_All(1, 0, "100T冲床", "开式冲床", "JB23-100", "100吨", "", 0)
+        E.Insert()
+        Assert.Equal(0, CInt(DC.GetRow("Select Count(*) As N From [" & Other & "]")("N")))
+        Assert.Equal("100T冲床", CStr(DC.GetRow("Select PEP_ShowName From P_Equip_Prototype Where PEP_ID=" & E.IDValue)("PEP_ShowName")))
+    End Sub
+
+    <Fact>
     Public Sub The_picker_lists_the_current_versions_of_a_customers_programs_and_filters_them()
         Dim CF_ID As Long = DC.Insert("Customer_Facility", "CF_Chinese_Name", New Object() {NewName("客户")}, "CF_ID")
         Dim P1 As Product = NewProduct()

@@ -141,8 +141,7 @@ Public Class t_P_Equip_Prototype
         MyBase.New()
     End Sub
     ''' <summary>
-    ''' mTable is Shared, so this name stays in effect for every instance made after it, not only
-    ''' this one.
+    ''' An empty object over another table of the same layout; other instances keep their own.
     ''' </summary>
     Public Sub New(ByVal UserDefineTableName As String)
         MyBase.New()
@@ -242,10 +241,9 @@ Public Class t_P_Equip_Prototype
 #End Region
 
     ''' <summary>
-    ''' Default table name, shared by every instance and replaced by the constructors that take
-    ''' UserDefineTableName.
+    ''' Table name of this instance: the default, or the UserDefineTableName its constructor took.
     ''' </summary>
-    Private Shared mTable As String = "P_Equip_ProtoType"
+    Private mTable As String = "P_Equip_ProtoType"
     Public Overrides ReadOnly Property IDCol As String
         Get
             Return mIDCol
@@ -275,7 +273,8 @@ Public Class t_P_Equip_Prototype
 
     Public Overrides ReadOnly Property Table As String
         Get
-            Return mTable
+            ' The base constructors read the name before mTable is initialised.
+            Return If(mTable, "P_Equip_ProtoType")
         End Get
     End Property
     Public Overrides ReadOnly Property Cols As List(Of String)
