@@ -163,6 +163,28 @@ Public Class ErpCoreTests
         dt.Rows(1)("批次出库数") = 4
         Assert.Equal("A" & T & " 4", B.dtGet_SO_Inv_String(dt))
     End Sub
+
+    <Fact>
+    Public Sub outside_warehouse_book_gives_a_customers_good_stock_as_of_a_past_date()
+        Dim T As String = Tag()
+        Dim Bu_ID As Integer
+        Dim C As Integer = NewCompany("外库日期" & T, Bu_ID)
+        Dim Book_ID As Integer = NewOutsideBook(C, Bu_ID, T)
+        LoadGroup(C)
+        Dim B As New Ac_Book(CLng(Book_ID))
+        Dim CF As Integer = New Random().Next(100000, 900000)
+        Dim PS As Integer = CF + 7
+        Dim Good As Long = CLng(DC.Insert("Lot_" & Bu_ID, "LotNo,LotDate,LotStatus_ID,Des_ID", New Object() {"G" & T, #1/5/2026#, 101, CF}, "LotID"))
+        ' 10 received on 5 January, 4 issued on 10 February; 6 in stock now.
+        For Each R As Object() In New Object()() {New Object() {#1/5/2026#, 1, 10D}, New Object() {#2/10/2026#, -1, 4D}}
+            DC.Insert("Ac_SO_" & T, "Ac_Date,Ac_IO,LotID,PS_ID,Ac_Quantity", New Object() {R(0), R(1), Good, PS, R(2)}, "Ac_ID")
+        Next
+        DC.Insert("Inv_SO_" & T, "LotID,PS_ID,Inv_Qty", New Object() {Good, PS, 6D}, "Inv_ID")
+
+        Assert.Equal(0D, B.Get_SO_Inv_Good_ByDate(CF, PS, #1/4/2026#))
+        Assert.Equal(10D, B.Get_SO_Inv_Good_ByDate(CF, PS, #1/31/2026#))
+        Assert.Equal(6D, B.Get_SO_Inv_Good_ByDate(CF, PS, #2/10/2026#))
+    End Sub
     <Fact>
     Public Sub parts_book_shows_its_recent_good_entries_and_finds_them_by_text_and_date()
         Dim T As String = Tag()

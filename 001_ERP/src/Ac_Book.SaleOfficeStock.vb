@@ -8,12 +8,14 @@ Partial Public Class Ac_Book
         ' join the plain Lot table.
         Dim y As String = Me.Bu.Lot_Table
 
-        ' Because of Group By, no matching inventory yields no row at all rather than a zero sum.
+        ' The stock at DateX is the signed sum of the ledger's entries up to that day: one day is
+        ' added because Ac_Date is kept strictly earlier, so entries dated on DateX count.
+        ' Because of Group By, no matching entry yields no row at all rather than a zero sum.
         ' The Nothing branch turns that into 0, and Isnull covers a sum over null quantities.
-        Dim rowX As DataRow = DC.GetRow("Select Isnull(Sum(Inv_Qty),0) As Inv From " + Inv_Table + " As Inv  " + _
-        " Inner Join " + y + " As Lot On Lot.LotID=Inv.LotID " + _
-        " Where Lot.Des_ID=" & CF_ID & " And Inv.PS_ID=" & PS_ID & _
-        " And Lot.LotStatus_ID=" & LotStatus.正常使用 & " Group By Inv.PS_ID")
+        Dim rowX As DataRow = ERP_Sql.PRow("Select Isnull(Sum(AcX.Ac_IO*AcX.Ac_Quantity),0) As Inv From " + Ac_Table + " As AcX " + _
+        " Inner Join " + y + " As Lot On Lot.LotID=AcX.LotID " + _
+        " Where Lot.Des_ID=" & CF_ID & " And AcX.PS_ID=" & PS_ID & _
+        " And Lot.LotStatus_ID=" & LotStatus.正常使用 & " And AcX.Ac_Date<@p0 Group By AcX.PS_ID", DateAdd(DateInterval.Day, 1, DateX))
 
         If rowX Is Nothing Then
             Return 0
