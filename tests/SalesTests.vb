@@ -122,6 +122,15 @@ Public Class SalesTests
     End Sub
 
     <Fact>
+    Public Sub Letters_typed_in_a_sales_quantity_box_are_reported_and_not_taken()
+        Dim SV As New t_sale_value
+        SV.f_S_Qty = 5
+        SV.Add_ControlPair(t_sale_value.en_Sale_Value.e_S_Qty, New TextBox With {.Text = "十个"})
+        Assert.ThrowsAny(Of Exception)(Sub() SV.Fill_Object_By_Control())
+        Assert.Equal(5, SV.f_S_Qty)
+    End Sub
+
+    <Fact>
     Public Sub Sale_sums_take_a_return_off_the_total_with_tax_as_off_the_others()
         DC.Ini(True)
         Dim T As String = Tag()

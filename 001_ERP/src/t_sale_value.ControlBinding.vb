@@ -60,7 +60,9 @@ Partial Public Class t_sale_value
                 Try
                     Me.SetPropertyValue(GetColName(FieldName), DirectCast(C, TextBox).Text)
                 Catch ex As Exception
-
+                    ' Typed text that does not convert to the field's type is passed on to the
+                    ' caller, so the entry is not taken as accepted while the field keeps its old value.
+                    Throw
                 End Try
             End If
 
@@ -74,7 +76,8 @@ Partial Public Class t_sale_value
                         Me.SetPropertyValue(GetColName(FieldName), DirectCast(C, ComboBox).SelectedValue)
                     End If
                 Catch ex As Exception
-
+                    ' As for a text box: a value that does not convert is passed on to the caller.
+                    Throw
                 End Try
             End If
 
