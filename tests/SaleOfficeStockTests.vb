@@ -1183,6 +1183,24 @@ Public Class SaleOfficeStockTests
     End Sub
 
     ''' <summary>
+    ''' 对外出货's product picker offers the versions the book holds in stock, not the product's other versions.
+    ''' </summary>
+    <Fact>
+    Public Sub The_picker_of_an_issue_to_others_offers_only_the_versions_in_stock()
+        Dim S As Site = NewSite()
+        DC.Insert("PS_Version", "Product_ID,PS_Version,PS_Table,PS_EffectiveDate,Active,IV_ID", New Object() {S.Product_ID, "B", "PS_" & S.Product_ID & "_B", Today, True, S.IV_ID}, "PS_ID")
+        Entry(S, Today, 809, 1, 10D, 101)
+        Dim f As New ERP.frmSelectProduct(S.B, ERP.en_Bu_Select_Product_Option.SOInvPSWithoutEntity, New Long() {S.AW.IDValue, S.Book_ID})
+        f.ShowItemPic = False
+        f.Show()
+        Try
+            Assert.Equal(New Integer() {S.PS_ID}, f.dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("PS_ID").Value)).ToArray())
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' 修改单据 on an in-sheet: the 其它入库 of 20 raised to 25 in the sheet opened from the journal row is
     ''' saved on the row's own lot, which now holds 25; 25 are in stock.
     ''' </summary>

@@ -458,13 +458,13 @@ Public Class frmSelectProduct
         Dim Inv_Table As String = B.Ac_Books.Get_Book_By_ID(Ac_Book_ID).Inv_Table
         Dim Lot_Table As String = B.Lot_Table
 
-        ' Joining PS_Version on Product_ID lists every version of each product in inventory, not
-        ' only the stocked one. "Where 1=1" gives the filter a clause to append " And " to.
+        ' Only the versions the book holds in inventory are listed. "Where 1=1" gives the filter a
+        ' clause to append " And " to.
         S1 = "Select Distinct Product.Product_ID,Product.Item_ID,PS_Version.PS_ID,Program.Program_Name As 项目,Product_Chinese_Name As 产品,Product.Product_PartNo As 客户零件号,Product.Abb As 产品通称,PS_Version.PS_Version As 版本" _
             & " From " & Inv_Table & " As Inv " _
             & " Inner Join " & Lot_Table & " As Lot On Inv.LotID = Lot.LotID " _
             & " Inner Join Product On Product.Product_ID=Inv.Product_ID " _
-            & " Inner Join PS_Version On PS_Version.Product_ID=Product.Product_ID " _
+            & " Inner Join PS_Version On PS_Version.PS_ID=Inv.PS_ID " _
             & " Inner Join Program On Product.Program_ID=Program.Program_ID " _
             & " Where  1=1 "
 
