@@ -164,6 +164,45 @@ Public Class ProductBomTests
     End Sub
 
     <Fact>
+    Public Sub A_new_versions_BOM_keeps_the_lines_units_and_second_quantity_and_loads()
+        Dim P As Product = NewProduct()
+        Dim Bolt As Integer = NewPart("螺栓")
+        Dim Line As Long = NewBomLine(P.CurrentVersion.PS_Table, 0, P.CurrentVersion.IV_ID, Bolt, 4, 1)
+        DC.Update("[" & P.CurrentVersion.PS_Table & "]", "Unit,Unit2,UnitExchange,Qty2", New Object() {"pc", "kg", 0.5, 2}, "ID", Line)
+        Dim L As New Product(P.ID)
+
+        Assert.True(L.UpdateVersion("B", Today, "改版", "B"))
+        Dim R As DataRow = DC.GetRow("Select Unit,Unit2,UnitExchange,Qty2 From [" & L.CurrentVersion.PS_Table & "] Where ID=" & Line)
+        Assert.Equal("kg", CStr(R("Unit2")))
+        Assert.Equal(2.0, CDbl(R("Qty2")))
+        L.ReLoadBom(L.CurrentVersion)
+        Assert.Equal("螺栓", L.GetMaterial(CLng(Bolt)).Name)
+    End Sub
+
+    <Fact>
+    Public Sub A_version_is_made_for_a_product_without_one_and_for_one_whose_version_has_no_parts_list_table()
+        Dim None As Product = NewProduct()
+        DC.ExecuteNonQuery("Delete From PS_Version Where Product_ID=" & None.ID)
+        DC.Update("Product", "Current_PS", New Object() {0}, "Product_ID", None.ID)
+        Dim NoTable As Product = NewProduct()
+        Dim Table As String = NoTable.CurrentVersion.PS_Table
+        DC.Update("PS_Version", "PS_Table", New Object() {""}, "PS_ID", NoTable.CurrentVersion.ID)
+        Try
+            For Each P As Product In New Product() {None, NoTable}
+                Dim L As New Product(P.ID)
+                Dim Made As Boolean
+                Assert.Empty(Answering(DialogResult.OK, Sub() Made = L.UpdateVersion("B", Today, "改版", "B")))
+                Assert.True(Made)
+                Assert.Equal("B", New t_Product(P.ID).f_Product_Version)
+                Assert.Equal(1, DC.GetTable("Select PS_ID From PS_Version Where PS_Version='B' And Product_ID=" & P.ID).Rows.Count)
+            Next
+        Finally
+            ' Company.Update_PS_Function reads every version's table, so none is left without one.
+            DC.Update("PS_Version", "PS_Table", New Object() {Table}, " Where Product_ID=" & NoTable.ID)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Ids_convert_to_items_and_names()
         Dim P As Product = NewProduct()
         Dim PS_ID As Integer = CInt(P.CurrentVersion.ID)

@@ -578,28 +578,35 @@ Imports DataControl
 
             Dim PS_ID As Long = DC.Insert(T, "PS_Version", "Product_ID,PS_Version,IV_ID,PS_Table,PS_EffectiveDate,Version_Description", New Object() {ID, NV, IV_ID, PS.PS_Table, PS.EffectiveDate, PS.Description}, "PS_ID")
             PS.ID = PS_ID
-            DC.T_ExecuteNonQuery(T, "Create Table [" & PS.PS_Table & "] (ID int IDENTITY(1,1) Primary Key, ParentRowID int, PIV_ID int, CIV_ID int, Quantity real, OrderID int,Remark ntext NULL)")
-            Dim SqlCode As String = My.Resources.Resources.TR_PS_Insert
-            SqlCode = SqlCode.Replace("#TableName", PS.PS_Table)
-            SqlCode = SqlCode.Replace("#PS_ID", PS_ID)
-            DC.T_ExecuteNonQuery(T, SqlCode)
+            ' NewPS_Version leaves the table name empty when the current version has no parts-list
+            ' table; the new version then has none either.
+            If PS.PS_Table <> "" Then
+                DC.T_ExecuteNonQuery(T, "Create Table [" & PS.PS_Table & "] (ID int IDENTITY(1,1) Primary Key, ParentRowID int, PIV_ID int, CIV_ID int, Quantity real, OrderID int,Remark ntext NULL, Unit nvarchar(10), Unit2 nvarchar(10),UnitExchange float,Qty2 real)")
+                Dim SqlCode As String = My.Resources.Resources.TR_PS_Insert
+                SqlCode = SqlCode.Replace("#TableName", PS.PS_Table)
+                SqlCode = SqlCode.Replace("#PS_ID", PS_ID)
+                DC.T_ExecuteNonQuery(T, SqlCode)
 
-            SqlCode = My.Resources.Resources.TR_PS_Update
-            SqlCode = SqlCode.Replace("#TableName", PS.PS_Table)
-            SqlCode = SqlCode.Replace("#PS_ID", PS_ID)
-            DC.T_ExecuteNonQuery(T, SqlCode)
+                SqlCode = My.Resources.Resources.TR_PS_Update
+                SqlCode = SqlCode.Replace("#TableName", PS.PS_Table)
+                SqlCode = SqlCode.Replace("#PS_ID", PS_ID)
+                DC.T_ExecuteNonQuery(T, SqlCode)
 
-            SqlCode = My.Resources.Resources.TR_PS_Delete
-            SqlCode = SqlCode.Replace("#TableName", PS.PS_Table)
-            SqlCode = SqlCode.Replace("#PS_ID", PS_ID)
-            DC.T_ExecuteNonQuery(T, SqlCode)
+                SqlCode = My.Resources.Resources.TR_PS_Delete
+                SqlCode = SqlCode.Replace("#TableName", PS.PS_Table)
+                SqlCode = SqlCode.Replace("#PS_ID", PS_ID)
+                DC.T_ExecuteNonQuery(T, SqlCode)
 
-            SqlCode = "Set Identity_Insert [" & PS.PS_Table & "] On" & vbCrLf
-            SqlCode &= "Insert Into [" & PS.PS_Table & "] (ID,ParentRowID,PIV_ID,CIV_ID,Quantity,OrderID,Remark)" & _
-                        " Select ID,ParentRowID,PIV_ID,CIV_ID,Quantity,OrderID,Remark From [" & CurrentVersion.PS_Table & "]" & vbCrLf
-            SqlCode &= "Set Identity_Insert [" & PS.PS_Table & "] Off " & vbCrLf & _
-                       "Update [" & PS.PS_Table & "] Set PIV_ID=" & IV_ID & " Where ParentRowID=0 "
-            DC.T_ExecuteNonQuery(T, SqlCode)
+                ' The lines are copied from the current version; a product without one starts empty.
+                If mCurrentVersion IsNot Nothing Then
+                    SqlCode = "Set Identity_Insert [" & PS.PS_Table & "] On" & vbCrLf
+                    SqlCode &= "Insert Into [" & PS.PS_Table & "] (ID,ParentRowID,PIV_ID,CIV_ID,Quantity,OrderID,Remark,Unit,Unit2,UnitExchange,Qty2)" & _
+                                " Select ID,ParentRowID,PIV_ID,CIV_ID,Quantity,OrderID,Remark,Unit,Unit2,UnitExchange,Qty2 From [" & CurrentVersion.PS_Table & "]" & vbCrLf
+                    SqlCode &= "Set Identity_Insert [" & PS.PS_Table & "] Off " & vbCrLf & _
+                               "Update [" & PS.PS_Table & "] Set PIV_ID=" & IV_ID & " Where ParentRowID=0 "
+                    DC.T_ExecuteNonQuery(T, SqlCode)
+                End If
+            End If
 
 
             DC.T_ExecuteNonQuery(T, "Update Product Set Product_Version='" & DC.Y(NV) & "' Where Product_ID=" & mID)
