@@ -203,6 +203,17 @@ Public Class ProductBomTests
     End Sub
 
     <Fact>
+    Public Sub A_BOM_table_made_for_a_version_takes_fractional_lines_and_loads()
+        Dim P As Product = NewProduct()
+        Dim V As PS_Version = P.NewPS_Version("C")
+        P.CreatBOM(V)
+        NewBomLine(V.PS_Table, 0, CInt(P.CurrentVersion.IV_ID), NewPart("螺栓"), 1.5, 1)
+        P.LoadBom(V)
+        Assert.Equal(2, P.Materials.Count)
+        Assert.Equal(1.5, CDbl(DC.GetRow("Select Quantity From [" & V.PS_Table & "]")("Quantity")))
+    End Sub
+
+    <Fact>
     Public Sub Ids_convert_to_items_and_names()
         Dim P As Product = NewProduct()
         Dim PS_ID As Integer = CInt(P.CurrentVersion.ID)

@@ -559,7 +559,7 @@ Imports DataControl
     End Sub
 
     Public Sub CreatBOM(ByVal V As PS_Version)
-        DC.ExecuteNonQuery("Create Table [" & V.PS_Table & "] (ID int IDENTITY(1,1) Primary Key, ParentRowID int, PIV_ID int, CIV_ID int, Quantity bigint, Remark Text)")
+        DC.ExecuteNonQuery("Create Table [" & V.PS_Table & "] (ID int IDENTITY(1,1) Primary Key, ParentRowID int, PIV_ID int, CIV_ID int, Quantity real,OrderID smallint,Remark Text, Unit nvarchar(10), Unit2 nvarchar(10),UnitExchange float,Qty2 real)")
     End Sub
 
     Public Function UpdateVersion(ByVal NV As String, ByVal EffectiveDate As Date, ByVal Des As String, Optional ByVal NIV As String = "") As Boolean
