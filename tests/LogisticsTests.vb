@@ -130,6 +130,21 @@ Public Class LogisticsTests
         End Using
     End Sub
 
+    ''' <summary>frmLogisticsPublicQuery's 待返工 button lists the deliveries waiting for rework, not those waiting for review.</summary>
+    <Fact>
+    Public Sub The_public_query_rework_button_lists_the_deliveries_to_rework()
+        Dim B As Bu = NewSession()
+        Dim Rework As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.DII_Rework, True)
+        Dim Review As t_DS_Item_Income = NewDII(B, t_DS_Item_Income_Status.enDII_Status.waitReview, True)
+
+        Using F As New frmLogisticsPublicQuery
+            Run(F, "rbNeedToRework_Click", F, EventArgs.Empty)
+            Dim Shown As List(Of Long) = IDs_In(Member(F, "fg"))
+            Assert.Contains(Rework.IDValue, Shown)
+            Assert.DoesNotContain(Review.IDValue, Shown)
+        End Using
+    End Sub
+
     ''' <summary>Printing a delivery's label (frmPrintDII) hands one not yet accepted to inspection; an accepted one keeps its step.</summary>
     <Fact>
     Public Sub Printing_a_label_sends_only_a_delivery_not_yet_accepted_to_inspection()

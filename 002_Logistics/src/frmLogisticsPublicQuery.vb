@@ -150,7 +150,7 @@ Public Class frmLogisticsPublicQuery
     Private Sub rbNeedToRework_Click(sender As System.Object, e As System.EventArgs) Handles rbNeedToRework.Click
         Dim strFilter As String = txtFilter.Text.Trim
 
-        Dim dt As DataTable = dtLoadProcessingDII_State(enDII_Status.waitReview, ERP.DateOption.None, strFilter)
+        Dim dt As DataTable = dtLoadProcessingDII_State(enDII_Status.DII_Rework, ERP.DateOption.None, strFilter)
 
         fg.DataSource = Nothing
         fg.MergedRanges.Clear()
