@@ -800,6 +800,49 @@ Public Class IncomingGoodsTests
         Assert.Equal(0D, Stock(U, U.A.IDValue, U.A1.IDValue, Lot))
         Assert.Equal({10D, 20D}, Listed.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("出库"))).OrderBy(Function(q) q))
     End Sub
+
+    ''' <summary>
+    ''' 投料 by scanning (frmMPI_Issuance_Scan) hands frmPartScanOut lines not saved before; the second package is emptied
+    ''' elsewhere before the line signs. 确定出库 books the first, refuses the second, and the result lists the first alone.
+    ''' </summary>
+    <Fact>
+    Public Sub unsaved_issue_lines_are_booked_and_listed_and_a_refused_one_is_not()
+        Dim CID As Long = LogisticsTests.NewSession().Company.ID
+        Dim U = NewUnit(Bu:=CInt(ERP_RALDATEC.theBu.ID))
+        Dim D = Stocked(U, 10D, 20D)
+        Dim MW = NewPlan(U)
+        MW.objItem_ID = New t_Item(CLng(U.Item))
+        MW.objPShift_ID = New t_PShift With {.f_Shift_Name = "白班"}
+        DC.Update("Bu_Ac", "Inv_Table", New Object() {"Inv_" & U.Ledger}, "Ac_Table", U.Ledger)
+        DC.Update("Item", "Item_Type_ID", New Object() {DC.Insert("Item_Type", "Item_Type_Name,Is_Equip_Type,Is_WuJin_Type", New Object() {NewName(), False, False}, "Item_Type_ID")}, "Item_ID", U.Item)
+        ERP_RALDATEC.RALDATEC = New Company(New t_Company().SmartQuery("*", "Company_ID", CID).Rows(0))
+        ERP_RALDATEC.theBu = ERP_RALDATEC.RALDATEC.GetBu(U.Bu)
+        Dim Listed As DataTable = Nothing
+        Using F As New Logistics.frmMPI_Issuance_Scan
+            CType(Ctl(F, "cdtMPIWC"), C1.Win.C1Command.C1DockingTab).SelectedTab = F.GetType().GetMethod("Append_New_MW", Flags).Invoke(F, New Object() {MW})
+            Raise(F, "cdtMPIWC_SelectedTabChanged")
+            For Each P In D.Pk
+                Scan(F, "frmMPI_Issuance_Scan_KeyPress", Pkg(P).f_Code)
+            Next
+            Dim SH As New t_MPIWC_ISS_Sheet With {.f_Bu_ID = U.Bu, .f_WC_ID = MW.f_WC_ID, .f_MPIWC_ID = MW.IDValue, .f_ISS_Moment = Now}
+            Assert.NotNull(t_MPI_WC.op_Warehouse_Iss_To_MPI_Wc(MW, SH, IssueLine(U, MW, U.Def.Get_Box_Inv_Info(Pkg(D.Pk(1))), 20D), Pkg(D.Pk(1))))
+            Using Dl As New Dialogs
+                Dl.On(Of Logistics.frmPartScanOut)(
+                    Sub(S)
+                        CType(Ctl(S, "txtBox"), Windows.Forms.TextBox).Text = "PWC-" & MW.f_WC_ID
+                        Raise(S, "txtBox_KeyPress", New Windows.Forms.KeyPressEventArgs(ChrW(13)))
+                        Raise(S, "btnOK_Click")
+                    End Sub).On(Of Logistics.frmShowToWarehouseResult)(
+                    Sub(R)
+                        Listed = CType(Member(R, "fgAc"), C1.Win.C1FlexGrid.C1FlexGrid).DataSource
+                        Press(R, "btnOK")
+                    End Sub)
+                Raise(F, "rbNewIss_Click")
+                Assert.Equal({"第2行，没有成功签收出库，请重新执行‘确认出库’"}, Dl.Messages)
+            End Using
+        End Using
+        Assert.Equal({10D}, Listed.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("出库"))))
+    End Sub
 #End Region
 
     ''' <summary>

@@ -175,11 +175,6 @@ Public Class frmPartScanOut
                         Dim mw As New t_MPI_WC(F_MPIWC_ID)
                         Dim SH As t_MPIWC_ISS_Sheet = Get_Iss_Sheet(mw, dr)
                         Dim I0 As t_MPIWC_ISS = Get_Iss_Data(mw, dr)
-                        ' Overwritten on every eligible row, so the summary uses the business unit
-                        ' of the last one. If none was eligible it stays Nothing and the form does
-                        ' not close.
-                        xBU = RALDATEC.GetBu(I0.f_Bu_ID)
-                        L.Add(I0.IDValue)
 
                         Dim LI_ID As Long = dr("SMLI_ID")
                         Dim LM_ID As Long = dr("SMM_ID")
@@ -207,6 +202,11 @@ Public Class frmPartScanOut
                         If op IsNot Nothing Then
                             dr("签收") = True
                             Iss_List.Add(dr)
+                            ' Overwritten on every posted row, so the summary uses the business unit
+                            ' of the last one. If none posted it stays Nothing and the form does
+                            ' not close. The issue line's ID is read once posting has saved it.
+                            xBU = RALDATEC.GetBu(I0.f_Bu_ID)
+                            L.Add(I0.IDValue)
                             ' The issue is already posted, so a broadcast failure is ignored and
                             ' must not stop the remaining rows.
                             Try
@@ -259,7 +259,7 @@ Public Class frmPartScanOut
 
         ' The accepted moment comes from the scan stamp, which is non-null here because of the
         ' check in the confirm loop.
-        Dim SH As New t_MPIWC_ISS_Sheet With {.f_MIS_ID = dr("MIS_ID"), _
+        Dim SH As New t_MPIWC_ISS_Sheet With {.f_MIS_ID = DC.Isnull(dr("MIS_ID"), 0), _
                                          .f_Bu_ID = MW.f_Bu_ID, _
                                          .f_WC_ID = MW.f_WC_ID, _
                                          .f_MPIWC_ID = MW.IDValue, _
@@ -272,8 +272,8 @@ Public Class frmPartScanOut
     End Function
 
     Private Function Get_Iss_Data(ByVal MW As t_MPI_WC, ByVal dr As DataRow) As t_MPIWC_ISS
-        Dim I As New t_MPIWC_ISS With {.f_MIS_ID = dr("MIS_ID"), _
-                                        .f_MI_ID = dr("MI_ID"), _
+        Dim I As New t_MPIWC_ISS With {.f_MIS_ID = DC.Isnull(dr("MIS_ID"), 0), _
+                                        .f_MI_ID = DC.Isnull(dr("MI_ID"), 0), _
                                         .f_Bu_ID = MW.f_Bu_ID, _
                                         .f_WC_ID = MW.f_WC_ID, _
                                         .f_MPIWC_ID = MW.IDValue, _
