@@ -846,6 +846,31 @@ Public Class SaleOfficeStockTests
         End Using
     End Sub
 
+    ''' <summary>退回工厂记录 in a warehouse keeping two books: two like returns of one day are both listed.</summary>
+    <Fact>
+    Public Sub like_returns_to_the_factory_are_each_listed_when_the_warehouse_keeps_two_books()
+        Dim S As Site = NewSite()
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", "Ac_SO2_" & S.T))
+        Dim Book2 As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                      New Object() {S.B.ID, S.C, "二号帐" & S.T, CInt(Ac_Book_Type.在外仓库帐), "Ac_SO2_" & S.T, "Inv_SO_" & S.T, True, #1/1/2026#}, "Ac_Book_ID")
+        DC.ExecuteNonQuery("Insert Into Bu_W_Ac (Ac_Book_ID, Warehouse_ID) Values (" & Book2 & ", " & S.Wa.ID & ")")
+        Load(S)
+        For i As Integer = 1 To 2
+            Dim R As DataRow = Entry(S, #3/9/2026#, 830, -1, 10D, 108)
+            Dim AD As Long = DC.Insert("Account_Delivery", "Ac_Book_ID,Ac_Title_ID,AWarehouse,AW_ID,CF_ID,Company_ID,Bu_ID,IsReturn,Delivery_Date,MixedCF,MixedCompany,SID",
+                                       New Object() {S.Book.ID, 830, True, S.AW.f_AW_ID, S.CF_ID, S.C, S.B.ID, True, #3/9/2026#, False, False, CLng(R("SID"))}, "Delivery_ID")
+            DC.Insert("Account_Delivery_Sheet", "Ac_Book_ID,SID,Delivery_ID,Done,Ac_Title_ID,CF_ID", New Object() {S.Book.ID, CLng(R("SID")), AD, False, 830, S.CF_ID}, "ADS_ID")
+        Next
+        Using SO As SaleOffice.frmSO = Open_Main(S.AW)
+            CheckPage(SO, "tpCheckReturnToFactory")
+            Find(Of DateTimePicker)(SO, "dtpReStart").Value = #3/1/2026#
+            Find(Of DateTimePicker)(SO, "dtpReEnd").Value = #3/31/2026#
+            Find(Of ComboBox)(SO, "cboReFilter").Text = "PN" & S.T
+            Find(Of Button)(SO, "btnQueryReturnToFactory").PerformClick()
+            Assert.Equal(2, CType(CType(Member(SO, "dgvReturnToFactory"), DataGridView).DataSource, DataTable).Rows.Count)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' 用量趋势 产品每周用量查询: one line per product of its weekly customer take-outs.
     ''' </summary>

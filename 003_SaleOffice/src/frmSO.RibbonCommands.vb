@@ -313,7 +313,7 @@ Partial Public Class frmSO
             If SQRES = "" Then
                 SQRES = SQ
             Else
-                SQRES &= vbNewLine & " Union " & vbNewLine & SQ
+                SQRES &= vbNewLine & " Union All " & vbNewLine & SQ
             End If
         Next
         If SQRES <> "" Then
