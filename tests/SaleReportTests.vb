@@ -677,6 +677,26 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
+    ''' 本外库单业务报表: after 统计报表 for March, laying the facility's product report on fgMrP
+    ''' (SaleReport2018_AW.Show_Sale_Product_Report, as 导出产品报表 does) leaves both it and the facility report fgMR shown.
+    ''' </summary>
+    <Fact>
+    Public Sub product_report_leaves_the_monthly_report_shown()
+        Dim S As MainSite = NewMainSite()
+        Price(S)
+        Feb_And_March(S)
+        Using Main As SaleOffice.frmSO = Open_Main(S.AW)
+            Using R As SaleOffice.frmSR = March_Report(Main, "rbNewSaleReport")
+                Member(Of SaleOffice.SaleReport2018_AW)(R, "SR_AW").Show_Sale_Product_Report()
+                Assert.True(Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMR").Visible)
+                Assert.True(Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(R, "fgMrP").Visible)
+                R.Close()
+            End Using
+            Main.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' 本外库多个业务账本合并: the warehouse keeps a second book of the unit; the ribbon button opens frmSR over
     ''' both books, and 统计报表 for March adds the second book's 20 received to the first book's 100.
     ''' </summary>

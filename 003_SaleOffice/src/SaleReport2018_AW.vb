@@ -474,7 +474,7 @@ Partial Public Class SaleReport2018_AW
         ' also records C as the currency being shown.
         Dim dt As DataTable = Real_Time_Stat_Sale_Total_Filter_Currency(dtMR, C)
         fgCF.DataSource = dt
-        fgCF.Visible = True
+        fgCF.Visible = False
         SetupColumnHeaderTotal(fgCF)
         Merge_Data(fgCF)
         Format_Data(fgCF)
@@ -488,14 +488,14 @@ Partial Public Class SaleReport2018_AW
         ' Binds the same dtMR table to fgPro. That grid is formatted with the CF-specific
         ' steps, and its sum columns are hidden before the subtotals are added.
         fgPro.DataSource = dtMR
-        fgCF.Visible = True
+        fgPro.Visible = False
         SetupColumnHeader(fgPro)
         Merge_Data(fgPro)
         Format_Data(fgPro)
         Format_Data_CF(fgPro)
         Hide_Sum_Cols(fgPro)
         CFSubTotal(fgPro)
-        fgCF.Visible = False
+        fgPro.Visible = True
     End Sub
 #End Region
 End Class
