@@ -938,6 +938,35 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
+    ''' 按产品统计 over March and April after February's 30 received, March's 52 taken out and 2 as spares
+    ''' (备品出库) and a March invoice of 40 for 200: 累计出库金额 prices the year's takings as 本月出库金额 does,
+    ''' 52 × 5 + 2 × 4 = 268, and 累计结算金额汇总 is the year's invoiced 200; April, with no movement, keeps both.
+    ''' </summary>
+    <Fact>
+    Public Sub product_report_values_the_years_takings_and_invoices()
+        Dim S As MainSite = NewMainSite()
+        Price(S)
+        Dim L As Long = Feb_And_March(S)
+        Entry(S, #3/21/2026#, 811, -1, 2D, L)
+        Dim CI As Integer = CInt(DC.Insert("Cu_Invoice", "CI_Date,CF_ID,Company_ID,Bu_ID,CI_Type,CI_MoneyPlusTax,CI_No",
+                                           New Object() {#3/25/2026#, S.CF_ID, S.C, S.B.ID, 1, 200D, "F" & S.T}, "CI_ID"))
+        DC.Insert("Cii", "CI_ID,PS_ID,Qty,Price,MoneyPlusTax", New Object() {CI, S.PS_ID, 40D, 5D, 200D}, "CII_ID")
+        Using P As New frmSaleMR_Product(S.AW, S.Book, S.CF_ID, S.PS_ID)
+            P.Show()
+            Member(Of System.Windows.Forms.DateTimePicker)(P, "dtpFromMonth").Value = #3/1/2026#
+            Member(Of System.Windows.Forms.DateTimePicker)(P, "dtpToMonth").Value = #4/30/2026#
+            Press(P, "btnQuery")
+            Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(P, "fgMR")
+            For Each Mo As Integer In {3, 4}
+                Dim R As Integer = Report_Row(fg, "月", Mo)
+                Assert.Equal(268D, CDec(fg(R, "累计出库金额")))
+                Assert.Equal(200D, CDec(fg(R, "累计结算金额汇总")))
+            Next
+            P.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' 按产品统计 for a facility whose price record holds only the backup price (批量含税价 left empty): the
     ''' report opens and prices the months at 0.
     ''' </summary>

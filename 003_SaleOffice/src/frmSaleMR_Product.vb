@@ -181,9 +181,12 @@ Public Class frmSaleMR_Product
                 Dim iPackUp As Decimal = Get_Price_BackUp(DT_Px, Ye, Mo)
                 nR("本月出库金额") = DC.FormatDot4(DC.Isnull(nR("配套出库"), 0) * DC.Isnull(nR("单价含税"), 0) + DC.Isnull(nR("备品出库"), 0) * iPackUp)
             End If
+            ' The year's set and backup issues up to month Mo, priced as 本月出库金额 prices the month's.
+            nR("累计出库金额") = DC.FormatDot4(DC.Isnull(DTIO.Compute("Sum(SetOut)", sYTD), 0) * DC.Isnull(nR("单价含税"), 0) + DC.Isnull(vSUMQC, 0) * Get_Price_BackUp(DT_Px, Ye, Mo))
 
             ' As with 累计入库, this is the sum over the DT_Iv rows of year Ye up to month Mo.
             nR("累计结算数量") = DT_Iv.Compute("Sum(InvoicedQty)", sYTD)
+            nR("累计结算金额汇总") = DT_Iv.Compute("Sum(InvoicedValue)", sYTD)
 
             tDT.Rows.Add(nR)
         Next
