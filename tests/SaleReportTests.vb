@@ -729,6 +729,27 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
+    ''' 结算本月入库's detail in the company report (SaleReport2018_Company.GetDetail_GoodOut_BackOut) for a facility kept in
+    ''' two books of the unit: March's two equal 配套出库 of 5 on one day in the first book both count, 10 in all.
+    ''' </summary>
+    <Fact>
+    Public Sub company_report_detail_counts_two_equal_takings_of_a_day()
+        Dim S As MainSite = NewMainSite()
+        Dim L As Long = Entry(S, #3/2/2026#, 801, 1, 30D, 0)
+        Entry(S, #3/20/2026#, 802, -1, 5D, L)
+        Entry(S, #3/20/2026#, 802, -1, 5D, L)
+        Dim Ac2 As String = "Ac_SO2_" & S.T
+        DC.ExecuteNonQuery(Ac_Book.Ac_Pro_Create_Ac_Table().Replace("#TableName", Ac2))
+        Dim Book2 As Long = DC.Insert("Bu_Ac", "Bu_ID,Company_ID,Name,Ac_Type,Ac_Table,Inv_Table,Active,StartDate",
+                                      New Object() {S.B.ID, S.C, "外库帐2" & S.T, CInt(Ac_Book_Type.在外仓库帐), Ac2, "", True, #1/1/2026#}, "Ac_Book_ID")
+        DC.Insert("Bu_W_Ac", "Ac_Book_ID,Warehouse_ID", New Object() {Book2, S.AW.f_Warehouse_ID}, "")
+        Dim SR As New SaleOffice.SaleReport2018_Company With {.theBu = S.B}
+        SR.Real_Time_Stat_Sale(2026, 3)
+        Dim D As DataTable = SR.GetDetail_GoodOut_BackOut(S.CF_ID, S.PS_ID)
+        Assert.Equal(10D, D.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("数量"))))
+    End Sub
+
+    ''' <summary>
     ''' 按产品统计: on the version's row of 本外库单业务报表's report the button opens the product history; 统计报表 over
     ''' February to March lists one row a month: February receives 30, March carries 30, receives 100,
     ''' takes out 52 and leaves 78 (130 received and 52 taken out in all).

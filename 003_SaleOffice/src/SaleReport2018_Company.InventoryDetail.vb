@@ -72,7 +72,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 iSQL = SQL
             Else
-                iSQL &= " Union " & vbCrLf & SQL
+                iSQL &= " Union All " & vbCrLf & SQL
             End If
         Next
 
@@ -142,7 +142,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 iSQL = SQL
             Else
-                iSQL &= " Union " & vbCrLf & SQL
+                iSQL &= " Union All " & vbCrLf & SQL
             End If
         Next
 
@@ -177,7 +177,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 iSQL = SQL
             Else
-                iSQL &= " Union " & vbCrLf & SQL
+                iSQL &= " Union All " & vbCrLf & SQL
             End If
         Next
 
@@ -214,7 +214,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 iSQL = SQL
             Else
-                iSQL &= " Union " & vbCrLf & SQL
+                iSQL &= " Union All " & vbCrLf & SQL
             End If
         Next
 

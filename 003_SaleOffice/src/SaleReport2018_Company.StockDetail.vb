@@ -82,7 +82,7 @@ Partial Public Class SaleReport2018_Company
         Dim ReturnAll As String = ""
         For i As Integer = 0 To aBooks.Count - 1
             Dim aBook As Ac_Book = aBooks(i)
-            ' The book name is a column, so under Union only rows from the same book can merge.
+            ' The book name is a column, so each row shows the book it comes from.
             ReturnSQL = "Select '" & DC.Y(aBook.Name) & "' As 账本, Ac_Date As 日期,"
             ReturnSQL &= " dbo.Get_Title(Ac_Title_ID) As 科目, Ac_IO*Ac_Quantity As 数量, Convert(nvarchar(500),Ac_Remark) As 备注 "
             ReturnSQL &= "  From [" & aBook.Ac_Table & "] "
@@ -94,7 +94,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 ReturnAll = ReturnSQL
             Else
-                ReturnAll &= " Union " & vbNewLine & ReturnSQL
+                ReturnAll &= " Union All " & vbNewLine & ReturnSQL
             End If
         Next
         Return DC.GetTable(ReturnAll, True)
@@ -176,7 +176,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 ReturnAll = ReturnSQL
             Else
-                ReturnAll &= " Union " & vbNewLine & ReturnSQL
+                ReturnAll &= " Union All " & vbNewLine & ReturnSQL
             End If
         Next
         Return DC.GetTable(ReturnAll, True)
@@ -204,7 +204,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 strALL = strSql
             Else
-                strALL &= " Union " & vbNewLine & strSql
+                strALL &= " Union All " & vbNewLine & strSql
             End If
         Next
         Return DC.GetTable(strALL, True)
@@ -212,8 +212,8 @@ Partial Public Class SaleReport2018_Company
 
     ''' <summary>
     ''' Two paths. When Is_AW_CF is true, it reads the entity's own books by titles 802, 805 and 821
-    ''' and joins them with Union. Otherwise it reads the period's consignment-out books by titles
-    ''' 658 and 657, as GetDetail_LocalOut does, and joins them with Union All. The first path adds
+    ''' and joins them with Union All. Otherwise it reads the period's consignment-out books by titles
+    ''' 658 and 657, as GetDetail_LocalOut does, and joins them with Union All too. The first path adds
     ''' 帐本 and 生产基地 columns, so callers cannot count on one column layout.
     ''' </summary>
     Public Function GetDetail_GoodOut(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As t_Sale_Report.SettleScope = t_Sale_Report.SettleScope.结算都考虑) As DataTable
@@ -238,7 +238,7 @@ Partial Public Class SaleReport2018_Company
                 If i = 0 Then
                     SaleOutSql = strSql
                 Else
-                    SaleOutSql &= " Union " & vbNewLine & strSql
+                    SaleOutSql &= " Union All " & vbNewLine & strSql
                 End If
             Next
             Return DC.GetTable(SaleOutSql, True)
@@ -276,7 +276,7 @@ Partial Public Class SaleReport2018_Company
         If aBooks Is Nothing OrElse aBooks.Count = 0 Then Return Nothing
         For i As Integer = 0 To aBooks.Count - 1
             Dim aBook As Ac_Book = aBooks(i)
-            ' The 账本 label keeps rows from different books apart under Union.
+            ' The 账本 label shows the book each row comes from.
             strSql = "Select '" & DC.Y(aBook.Name) & "' As 账本," & Get_CF_CC(CF_ID) & "Sub_Entity_Name As 生产基地,Ac_Date As 日期,Ac_Title.Ac_Title As 科目,"
             strSql &= " Ac_Quantity As 数量, Convert(nvarchar(500),Ac_Remark) As 备注 "
             strSql &= "  From [" & aBook.Ac_Table & "] "
@@ -291,7 +291,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 SaleOutBackSql = strSql
             Else
-                SaleOutBackSql &= vbNewLine & " Union " & vbNewLine & strSql
+                SaleOutBackSql &= vbNewLine & " Union All " & vbNewLine & strSql
             End If
         Next
         Return DC.GetTable(SaleOutBackSql, True)
@@ -299,7 +299,7 @@ Partial Public Class SaleReport2018_Company
 
     ''' <summary>
     ''' Like GetDetail_GoodOut, but the Is_AW_CF path also reads title 811 and leaves out the 批次 and
-    ''' 备注 columns, so more rows can merge under Union.
+    ''' 备注 columns. Union All keeps equal entries of one day apart, so each one counts.
     ''' </summary>
     Public Function GetDetail_GoodOut_BackOut(ByVal CF_ID As Integer, ByVal PS_ID As Integer, Optional ByVal SC As t_Sale_Report.SettleScope = t_Sale_Report.SettleScope.结算都考虑) As DataTable
         Dim SaleOutBackSql As String = " "
@@ -322,7 +322,7 @@ Partial Public Class SaleReport2018_Company
                 If i = 0 Then
                     SaleOutBackSql = strSql
                 Else
-                    SaleOutBackSql &= " Union " & vbNewLine & strSql
+                    SaleOutBackSql &= " Union All " & vbNewLine & strSql
                 End If
             Next
             Return DC.GetTable(SaleOutBackSql, True)
@@ -361,8 +361,8 @@ Partial Public Class SaleReport2018_Company
         Dim RetailAll As String = ""
         For i As Integer = 0 To aBooks.Count - 1
             Dim aBook As Ac_Book = aBooks(i)
-            ' The book name and the customer name are both columns, so rows merge under Union only
-            ' within one book and one customer.
+            ' The book name and the retail customer's name are both columns, so each row shows
+            ' its book and the customer it was sold to.
             RetailSql = "Select '" & DC.Y(aBook.Name) & "' As 帐本," & Get_CF_CC(CF_ID) & "Ac_Date As 日期,Ac.Ac_Entity_Name As 零售客户,"
             RetailSql &= " Ac_Quantity As 数量, Convert(nvarchar(500),Ac_Remark) As 备注 "
             RetailSql &= "  From [" & aBook.Ac_Table & "] As Ac "
@@ -379,7 +379,7 @@ Partial Public Class SaleReport2018_Company
             If i = 0 Then
                 RetailAll = RetailSql
             Else
-                RetailAll &= " Union " & vbNewLine & RetailSql
+                RetailAll &= " Union All " & vbNewLine & RetailSql
             End If
         Next
         Return DC.GetTable(RetailAll, True)
