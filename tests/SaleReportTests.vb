@@ -750,6 +750,25 @@ Public Class SaleReportTests
     End Sub
 
     ''' <summary>
+    ''' 结算数量's detail in the company report (SaleReport2018_Company.GetDetail_InvoicedNormalQty): of March's two invoice
+    ''' lines of the version, the 10 billed on a sale value of title 2349 is another invoice (其它发票), so only the 40 is listed.
+    ''' </summary>
+    <Fact>
+    Public Sub company_report_invoiced_detail_leaves_out_other_invoices()
+        Dim S As MainSite = NewMainSite()
+        Dim CI As Integer = CInt(DC.Insert("Cu_Invoice", "CI_Date,CF_ID,Company_ID,Bu_ID,CI_Type,CI_MoneyPlusTax,CI_No",
+                                           New Object() {#3/25/2026#, S.CF_ID, S.C, S.B.ID, 1, 250D, "F" & S.T}, "CI_ID"))
+        DC.Insert("Cii", "CI_ID,PS_ID,Qty,Price,MoneyPlusTax", New Object() {CI, S.PS_ID, 40D, 5D, 200D}, "CII_ID")
+        Dim Other As Integer = CInt(DC.Insert("Cii", "CI_ID,PS_ID,Qty,Price,MoneyPlusTax", New Object() {CI, S.PS_ID, 10D, 5D, 50D}, "CII_ID"))
+        Dim SV As Integer = CInt(DC.Insert("Sale_Value", "S_Date,CF_ID,PS_ID,Ac_Title_ID,Ac_IO,S_Qty,Bu_ID",
+                                           New Object() {#3/20/2026#, S.CF_ID, S.PS_ID, 2349, 1, 10, S.B.ID}, "SV_ID"))
+        DC.Insert("SV_CII", "SV_ID,CII_ID,Qty", New Object() {SV, Other, 10D}, "SV_CII_ID")
+        Dim SR As New SaleOffice.SaleReport2018_Company With {.theBu = S.B, .Ye = 2026, .Mo = 3}
+        Dim D As DataTable = SR.GetDetail_InvoicedNormalQty(S.CF_ID, S.PS_ID)
+        Assert.Equal(New Decimal() {40D}, D.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("开票数量"))).ToArray)
+    End Sub
+
+    ''' <summary>
     ''' 按产品统计: on the version's row of 本外库单业务报表's report the button opens the product history; 统计报表 over
     ''' February to March lists one row a month: February receives 30, March carries 30, receives 100,
     ''' takes out 52 and leaves 78 (130 received and 52 taken out in all).

@@ -458,8 +458,8 @@ Partial Public Class SaleReport2018_Company
 
         ' A temp table is used so the invoice query below can join on it. It is dropped first so
         ' that a second run on the same connection does not fail at Select Into. Distinct keeps
-        ' one row per CII_ID, so the left join on it never repeats an invoice line and never
-        ' filters one out.
+        ' one row per CII_ID, so the left join on it never repeats an invoice line; the Is Null
+        ' test below keeps only the lines with no link in it.
         Dim iTemp_ As String = "select distinct CII_ID from sv_cii Inner join sale_value on sv_cii.sv_id=sale_value.sv_ID where Sale_value.Ac_Title_ID in (2305,2349,2351,2399) And CF_ID = " & CF_ID
         Dim SQL As String = ""
         SQL &= ""
@@ -480,6 +480,7 @@ Partial Public Class SaleReport2018_Company
         SQL &= " And Cu_Invoice.CF_ID=" & CF_ID & " And CII.PS_ID=" & PS_ID
         ' Invoices of type 4 are never counted, as in the other invoice queries here.
         SQL &= " And Not Cu_Invoice.CI_Type=4 "
+        SQL &= " And X.CII_ID Is null "
         If SC = ERP.t_Sale_Report.SettleScope.Only_Hbrz Then SQL &= " And Exists (" & ZenleVo_CP(CF_ID, PS_ID) & ")"
         If SC = ERP.t_Sale_Report.SettleScope.No_Hbrz Then SQL &= " And Not Exists (" & ZenleVo_CP(CF_ID, PS_ID) & ")"
         Return DataControl.DC.GetTable(SQL, True)
