@@ -781,6 +781,42 @@ Public Class SaleOfficeSettleTests
     End Sub
 
     ''' <summary>
+    ''' 新的发票, 输入开票数量 below a registered line of 10: 4 typed takes the excess off the line's sale, which
+    ''' keeps 4 at its price; the product's next sale is not added, and no sale goes below zero.
+    ''' </summary>
+    <Fact>
+    Public Sub a_smaller_typed_invoice_quantity_is_taken_off_the_lines_sale()
+        Dim S As Site = NewSite()
+        Dim First As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-3))
+        Dim Second As t_sale_value = NewSale(S, 10, 8D, Today.AddDays(-2))
+        t_sale_value.Check_Sale_Value(New List(Of Long) From {First.IDValue, Second.IDValue})
+        Dim Parts As DataTable = Nothing
+        Using F As SaleOffice.frmSO = Open(S)
+            Page(F, "tpInvoice")
+            Click(F, "btnNewInvoice",
+                  Sub(D)
+                      If Not TypeOf D Is SaleOffice.frmCustomer_Invoice Then
+                          D.Controls.OfType(Of TextBox).First.Text = "4"
+                          D.DialogResult = DialogResult.OK
+                          Return
+                      End If
+                      Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(D, "cfgSV")
+                      Pick(fg, Row_Of(fg, "SV_ID", First.IDValue))
+                      Member(Of ToolStripMenuItem)(D, "登记ToolStripMenuItem").PerformClick()
+                      Dim Lines As DataGridView = Member(Of DataGridView)(D, "dgvSII")
+                      Lines.CurrentCell = Lines.Rows(0).Cells("货物")
+                      Member(Of ToolStripMenuItem)(D, "tsmCII_Input_Qty_To_Select_PV").PerformClick()
+                      Parts = CType(Member(Of Hashtable)(D, "hts")(Lines.Rows(0).DataBoundItem.Row), DataTable)
+                      D.DialogResult = DialogResult.Cancel
+                  End Sub)
+        End Using
+        Dim Part As DataRow = Assert.Single(Parts.Rows.Cast(Of DataRow))
+        Assert.Equal(First.IDValue, CLng(Part("SV_ID")))
+        Assert.Equal(4D, CDec(Part("数量")))
+        Assert.Equal(32D, CDec(Part("金额")))
+    End Sub
+
+    ''' <summary>
     ''' 调整过量开票销售 at a price of four decimals (1234.5678): the new invoice dialog still finds the over-invoiced
     ''' sale beside an open one of the same price and warns of it.
     ''' </summary>

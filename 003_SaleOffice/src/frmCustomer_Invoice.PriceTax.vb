@@ -30,6 +30,25 @@ Partial Public Class frmCustomer_Invoice
         Dim dr As DataRow = dgvr.DataBoundItem.Row
         Dim PS_ID As Integer = DC.Isnull(dr("PS_ID"), 0)
 
+        ' A quantity below the line's own takes the excess off the line's shipments, the last added
+        ' first, none below zero, and adds no shipment.
+        Dim dtLine As DataTable = hts(dr)
+        Dim Excess As Decimal = DC.Isnull(dtLine.Compute("Sum(数量)", ""), 0) - Iq
+        If Excess > 0 Then
+            For r = dtLine.Rows.Count - 1 To 0 Step -1
+                Dim svr As DataRow = dtLine.Rows(r)
+                Dim Cut As Decimal = Min(Excess, Max(0D, CDec(svr("数量"))))
+                If Cut = 0 Then Continue For
+                svr("数量") = svr("数量") - Cut
+                svr("金额") = svr("数量") * svr("单价")
+                svr("税额") = svr("金额") * svr("税率")
+                If FM = OP_Mode.Update AndAlso svr("State") = "" Then svr("State") = "Update"
+                Excess -= Cut
+            Next
+            Update_CII_After_Change_Of_CII_SV(dr, dtLine)
+            Exit Sub
+        End If
+
         ' Shipments are taken in ascending 发生日期 order, so the earliest ones are added to the
         ' invoice line first.
         Dim drsv = CType(Me.cfgSV.DataSource, DataTable).Select("PS_ID" & "=" & PS_ID, "发生日期")  '按发生日期升序排列，以确定哪个在前哪个在后
