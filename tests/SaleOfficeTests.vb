@@ -91,6 +91,32 @@ Public Class SaleOfficeTests
     End Sub
 
     ''' <summary>
+    ''' The program's first sign-in, before any role is set, failing inside the sign-in (an account whose
+    ''' person holds no post): the error is said once and the sign-in form stays open for another try.
+    ''' </summary>
+    <Fact>
+    Public Sub A_first_sign_in_that_fails_keeps_the_sign_in_form()
+        Dim Name As String = "无岗" & Tag()
+        Dim HR_ID As Integer = NewHR(Name)
+        DC.Insert("Login", "HR_ID,Password,Initial_PW", New Object() {HR_ID, New Simple3Des().EncryptData("pw3"), False}, "Login_ID")
+        Dim Was As Role = ERP_RALDATEC.theRole
+        ERP_RALDATEC.theRole = Nothing
+        Try
+            Using F As New SaleOffice.frmSOLogin
+                F.Show()
+                Application.DoEvents()
+                Find(Of ComboBox)(F, "cboName").Text = Name
+                Find(Of TextBox)(F, "PasswordTextBox").Text = "pw3"
+                Assert.Single(Answering(DialogResult.OK, Sub() Find(Of Button)(F, "OK").PerformClick()))
+                Assert.True(F.Visible)
+                F.Close()
+            End Using
+        Finally
+            ERP_RALDATEC.theRole = Was
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' 配套出库 (802): the stock-movement dialog opened for a new sheet in a mode other than Insert
     ''' (frmSO's btnOnWayArrive_Click opens it with OP_Mode.Add) offers 自动批次 and the lot drop-down; unchecking
     ''' 自动批次 shows 批次 and lets 数量 follow the picked lots; 生成单号 takes the date.

@@ -112,6 +112,7 @@ Public Class frmSOLogin
             Start_Specific_Program(Dep_ID)
 
             PasswordTextBox.Text = ""
+            Dim mRole_HR_ID As Long = theRole.HR_ID
         Catch ex As Exception
             If TypeOf ex Is Module_Exception Then
             Else
@@ -122,8 +123,6 @@ Public Class frmSOLogin
             End If
             Me.Show()
         End Try
-
-        Dim mRole_HR_ID As Long = theRole.HR_ID
     End Sub
 
     Sub Tell_Evtetix(ByVal SoftName As String, ByVal ex As Exception)
