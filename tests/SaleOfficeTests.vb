@@ -155,6 +155,31 @@ Public Class SaleOfficeTests
     End Sub
 
     ''' <summary>
+    ''' A combined title of a return (退库_一般销售) opens the stock-movement dialog on the combination's first
+    ''' sheet, as the 出库 combinations do: its title and the combination's name are shown, and no error.
+    ''' </summary>
+    <Fact>
+    Public Sub A_return_combined_title_opens_its_sheet()
+        Dim T As String = Tag()
+        Dim C As Integer = AddCompany("驻外", T)
+        Dim Bu_ID As Integer = CInt(DC.Insert("Bu", "Bu_Name,Company_ID,Enabled", New Object() {"车间" & T, C, True}, "Bu_ID"))
+        Dim W As Integer = CInt(DC.Insert("Warehouse", "company_ID,Warehouse_Name,AW_ID", New Object() {C, "外库" & T, 0}, "Warehouse_ID"))
+        Dim Book_ID As Long = AddOutsideBook(C, Bu_ID, W, T)
+        LoadGroup(C)
+        Dim Wa As WareHouse = ERP_RALDATEC.RALDATEC.GetWarehouse(W)
+        Dim Bo As New Ac_Book(Book_ID)
+        Dim Tc As New t_Ac_Title_Combine With {.f_ATC_ID = t_Ac_Title_Combine.Title_Combine.退库_一般销售, .f_ATC_Name = "退库_一般销售",
+                                               .f_Title_ID_0 = 821, .f_Title_ID_1 = 802}
+
+        Dim F As SaleOffice.frmSOSheet = Nothing
+        Assert.Empty(Answering(DialogResult.OK, Sub() F = New SaleOffice.frmSOSheet(OP_Mode.Insert, Wa, Bo, Tc)))
+        Using F
+            Assert.Equal("退库_一般销售", Find(Of Label)(F, "lblTitle").Text)
+            Assert.EndsWith("客户退回(合格)", F.Text)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' 便捷出库 of a facility of the group with one of its sites picked and no program chosen: the
     ''' site's program products in stock are listed.
     ''' </summary>

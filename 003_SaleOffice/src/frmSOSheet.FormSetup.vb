@@ -72,6 +72,8 @@ Partial Public Class frmSOSheet
                     Ti = Sheet.Ac_Title
                 Case ERP.t_Ac_Title_Combine.Title_Combine.退库_一般销售 _
                     , ERP.t_Ac_Title_Combine.Title_Combine.退库_出库
+                    Sheet = Asc.Ac_Sheets(0)
+                    Ti = Sheet.Ac_Title
                 Case Else
 
             End Select
