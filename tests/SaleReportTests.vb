@@ -751,7 +751,8 @@ Public Class SaleReportTests
 
     ''' <summary>
     ''' 结算数量's detail in the company report (SaleReport2018_Company.GetDetail_InvoicedNormalQty): of March's two invoice
-    ''' lines of the version, the 10 billed on a sale value of title 2349 is another invoice (其它发票), so only the 40 is listed.
+    ''' lines of the version, the 10 billed on a sale value of title 2349 is another invoice (其它发票), so only the 40 is listed,
+    ''' in the detail and in the product's monthly history.
     ''' </summary>
     <Fact>
     Public Sub company_report_invoiced_detail_leaves_out_other_invoices()
@@ -766,6 +767,9 @@ Public Class SaleReportTests
         Dim SR As New SaleOffice.SaleReport2018_Company With {.theBu = S.B, .Ye = 2026, .Mo = 3}
         Dim D As DataTable = SR.GetDetail_InvoicedNormalQty(S.CF_ID, S.PS_ID)
         Assert.Equal(New Decimal() {40D}, D.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("开票数量"))).ToArray)
+        ' The product's monthly history (按产品统计) leaves it out of March's 结算数量 the same way.
+        Dim H As DataTable = SR.Real_Time_Stat_Sale_Single_Product(S.CF_ID, S.PS_ID, #3/1/2026#, #3/31/2026#)
+        Assert.Equal(40D, CDec(H.Rows(0)("结算数量")))
     End Sub
 
     ''' <summary>

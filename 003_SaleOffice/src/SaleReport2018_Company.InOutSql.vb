@@ -276,6 +276,7 @@ Partial Public Class SaleReport2018_Company
         SQLTemp = SQLTemp & " And Cu_Invoice.CI_Date> = " & Date_Y(SD_Accu) & " And Cu_Invoice.CI_Date< " & Date_Y(ED) & " "
         SQLTemp += " And Not Cu_Invoice.CI_Type=4 "
         SQLTemp = SQLTemp & " And Cu_Invoice.CF_ID=" & CF_ID & " And CII.PS_ID=" & PS_ID
+        SQLTemp += " And X.CII_ID is null "
         SQLTemp += " Group By DatePart(yyyy,Cu_Invoice.CI_Date), DatePart(month,Cu_Invoice.CI_Date) "
         Return SQLTemp
     End Function
