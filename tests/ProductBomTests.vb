@@ -185,21 +185,17 @@ Public Class ProductBomTests
         DC.ExecuteNonQuery("Delete From PS_Version Where Product_ID=" & None.ID)
         DC.Update("Product", "Current_PS", New Object() {0}, "Product_ID", None.ID)
         Dim NoTable As Product = NewProduct()
-        Dim Table As String = NoTable.CurrentVersion.PS_Table
         DC.Update("PS_Version", "PS_Table", New Object() {""}, "PS_ID", NoTable.CurrentVersion.ID)
-        Try
-            For Each P As Product In New Product() {None, NoTable}
-                Dim L As New Product(P.ID)
-                Dim Made As Boolean
-                Assert.Empty(Answering(DialogResult.OK, Sub() Made = L.UpdateVersion("B", Today, "改版", "B")))
-                Assert.True(Made)
-                Assert.Equal("B", New t_Product(P.ID).f_Product_Version)
-                Assert.Equal(1, DC.GetTable("Select PS_ID From PS_Version Where PS_Version='B' And Product_ID=" & P.ID).Rows.Count)
-            Next
-        Finally
-            ' Company.Update_PS_Function reads every version's table, so none is left without one.
-            DC.Update("PS_Version", "PS_Table", New Object() {Table}, " Where Product_ID=" & NoTable.ID)
-        End Try
+        For Each P As Product In New Product() {None, NoTable}
+            Dim L As New Product(P.ID)
+            Dim Made As Boolean
+            Assert.Empty(Answering(DialogResult.OK, Sub() Made = L.UpdateVersion("B", Today, "改版", "B")))
+            Assert.True(Made)
+            Assert.Equal("B", New t_Product(P.ID).f_Product_Version)
+            Assert.Equal(1, DC.GetTable("Select PS_ID From PS_Version Where PS_Version='B' And Product_ID=" & P.ID).Rows.Count)
+        Next
+        ' Versions without a table leave dbo.PS (Company.Update_PS_Function) to the others: a product is still made.
+        Assert.Empty(Answering(DialogResult.OK, Sub() NewProduct_ByCompany()))
     End Sub
 
     <Fact>

@@ -1132,7 +1132,8 @@ Public Class Company
         SQL += "(ID int,ParentRowID int, PIV_ID int,CIV_ID int, Quantity real, OrderID smallint,Remark ntext)" & vbCrLf
         SQL += "As" & vbCrLf
         SQL += "BEGIN " & vbCrLf
-        Dim dt As DataTable = DC.GetTable(T, "Select * From PS_Version")
+        ' A version without a parts-list table (NewPS_Version leaves its name empty) has no branch.
+        Dim dt As DataTable = DC.GetTable(T, "Select * From PS_Version Where PS_Table<>''")
         For i As Integer = 0 To dt.Rows.Count - 1
             SQL += "If @Table='" & dt.Rows(i)("PS_Table") & "' Insert Into @PS Select [ID],ParentRowID,PIV_ID,CIV_ID,Quantity,OrderID,Remark From [" & dt.Rows(i)("PS_Table") & "]" & vbCrLf
         Next
