@@ -487,29 +487,10 @@ Public Class ErpCoreTests
         DC.ExecuteNonQuery("Update [" & Ac & "] Set LotID=" & L2 & " Where Ac_ID=" & R2)
         Assert.Equal(1.2345D, Price(L2))
         Assert.Equal(5D, CDec(DC.GetRow("Select Inv_Qty From [" & Inv & "] Where LotID=" & L2)("Inv_Qty")))
-    End Sub
 
-    <Fact>
-    Public Sub Parts_ledger_update_trigger_applies_every_row_of_one_update_statement()
-        Dim T As String = Tag()
-        Dim Ac As String = "Ac_PartTrM_" & T, Inv As String = "Inv_PartTrM_" & T
-        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Table().Replace("#TableName", Ac))
-        DC.ExecuteNonQuery(Ac_Book.Ac_Part_Wujin_Create_Inv_Table().Replace("#InvName", Inv))
-        For Each Tr As String In New String() {Ac_Book.Ac_Part_Wujin_Create_Trigger_Insert, Ac_Book.Ac_Part_Wujin_Create_Trigger_Update, Ac_Book.Ac_Part_Wujin_Create_Trigger_Delete}
-            DC.ExecuteNonQuery(Tr.Replace("#TableName", Ac).Replace("#InvName", Inv))
-        Next
-        Dim It As Integer = New Random().Next(100000, 900000)
-        Dim L1 As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"M1" & T, 101, It}, "LotID")
-        Dim L2 As Long = DC.Insert("Lot", "LotNo,LotStatus_ID,IV_ID", New Object() {"M2" & T, 101, It}, "LotID")
-        For Each Lot As Long In New Long() {L1, L2}
-            DC.Insert(Ac, "Ac_Date,Ac_IO,Ac_Title_ID,Item_ID,IV_ID,LotID,Ac_Quantity,Ac_Price,Status_ID",
-                      New Object() {#3/2/2026#, 1, 801, It, It, Lot, 10D, 1D, 101}, "Ac_ID")
-        Next
-        Dim Qty = Function(Lot As Long) CDec(DC.GetRow("Select Inv_Qty From [" & Inv & "] Where LotID=" & Lot)("Inv_Qty"))
-
-        ' One statement lowers both receipts to 4: both lots follow.
-        DC.ExecuteNonQuery("Update [" & Ac & "] Set Ac_Quantity=4 Where IV_ID=" & It)
-        Assert.Equal(New Decimal() {4D, 4D}, New Decimal() {Qty(L1), Qty(L2)})
+        ' One statement lowers both receipts (10 in lot 1, 5 in lot 2) to 4: both lots follow.
+        DC.ExecuteNonQuery("Update [" & Ac & "] Set Ac_Quantity=4 Where Ac_IO=1")
+        Assert.Equal(New Decimal() {4D, 4D}, New Long() {L1, L2}.Select(Function(L) CDec(DC.GetRow("Select Inv_Qty From [" & Inv & "] Where LotID=" & L)("Inv_Qty"))).ToArray)
     End Sub
 
     <Fact>
